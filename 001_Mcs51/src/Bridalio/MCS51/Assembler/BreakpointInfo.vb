@@ -1,0 +1,11 @@
+Namespace Bridalio.MCS51.Assembler
+    ''' <summary>
+    ''' Flags enum: values are bit masks that can be combined with Or; None is 0.
+    ''' </summary>
+    <Flags()>
+    Public Enum BreakpointInfo
+        None = 0
+        HardCoded = 1
+        Temporary = 2
+    End Enum
+End Namespace

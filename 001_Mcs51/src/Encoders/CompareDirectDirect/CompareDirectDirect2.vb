@@ -1,0 +1,47 @@
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+Imports Mcs51.Emitters
+
+Namespace Encoders.CompareDirectDirect
+
+Friend Class CompareDirectDirect2
+Implements IResolver
+
+  Private m_CodeSegment As CodeSegment
+
+  Sub New(ByVal csAssembler As CodeSegment)
+    m_CodeSegment = csAssembler
+  End Sub
+
+  Public Function Resolve(ByVal anInstruction As CompareCondition) As BranchFixup Implements IResolver.Resolve
+    If (anInstruction Is Nothing) Then Throw New ArgumentNullException("anInstruction")
+
+    Dim Op1Val As Byte
+    Dim Op2Val As Byte
+    ' Both direct addresses keep only their low byte; &H1A5 becomes &HA5 without an error.
+    Op1Val = CByte(anInstruction.GetLeft.Value And &HFF)
+    Op2Val = CByte(anInstruction.GetRight.Value And &HFF)
+
+    Dim bCode() As Byte
+    Dim addr As BranchFixup
+    If (anInstruction.IsNegated) Then
+      bCode = New Byte() {&HC0, &HE0, &HE5, Op1Val, &HB5, Op2Val, &H5, &HD0, &HE0, &H2, &H0, &H0, &HD0, &HE0}
+      ' Offset 10 is the first of two zeros that take the long target; two more bytes follow this
+      ' slot, so it does not end the array.
+      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic2, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
+    Else
+      bCode = New Byte() {&HC0, &HE0, &HE5, Op1Val, &HB5, Op2Val, &H4, &HD0, &HE0, &H80, &H0, &HD0, &HE0}
+      ' Offset 10 is the single zero that takes the short target, and it is again followed by two
+      ' bytes.
+      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic0, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
+    End If
+
+    m_CodeSegment.LoadContent(bCode)
+
+    Resolve = addr
+  End Function
+
+End Class
+
+End Namespace

@@ -1,0 +1,55 @@
+Imports Bridalio.Shared
+Imports Bridalio.Parser
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+
+Namespace Mcs51.Emitters.CompareAccumulator
+	Friend Class CompareAccumulatorBranch
+		Implements IResolver
+
+		Private ReadOnly mCodeSegment As CodeSegment
+
+		''' <exclude />
+		Public Sub New(ByVal anSegment As CodeSegment)
+			mCodeSegment = anSegment
+		End Sub
+
+		''' <exclude />
+		Public Function Resolve(ByVal aNode As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If aNode Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
+
+			'PUSH ACC
+
+			'POP	 ACC
+
+			Dim Opcode1 As Byte = CByte(aNode.GetLeft().Value And &HFF)
+			' Only the low byte is kept, so a value of &H1FF is emitted as &HFF.
+			Dim Opcode2 As Byte = CByte(aNode.GetRight().Value And &HFF)
+
+			Dim Result As Byte()
+			Dim Range As BranchFixup
+
+			If aNode.IsNegated() Then
+
+				' Loads A from direct Opcode1. CJNE A,#Opcode2 with displacement 0 goes on to the
+				' next byte either way and only sets carry when A is below Opcode2.
+				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
+				' Offset 12 is the LJMP address. JNC 3 lets the far jump run only when carry is
+				' set.
+				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 12, aNode.GetPosition())
+
+			Else
+
+				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
+				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 10, aNode.GetPosition())
+
+			End If
+
+			mCodeSegment.LoadContent(Result)
+
+			Return Range
+		End Function
+
+	End Class
+End Namespace

@@ -1,0 +1,49 @@
+Imports Bridalio.Shared
+Imports Bridalio.Parser
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+
+Namespace Mcs51.Emitters.CompareDirect
+	Friend Class CompareDirectBranch
+		Implements IResolver
+
+		Private ReadOnly mCodeSegment As CodeSegment
+
+		''' <exclude />
+		Public Sub New(ByVal aCodeSegment As CodeSegment)
+			mCodeSegment = aCodeSegment
+		End Sub
+
+		''' <exclude />
+		Public Function Resolve(ByVal aInstruction As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
+
+			Dim Opcode1 As Byte = CByte(aInstruction.GetLeft().Value And &HFF)
+			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
+
+			Dim Result As Byte()
+			Dim Range As BranchFixup
+			If aInstruction.IsNegated() Then
+
+				' CJNE A,direct sets carry when the byte at Opcode1 is below the byte at Opcode2.
+				' POP ACC restores A and keeps that carry.
+				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB5, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
+				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 12, aInstruction.GetPosition())
+
+			Else
+
+				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB5, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
+				' Offset 10 is the JC displacement byte. Any change to Result must move this
+				' offset with it.
+				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
+
+			End If
+
+			' The offsets count from the cursor as it stood before these bytes were loaded.
+			mCodeSegment.LoadContent(Result)
+
+			Return Range
+		End Function
+	End Class
+End Namespace

@@ -1,0 +1,48 @@
+Imports Bridalio.Shared
+Imports Bridalio.Parser
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+
+Namespace Mcs51.Emitters.CompareDirectValue
+	Friend Class CompareDirectValueBranch
+		Implements IResolver
+
+		Private ReadOnly mCodeSegment As CodeSegment
+
+		''' <exclude />
+		Public Sub New(ByVal aCodeSegment As CodeSegment)
+			mCodeSegment = aCodeSegment
+		End Sub
+
+		''' <exclude />
+		Public Function Resolve(ByVal aInstruction As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
+
+			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
+
+			Dim Result As Byte()
+			Dim Range As BranchFixup
+			If aInstruction.IsNegated() Then
+
+				' When unequal, CJNE A,direct jumps 3 to JC. On equality it falls into the LJMP,
+				' and JC -5 returns to it, so the branch is taken when A <= the byte at Opcode2.
+				Result = New Byte() {&HB5, Opcode2, 3, 2, &H0, &H0, &H40, &HFB}
+				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+
+			Else
+
+				' JC -4 reuses the SJMP, whose displacement at offset 4 is patched later. These
+				' displacements must stay in step with the layout.
+				Result = New Byte() {&HB5, Opcode2, 2, &H80, &H0, &H40, &HFC}
+				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+
+			End If
+
+			mCodeSegment.LoadContent(Result)
+
+			Return Range
+		End Function
+
+	End Class
+End Namespace

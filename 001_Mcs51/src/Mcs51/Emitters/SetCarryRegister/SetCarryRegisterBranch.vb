@@ -1,0 +1,48 @@
+Imports Bridalio.Shared
+Imports Bridalio.Parser
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+
+Namespace Mcs51.Emitters.SetCarryRegister
+	Friend Class SetCarryRegisterBranch
+		Implements IResolver
+
+		Private ReadOnly mCodeSegment As CodeSegment
+
+		''' <exclude />
+		Public Sub New(ByVal aCodeSegment As CodeSegment)
+			mCodeSegment = aCodeSegment
+		End Sub
+
+		''' <exclude />
+		Public Function Resolve(ByVal aInstruction As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
+
+			' Typ 4 gives 152 (&H98, SUBB A,R0).
+			Dim Opcode2 As Byte = CByte(152 + (CInt(aInstruction.GetRight().Typ) - 4))
+
+			Dim Result As Byte()
+			Dim Range As BranchFixup
+			If aInstruction.IsNegated() Then
+
+				' SETB C makes SUBB compute A - reg - 1, so carry means A <= reg. For example, A 5
+				' with reg 5 gives -1 and borrows, while A 6 gives 0.
+				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
+				' Offset 9 is the LJMP address bytes.
+				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+
+			Else
+
+				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H40, &H0}
+				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 7, aInstruction.GetPosition())
+
+			End If
+
+			mCodeSegment.LoadContent(Result)
+
+			Return Range
+		End Function
+
+	End Class
+End Namespace

@@ -1,0 +1,58 @@
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+Imports Mcs51.Emitters
+
+Namespace Mcs51.Encoders.AccumulatorBranchWide
+    Friend Class AccumulatorBranchWideEncoder
+        Implements IResolver
+
+        Private ReadOnly m_segment As CodeSegment
+
+        Public Sub New(e As CodeSegment)
+            MyBase.New()
+            m_segment = e
+        End Sub
+
+        Public Function Resolve(e As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If e Is Nothing Then Throw New ArgumentNullException("eOpCodeArg1")
+
+            ' Typ 4 gives 232 (0xE8). CByte throws OverflowException if the sum falls outside 0 to
+            ' 255.
+            Dim typIndex As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - 4))
+            ' Only the low byte is kept, and it is the direct address for SUBB (0x95), so 0x1234
+            ' becomes 0x34.
+            Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
+
+            Dim code As Byte()
+            Dim expression As BranchFixup
+
+            If e.IsNegated() Then
+                ' SETB C makes carry end set exactly when left <= that byte, unsigned. PUSH and
+                ' POP ACC keep A and leave carry for the branch.
+                code = New Byte() {&HC0, &HE0, &HD3,
+                                   CByte(typIndex), &H95, CByte(valueIndex),
+                                   &HD0, &HE0,
+                                   &H50,
+                                   &H3,
+                                   &H2, &H0, &H0}
+
+                ' Offset 11 is the LJMP address. JNC +3 skips the LJMP when carry is clear.
+                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 11,
+                                             e.GetPosition())
+            Else
+                code = New Byte() {&HC0, &HE0, &HD3,
+                                   CByte(typIndex), &H95, CByte(valueIndex),
+                                   &HD0, &HE0,
+                                   &H40,
+                                   &H0}
+
+                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 9,
+                                             e.GetPosition())
+            End If
+
+            m_segment.LoadContent(code)
+            Return expression
+        End Function
+    End Class
+End Namespace

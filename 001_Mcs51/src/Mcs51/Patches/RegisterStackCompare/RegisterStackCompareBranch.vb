@@ -1,0 +1,49 @@
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+Imports Mcs51.Emitters
+
+Namespace Mcs51.Patches.RegisterStackCompare
+    Friend Class RegisterStackCompareBranch
+        Implements IResolver
+
+        Private parent As CodeSegment
+
+        Public Sub New(ByVal e As CodeSegment)
+            parent = e
+        End Sub
+
+        Public Function Resolve(ByVal e As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If e Is Nothing Then
+                Throw New ArgumentNullException("Parameter Command is NULL.")
+            End If
+
+            Dim code() As Byte
+            Dim relocation As BranchFixup
+
+            ' Typ 4 gives 0xE8, which is MOV A,R0.
+            Dim offset1 As Byte = CByte(&HE8 + (CInt(e.GetLeft().Typ) - 4))
+            ' Typ 20 gives 0x96, which is SUBB A,@R0.
+            Dim offset2 As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - 20))
+
+            If e.IsNegated() Then ' Extended'
+                code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, _
+                                   &HE0, &H40, &H3, &H2, 0, 0 _
+                                    }
+                ' Index 10 is the LJMP address.
+                relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 10, e.GetPosition())
+            Else
+                code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, _
+                                   &HE0, &H50, 0 _
+                                    }
+                ' Index 8 is the JNC displacement.
+                relocation = New BranchFixup(BranchKind.BranchKind.Relative, parent.CursorPosition() + 8, e.GetPosition())
+            End If
+
+            parent.LoadContent(code)
+
+            Return relocation
+        End Function
+
+    End Class
+End Namespace

@@ -1,0 +1,51 @@
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+Imports Mcs51.Emitters
+
+Namespace Mcs51.Patches.StackWordCompare
+    ''' <summary>
+    ''' Branches on the carry from A minus Rn. PUSH/POP ACC keep A unchanged, and POP leaves the
+    ''' carry as SUBB set it.
+    ''' </summary>
+    Friend Class StackWordCompareBranch
+        Implements IResolver
+
+        Private parent As CodeSegment
+
+        Public Sub New(ByVal e As CodeSegment)
+            parent = e
+        End Sub
+
+        Public Function Resolve(ByVal e As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If e Is Nothing Then
+                Throw New ArgumentNullException("Parameter Command is NULL.")
+            End If
+
+            Dim code() As Byte
+            Dim relocation As BranchFixup
+
+            ' Typ 4 gives 0x98, which is SUBB A,R0. Each step up selects the next register.
+            Dim offset As Byte = CByte(&H98 + (CInt(e.GetRight().Typ) - 4))
+
+            If e.IsNegated() Then ' Extended'
+                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                                   &HD0, &HE0, &H40, &H3, &H2, 0, 0 _
+                                    }
+                ' Index 9 is the LJMP address. JC +3 skips the LJMP on borrow.
+                relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 9, e.GetPosition())
+            Else
+                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                                   &HD0, &HE0, &H50, 0 _
+                                    }
+                ' Index 7 is the JNC displacement.
+                relocation = New BranchFixup(BranchKind.BranchKind.Relative, parent.CursorPosition() + 7, e.GetPosition())
+            End If
+
+            parent.LoadContent(code)
+
+            Return relocation
+        End Function
+
+    End Class
+End Namespace

@@ -1,0 +1,43 @@
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+Imports Mcs51.Emitters
+
+Namespace UBaskCRybaF6AMkuBBV
+    Friend Class ImmediateCompareBranchEmitter
+        Implements IResolver
+
+        Private _segment As CodeSegment
+
+        Sub New(ByVal segment As CodeSegment)
+            _segment = segment
+        End Sub
+
+        Function Resolve(ByVal condition As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If condition Is Nothing Then
+                Throw New ArgumentNullException(NameOf(condition))
+            End If
+
+            Dim bytes() As Byte
+
+            ' Right Typ is rebased by 20: a Typ of 21 gives &H97. Sums above 255 make CByte throw.
+            Dim first As Byte = CByte(&H96US + condition.GetRight().Typ - 20)
+
+            Dim ret As BranchFixup
+
+            If condition.IsNegated() Then
+                bytes = New Byte() {&HC0, &HE0, &HC3, first, &HD0, &HE0, &H50, &H3, &H2, &H0, &H0}
+                ' Offset 9 is the two trailing zero bytes of this 11-byte array.
+                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 9, condition.GetPosition())
+            Else
+                bytes = New Byte() {&HC0, &HE0, &HC3, first, &HD0, &HE0, &H40, &H0}
+                ' The 8-byte form ends in one placeholder at offset 7, so the offsets differ by
+                ' branch.
+                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 7, condition.GetPosition())
+            End If
+
+            _segment.LoadContent(bytes)
+            Return ret
+        End Function
+    End Class
+End Namespace

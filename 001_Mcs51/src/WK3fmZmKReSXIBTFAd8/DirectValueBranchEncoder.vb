@@ -1,0 +1,54 @@
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+Imports Mcs51.Emitters
+
+Namespace WK3fmZmKReSXIBTFAd8
+    Friend Class DirectValueBranchEncoder
+        Implements IResolver
+
+        Private ReadOnly m_segment As CodeSegment
+
+        Public Sub New(e As CodeSegment)
+            MyBase.New()
+            m_segment = e
+        End Sub
+
+        Public Function Resolve(e As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If e Is Nothing Then Throw New ArgumentNullException("eOpCodeArg1")
+
+            ' MOV A (0xE5) loads from the left byte as a direct address. The right byte is the
+            ' SUBB immediate (0x94). Only the low 8 bits of each are kept.
+            Dim value1Index As Byte = CByte(e.GetLeft().Value And &HFF)
+            Dim value2Index As Byte = CByte(e.GetRight().Value And &HFF)
+
+            Dim code As Byte()
+            Dim expression As BranchFixup
+
+            If e.IsNegated() Then
+                ' With SETB C first, carry ends set exactly when the byte at that address <= the
+                ' immediate. POP ACC keeps carry.
+                code = New Byte() {&HC0, &HE0, &HD3, &HE5, CByte(value1Index), &H94, CByte(value2Index),
+                                   &HD0, &HE0,
+                                   &H50,
+                                   &H3,
+                                   &H2, &H0, &H0}
+
+                ' Offset 12 is the LJMP address. In the other branch, offset 10 is the JC
+                ' displacement.
+                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 12,
+                                             e.GetPosition())
+            Else
+                code = New Byte() {&HC0, &HE0, &HD3, &HE5, CByte(value1Index), &H94, CByte(value2Index),
+                                   &HD0, &HE0,
+                                   &H40, &H0}
+
+                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 10,
+                                             e.GetPosition())
+            End If
+
+            m_segment.LoadContent(code)
+            Return expression
+        End Function
+    End Class
+End Namespace

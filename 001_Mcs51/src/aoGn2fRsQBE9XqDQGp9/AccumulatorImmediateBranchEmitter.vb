@@ -1,0 +1,45 @@
+Imports Bridalio.MCS51.Assembler
+Imports Conditions
+Imports DAlt9SbgcrlA5p4PLm1
+Imports Mcs51.Emitters
+
+Namespace aoGn2fRsQBE9XqDQGp9
+    Friend Class AccumulatorImmediateBranchEmitter
+        Implements IResolver
+
+        Private _segment As CodeSegment
+
+        Sub New(ByVal segment As CodeSegment)
+            _segment = segment
+        End Sub
+
+        ''' <summary>
+        ''' Only Right is read, so Left does not affect the emitted bytes.
+        ''' </summary>
+        Function Resolve(ByVal condition As CompareCondition) As BranchFixup Implements IResolver.Resolve
+            If condition Is Nothing Then
+                Throw New ArgumentNullException(NameOf(condition))
+            End If
+
+            Dim bytes() As Byte
+
+            ' Masking keeps CByte in range: &H1FF becomes &HFF.
+            Dim low As Byte = CByte(condition.GetRight().Value And &HFFUS)
+
+            Dim ret As BranchFixup
+
+            If condition.IsNegated() Then
+                bytes = New Byte() {&HB4, low, &H2, &H80, &H5, &H50, &H3, &H2, &H0, &H0}
+                ' Offset 8 is the two trailing zero bytes of this 10-byte array.
+                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 8, condition.GetPosition())
+            Else
+                bytes = New Byte() {&HB4, low, &H2, &H80, &H2, &H40, &H0}
+                ' The 7-byte form has one placeholder at offset 6.
+                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 6, condition.GetPosition())
+            End If
+
+            _segment.LoadContent(bytes)
+            Return ret
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,28 @@
+Imports Bridalio.Progstudio
+Imports App.Mcs51.Arithmetic
+
+Namespace App.Mcs51.AddWithCarryImmediate
+
+Friend Class AddWithCarryImmediateInstruction
+
+Inherits ArithmeticInstruction
+
+    Public Sub New(ByVal binstcode As MCS51Simulator, ByVal bmask As Integer, ByVal bcycles As Integer, ByVal bbytes As Integer)
+        MyBase.New(binstcode, bmask, bcycles, bbytes)
+    End Sub
+
+    Public Overrides Sub Perform()
+        Dim carry As Integer
+        Dim accumulator As Integer
+        Dim operand As Integer
+        ' CY is read before AddWithFlags overwrites it. The carry-in is added to the operand, so
+        ' the flags come from operand plus carry.
+        carry = CType(IIf(_simulator.Memory.BitSegment(&HD7S), 1, 0), Integer)
+        accumulator = _simulator.Memory.SFRSegment(&HE0S)
+        operand = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
+        _simulator.Memory.SFRSegment(&HE0S) = CByte(AddWithFlags(accumulator, operand + carry))
+        _simulator.Memory.ProgramSegment.Programcounter += 2
+    End Sub
+End Class
+
+End Namespace

@@ -1,0 +1,27 @@
+#Region "Using"
+Imports Bridalio.MCS51
+Imports Bridalio.Localizer
+Imports Bridalio.Compiler
+Imports ActiproSoftware.SyntaxEditor
+Imports Bridalio.Progstudio.Resources
+Imports ActiproSoftware.Shared
+Imports Bridalio.Updater
+Imports Bridalio.Compiler.RuntimeChecks
+Imports Bridalio.Monitor
+Imports CySystemInfoLib
+Imports ActiproSoftware.ProductLicensing
+Imports Bridalio.Windows.Forms
+#End Region
+
+Namespace Bridalio.Progstudio
+
+Partial Public Class BxProgStudio
+    Implements ILanguageObserver
+    ''' <summary>
+    ''' Renaming this event or changing its EventArgs type breaks the
+    ''' ILanguageObserver.LanguageChanged implementation.
+    ''' </summary>
+    Public Event LanguageChanged As EventHandler(Of EventArgs) Implements ILanguageObserver.LanguageChanged
+
+End Class
+End Namespace

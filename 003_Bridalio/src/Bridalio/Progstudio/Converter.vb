@@ -1,0 +1,2 @@
+Namespace Bridalio.Progstudio
+End Namespace

@@ -1,0 +1,3 @@
+Namespace Bridalio.Progstudio
+
+End Namespace

@@ -1,0 +1,5 @@
+Imports Microsoft.Win32
+Imports Bridalio.Software
+
+Namespace Bridalio.Progstudio
+End Namespace

@@ -1,0 +1,28 @@
+Imports Bridalio.Progstudio
+Imports Instructions
+
+Namespace nZwQxVZ2aqJQF75qAs
+
+Friend MustInherit Class RelativeJumpInstruction
+
+Inherits Mcs51Instruction
+Public Sub New(ByVal binstcode As MCS51Simulator, ByVal bmask As Integer, ByVal bcycles As Integer, ByVal bbytes As Integer)
+MyBase.New(binstcode, CByte(bmask), bcycles, bbytes)
+End Sub
+ 
+''' <summary>
+''' Reads the relative jump byte as two's complement: &amp;H7F stays 127, &amp;H80 becomes -128,
+''' &amp;HFE becomes -2.
+''' </summary>
+Protected Shared Function ToSignedOffset(ByVal value As Byte) As Integer
+    Dim result As Integer
+
+    result = CType(IIf((value > &H7F), value - &H100, value), Integer)
+
+    Return result
+
+End Function
+
+End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+''' <summary>
+''' Uses base Reduce, so even a null reduction passes unchecked.
+''' </summary>
+Public Class StructOrUnionSpecifier1
+    Inherits BxReduction
+
+End Class

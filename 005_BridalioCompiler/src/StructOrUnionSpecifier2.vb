@@ -1,0 +1,7 @@
+''' <summary>
+''' Uses base Reduce: no rule check; the reduction is ignored.
+''' </summary>
+Public Class StructOrUnionSpecifier2
+    Inherits BxReduction
+
+End Class

@@ -1,0 +1,8 @@
+Namespace Bridalio.Shared
+Public Enum BxCreationMode
+    Create
+    CreateNew
+    CreateOrOpen
+
+End Enum
+End Namespace

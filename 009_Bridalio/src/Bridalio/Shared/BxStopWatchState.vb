@@ -1,0 +1,7 @@
+Namespace Bridalio.Shared
+Public Enum BxStopWatchState
+    Stopped
+    Running
+    Pause
+End Enum
+End Namespace

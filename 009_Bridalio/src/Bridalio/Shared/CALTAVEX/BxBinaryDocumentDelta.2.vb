@@ -1,0 +1,3 @@
+Namespace Bridalio.Shared.CALTAVEX
+Friend Delegate Sub BxBinaryDocumentDeltaDelegate(ByVal aDelta As BxBinaryDocumentDelta)
+End Namespace

@@ -1,0 +1,15 @@
+Namespace Bridalio.Shared.Rendering
+Public Interface IRenderer
+
+
+    Sub DrawToolBarBackground(ByVal gfx As Drawing.Graphics, ByVal bounds As Drawing.Rectangle, ByVal vertical As Boolean, ByVal container As Boolean)
+
+    Sub DrawToolBarSeparator(ByVal gfx As Drawing.Graphics, ByVal bounds As Drawing.Rectangle, ByVal vertical As Boolean)
+
+End Interface
+
+Public Interface ISupportsRenderer
+    Property Renderer As IRenderer
+End Interface
+
+End Namespace

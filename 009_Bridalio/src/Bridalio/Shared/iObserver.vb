@@ -1,0 +1,5 @@
+Namespace Bridalio.Shared
+Public Interface iObserver
+    Sub Notify(ByVal sender As Object)
+End Interface
+End Namespace

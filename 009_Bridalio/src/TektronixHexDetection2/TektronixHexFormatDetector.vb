@@ -1,0 +1,55 @@
+Imports Bridalio.Shared
+Imports Bridalio.Shared.CALTAVEX
+
+Namespace TektronixHexDetection2
+	Friend Class TektronixHexFormatDetector
+		Implements Bridalio.Shared.CALTAVEX.IHexFileFormatDetectionAlgorithm
+
+		''' <summary>
+		''' Same scheme as the Intel check, but lines must start with '/'. No whitespace is
+		''' accepted. An empty range returns Tektronix, so it passes both checks.
+		''' </summary>
+		Public Function CheckBuffer(ByVal sender As System.IO.FileInfo, ByVal buffer() As Byte, ByVal offset As Integer, ByVal length As Integer) As HexFileFormat Implements CALTAVEX.IHexFileFormatDetectionAlgorithm.CheckBuffer
+			If buffer Is Nothing Then Throw New ArgumentNullException("buffer")
+			If offset < 0 OrElse offset > buffer.Length - 1 Then Throw New ArgumentOutOfRangeException("offset")
+			If length < 0 OrElse length > offset + buffer.Length Then Throw New ArgumentOutOfRangeException("length")
+
+			Dim c As Byte
+			Dim i As Integer
+			Dim isFirst As Boolean = True
+			Dim result As HexFileFormat
+
+			i = offset
+			result = HexFileFormat.Tektronix
+			While i < length AndAlso result = HexFileFormat.Tektronix
+				c = buffer(i)
+				If (c >= &H30 AndAlso c <= &H39) OrElse (c >= &H41 AndAlso c <= &H46) OrElse (c >= &H61 AndAlso c <= &H66) Then
+					If isFirst Then
+						'is this character not allowed, because it's the first char of the byte
+						result = HexFileFormat.Unknown
+					End If
+					'allow reset of high-digit, because we have seen a low digit ?
+					isFirst = False
+				ElseIf c = 26 Then
+					'allow reset of high-digit, because we have seen a low digit 
+					isFirst = False
+				ElseIf c = 47 Then
+					' A '/' after the line start is rejected.
+					If isFirst = False Then
+						'not allowed, because more than 2 digits are used 
+						result = HexFileFormat.Unknown
+					End If
+					isFirst = False
+				ElseIf c = 10 OrElse c = 13 Then
+					'next byte starts with a new high-digit ?
+					isFirst = True
+				Else
+					result = HexFileFormat.Unknown
+				End If
+
+				i += 1
+			End While
+			Return result
+		End Function
+	End Class
+End Namespace

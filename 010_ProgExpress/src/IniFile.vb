@@ -1,0 +1,7 @@
+Imports Bridalio.Shared.Utitilities
+''' <summary>
+''' Declares no members of its own.
+''' </summary>
+Public Class IniFile
+
+End Class

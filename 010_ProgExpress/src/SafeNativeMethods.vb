@@ -1,0 +1,17 @@
+Imports Bridalio.Shared.Utitilities
+
+Class SafeNativeMethods
+
+    Private Declare Function NativeLockWindowUpdate Lib "User32.dll" Alias "LockWindowUpdate" (ByVal hWndLock As IntPtr) As Boolean
+
+    ''' <summary>
+    ''' On Linux or macOS the native call is skipped and the function reports success.
+    ''' </summary>
+    Public Shared Function LockWindowUpdate(ByVal hWndLock As IntPtr) As Boolean
+        If BxOSInfo.IsLinuxOrMacOS Then
+            Return True
+        Else
+            Return NativeLockWindowUpdate(hWndLock)
+        End If
+    End Function
+End Class

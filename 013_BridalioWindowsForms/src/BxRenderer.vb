@@ -1,0 +1,7 @@
+''' <summary>
+''' Vista is 0, the renderer an unset field selects.
+''' </summary>
+Public Enum BxRenderer
+    Vista
+    ProgExpress
+End Enum

@@ -1,0 +1,34 @@
+Namespace TypeConverter
+    Public Class IntegerArrayConverter
+
+        Public Shared Function Extract(ByVal value As String) As Integer()
+
+            Dim arrValue() As String = Split(value, ";")
+            ' One element per ";"-separated part, so a trailing ";" adds a final element.
+            Dim ret(arrValue.GetUpperBound(0)) As Integer
+
+            For i As Integer = 0 To arrValue.Length - 1
+                Dim val As String = arrValue(i).Replace("{59}", ";")
+                ret(i) = CInt(Bridalio.[Shared].Number.BxValPlus(val))
+            Next
+
+            Return ret
+
+        End Function
+
+        Public Shared Function ToDBString(ByVal value() As Integer) As String
+
+            Dim ret As String = ""
+
+            For i As Integer = 0 To value.Length - 1
+                ' Every value is followed by ";", e.g. {1,2} becomes "1;2;"; an empty array gives
+                ' "".
+                ret &= value(i) & ";"
+            Next
+
+            Return ret
+
+        End Function
+
+    End Class
+End Namespace

@@ -1,0 +1,28 @@
+Namespace Bridalio.Driver.Setup
+
+    ''' <summary>
+    ''' VB Declare sets SetLastError, so Marshal.GetLastWin32Error after a False result gives the
+    ''' error of that call.
+    ''' </summary>
+    Class NewDev
+        Declare Function GetLastError Lib "kernel32.dll" Alias "GetLastError" () As Long
+        Declare Function FormatMessage Lib "kernel32" Alias "FormatMessageA" (ByVal dwFlags As Long, ByVal lpSource As Object, ByVal dwMessageId As Long, ByVal dwLanguageId As Long, ByVal lpBuffer As String, ByVal nSize As Long, ByVal Arguments As Long) As Long
+
+        ''' <summary>
+        ''' The Unicode entry point takes the hardware ID and full INF path. needReboot is set only
+        ''' when the call succeeds.
+        ''' </summary>
+        Declare Auto Function UpdateDriverForPlugAndPlayDevices Lib "newdev.dll" Alias "UpdateDriverForPlugAndPlayDevicesW" (
+                         ByVal hwnd As IntPtr,
+                         ByVal hardwareId As String,
+                         ByVal infPath As String,
+                         ByVal flags As Integer,
+                         ByRef needReboot As Boolean
+                         ) As Boolean
+
+        Declare Function DiInstallDriver Lib "newdev" Alias "DiInstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByVal NeedReboot As Boolean) As Boolean
+        Declare Function DiUninstallDriver Lib "newdev" Alias "DiUninstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByVal NeedReboot As Boolean) As Boolean
+        Declare Function DiUninstallDevice Lib "newdev" (ByVal HWND As Integer, ByVal DeviceInfoSet As String, ByVal DeviceInfoData As String, ByVal Flags As Integer, ByVal NeedReboot As Boolean) As Boolean
+
+    End Class
+End Namespace

@@ -1,0 +1,30 @@
+''' <summary>
+''' Records runs of at least 128 equal words as empty ranges.
+''' </summary>
+Public Class BxDataEmptyAreaSearcher
+    Inherits BxEngineMapSearcher
+
+    Protected Friend Overrides Sub StartAnalyserTool()
+        Dim AreaSize As Integer = 0
+        Dim LastAreaSize As Integer = -1
+
+        For i As Integer = 0 To mEngineControlData.GetDataLastAddress
+
+            Dim WordValue As Integer = mEngineControlData.GetValue(i)
+            AreaSize += 1
+            ' A run also closes at the last address, so a trailing run is kept.
+            If WordValue <> LastAreaSize Or i = mEngineControlData.GetDataLastAddress Then
+
+                If AreaSize >= 128 Then
+
+                    Dim EmptyRange As New BxEngineDataRange(i - AreaSize, AreaSize)
+                    mEngineControlData.AddEmptyRange(EmptyRange)
+                End If
+                AreaSize = 0
+            End If
+
+            LastAreaSize = WordValue
+        Next
+    End Sub
+
+End Class

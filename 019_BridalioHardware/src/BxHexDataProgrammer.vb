@@ -1,0 +1,6 @@
+''' <summary>
+''' The panel's layout, child controls and buttons live in the designer-generated partial class.
+''' </summary>
+Public Class BxHexDataProgrammer
+
+End Class

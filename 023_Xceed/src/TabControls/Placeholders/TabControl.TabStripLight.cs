@@ -1,0 +1,201 @@
+using System;
+using System.Windows.Forms;
+using System.Drawing ;
+using System.Drawing.Text ;
+using Xceed.Chart.UIControls;
+using TabRendering;
+using FormTabRendering;
+
+namespace TabControls.Placeholders
+{
+	/// <summary>
+	/// Non-focusable variant that lays out one tab per form, labelled by the form's Text and always
+	/// along the top. Selecting a tab does not toggle page visibility.
+	/// </summary>
+	internal class TabStripFiller : TabStripBase
+	{
+		internal TabStripFiller()
+		{
+			// Unlike the base, selection style is turned off at construction so the strip never
+			// takes focus.
+			this.SetStyle( ControlStyles.Selectable, false );
+			this.TabStop= false;
+			this.canSelect = false ;
+
+			this.LabelFormat.Alignment = StringAlignment.Near;
+		}
+
+		#region Overrides
+
+		/// <summary>
+		/// Keys are never handled here, so arrow keys go on to other controls.
+		/// </summary>
+		protected override bool ProcessDialogKey(System.Windows.Forms.Keys c)
+		{
+			return false;
+		}
+
+		protected override void OnGotFocus(System.EventArgs c)
+		{
+			MessageBox.Show( "you should never see this message!!!!" );
+		}
+
+		protected override void OnLostFocus(System.EventArgs c)
+		{
+
+		}
+
+		/// <summary>
+		/// Draws the baseline along the bottom only, because this variant always lays out
+		/// horizontally.
+		/// </summary>
+		protected override void OnPaint(System.Windows.Forms.PaintEventArgs c)
+		{
+			SolidBrush db = new SolidBrush( SystemColors.Control );
+			Rectangle invalid;
+
+			Rectangle r1 = Rectangle.Empty;
+
+			TabItemRenderer i2 = this.SelectedTab ;
+			if( i2 != null )
+				r1 = i2.Bounds ;
+
+			foreach( TabItemRenderer item in this.Tabs )
+			{
+				invalid = item.Bounds;
+				invalid.Inflate( 1, 1 ) ;
+				if( invalid.IntersectsWith( c.ClipRectangle ) == true )	
+				{
+					item.Paint( c.Graphics, db ) ;
+				}
+			}
+
+			c.Graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, 0, this.Height-1, r1.Left-0, this.Height-1);
+			c.Graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, r1.Right+0+1, this.Height-1, this.Width, this.Height-1);
+
+		}
+
+
+		/// <summary>
+		/// Tooltips are disabled by overriding with an empty body.
+		/// </summary>
+		internal override void SetToolTip( TabItemRenderer item )
+		{
+		}
+
+		/// <summary>
+		/// Returns early without a parent because CalcSize, the container cast and Refresh all
+		/// depend on one.
+		/// </summary>
+		internal override void ArrangeTabs()
+		{
+			if( this.Parent == null )
+				return ;
+
+			if( this.Tabs.Count == 0 )
+			{
+				this.Refresh() ;
+				return;
+			}
+
+			TabStripContainer cont = this.Parent as TabStripContainer;
+			
+			Graphics g = this.CreateGraphics();
+			FormTabItemRenderer t, t2 = null ;
+
+			Size size;
+			int x = 0 , y =  0 , w = 0, h  = 0;
+
+			bool hasImage;
+
+			for( int counter=0; counter<this.Tabs.Count; counter++ )
+			{
+				// Every tab must be a FormTabItemRenderer; any other type yields null and fails on
+				// the next line.
+				t = this.Tabs.Bro3nETWQy( counter ) as FormTabItemRenderer;
+				hasImage = t.GetTabImage() != null;
+
+				if( counter > 0 )
+					t2 = this.Tabs.Bro3nETWQy( counter-1 ) as FormTabItemRenderer;
+
+				size = DrawHelper.MeasureText( g, t.OwnerForm.Text, this.Font, this.LabelFormat ) ;
+				t.IconSize = size;
+
+				if( t2 == null )
+					x = 2 ;
+				else
+					x = t2.Bounds.Right;
+
+				y = 2;
+				// Padding is 8 pixels here rather than the 10 used in the base layout.
+				w = size.Width + 8 ;
+
+				if (hasImage)
+					w += this.IconSize.Width + 4;
+
+				h =  this.Height - 2 ;
+
+				t.Bounds = new Rectangle( x, y, w, h );
+
+			}
+
+			this.CalcSize();
+
+			g.Dispose();
+
+			// An existing selection is still passed to the container after a reflow so that the
+			// container can account for the tab's new bounds.
+			if( this.SelectedTab == null )
+				this.SetSelected( this.Tabs.Bro3nETWQy( 0 ) );
+			else
+				cont.LoDBtusDYE( this.SelectedTab );
+
+			if( this.Parent != null )
+			{
+				( ( TabStripContainer ) this.Parent ).UpdateButtonsState();
+				this.Refresh();
+			}
+		}
+
+		internal override void CalcSize()
+		{
+			if( this.Parent == null )
+				return ;
+			
+			Size s = this.GetTabsSize ();
+			this.Width = s.Width + 3 ;
+			this.Height = this.Parent.Height ;
+		}
+
+		/// <summary>
+		/// Changes only the selection state and repaint. Form visibility and layout suspension are
+		/// left to others.
+		/// </summary>
+		internal override void SetSelected( TabItemRenderer item )
+		{
+			Rectangle r2;
+
+			r2 = item.Bounds ;
+			r2.Inflate( 1, 1 );
+			
+			if( this.SelectedTab != null )
+			{
+				this.SelectedTab.IsSelected = false ;
+				Rectangle r1 = this.SelectedTab.Bounds ;
+				r1.Inflate( 1 ,1 );
+				r2 = Rectangle.Union( r2, r1 );			
+
+			}
+
+			item.IsSelected = true ;
+			this.SelectedTab = item;
+			this.SelectionPending = true ;
+
+			this.Invalidate( r2 );
+
+			( ( TabStripContainer ) this.Parent ).LoDBtusDYE( item );
+		}
+
+		#endregion
+	}
+}

@@ -1,0 +1,619 @@
+using System;
+using System.Windows.Forms;
+using System.Drawing ;
+using System.Drawing.Text ;
+using Xceed.Chart.UIControls ;
+using TabRendering ;
+using MU2wiMFfOCH68OSCL9r ;
+using TabControl = Xceed.Chart.UIControls.TabControl ;
+
+namespace TabControls
+{
+	#region TabStrip
+
+	/// <summary>
+	/// Tab strip hosted in a TabStripContainer whose parent is a TabControl; painting and layout
+	/// cast Parent.Parent to TabControl, so the strip must sit exactly two levels below one.
+	/// </summary>
+	internal class TabStripBase : Control
+	{
+		internal TabStripBase()
+		{
+			this.SetStyle( ControlStyles.UserPaint, true);
+			this.SetStyle( ControlStyles.DoubleBuffer, true);
+			this.SetStyle( ControlStyles.AllPaintingInWmPaint, true);
+			this.SetStyle( ControlStyles.Selectable, true );
+			this.TabStop= true;
+
+			// The backing field is set directly rather than through CanSelect, because that setter
+			// recreates the handle, which is not wanted in the constructor.
+			this.canSelect = true ;
+			this.AllowDrag = false ;
+			this.ShowToolTips = true ;
+
+			this.Tabs = new TabItemCollection(this);
+			this.DefaultTabSize = new Size( 50, 20 );
+			this.TabBackColor = SystemColors.Control;		
+
+			this.LabelFormat = new StringFormat();
+			this.LabelFormat.Alignment = StringAlignment.Center;
+			this.LabelFormat.LineAlignment = StringAlignment.Center;
+			this.LabelFormat.FormatFlags = StringFormatFlags.NoWrap;
+			this.LabelFormat.Trimming = StringTrimming.None;
+			
+			this.TabToolTip = new ToolTip();
+			this.TabToolTip.AutomaticDelay = 500;
+			this.TabToolTip.ShowAlways = true;
+
+			this.IconSize= new Size( 16, 16 ) ;
+		}
+
+		#region Events
+
+		internal event EventHandler SelectionChanged
+		{
+			add { this.selectionChanged += value; }
+			remove { this.selectionChanged -= value; }
+		}
+
+		#endregion
+
+		#region Properties
+
+		internal new bool CanSelect
+		{
+			get { return this.canSelect ; }
+			set
+			{
+				this.canSelect = value ;
+				if( value )
+				{
+					this.SetStyle( ControlStyles.Selectable, true );
+					this.TabStop = true ;
+					// Selectable and TabStop only take effect on a fresh handle, so the handle is
+					// recreated for both the true and the false case.
+					this.RecreateHandle() ;
+					return ;
+				}
+
+				this.SetStyle( ControlStyles.Selectable, false );
+				this.TabStop = false ;
+				this.RecreateHandle() ;
+			}
+		}
+
+		#endregion
+
+		#region Overrides
+
+		protected override bool ProcessDialogKey(System.Windows.Forms.Keys c)
+		{
+			// Arrow keys cycle tabs only while the strip has focus and holds at least one tab;
+			// otherwise the base dialog handling runs.
+			if( this.Focused == false ||
+				this.Tabs.Count == 0 )
+				return base.ProcessDialogKey (c);	
+
+			TabItemRenderer item = this.SelectedTab;
+			
+			// If no tab is selected, IndexOf gives -1, so Left moves to -2 and Right moves to 0.
+			int i1 = this.Tabs.IndexOf( item );
+			switch( c )
+			{
+				case Keys.Left:
+				{
+					// Left wraps from the first tab to the last. With 4 tabs, index 0 goes to 3.
+					if( i1 == 0 )
+						i1 = this.Tabs.Count - 1;
+					else
+						i1--;
+
+					this.SetSelected( this.Tabs.Bro3nETWQy( i1 ) );
+                    return true ;
+				}
+				case Keys.Right:
+				{
+					// Right wraps from the last tab back to the first. With 4 tabs, index 3 goes
+					// to 0.
+					if( i1 == this.Tabs.Count - 1 )
+						i1 = 0 ;
+					else
+						i1 ++ ;
+					this.SetSelected( this.Tabs.Bro3nETWQy( i1 ) );
+					return true ;
+				}
+				default:
+					return base.ProcessDialogKey (c);	
+			}
+		}
+
+		/// <summary>
+		/// Repaints the selected tab so that its focus look appears. The same happens on losing
+		/// focus so that the look is removed.
+		/// </summary>
+		protected override void OnGotFocus(System.EventArgs c)
+		{
+			TabItemRenderer item = this.SelectedTab;
+			if( item != null )
+				this.Invalidate( item.Bounds );
+
+			base.OnGotFocus (c);
+		}
+
+		protected override void OnLostFocus(System.EventArgs c)
+		{
+			TabItemRenderer item = this.SelectedTab;
+			if( item != null )
+				this.Invalidate( item.Bounds );
+
+			base.OnLostFocus (c);
+		}
+
+		protected override void OnParentChanged(System.EventArgs c)
+		{
+			base.OnParentChanged (c);
+			if( this.Parent != null )
+				this.ArrangeTabs();
+		}
+
+		protected override void OnMouseDown(System.Windows.Forms.MouseEventArgs c)
+		{
+			if( c.Button != MouseButtons.Left )
+				return ;
+
+			Point p = new Point(c.X, c.Y);
+
+			TabItemRenderer item = this.TabAt( p );
+			if (item != null && item.IsSelected == false)
+			{
+				this.SetSelected(item);
+			}
+
+			// Focus is taken only when the strip is selectable, so the non-focusable variant never
+			// grabs focus on a click.
+			if( this.canSelect && !this.Focused )
+				this.Focus();
+
+			base.OnMouseDown (c);
+		}
+
+		protected override void OnMouseUp(System.Windows.Forms.MouseEventArgs c)
+		{
+			// Any cursor set while dragging is reset on every mouse-up, whichever button is
+			// released.
+			this.Cursor = Cursors.Default ;
+
+			if( c.Button != MouseButtons.Left )
+				return ;
+
+			// SetSelected only marks a change as pending. The event fires here, once, on
+			// left-button release, so a drag across several tabs raises it a single time.
+			if( this.SelectionPending == true )
+				this.RaiseSelectionChanged();
+	
+			this.SelectionPending = false;
+		}
+
+		protected override void OnPaint(System.Windows.Forms.PaintEventArgs c)
+		{
+			TabAlign YXxmno6Aax = ((TabControl)this.Parent.Parent).t9H3M7PAvB ;
+			Pen k1 = ((TabControl)this.Parent.Parent).yQ03kGAxri ;
+			Pen k2 = ((TabControl)this.Parent.Parent).NsQ3WrUCkr ;
+
+			// The same brush is handed to every tab paint.
+			SolidBrush db = new SolidBrush( SystemColors.Control );
+			Rectangle invalid;
+
+			Rectangle r1 = Rectangle.Empty;
+
+			TabItemRenderer i2 = this.SelectedTab ;
+			if( i2 != null )
+				r1 = i2.Bounds ;
+
+			foreach( TabItemRenderer item in this.Tabs )
+			{
+				invalid = item.Bounds;
+				// Inflated by one pixel so that borders drawn just outside a tab still repaint
+				// when the clip touches only that edge.
+				invalid.Inflate( 1, 1 ) ;
+				if( invalid.IntersectsWith( c.ClipRectangle ) == true )	
+				{
+					item.Paint( c.Graphics, db ) ;
+				}
+			}
+
+			// Draws the baseline along the page side, leaving a gap under the selected tab so that
+			// it looks joined to its page. With no selection, r1 is empty and the line runs
+			// unbroken.
+			switch (YXxmno6Aax)
+			{
+				case TabAlign.Top:
+				{
+					c.Graphics.DrawLine( k2, 0, this.Height-1, r1.Left-0, this.Height-1);
+					c.Graphics.DrawLine( k2, r1.Right+0+1, this.Height-1, this.Width, this.Height-1);
+					break ;
+				}
+				case TabAlign.Bottom:
+				{
+					c.Graphics.DrawLine( k1, 0, 0, r1.Left-0 , 0);
+					c.Graphics.DrawLine( k1, r1.Right+0+1, 0, this.Width, 0);
+					break ;
+				}
+				case TabAlign.Left:
+				{
+					c.Graphics.DrawLine( k2, this.Width-1, this.Height-1, this.Width-1, r1.Bottom );
+					c.Graphics.DrawLine( k2, this.Width-1, r1.Top, this.Width-1, 0);
+					break ;
+				}
+				case TabAlign.Right:
+				{
+					c.Graphics.DrawLine( k1, 0, 0, 0, r1.Top);
+					c.Graphics.DrawLine( k1, 0, r1.Bottom, 0, this.Height);
+					break ;
+				}
+			}
+		}
+
+		protected override void OnMouseMove(System.Windows.Forms.MouseEventArgs c)
+		{
+			Point p = new Point(c.X, c.Y);
+			TabItemRenderer item = this.TabAt( p );
+
+			// Without a left-button drag or a selection, the move only updates tooltips, and only
+			// while no button is held.
+			if( c.Button != MouseButtons.Left || this.SelectedTab == null ) //tooltips
+			{
+				if( c.Button == MouseButtons.None && this.ShowToolTips == true )
+					this.SetToolTip( item );
+
+				base.OnMouseMove (c);
+				return ;
+			}
+
+			if( this.AllowDrag == false )
+				return ;
+
+			this.Cursor = Cursors.SizeAll ;
+
+			// Dragging over empty space or over the dragged tab itself does nothing.
+			if( item == null || (object)item == (object)this.SelectedTab )
+				return ;
+
+			// Swaps happen only inside the visible area, which excludes the container's button
+			// panel.
+			Rectangle pr1 = this.GetDragBounds();
+
+			if( pr1.Contains( p ) == false )
+			{
+				base.OnMouseMove (c);
+				return ;
+			}
+
+			// swap
+
+			int i1 = this.Tabs.IndexOf( item );
+			int i2 = this.Tabs.IndexOf( this.SelectedTab );
+ 
+			// Swaps the hovered tab and the selected tab, using indices taken before either move.
+			this.Tabs.DZS3wnbnIT( item, i2 );
+			this.Tabs.DZS3wnbnIT( this.SelectedTab, i1 );
+
+			this.ArrangeTabs();
+			// Moves the pointer to the centre of the selected tab's new bounds so that it stays
+			// over the tab being dragged after the reflow.
+			Rectangle p3 = this.RectangleToScreen( this.SelectedTab.Bounds );
+
+			Point p2 = new Point( p3.Left + p3.Width/2, p3.Top + p3.Height/2 );
+			Cursor.Position = p2 ;
+
+			base.OnMouseMove (c);
+		}
+
+		#endregion
+
+		#region Private Methods
+
+		/// <summary>
+		/// Visible region of the strip in its own coordinates. When the strip is scrolled left
+		/// (negative Left), x shifts right by that amount: Left -40 gives x = 42.
+		/// </summary>
+		internal Rectangle GetDragBounds()
+		{
+			TabStripContainer cont = this.Parent as TabStripContainer;
+
+			int x = 2;
+			int y = 0;
+			if( this.Left < 0 )
+				x += Math.Abs( this.Left );
+
+			int w = cont.Width - cont.ButtonsPanel.Width;
+			int h = this.Height;
+
+			return new Rectangle( x, y, w, h );
+		}
+
+		internal void RaiseSelectionChanged()
+		{
+			if (this.selectionChanged != null )
+				this.selectionChanged( this, new EventArgs() );		
+		}
+
+		#endregion
+
+		#region Internal Methods
+
+		internal Pen GetBorderPen()
+		{
+			TabControl con = (TabControl)this.Parent.Parent;
+			return con.yQ03kGAxri;
+		}
+
+		/// <summary>
+		/// Lays tabs end to end along the aligned side. Each tab is text length plus 10 pixels of
+		/// padding, plus the icon and 4 pixels when an image is present. The first tab starts 2
+		/// pixels in.
+		/// </summary>
+		internal virtual void ArrangeTabs()
+		{
+			if( this.Tabs.Count == 0 )
+			{
+				this.Refresh() ;
+				return;
+			}
+
+			Graphics g = this.CreateGraphics();
+			TabAlign align = ( ( TabControl ) this.Parent.Parent ).t9H3M7PAvB ;
+
+			// t2 keeps the previous tab so that each tab starts where that one ends.
+			TabItemRenderer t, t2  = null;
+			Size size;
+			int x = 0 , y =  0 , w = 0, h  = 0;
+
+			bool hasImage;
+
+			for( int counter=0; counter<this.Tabs.Count; counter++ )
+			{
+				t = this.Tabs.Bro3nETWQy( counter );
+				hasImage = t.GetTabImage() != null;
+
+				if( counter > 0 )
+					t2 = this.Tabs.Bro3nETWQy( counter - 1 );
+
+				// The measured text size is stored in the tab's IconSize.
+				size = DrawHelper.MeasureText( g, t.Page.NXN3liKquw, this.Font, this.LabelFormat ) ;
+				t.IconSize = size;
+
+				switch ( align )
+				{
+					case TabAlign.Top:
+					{
+						if( t2 == null )
+							x = 2 ;
+						else
+							x = t2.Bounds.Right;
+						
+						y = 2;
+						w = size.Width + 10 ;
+
+						if (hasImage)
+							w += this.IconSize.Width + 4;
+
+						h =  this.Height - 2 ;
+						break;
+					}
+					case TabAlign.Bottom:
+					{
+						if( t2 == null )
+							x = 2 ;
+						else
+							x = t2.Bounds.Right;
+
+						y = 0;
+						w = size.Width + 10 ;
+
+						if (hasImage)
+							w += this.IconSize.Width + 4;
+
+						h =  this.Height - 2 ;
+						break;
+					}
+					case TabAlign.Left:
+					{
+						if( t2 == null )
+							y = 2 ;
+						else
+							y = t2.Bounds.Bottom;
+						
+						x = 2;
+						w =  this.Width - 2 ;
+						// On the left and right sides the text length sets the tab height, with
+						// the same padding as the horizontal layout.
+						h = size.Width + 10 ;
+
+						if (hasImage)
+							h += this.IconSize.Height + 4;
+
+						break;
+					}
+					case TabAlign.Right:
+					{
+						if( t2 == null )
+							y = 2 ;
+						else
+							y = t2.Bounds.Bottom;
+						
+						x = 0;
+						w =  this.Width - 2 ;
+						h = size.Width + 10 ;
+
+						if (hasImage)
+							h += this.IconSize.Height + 4;
+
+						break;
+					}
+				}
+
+				t.Bounds = new Rectangle( x, y, w, h );
+
+			}
+
+			this.CalcSize();
+
+			g.Dispose();
+
+			// Selects the first tab by default once tabs exist.
+			if( this.SelectedTab == null )
+				this.SetSelected( this.Tabs.Bro3nETWQy(0) );
+
+			if( this.Parent != null )
+			{
+				( ( TabStripContainer ) this.Parent ).UpdateButtonsState();
+				this.Refresh();
+			}
+		}
+
+		internal virtual void CalcSize()
+		{
+			if( this.Parent == null )
+				return ;
+			
+			Size s = this.GetTabsSize ();
+			TabAlign YXxmno6Aax = ( ( TabControl ) this.Parent.Parent ).t9H3M7PAvB ;
+			switch ( YXxmno6Aax )
+			{
+				case TabAlign.Top:
+				case TabAlign.Bottom:
+				{
+					// Resizes the strip to hold every tab plus a 3-pixel margin along its long
+					// axis and fills the container across the other axis.
+					this.Width = s.Width + 3 ;
+					this.Height = this.Parent.Height ;
+					break ;
+				}
+				case TabAlign.Left:
+				case TabAlign.Right:
+				{
+					this.Width = this.Parent.Width ;
+					this.Height = s.Height + 3 ;
+					break ;
+				}
+
+			}
+		}
+	
+		/// <summary>
+		/// Adds up all tab widths and heights starting from 2. Only the component along the layout
+		/// axis is used.
+		/// </summary>
+		internal Size GetTabsSize ()
+		{
+			Size s = new Size(2, 2);
+			
+			foreach (TabItemRenderer item in this.Tabs)
+			{
+				s.Width  += item.Bounds.Width;
+				s.Height += item.Bounds.Height;
+			}
+			
+			return s;
+		}
+
+		internal virtual void SetSelected( TabItemRenderer item )
+		{
+			// Layout is suspended on the TabControl while pages swap visibility so that it reflows
+			// only once.
+			this.Parent.Parent.SuspendLayout() ;
+			Rectangle r2;
+
+			r2 = item.Bounds ;
+			r2.Inflate( 1, 1 );
+			
+			if( this.SelectedTab != null )
+			{
+				this.SelectedTab.IsSelected = false ;
+				Rectangle r1 = this.SelectedTab.Bounds ;
+				r1.Inflate( 1 ,1 );
+				// The invalidated area covers both the old and the new tab, each grown by a pixel
+				// for borders.
+				r2 = Rectangle.Union( r2, r1 );			
+
+				this.SelectedTab.Page.Visible = false ;
+			}
+
+			item.IsSelected = true;
+			this.SelectedTab = item;
+			item.Page.Visible = true ;
+			// The event is deferred until mouse-up; keyboard selection only sets this flag.
+			this.SelectionPending = true ;
+
+			this.Invalidate( r2 );
+			( ( TabStripContainer ) this.Parent ).LoDBtusDYE( item );
+
+			this.Parent.Parent.ResumeLayout() ;
+		}
+
+		#endregion
+
+		#region Private Methods
+		internal TabItemRenderer TabAt( Point p )
+		{
+			foreach (TabItemRenderer item in this.Tabs)
+				if (item.Bounds.Contains(p))
+					return item;
+			
+			return null;
+		}
+
+		internal virtual void SetToolTip( TabItemRenderer item  )
+		{
+			if( item == null )
+			{
+				if( this.TabToolTip.Active )
+					this.TabToolTip.RemoveAll();
+				
+				return ;
+			}
+
+			string tip = item.Page.qka3AHMF8E ;
+					
+			// An empty tip leaves the current tooltip in place.
+			if( tip == "" )
+				return ;
+			
+			// The tooltip is reset only when the text changes; toggling Active restarts the
+			// tooltip with the new text.
+			if( tip != this.TabToolTip.GetToolTip( this ) )
+			{
+				this.TabToolTip.Active = false;
+				this.TabToolTip.SetToolTip( this, tip );
+				this.TabToolTip.Active = true;
+			}
+		}
+
+		#endregion
+
+		#region Member Variables
+
+		internal bool canSelect ;
+		internal Size DefaultTabSize ;
+		private System.EventHandler selectionChanged;
+		internal bool SelectionPending;
+		internal Color TabBackColor ;
+
+		internal ImageList TabImages ;
+
+
+		internal TabItemCollection Tabs;
+		internal StringFormat LabelFormat;
+		internal bool AllowDrag;
+		internal ToolTip TabToolTip;
+		internal bool ShowToolTips;
+		internal Size IconSize;
+		internal TabItemRenderer SelectedTab;
+
+		#endregion
+
+	}
+	
+	#endregion TabStrip
+}
