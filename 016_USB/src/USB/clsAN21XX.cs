@@ -227,8 +227,8 @@ namespace USB
 
 			if (Device[DevNum].DeviceHandle == InvalideDeviceHandle)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
 				CloseDevice(DevNum);
+				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -245,8 +245,8 @@ namespace USB
 				// closed again and OpenDriverError is reported.
 				if ((usbDD.idProduct == 0x8613) || (usbDD.idProduct == 0x2235))
 				{
-					Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
 					CloseDevice(DevNum);
+					Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return 0;
@@ -342,7 +342,10 @@ namespace USB
 			// OpenDevice again.
 			if (Device[DevNum].Error != 0)
 			{
+				// CloseDevice clears Error, so the flags are kept across it for DeviceError.
+				int Error = Device[DevNum].Error;
 				CloseDevice(DevNum);
+				Device[DevNum].Error = Error;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
