@@ -90,7 +90,7 @@ Partial Public Class HardwareHelperGUI
 #Region "Private Methodes"
 
   Private Sub FakeInstallationOfUninstaller()
-    Dim version As Version = Environment.OSVersion.Version
+    Dim version As Version = WindowsVersion.GetOSVersion()
 
     'on Windows 7
     If version.Major = 6 AndAlso version.Minor = 1 Then

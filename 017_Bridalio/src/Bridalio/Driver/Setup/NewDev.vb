@@ -6,7 +6,8 @@ Namespace Bridalio.Driver.Setup
     ''' </summary>
     Class NewDev
         Declare Function GetLastError Lib "kernel32.dll" Alias "GetLastError" () As Long
-        Declare Function FormatMessage Lib "kernel32" Alias "FormatMessageA" (ByVal dwFlags As Long, ByVal lpSource As Object, ByVal dwMessageId As Long, ByVal dwLanguageId As Long, ByVal lpBuffer As String, ByVal nSize As Long, ByVal Arguments As Long) As Long
+        ' lpSource is a pointer (LPCVOID); an Object would go as a VARIANT, which Mono cannot marshal.
+        Declare Function FormatMessage Lib "kernel32" Alias "FormatMessageA" (ByVal dwFlags As Long, ByVal lpSource As IntPtr, ByVal dwMessageId As Long, ByVal dwLanguageId As Long, ByVal lpBuffer As String, ByVal nSize As Long, ByVal Arguments As Long) As Long
 
         ''' <summary>
         ''' The Unicode entry point takes the hardware ID and full INF path. needReboot is set only

@@ -22,7 +22,7 @@ Namespace Bridalio.Driver.Setup
             Dim desOS As String = "Unknown"
             ' On .NET Framework this value depends on the application manifest. Without entries
             ' for newer Windows, those systems report 6.2.
-            Dim osVersion As Version = Environment.OSVersion.Version
+            Dim osVersion As Version = GetOSVersion()
 
             ' Any other major version returns "Unknown", which has no architecture suffix.
             Select Case osVersion.Major
@@ -88,7 +88,7 @@ Namespace Bridalio.Driver.Setup
 
         Private Shared Function Is64BitProcess() As Boolean
             Dim returnValue As Boolean = False
-            Dim osVersion As Version = Environment.OSVersion.Version
+            Dim osVersion As Version = GetOSVersion()
             ' IsWow64Process is only called from version 5.1 on. Earlier versions and a failed
             ' call give False.
             If osVersion.Major > 5 OrElse osVersion.Major = 5 AndAlso osVersion.Minor >= 1 Then
@@ -139,6 +139,22 @@ Namespace Bridalio.Driver.Setup
         End Function
 
         Private Declare Function IsWow64Process Lib "kernel32" (ByVal aProcessHandle As IntPtr, ByRef retval As Boolean) As Boolean
+
+        ''' <summary>
+        ''' Environment.OSVersion on Windows. Under Mono on Linux, where Environment.OSVersion gives
+        ''' the kernel's version, the version ntdll's RtlGetVersion reports (there the WinDriverApi
+        ''' stand-in).
+        ''' </summary>
+        Friend Shared Function GetOSVersion() As Version
+            If Environment.OSVersion.Platform <> PlatformID.Unix Then Return Environment.OSVersion.Version
+            ' OSVERSIONINFOW: size, major, minor, build, platform id, then 128 WCHARs (276 bytes).
+            Dim info(68) As Integer
+            info(0) = 276
+            RtlGetVersion(info)
+            Return New Version(info(1), info(2), info(3))
+        End Function
+
+        Private Declare Function RtlGetVersion Lib "ntdll" (ByVal info As Integer()) As Integer
 
     End Class
 End Namespace
