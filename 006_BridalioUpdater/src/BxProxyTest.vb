@@ -22,7 +22,7 @@ Public Class BxProxyTest
         Dim result As Boolean
 
         Try
-            Dim req As System.Net.HttpWebRequest = DirectCast(System.Net.WebRequest.Create("http://updates.example/info/test.xml"), System.Net.HttpWebRequest)
+            Dim req As System.Net.HttpWebRequest = DirectCast(System.Net.WebRequest.Create(BXUpdateControl.ServerUrl("http://updates.example/info/test.xml")), System.Net.HttpWebRequest)
 
             req.Proxy = proxy
             req.Method = "GET"

@@ -84,6 +84,16 @@ Public Class BXUpdateControl
         Return False
     End Function
 
+    ''' <summary>
+    ''' The update server: the environment variable BXUPDATER_SERVER (e.g. http://127.0.0.1:8765)
+    ''' replaces the scheme, host and port of aUrl; unset, aUrl stays as it is.
+    ''' </summary>
+    Public Shared Function ServerUrl(aUrl As String) As String
+        Dim server As String = Environment.GetEnvironmentVariable("BXUPDATER_SERVER")
+        If String.IsNullOrEmpty(server) Then Return aUrl
+        Return server.TrimEnd("/"c) & New Uri(aUrl).PathAndQuery
+    End Function
+
     Public Shared Function GetApplicationInfo(aStartupPath As String) As BxAppInfo
         Dim di = New DirectoryInfo(aStartupPath)
         ' The first matching file in GetFiles order wins if both programs exist; Nothing when

@@ -361,15 +361,17 @@ Public Class Form1
 
         Me.Text = My.Application.Info.ProductName
 
-        'initialize update information path
-        If Not File.Exists(_myShadowCopyInfoPath) Then
-            MsgBox(Lang.GetString(BxUpdaterStringID.UnableToLocateTheIniFile), MsgBoxStyle.Critical, Application.ProductName)
-            Close()
-            Return
+        'initialize update information path (with /dsc OnLoad has set it)
+        If Not _disableShadowCopy Then
+            If Not File.Exists(_myShadowCopyInfoPath) Then
+                MsgBox(Lang.GetString(BxUpdaterStringID.UnableToLocateTheIniFile), MsgBoxStyle.Critical, Application.ProductName)
+                Close()
+                Return
+            End If
+            Using infoFileReader As New StreamReader(_myShadowCopyInfoPath)
+                _myUpdatePath = infoFileReader.ReadLine()
+            End Using
         End If
-        Using infoFileReader As New StreamReader(_myShadowCopyInfoPath)
-            _myUpdatePath = infoFileReader.ReadLine()
-        End Using
 
         'to enable the manual refresh we delegate the further initialisation
         InspectUpdateFolder(_myUpdatePath)
@@ -532,7 +534,7 @@ Public Class Form1
         End If
     End Sub
     Protected Overrides Sub OnShown(ByVal e As EventArgs)
-        If Not _isShadowCopy Then
+        If Not _isShadowCopy AndAlso Not _disableShadowCopy Then
             MsgBox(Lang.GetString(BxUpdaterStringID.InvalidApplicationStartMessage), MsgBoxStyle.Critical, Application.ProductName)
             Close()
         End If
@@ -839,7 +841,7 @@ Public Class Form1
         State = UpdateState.LoadingUpdateInfo
         ProgressLabel.Text = Lang.GetString(BxUpdaterStringID.LoadingOnlineInformationen)
         BxWebLoader1.ProxySettings = ProxySettings
-        BxWebLoader1.Url = "http://updates.example/info/test.xml"
+        BxWebLoader1.Url = BXUpdateControl.ServerUrl("http://updates.example/info/test.xml")
 
         BxWebLoader1.LoadTextAsync()
     End Sub
@@ -923,7 +925,7 @@ Public Class Form1
             If Not e.Cancelled Then
                 MsgBox(e.Error.ToString, MsgBoxStyle.Critical)
             End If
-            BxWebLoader1.Url = "http://updates.example/info/test.xml"
+            BxWebLoader1.Url = BXUpdateControl.ServerUrl("http://updates.example/info/test.xml")
             State = UpdateState.None
             MultifunctionButtonButton.Tag = Nothing
             If _mySilentFlag Then
