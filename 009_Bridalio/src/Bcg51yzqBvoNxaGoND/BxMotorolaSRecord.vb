@@ -67,7 +67,7 @@ Friend NotInheritable Class BxMotorolaSRecord
             End If
 
 
-            Dim CharArray() As Char = BxFileIO.MVrUcdO64P()
+            Dim CharArray() As Char = BxFileIO.GetTextFileTrimmChars()
             Do
                 ' 1-based line number for the checksum exception; empty lines are counted too.
                 Count += 1
@@ -237,7 +237,7 @@ Friend NotInheritable Class BxMotorolaSRecord
         Dim dataStart As Integer = 0
         Dim hasData As Boolean = False
         Dim byteCount As Integer = 0
-        Dim CharArray() As Char = BxFileIO.MVrUcdO64P()
+        Dim CharArray() As Char = BxFileIO.GetTextFileTrimmChars()
         ' FileShare.ReadWrite lets the file be read while another handle has it open for writing.
         Using inputStream = New IO.FileStream(fileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
             Using reader As StreamReader = New StreamReader(inputStream)

@@ -64,10 +64,10 @@ Namespace Bridalio.Shared
             ' Themes aren't supported on Windows 95/98/NT...
             bRet = False
 
-            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            If Global.System.Environment.OSVersion.Platform = PlatformID.Win32NT Then
 
                 ' Themes are only supported on XP or later
-                bRet = Environment.OSVersion.Version >= New Version(5, 1, 0, 0)
+                bRet = Global.System.Environment.OSVersion.Version >= New Version(5, 1, 0, 0)
 
             End If
 

@@ -122,7 +122,7 @@ SetLastError:=True, EntryPoint:="SendMessage")>
     Public Shared Function SendMessage(hWnd As System.IntPtr,
                                        Msg As Int32,
                                        ByRef wParam As GETTEXTEX,
-                                       lParam As Text.StringBuilder) As Int32
+                                       lParam As Global.System.Text.StringBuilder) As Int32
 
     End Function
 

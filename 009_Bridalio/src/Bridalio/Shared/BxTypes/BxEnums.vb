@@ -30,10 +30,10 @@ End Enum
 End Namespace
 
 Namespace Bridalio.Shared.CALTAVEX
-Friend Enum IntelRecord
+Friend Enum BxIntelHexRecordType
     Data
     EndOfFile   '//File End
-    ExtendedSegementAddress  '//Extended Segement Address
+    ExtendedSegmentAddress  '//Extended Segement Address
     StartSegmentAddress  '//Start Segment Address
     ExtendedLinearAddress  '//Extended Linear Address
     StartLinearAddress '//Start Linear Address

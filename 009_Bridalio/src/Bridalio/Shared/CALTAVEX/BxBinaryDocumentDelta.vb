@@ -210,7 +210,7 @@ Namespace Bridalio.[Shared].CALTAVEX
             End Get
         End Property
 
-        Protected ReadOnly Property [Next] As IBxBinaryDocumentMetaInfoDelta
+        Protected ReadOnly Property [Next] As IBxBinaryDocumentMetaInfoDelta Implements IBxBinaryDocumentMetaInfoDelta.Next
             Get
                 Return NextDelta
             End Get

@@ -388,8 +388,10 @@ Namespace Bridalio.Shared.CALTAVEX
 
         Private Function DoSafeTest(buf() As Byte, length As Integer) As Boolean
             ' Returns False on a second STX, an ETX before any STX, a second ETX, or any byte
-            ' outside 32..126 other than CR and LF. Otherwise it returns True once both STX and
-            ' ETX have been seen. Scans from index 0 up to, not including, length.
+            ' outside 32..126 other than CR and LF. The four hex digits after ETX must equal the
+            ' byte sum from STX to ETX (low 16 bits), and nothing may follow them. Otherwise it
+            ' returns True once both STX and ETX have been seen. Scans from index 0 up to, not
+            ' including, length.
             Dim checksum As Long = 0
             Dim value As Integer
             Dim inJedecArea = False
@@ -404,12 +406,16 @@ Namespace Bridalio.Shared.CALTAVEX
                 If value = 2 Then
                     If inJedecArea = False Then
                         inJedecArea = True
+                        ' The transmission checksum counts STX and ETX too, as the writer does.
+                        checksum += value
                     Else
                         Return False
                     End If
                 ElseIf value = 3 Then
                     If inJedecArea AndAlso jedecAreaEnded = False Then
                         jedecAreaEnded = True
+                        inJedecArea = False
+                        checksum += value
                     Else
                         Return False
                     End If
@@ -428,7 +434,9 @@ Namespace Bridalio.Shared.CALTAVEX
                         Dim sVal(3) As Byte
                         System.Buffer.BlockCopy(buf, i, sVal, 0, 4)
                         Dim number As String = System.Text.Encoding.ASCII.GetString(sVal, 0, sVal.Length)
-                        fuseListChecksum = Integer.Parse(number, Globalization.NumberStyles.HexNumber)
+                        If Not Long.TryParse(number, Globalization.NumberStyles.HexNumber, Globalization.CultureInfo.InvariantCulture, fuseListChecksum) Then
+                            Return False
+                        End If
 
                         checksum = checksum And &HFFFF
 
@@ -436,7 +444,8 @@ Namespace Bridalio.Shared.CALTAVEX
                         If fuseListChecksum <> checksum Then
                             Return False
                         Else
-                            i += 2
+                            ' Skips the rest of the 4 checksum digits.
+                            i += 3
                         End If
                     ElseIf jedecAreaEnded AndAlso fuseListChecksum >= 0 Then
                         Return False
@@ -445,7 +454,7 @@ Namespace Bridalio.Shared.CALTAVEX
                 i += 1
             End While
 
-            Return inJedecArea And jedecAreaEnded
+            Return jedecAreaEnded
         End Function
 
 
@@ -498,17 +507,17 @@ Namespace Bridalio.Shared.CALTAVEX
         ''' <returns>HexFileFormat (AsciiHex or Unknown)</returns>
         Public Function CheckBuffer(aFileInfo As FileInfo, buffer() As Byte, offset As Integer,
                                     length As Integer) As HexFileFormat Implements IHexFileFormatDetectionAlgorithm.CheckBuffer
-            ' Works on the whole buffer, ignoring offset and length, and rejects unless the first
-            ' byte is STX.
-            If (buffer.Length = 0) OrElse (buffer(0) <> 2) Then
+            ' Works on the bytes from offset up to length (the bytes read from the file), and
+            ' rejects unless the first one is STX.
+            If (length <= offset) OrElse (buffer(offset) <> 2) Then
                 Return HexFileFormat.Unknown
             End If
 
-            ' Byte filter: only STX, ETX, CR, LF, space, '$', ',' and hex digits may appear
-            ' anywhere in the buffer.
-            For Each lByte As Byte In buffer
-                Select Case lByte
-                    Case 2, 3, 10, 13, 36, 44, 32 '$,
+            ' Byte filter: only STX, ETX, CR, LF, space, '$', ',', the 'S' of the checksum line
+            ' and hex digits may appear anywhere in the range.
+            For i As Integer = offset To length - 1
+                Select Case buffer(i)
+                    Case 2, 3, 10, 13, 36, 44, 32, 83 '$,S
                     Case 48 To 57, 65 To 70, 97 To 102
                     Case Else
                         Return HexFileFormat.Unknown
@@ -520,7 +529,7 @@ Namespace Bridalio.Shared.CALTAVEX
             Dim iFileReadUnknownLines As Integer = 0
             Dim etxreached As Boolean = False
             ' Ansatz: Die Datei muss mindestens 3 korrekte Eigenschaftsmerkmale erfüllen.
-            Using ms As New MemoryStream(buffer),
+            Using ms As New MemoryStream(buffer, offset, length - offset),
                   sr As New StreamReader(ms, System.Text.Encoding.Default)
                 Dim line As String
                 Do

@@ -150,7 +150,9 @@ Public Class BxInOutAsciiHex
     Friend Shared Sub SaveFile(aFilePath As String, databuffer() As Byte)
         ' Layout: an STX line, an $A line every 512 bytes, data lines of 16 bytes, an ETX line,
         ' then the $S line. An empty buffer gives STX, ETX and $S0000.
-        Using sw As New StreamWriter(aFilePath, False, System.Text.Encoding.Default)
+        ' The text is plain ASCII; Encoding.ASCII writes it without the byte order mark that
+        ' Encoding.Default adds under Mono, which the format detection would reject.
+        Using sw As New StreamWriter(aFilePath, False, System.Text.Encoding.ASCII)
             sw.WriteLine(ChrW(2))
 
             Dim lineChecksum As Integer = 0

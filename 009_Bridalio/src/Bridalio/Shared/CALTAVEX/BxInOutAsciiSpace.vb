@@ -75,7 +75,9 @@ Public Class BxInOutAsciiSpace
 	''' <param name="fileName">Path of file.</param>
 	''' <param name="databuffer">Byte array containing the data.</param>
 	Friend Shared Sub SaveFile(ByVal fileName As String, ByVal databuffer() As Byte)
-		Using sw As New StreamWriter(fileName, False, System.Text.Encoding.Default)
+		' The text is plain ASCII; Encoding.ASCII writes it without the byte order mark that
+		' Encoding.Default adds under Mono, which the format detection would reject.
+		Using sw As New StreamWriter(fileName, False, System.Text.Encoding.ASCII)
 			Dim lineCounter As Integer
 
 			For lineCounter = 0 To databuffer.Length - 1 Step 16

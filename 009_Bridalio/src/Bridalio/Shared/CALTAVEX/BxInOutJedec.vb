@@ -98,7 +98,7 @@ Namespace Bridalio.[Shared].CALTAVEX
         End Sub
 
         Private Function ReadNumber(fs As System.IO.FileStream) As Int32
-            Dim sb As New Text.StringBuilder
+            Dim sb As New Global.System.Text.StringBuilder
             Dim b As Int32
             Dim c As Char
             Do

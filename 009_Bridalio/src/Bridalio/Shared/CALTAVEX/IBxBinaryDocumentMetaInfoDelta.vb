@@ -5,6 +5,8 @@ Public Interface IBxBinaryDocumentMetaInfoDelta
 
     ReadOnly Property IsSentinel As Boolean
 
+    ReadOnly Property [Next] As IBxBinaryDocumentMetaInfoDelta
+
 
     Function CountNodes() As Long
 End Interface

@@ -113,10 +113,10 @@ Public Class FormEffects
     ''' <summary>
     ''' Read once at type load, and read again on every Fade call.
     ''' </summary>
-    Private Shared mOsInfo As OperatingSystem = Environment.OSVersion
+    Private Shared mOsInfo As OperatingSystem = Global.System.Environment.OSVersion
 
     Shared Sub Fade(ByVal Form As Form, ByVal DelayTimeMilliseconds As Integer, ByVal StartOpacity As Double, ByVal EndOpacity As Double, ByVal FadeTimeMilliseconds As Integer)
-        mOsInfo = Environment.OSVersion
+        mOsInfo = Global.System.Environment.OSVersion
 
         ' A form already listed is faded again by its existing FadeDetails instead of a new one.
         For Each mFadeDetails As FadeDetails In FadeDetailList

@@ -76,7 +76,7 @@ Public Class BxRawTextPosition
 	''' <summary>
 	''' Gibt den String im angegebenen Format zurück
 	''' </summary>
-	Public Function ToString(ByVal format As BxRawTextStringFormat) As String
+	Public Overloads Function ToString(ByVal format As BxRawTextStringFormat) As String
 		Dim retValue As String = ToString()
 		Select Case format
 			Case BxRawTextStringFormat.Compact

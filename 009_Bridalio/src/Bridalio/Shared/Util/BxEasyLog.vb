@@ -50,7 +50,7 @@ Public Class BxEasyLog
     End If
 
     Dim loggingFolder As String = folderPath
-    loggingFolder = Environment.ExpandEnvironmentVariables(loggingFolder)
+    loggingFolder = Global.System.Environment.ExpandEnvironmentVariables(loggingFolder)
     loggingFolder = Path.GetFullPath(loggingFolder)
 
     If Not Directory.Exists(loggingFolder) Then

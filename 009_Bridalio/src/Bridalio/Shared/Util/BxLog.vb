@@ -85,6 +85,14 @@ Public Class BxLog
   End Sub
 
   ''' <summary>
+  ''' Opens (or creates) the log file at aFilePath for appending and writes the header.
+  ''' </summary>
+  Public Sub New(ByVal aFilePath As String)
+    Me.New(New StreamWriter(aFilePath, True))
+    _filePath = aFilePath
+  End Sub
+
+  ''' <summary>
   ''' Write line to the log file.
   ''' </summary>
   ''' <param name="format">the log entry with or without format strings</param>

@@ -34,10 +34,10 @@ Public Class BxMsBuild
   ''' </summary>
   Private Shared Sub FindMsBuild(ByVal aList As IList(Of String), ByVal path As String)
     Dim currentDir As New DirectoryInfo(path)
-    For Each file In currentDir.GetFiles("msbuild.exe")
+    For Each file As FileInfo In currentDir.GetFiles("msbuild.exe")
       aList.Add(file.FullName)
     Next
-    For Each dir In currentDir.GetDirectories()
+    For Each dir As DirectoryInfo In currentDir.GetDirectories()
       FindMsBuild(aList, dir.FullName)
     Next
   End Sub
@@ -47,7 +47,7 @@ Public Class BxMsBuild
   ''' </summary>
   Public Shared Function FindMsBuildPaths() As String()
     Dim msbuilds As New List(Of String)
-    FindMsBuild(msbuilds, IO.Path.Combine(Environment.GetEnvironmentVariable("windir"), "Microsoft.NET"))
+    FindMsBuild(msbuilds, IO.Path.Combine(Global.System.Environment.GetEnvironmentVariable("windir"), "Microsoft.NET"))
 
     ' Reversed so the last path found comes first; BuildAsync takes element 0 when MsBuildPath is
     ' unusable.
@@ -63,7 +63,7 @@ Public Class BxMsBuild
 
   Private Sub InitializeComponent()
     Me.components = New System.ComponentModel.Container()
-    Me.BxCliProcess1 = New Bridalio.[Shared].Util.BxCliProcess(Me.components)
+    Me.BxCliProcess1 = New Bridalio.[Shared].BxCliProcess(Me.components)
     '
     'BxCliProcess1
     '

@@ -50,7 +50,7 @@ Namespace Bridalio.Shared.Util
         ''' My.Application.Info.
         ''' </summary>
         Public Sub New(Optional lockName As String = "instance.lock")
-            Dim appData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+            Dim appData As String = Global.System.Environment.GetFolderPath(Global.System.Environment.SpecialFolder.ApplicationData)
             _manufacturerDir = Path.Combine(appData, My.Application.Info.CompanyName)
             _applicationDataDir = Path.Combine(Me._manufacturerDir, My.Application.Info.ProductName)
             _lockFilePath = Path.Combine(Me._applicationDataDir, lockName)

@@ -336,7 +336,7 @@ Namespace Bridalio.Shared.Utitilities
         Dim verifyendoffset As Integer = startindex + count - 1
         ' Mask bytes are requested in little-endian order and cycle per word starting at
         ' startindex, not at index 0.
-        VerifyMaskBuffer = Utitilities.Number.ConvertNumberToByteArray(verifyMask, verifyMaskBytesPerWord, BxTypes.BxByteOrder.LittleEndian)
+        VerifyMaskBuffer = Number.ConvertNumberToByteArray(verifyMask, verifyMaskBytesPerWord, BxTypes.BxByteOrder.LittleEndian)
 
         For VerifyPos = startindex To verifyendoffset
           If (array1(VerifyPos) And VerifyMaskBuffer(VerifyMaskOffset)) <> array2(VerifyPos) Then Return VerifyPos

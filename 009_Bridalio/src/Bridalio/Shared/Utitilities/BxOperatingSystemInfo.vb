@@ -314,7 +314,7 @@ Namespace Bridalio.Shared.Utitilities
         exitcode = cp.ExitCode
         res = cp.StandardOutput.ReadToEnd()
 
-      Catch exWin32 As ComponentModel.Win32Exception
+      Catch exWin32 As Global.System.ComponentModel.Win32Exception
         'no caching until mono bug is fixed: https://bugzilla.novell.com/show_bug.cgi?id=655805
         'note: bug seems to be fixed in recent mono versions 
         res = "Windows"
@@ -380,16 +380,16 @@ Namespace Bridalio.Shared.Utitilities
     Public Shared Function GetOSProductName() As String
       Dim OsName As String
 
-      Select Case Environment.OSVersion.Platform
+      Select Case Global.System.Environment.OSVersion.Platform
         Case PlatformID.Win32Windows
 
-          Select Case Environment.OSVersion.Version.Minor
+          Select Case Global.System.Environment.OSVersion.Version.Minor
             Case 0
               OsName = "Windows 95"
 
             Case 10
               OsName = "Windows 98"
-              If Environment.OSVersion.Version.Revision.ToString() = "2222A" Then
+              If Global.System.Environment.OSVersion.Version.Revision.ToString() = "2222A" Then
                 OsName = OsName & "SE"
               End If
 
@@ -402,14 +402,14 @@ Namespace Bridalio.Shared.Utitilities
 
         Case PlatformID.Win32NT
 
-          Select Case Environment.OSVersion.Version.Major
+          Select Case Global.System.Environment.OSVersion.Version.Major
             Case 3
               OsName = "Windows NT 3.51"
             Case 4
               OsName = "Windows NT 4.0"
             Case 5
 
-              Select Case Environment.OSVersion.Version.Minor
+              Select Case Global.System.Environment.OSVersion.Version.Minor
                 Case 0
                   OsName = "Windows 2000"
                 Case 1
@@ -421,17 +421,17 @@ Namespace Bridalio.Shared.Utitilities
               End Select
             Case 6
 
-              Select Case Environment.OSVersion.Version.Minor
+              Select Case Global.System.Environment.OSVersion.Version.Minor
                 Case 0
                   OsName = "Windows Vista"
-                  If Environment.OSVersion.Version.Build = 6001 Then
+                  If Global.System.Environment.OSVersion.Version.Build = 6001 Then
                     OsName = OsName & " (SP1)"
-                  ElseIf Environment.OSVersion.Version.Build = 6002 Then
+                  ElseIf Global.System.Environment.OSVersion.Version.Build = 6002 Then
                     OsName = OsName & " (SP2)"
                   End If
                 Case 1
                   OsName = "Windows 7"
-                  If Environment.OSVersion.Version.Build = 7601 Then
+                  If Global.System.Environment.OSVersion.Version.Build = 7601 Then
                     OsName = OsName & " (SP1)"
                   End If
                 Case 2
@@ -441,11 +441,11 @@ Namespace Bridalio.Shared.Utitilities
               End Select
             Case Else
               ' ToString(2) keeps major and minor only, so 10.0 gives "Unknown NT 10.0 Windows".
-              OsName = "Unknown NT " & Environment.OSVersion.Version.ToString(2) & " Windows"
+              OsName = "Unknown NT " & Global.System.Environment.OSVersion.Version.ToString(2) & " Windows"
           End Select
 
         Case Else
-          OsName = "Unknown OS " & Environment.OSVersion.Version.ToString(4)
+          OsName = "Unknown OS " & Global.System.Environment.OSVersion.Version.ToString(4)
       End Select
 
       Return OsName

@@ -11,7 +11,7 @@ Public Class BxWeb
     ''' <summary>
     ''' One client shared by all posts. 50 * 1000 ms gives a 50-second timeout.
     ''' </summary>
-    Private Shared ReadOnly _httpClient As New Net.Http.HttpClient With {
+    Private Shared ReadOnly _httpClient As New Global.System.Net.Http.HttpClient With {
         .Timeout = TimeSpan.FromMilliseconds(50 * 1000)
     }
 

@@ -1,0 +1,91 @@
+Imports System.IO
+Imports Bridalio.Shared.CALTAVEX
+Imports Xunit
+
+Public Class BinaryDocumentTests
+
+    Private Shared Function Pattern(length As Integer) As Byte()
+        Dim d(length - 1) As Byte
+        For i As Integer = 0 To d.Length - 1
+            d(i) = CByte(i And &HFF)
+        Next
+        Return d
+    End Function
+
+    ''' <summary>
+    ''' Overwrite, insert, remove and fill on a document made from a file read back as the same
+    ''' edits on a List(Of Byte); cancelling the changes gives the file content again.
+    ''' </summary>
+    <Fact>
+    Public Sub EditsReadBackAndCancelRestoresTheFile()
+        Dim file As String = HexFileIOTests.TempFile(".bin")
+        Dim original As Byte() = Pattern(300)
+        IO.File.WriteAllBytes(file, original)
+        Try
+            Using doc As New BxBinaryDocument(file)
+                Dim expected As New List(Of Byte)(original)
+
+                doc.Seek(10, SeekOrigin.Begin)
+                doc.Write(New Byte() {&HAA, &HBB, &HCC}, 0, 3)
+                expected(10) = &HAA : expected(11) = &HBB : expected(12) = &HCC
+
+                doc.Seek(50, SeekOrigin.Begin)
+                doc.Insert(New Byte() {1, 2, 3, 4}, 0, 4)
+                expected.InsertRange(50, New Byte() {1, 2, 3, 4})
+
+                doc.Seek(100, SeekOrigin.Begin)
+                Assert.Equal(20L, doc.Remove(20))
+                expected.RemoveRange(100, 20)
+
+                doc.Seek(150, SeekOrigin.Begin)
+                doc.Insert(&H77, 30)
+                expected.InsertRange(150, Enumerable.Repeat(CByte(&H77), 30))
+
+                doc.Seek(200, SeekOrigin.Begin)
+                doc.Write(&H55, 25)
+                For i As Integer = 200 To 224 : expected(i) = &H55 : Next
+
+                ' Seeking past the end fills the gap with the fill value.
+                doc.FillValue = &HEE
+                doc.Seek(expected.Count + 5, SeekOrigin.Begin)
+                doc.Write(New Byte() {9}, 0, 1)
+                expected.AddRange(Enumerable.Repeat(CByte(&HEE), 5))
+                expected.Add(9)
+
+                Assert.Equal(CLng(expected.Count), doc.Length)
+                Assert.Equal(expected.ToArray(), doc.ReadAll())
+
+                doc.CancelChanges()
+                Assert.Equal(original, doc.ReadAll())
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' SaveAs writes the edited bytes, including a block too large for a memory delta, to a file.
+    ''' </summary>
+    <Fact>
+    Public Sub SaveAsWritesTheEditedBytes()
+        Dim file As String = HexFileIOTests.TempFile(".bin")
+        Dim target As String = HexFileIOTests.TempFile(".bin")
+        Dim original As Byte() = Pattern(1000)
+        IO.File.WriteAllBytes(file, original)
+        Try
+            Using doc As New BxBinaryDocument(file)
+                Dim big As Byte() = Pattern(70000)
+                doc.Seek(500, SeekOrigin.Begin)
+                doc.Insert(big, 0, big.Length)
+                doc.SaveAs(target)
+                Dim expected As New List(Of Byte)(original)
+                expected.InsertRange(500, big)
+                Assert.Equal(expected.ToArray(), IO.File.ReadAllBytes(target))
+            End Using
+        Finally
+            IO.File.Delete(file)
+            IO.File.Delete(target)
+        End Try
+    End Sub
+
+End Class
