@@ -486,7 +486,7 @@ Public Class BxFirmwareTools
 #Region "-- New BX48/I2/II firmware update code"
 
     Private Function CypressWriteRam(handle As MonoUsbDeviceHandle, address As UShort, data As Byte(), length As Integer) As Boolean
-        Return MonoUsbApi.ControlTransfer(handle, &H40, RW_INTERNAL, CShort(address), 0, data, CShort(length), 1000) = length
+        Return MonoUsbApi.ControlTransfer(handle, &H40, RW_INTERNAL, BitConverter.ToInt16(BitConverter.GetBytes(address), 0), 0, data, CShort(length), 1000) = length
     End Function
 
     Private Function CypressCpuReset(handle As MonoUsbDeviceHandle, doReset As Boolean) As Boolean

@@ -261,9 +261,9 @@ Public Class BxUsbMetaData
                 If UsbClaimInterface(handle, 0) Then
                     Atmel.Dfu.DfuClearStatus(handle)
                     Dim antw As Atmel.Dfu.DfuGetStatusReceive = Atmel.Dfu.DfuGetStatus(handle)
-                    ' No version queries go out on this path; an eOk status sets these fixed
+                    ' No version queries go out on this path; an OK status sets these fixed
                     ' values.
-                    If antw.Status = Atmel.Dfu.DfuStatus.eOk Then
+                    If antw.Status = Atmel.DfuStatus.OK Then
                         HardwareVersion = "1.0"
                         FirmwareVersion = "1.0"
                         Serial = "DFU"
