@@ -427,9 +427,9 @@ Public Class FastMonitor
         If _gridArea.Contains(e.Location) Then
 
             ' set tracer
-            If e.Button = Windows.Forms.MouseButtons.Left Then
+            If e.Button = Global.System.Windows.Forms.MouseButtons.Left Then
                 Tracer1.PositionInformation = PointToTimeScalePosition(e.Location)
-            ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
+            ElseIf e.Button = Global.System.Windows.Forms.MouseButtons.Right Then
                 Tracer2.PositionInformation = PointToTimeScalePosition(e.Location)
             End If
 
@@ -475,10 +475,10 @@ Public Class FastMonitor
 
         iIndex = Math.Floor(PointClientToChannelSurface(e.Location).X / _gridSpacing)
 
-        If e.Button = Windows.Forms.MouseButtons.Left AndAlso Not _channelArea.Contains(e.Location) Then
+        If e.Button = Global.System.Windows.Forms.MouseButtons.Left AndAlso Not _channelArea.Contains(e.Location) Then
             Tracer1.PositionInformation = PointToTimeScalePositionRelativeToChannelSurface(e.Location)
             Invalidate()
-        ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
+        ElseIf e.Button = Global.System.Windows.Forms.MouseButtons.Right Then
             Tracer2.PositionInformation = PointToTimeScalePositionRelativeToChannelSurface(e.Location)
             Invalidate()
         End If
@@ -610,6 +610,7 @@ Public Class FastMonitor
         _scrollBar = New System.Windows.Forms.HScrollBar()
         Me.Name = "Dk31BO4o0P294"
         _scrollBar.TabIndex = 0
+        _scrollBar.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.Controls.AddRange(New System.Windows.Forms.Control() {_scrollBar})
         Me.ResumeLayout(False)
         Me.AutoScroll = False
@@ -648,6 +649,11 @@ Public Class FastMonitor
     Friend _selected As Channel
 
     Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+        ' Info line on top, channel names left of the grid, time scale under the grid, scrollbar at the bottom.
+        _upperInfoArea = New Rectangle(0, 0, ClientSize.Width, Font.Height + 4)
+        _channelArea = New Rectangle(0, _upperInfoArea.Bottom, 80, ClientSize.Height - _scrollBar.Height - _upperInfoArea.Bottom - Font.Height - 8)
+        _gridArea = New Rectangle(_channelArea.Right, _channelArea.Top, ClientSize.Width - _channelArea.Right - 1, _channelArea.Height)
+        _timescaleArea = New Rectangle(_gridArea.X, _gridArea.Bottom, _gridArea.Width, Font.Height + 8)
         VScrollbarDimesion()
     End Sub
 
