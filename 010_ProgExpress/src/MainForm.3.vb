@@ -190,7 +190,7 @@ Partial Public Class MainForm
             BxLog.Write("Cache localization DB", False)
             StringProvider.CacheAllStrings()
 
-            BxLog.Write("Localization DB path: " & SqLiteDb.GetDatabaseFilename(DataBaseEnum.LocalizationDb, False), False)
+            BxLog.Write("Localization DB path: " & SqLiteDb.GetDatabaseFilename(DataBaseEnum.LocalizationDB, False), False)
 
             splashScreen.UpdateProgress(2)
             CheckBxInternTestCommands()
@@ -201,8 +201,8 @@ Partial Public Class MainForm
             BxProgrammerLock.InitProgrammerLock()
             BxLog.Write("Create chip database instance", False)
 
-            Dim localDB As DBAccess = DBAccess.GetInstance(DataBaseEnum.ChipDb)
-            BxLog.Write("Chip DB path: " & SqLiteDb.GetDatabaseFilename(DataBaseEnum.ChipDb, False), False)
+            Dim localDB As DBAccess = DBAccess.GetInstance(DataBaseEnum.ChipDB)
+            BxLog.Write("Chip DB path: " & SqLiteDb.GetDatabaseFilename(DataBaseEnum.ChipDB, False), False)
             BxLog.Write("Create chip database splash screen text", False)
 
             chipStatus = StringProvider.Strings.Chip.Common.ChipDatabaseDate & " "

@@ -441,7 +441,7 @@ Partial Public Class MainForm
           ' An ID of -1 or below means the chip was not recognized, and only a single line is
           ' written.
           If MyChip_ID > -1 Then
-            Dim ChipName As String = DBAccess.GetInstance(DataBaseEnum.ChipsDB).GetChipNameListFromChipVariantID(MyChip_ID, True)
+            Dim ChipName As String = DBAccess.GetInstance(DataBaseEnum.ChipDB).GetChipNameListFromChipVariantID(MyChip_ID, True)
             MySw.WriteLine("ChipVariantID: " & MyChip_ID.ToString)
             MySw.WriteLine("Name: " & ChipName)
           Else

@@ -7,7 +7,7 @@ Imports Bridalio.Shared.Utitilities
 ''' unless the file under the startup path exists.
 ''' </summary>
 Public Class SearchDirs
-    Inherits CALTAVEXTest.BxSearchDirectories
+    Inherits Bridalio.Shared.CALTAVEX.BxSearchDirectories
 
 #Region "Constructor"
     ''' <summary>

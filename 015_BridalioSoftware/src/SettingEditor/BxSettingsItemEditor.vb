@@ -57,7 +57,7 @@ Public Class BxSettingsItemEditor
 #Region " ctor "
     Public Sub New(ByVal tabbedDocument As TD.SandDock.TabbedDocument)
 
-        MyBase.New(DataBaseEnum.Settings, "Settings", "SettingID", True, tabbedDocument)
+        MyBase.New(DataBaseEnum.SettingsDB, "Settings", "SettingID", True, tabbedDocument)
 
         'Dieser Aufruf ist für den Windows Form-Designer erforderlich.
         InitializeComponent()
