@@ -14,6 +14,12 @@ Namespace TD.SandDock
         OnScreen
         OnScreenActivate
         OnScreenSelect
+        ''' <summary>Open the window and give it the focus.</summary>
+        Activate
+        ''' <summary>Open a document in the document area only.</summary>
+        OnlyDockContainer
+        ''' <summary>Open the window as a tabbed document.</summary>
+        DockAsTabbedDocument
     End Enum
 
     Public Enum ContainerDockLocation
@@ -22,6 +28,8 @@ Namespace TD.SandDock
         Top
         Bottom
         Fill
+        ''' <summary>The document area in the middle.</summary>
+        Center
     End Enum
 
     Public Enum ContextMenuContext
@@ -33,6 +41,28 @@ Namespace TD.SandDock
 
     Public Enum DockSituation
         Document
+        ''' <summary>A window docked at an edge.</summary>
+        Docked
+        ''' <summary>A window in a floating window.</summary>
+        Floating
+    End Enum
+
+    ''' <summary>What closing a window does.</summary>
+    Public Enum DockControlCloseAction
+        ''' <summary>The window is hidden and can be opened again.</summary>
+        HideOnly
+        ''' <summary>The window is closed and disposed.</summary>
+        Dispose
+    End Enum
+
+    ''' <summary>How a tab control lays out its tabs.</summary>
+    Public Enum TabLayout
+        ''' <summary>One line of tabs at their own widths.</summary>
+        SingleLineScrollable
+        ''' <summary>One line of tabs that share the width.</summary>
+        SingleLineFixed
+        ''' <summary>As many lines as the tabs need.</summary>
+        MultipleLine
     End Enum
 
 End Namespace

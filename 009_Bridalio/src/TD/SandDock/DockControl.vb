@@ -12,9 +12,101 @@ Public Class DockControl
     Public Sub New()
         mDockHandler = New DockContentHandler(Me)
         mDockHandler.CloseButton = True
-        ' Closing a docked window hides it, so the same instance can be shown again by Open.
-        mDockHandler.HideOnClose = True
+        ' A close from the dock panel comes through OnFormClosing, where the Closing events run
+        ' and CloseAction decides whether the window is only hidden, to be shown again by Open.
+        mDockHandler.HideOnClose = False
+        ' The layout names a window by its Guid, or by its Name while the Guid is empty.
+        mDockHandler.GetPersistStringCallback = AddressOf GetPersistString
+        ' A right click on the window's tab asks the manager for its context menu.
+        mTabMenu = New ContextMenuStrip()
+        AddHandler mTabMenu.Opening, AddressOf TabMenu_Opening
+        mDockHandler.TabPageContextMenuStrip = mTabMenu
     End Sub
+
+    Private mTabMenu As ContextMenuStrip
+    Private mCloseAction As DockControlCloseAction = DockControlCloseAction.HideOnly
+    ''' <summary>Set while Close closes the form, so OnFormClosing does not ask again.</summary>
+    Private mClosingFromCode As Boolean
+
+    ''' <summary>What closing the window does: hide it (it can be opened again) or dispose it.</summary>
+    Public Property CloseAction As DockControlCloseAction
+        Get
+            Return mCloseAction
+        End Get
+        Set(value As DockControlCloseAction)
+            mCloseAction = value
+        End Set
+    End Property
+
+    ''' <summary>The key of this window in a layout.</summary>
+    Friend Function GetPersistString() As String
+        If Guid <> Guid.Empty Then Return Guid.ToString()
+        Return Name
+    End Function
+
+    Private Sub TabMenu_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        ' The manager's handlers show their own menu; this empty one never opens.
+        e.Cancel = True
+        If mManager IsNot Nothing Then
+            mManager.OnShowControlContextMenu(New ShowControlContextMenuEventArgs(Me, Cursor.Position, ContextMenuContext.RightClick))
+        End If
+    End Sub
+
+    ''' <summary>Raises Closing, then the manager's DockControlClosing; True when a handler cancels.</summary>
+    Friend Function RaiseClosing() As Boolean
+        Dim args As New DockControlClosingEventArgs(Me)
+        RaiseEvent Closing(Me, args)
+        If Not args.Cancel AndAlso mManager IsNot Nothing Then mManager.OnDockControlClosing(args)
+        Return args.Cancel
+    End Function
+
+    Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+        MyBase.OnFormClosing(e)
+        If e.Cancel OrElse mClosingFromCode OrElse Not mHasBeenShown Then Return
+        ' Only a close by the user from the dock panel is handled here; an application exit
+        ' must not be held up by a window that hides.
+        If e.CloseReason <> CloseReason.UserClosing Then Return
+        If RaiseClosing() Then
+            e.Cancel = True
+        ElseIf mCloseAction = DockControlCloseAction.HideOnly Then
+            e.Cancel = True
+            mDockHandler.Hide()
+            If mManager IsNot Nothing Then mManager.OnDockControlRemoved(Me)
+        End If
+    End Sub
+
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        If mManager IsNot Nothing AndAlso mHasBeenShown Then mManager.OnDockControlRemoved(Me)
+        mHasBeenShown = False
+    End Sub
+
+    ''' <summary>The windows that share this window's group of tabs, this one included.</summary>
+    Public ReadOnly Property LayoutSystem As ControlLayoutSystem
+        Get
+            Dim group As New List(Of DockControl)
+            If _container IsNot Nothing Then
+                If _container.TabControl IsNot Nothing Then
+                    For Each tp As Windows.Forms.TabPage In _container.TabControl.TabPages
+                        Dim dc As DockControl = TryCast(tp.Tag, DockControl)
+                        If dc IsNot Nothing Then group.Add(dc)
+                    Next
+                End If
+            ElseIf mDockHandler.Pane IsNot Nothing Then
+                For Each content As IDockContent In mDockHandler.Pane.Contents
+                    Dim dc As DockControl = TryCast(content, DockControl)
+                    If dc IsNot Nothing AndAlso Not dc.DockHandler.IsHidden Then group.Add(dc)
+                Next
+            ElseIf mManager IsNot Nothing AndAlso mManager.TabControl IsNot Nothing Then
+                For Each tp As Windows.Forms.TabPage In mManager.TabControl.TabPages
+                    Dim dc As DockControl = TryCast(tp.Tag, DockControl)
+                    If dc IsNot Nothing Then group.Add(dc)
+                Next
+            End If
+            If group.Count = 0 Then group.Add(Me)
+            Return New ControlLayoutSystem(Drawing.SizeF.Empty, group.ToArray(), Me)
+        End Get
+    End Property
 
     Protected mManager As SandDockManager
     Private _allowClose As Boolean = True
@@ -24,7 +116,7 @@ Public Class DockControl
         ' A tab page is matched by its Tag referencing this form; the container's tab control
         ' takes precedence over the manager's.
         If _container IsNot Nothing AndAlso _container.TabControl IsNot Nothing Then
-            For Each tp As TabPage In _container.TabControl.TabPages
+            For Each tp As Windows.Forms.TabPage In _container.TabControl.TabPages
                 If tp.Tag Is Me Then
                     tp.Text = Me.Text
                     Exit For
@@ -88,7 +180,7 @@ Public Class DockControl
         End Set
     End Property
 
-    ReadOnly Property DockPanel As DockPanel Implements IDockContent.DockPanel
+    ReadOnly Property DockPanel As DockPanel
         Get
             Return mDockHandler.DockPanel
         End Get
@@ -109,7 +201,7 @@ Public Class DockControl
         ' path is not tried.
         If _container IsNot Nothing Then
             If _container.TabControl IsNot Nothing Then
-                For Each tp As TabPage In _container.TabControl.TabPages
+                For Each tp As Windows.Forms.TabPage In _container.TabControl.TabPages
                     If tp.Tag Is Me Then
                         _container.TabControl.SelectedTab = tp
                         Exit For
@@ -129,14 +221,14 @@ Public Class DockControl
     End Sub
 
     Private Sub OnActivated(e As EventArgs) Implements IDockContent.OnActivated
-
+        If mManager IsNot Nothing Then mManager.OnDockControlActivated(Me)
     End Sub
 
     Private Sub OnDeactivate(e As EventArgs) Implements IDockContent.OnDeactivate
 
     End Sub
 
-    Public Overridable Sub ApplyTheme()
+    Public Overridable Sub ApplyTheme() Implements IContextMenuStripHost.ApplyTheme
 
     End Sub
 
@@ -163,6 +255,7 @@ Public Class DockControl
     Public Property Manager As SandDockManager
         Set(value As SandDockManager)
             mManager = value
+            If value IsNot Nothing Then value.RegisterDockControl(Me)
         End Set
         Get
             Return mManager
@@ -236,29 +329,47 @@ Public Class DockControl
     End Sub
 
     Public Overridable Sub Close()
+        ' A Closing handler may keep the window open.
+        If RaiseClosing() Then Return
         ' Tries the container's tab first, then the manager's tab page, and uses the DockPanel
         ' handler only when neither tab control exists.
         If _container IsNot Nothing Then
             _container.HideDockControlTab(Me)
+            If mManager IsNot Nothing Then mManager.OnDockControlRemoved(Me)
         ElseIf mManager IsNot Nothing AndAlso mManager.TabControl IsNot Nothing Then
             For Each tp As TabPage In mManager.TabControl.TabPages
                 If tp.Tag Is Me Then
                     mManager.TabControl.TabPages.Remove(tp)
+                    ' The page is gone, so the next Open builds a new one.
+                    mHasBeenShown = False
+                    mManager.OnDockControlRemoved(Me)
+                    If mCloseAction = DockControlCloseAction.Dispose Then tp.Dispose()
                     Exit For
                 End If
             Next
         ElseIf mHasBeenShown Then
-            ' With HideOnClose the instance survives for reopening; otherwise the handler closes
+            ' With HideOnly the instance survives for reopening; otherwise the handler closes
             ' it.
-            If mDockHandler.HideOnClose Then
+            If mCloseAction = DockControlCloseAction.HideOnly Then
                 mDockHandler.Hide()
+                If mManager IsNot Nothing Then mManager.OnDockControlRemoved(Me)
             Else
-                mDockHandler.Close()
+                mClosingFromCode = True
+                Try
+                    mDockHandler.Close()
+                Finally
+                    mClosingFromCode = False
+                End Try
             End If
         End If
     End Sub
 
     Public Event Closing As EventHandler(Of DockControlClosingEventArgs)
+
+    ''' <summary>Notes that a layout put the window on screen.</summary>
+    Friend Sub MarkShown()
+        mHasBeenShown = True
+    End Sub
 
 End Class
 End Namespace

@@ -34,6 +34,44 @@ Namespace TD.SandDock
             End If
         End Sub
 
+        ''' <summary>
+        ''' Opens the window where it was: on its container's tab, or in the dock panel where it was
+        ''' last docked; a window never docked opens docked.
+        ''' </summary>
+        Public Overrides Sub Open(ByVal activate As Boolean)
+            If _container IsNot Nothing Then
+                _container.ShowDockControlTab(Me, True)
+                mHasBeenShown = True
+                If activate Then MyBase.Activate()
+            ElseIf mManager IsNot Nothing AndAlso mManager.DockPanel IsNot Nothing Then
+                If mDockHandler.DockPanel IsNot Nothing AndAlso mDockHandler.DockState <> DockState.Unknown Then
+                    mDockHandler.Show()
+                    mHasBeenShown = True
+                Else
+                    OpenDocked()
+                End If
+                If activate Then mDockHandler.Activate()
+            Else
+                MyBase.Open(activate)
+            End If
+        End Sub
+
+        ''' <summary>Opens the window; the methods that bring it forward also activate it.</summary>
+        Public Overloads Sub Open(ByVal method As WindowOpenMethod)
+            Open(ActivatesOn(method))
+        End Sub
+
+        ''' <summary>Opens the window docked at the location, then activates it if the method asks to.</summary>
+        Public Overridable Sub OpenDocked(ByVal location As ContainerDockLocation, ByVal method As WindowOpenMethod)
+            OpenDocked(location)
+            If ActivatesOn(method) AndAlso mDockHandler.DockPanel IsNot Nothing Then mDockHandler.Activate()
+        End Sub
+
+        Private Shared Function ActivatesOn(ByVal method As WindowOpenMethod) As Boolean
+            Return method = WindowOpenMethod.OnScreenActivate OrElse method = WindowOpenMethod.OnScreenSelect OrElse method = WindowOpenMethod.Activate OrElse
+                   method = WindowOpenMethod.OnlyDockContainer OrElse method = WindowOpenMethod.DockAsTabbedDocument
+        End Function
+
         ''' <summary>Returns True if the window is currently open.</summary>
         Public Function IsOpen() As Boolean
             ' A window that has never been shown has no DockPanel yet, so it reports closed even
@@ -64,6 +102,12 @@ Namespace TD.SandDock
             ' With no manager or no DockPanel this does nothing. Unlike the parameterless
             ' overload, it never routes through a DockContainer.
             If mManager IsNot Nothing AndAlso mManager.DockPanel IsNot Nothing Then
+                ' A window moved into the dock panel leaves its container's tab.
+                If _container IsNot Nothing Then
+                    _container.HideDockControlTab(Me)
+                    _container = Nothing
+                    mHasBeenShown = False
+                End If
                 Dim targetState As DockState
                 Select Case location
                     Case ContainerDockLocation.Left : targetState = DockState.DockLeft
@@ -131,6 +175,8 @@ Namespace TD.SandDock
             ' Restricting to the document area keeps the window out of the edge dock areas and
             ' prevents floating.
             mDockHandler.DockAreas = DockAreas.Document
+            ' A closed document is disposed unless its CloseAction is set to HideOnly.
+            CloseAction = DockControlCloseAction.Dispose
         End Sub
 
         ''' <summary>Opens the document.</summary>
@@ -138,6 +184,8 @@ Namespace TD.SandDock
             ' Only OnScreenActivate and OnScreenSelect activate the document; every other method
             ' opens it without focus.
             Dim activate As Boolean = (method = WindowOpenMethod.OnScreenActivate OrElse method = WindowOpenMethod.OnScreenSelect)
+            ' The methods that bring a window forward activate it as well.
+            activate = activate OrElse method = WindowOpenMethod.Activate OrElse method = WindowOpenMethod.OnlyDockContainer OrElse method = WindowOpenMethod.DockAsTabbedDocument
             MyBase.Open(activate)
         End Sub
 
@@ -236,8 +284,28 @@ Namespace TD.SandDock
                 _tabControl.Dock = Windows.Forms.DockStyle.Fill
                 _tabControl.Padding = New Drawing.Point(0, 0)
                 _tabControl.Margin = New Windows.Forms.Padding(0)
+                AddHandler _tabControl.SelectedIndexChanged, AddressOf TabControl_SelectedIndexChanged
+                AddHandler _tabControl.MouseUp, AddressOf TabControl_MouseUp
                 MyBase.Controls.Add(_tabControl)
             End If
+        End Sub
+
+        Private Sub TabControl_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+            If mManager Is Nothing OrElse _tabControl.SelectedTab Is Nothing Then Return
+            Dim dc As DockControl = TryCast(_tabControl.SelectedTab.Tag, DockControl)
+            If dc IsNot Nothing Then mManager.OnDockControlActivated(dc)
+        End Sub
+
+        ''' <summary>A right click on a tab asks the manager for the window's context menu.</summary>
+        Private Sub TabControl_MouseUp(ByVal sender As Object, ByVal e As Windows.Forms.MouseEventArgs)
+            If mManager Is Nothing OrElse e.Button <> Windows.Forms.MouseButtons.Right Then Return
+            For i As Integer = 0 To _tabControl.TabCount - 1
+                If _tabControl.GetTabRect(i).Contains(e.Location) Then
+                    Dim dc As DockControl = TryCast(_tabControl.TabPages(i).Tag, DockControl)
+                    If dc IsNot Nothing Then mManager.OnShowControlContextMenu(New ShowControlContextMenuEventArgs(dc, _tabControl.PointToScreen(e.Location), ContextMenuContext.RightClick))
+                    Exit For
+                End If
+            Next
         End Sub
 
         Friend Sub AddDockControlTab(ByVal dc As DockControl)
@@ -404,7 +472,13 @@ Namespace TD.SandDock
         ''' <param name="activeControl">Active control.</param>
         Public Sub New(ByVal size As Drawing.SizeF, ByVal controls() As DockControl, ByVal activeControl As DockControl)
             MyBase.New()
+            If controls IsNot Nothing Then Me.Controls.AddRange(controls)
+            Me.SelectedControl = activeControl
         End Sub
+        ''' <summary>The windows of this group of tabs.</summary>
+        Public ReadOnly Property Controls As New List(Of DockControl)
+        ''' <summary>The window whose tab is selected.</summary>
+        Public Property SelectedControl As DockControl
     End Class
 
 
@@ -423,6 +497,13 @@ Namespace TD.SandDock
         Public Sub New()
             MyBase.New()
         End Sub
+        ''' <summary>Creates a new DockControlEventArgs for a window.</summary>
+        Public Sub New(ByVal ctrl As DockControl)
+            MyBase.New()
+            DockControl = ctrl
+        End Sub
+        ''' <summary>The window the event is about.</summary>
+        Public Property DockControl As DockControl
     End Class
 
 End Namespace
@@ -430,9 +511,59 @@ End Namespace
 Namespace TD.SandDock.Rendering
     ''' <summary>Office 2007 renderer stub.</summary>
     Public Class Office2007Renderer
+        Inherits RendererBase
+
+        Public Overrides ReadOnly Property BackgroundColor As Drawing.Color
+            Get
+                Return Drawing.Color.FromArgb(191, 219, 255)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property TabColor As Drawing.Color
+            Get
+                Return Drawing.Color.FromArgb(227, 239, 255)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property TabTextColor As Drawing.Color
+            Get
+                Return Drawing.Color.FromArgb(21, 66, 139)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property SelectedTabColor As Drawing.Color
+            Get
+                Return Drawing.Color.FromArgb(255, 222, 129)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property SelectedTabTextColor As Drawing.Color
+            Get
+                Return Drawing.Color.Black
+            End Get
+        End Property
     End Class
     ''' <summary>Whidbey renderer stub.</summary>
     Public Class WhidbeyRenderer
+        Inherits RendererBase
+
+        Public Overrides ReadOnly Property BackgroundColor As Drawing.Color
+            Get
+                Return Drawing.Color.FromArgb(238, 238, 229)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property TabColor As Drawing.Color
+            Get
+                Return Drawing.Color.FromArgb(228, 226, 213)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property SelectedTabColor As Drawing.Color
+            Get
+                Return Drawing.Color.White
+            End Get
+        End Property
     End Class
     ''' <summary>Box model for shape rendering.</summary>
     Public Class BoxModel
