@@ -272,7 +272,7 @@ Namespace ConstantDeltas
 			End If
 
 		End Function
-		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As MYQRjv4HdJyXodTuuv.Delta
+		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As DeltaItems.Delta
 			If aDeltaIndex < 0 OrElse aDeltaIndex > Me.Length Then
 				Throw New ArgumentOutOfRangeException("aDeltaIndex")
 			End If

@@ -3,7 +3,7 @@ Namespace Deltas
 	''' Base of the delta kinds; its factories pick the storage class by size.
 	''' </summary>
 	Friend MustInherit Class DeltaBase
-		Inherits MYQRjv4HdJyXodTuuv.Delta
+		Inherits DeltaItems.Delta
 		Public Overrides ReadOnly Property IsModified() As Boolean
 			Get
 				'return true, may overwrite in derived classes
@@ -25,7 +25,7 @@ Namespace Deltas
 
 			' Up to 65536 bytes, the MemoryDelta.MaxBytes limit, stay in memory.
 			If count > &H10000 Then
-				del = New aZcHsKPHYc5cVjE93y.LargeArrayDelta(buffer, offset, count)
+				del = New FileDelta.FileEditDelta(buffer, offset, count)
 			Else
 				del = New MemoryDeltas.MemoryDelta(buffer, offset, count)
 			End If
@@ -46,6 +46,13 @@ Namespace Deltas
 				del = New MemoryDeltas.MemoryDelta(value, CInt(count))
 			End If
 			Return del
+		End Function
+		' The names FileEditDelta calls the two factories by.
+		Public Shared Function CreateFromBuffer(ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer) As DeltaBase
+			Return FromBytes(buffer, offset, count)
+		End Function
+		Public Shared Function CreateFromFill(ByVal value As Byte, ByVal count As Long) As DeltaBase
+			Return FromRepeatedByte(value, count)
 		End Function
 	End Class
 End Namespace

@@ -7,7 +7,7 @@ Namespace FileDelta
 	''' Represents a file edit delta
 	''' </summary>
 	Friend Class FileEditDelta
-		Inherits DeltaBase
+		Inherits Deltas.DeltaBase
 
 		''' <summary>
 		''' Backing file of this delta. Remove replaces it with a new file and deletes it when the
@@ -23,7 +23,7 @@ Namespace FileDelta
 		''' <summary>
 		''' Represents file edit deltas color
 		''' </summary>
-		Protected Overrides ReadOnly Property Backcolor() As Drawing.Color
+		Protected Overrides ReadOnly Property Backcolor() As System.Drawing.Color
 			Get
 				Return Color.Thistle
 			End Get
@@ -343,7 +343,7 @@ Namespace FileDelta
 			' The format is detected automatically, and the whole loaded document becomes one
 			' DocumentDelta.
 			Dim doc As BxBinaryDocument = BxFileIO.LoadFile(aBinaryFilePath, HexFileFormat.Auto)
-			Dim d As New DocumentDelta(doc, 0, doc.Length, True)
+			Dim d As New DocumentDeltas.WrappedDocumentDelta(doc, 0, doc.Length, True)
 			If deltaOffset = 0L Then
 				d.InsertBefore(Me)
 			Else
@@ -353,7 +353,7 @@ Namespace FileDelta
 			Return d.Length
 		End Function
 
-		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As Delta
+		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As DeltaItems.Delta
 			' Throws if fewer than aLength bytes are copied into the new temporary file.
 			Dim tmp As String = BxTemporaryFileProvider.GetNewTemporaryFile()
 			'copy the desired contents of this file to the tmp-file

@@ -81,7 +81,7 @@ Namespace MemoryDeltas
 
 			Dim buffer(Me.m_Data.Count - index - 1) As Byte
 			Me.m_Data.CopyTo(index, buffer, 0, buffer.Length)
-			Dim cnst As MYQRjv4HdJyXodTuuv.Delta = DeltaBase.FromBytes(buffer, 0, buffer.Length)
+			Dim cnst As DeltaItems.Delta = DeltaBase.FromBytes(buffer, 0, buffer.Length)
 			Me.m_Data.RemoveRange(index, buffer.Length)
 			cnst.x9RblRoVsj(Me)
 
@@ -171,7 +171,7 @@ Namespace MemoryDeltas
 				If Me.RemainingCapacity >= count Then
 					Me.m_Data.AddRange(CopySegment(buffer, offset, count))
 				Else
-					Dim data As MYQRjv4HdJyXodTuuv.Delta = DeltaBase.FromBytes(buffer, offset, count)
+					Dim data As DeltaItems.Delta = DeltaBase.FromBytes(buffer, offset, count)
 					data.x9RblRoVsj(Me)
 				End If
 			End If
@@ -202,7 +202,7 @@ Namespace MemoryDeltas
 			Me.m_Data.CopyTo(CInt(deltaOffset), buffer, offset, cnt)
 			readed = cnt
 			If readed < count Then
-				Dim nextc As MYQRjv4HdJyXodTuuv.Delta = Me.sk6bcvQZcl()
+				Dim nextc As DeltaItems.Delta = Me.sk6bcvQZcl()
 				While Not nextc.IsSentinel AndAlso readed < count
 					Dim available As Integer = count - readed
 					If available >= nextc.Length Then
@@ -238,7 +238,7 @@ Namespace MemoryDeltas
 			If deltaOffset = 0 AndAlso count >= Me.m_Data.Count Then
 				exp -= Me.m_Data.Count
 
-				Dim dx As MYQRjv4HdJyXodTuuv.Delta = Me.sk6bcvQZcl()
+				Dim dx As DeltaItems.Delta = Me.sk6bcvQZcl()
 				Me.RemoveMeFromList()
 
 				While exp > 0 AndAlso Not TypeOf dx Is SentinelDeltas.SentinelDelta
@@ -246,7 +246,7 @@ Namespace MemoryDeltas
 					' by its own Remove, which must take exactly the rest.
 					If dx.Length < exp Then
 						exp -= dx.Length
-						Dim n As MYQRjv4HdJyXodTuuv.Delta = dx.sk6bcvQZcl()
+						Dim n As DeltaItems.Delta = dx.sk6bcvQZcl()
 						dx.RemoveMeFromList()
 						dx = n
 					Else
@@ -286,7 +286,7 @@ Namespace MemoryDeltas
 				Throw New ArgumentOutOfRangeException("count")
 			End If
 
-			Dim data As MYQRjv4HdJyXodTuuv.Delta = Me
+			Dim data As DeltaItems.Delta = Me
 			' Overwriting from 0 through the end makes Remove drop this delta, so the new bytes
 			' are anchored on HhsbZIcyxZ() captured beforehand.
 			If deltaOffset = 0 And count >= Me.Length Then
@@ -300,7 +300,7 @@ Namespace MemoryDeltas
 			If data Is Me Then
 				Insert(deltaOffset, buffer, offset, count)
 			Else
-				Dim cnst As MYQRjv4HdJyXodTuuv.Delta = DeltaBase.FromBytes(buffer, offset, count)
+				Dim cnst As DeltaItems.Delta = DeltaBase.FromBytes(buffer, offset, count)
 				cnst.x9RblRoVsj(data)
 			End If
 
@@ -382,7 +382,7 @@ Namespace MemoryDeltas
 
 			Return 0
 		End Function
-		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As MYQRjv4HdJyXodTuuv.Delta
+		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As DeltaItems.Delta
 			If (aLength <> 0) AndAlso (aDeltaIndex >= Length) Then
 				Throw New ArgumentOutOfRangeException("aDeltaIndex")
 			End If
