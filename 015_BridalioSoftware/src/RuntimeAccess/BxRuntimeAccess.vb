@@ -53,6 +53,14 @@ Public NotInheritable Class BxRuntimeAccess
         End If
     End Sub
 
+    ''' <summary>
+    ''' Drops the lookup and builds it again from the file, as on a new start.
+    ''' </summary>
+    Public Shared Sub Reload()
+        _SettingsLookup = Nothing
+        Initialize()
+    End Sub
+
     Public Shared Sub SaveSettings()
         With New BxRuntimeAccess
             .Save()
