@@ -18,7 +18,7 @@ Namespace CodeSegmentAdapters
     ''' Each call gets an instruction that matches this condition and lets it resolve the same
     ''' condition.
     ''' </summary>
-    Public Function Resolve(ByVal condition As CompareCondition) As DAlt9SbgcrlA5p4PLm1.BranchFixup Implements IResolver.Resolve
+    Public Function Resolve(ByVal condition As CompareCondition) As BranchFixups.BranchFixup Implements IResolver.Resolve
       Dim itsInstruction As IResolver = _conditionGenerator.CreateComparison(condition)
       Return itsInstruction.Resolve(condition)
     End Function

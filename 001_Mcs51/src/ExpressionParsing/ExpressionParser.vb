@@ -729,7 +729,7 @@ Class ExpressionParser
 		currentParser.TrimReductions = True
 
 		lineOffset = argument.Displacement() 'The line of the start of the parsed string
-		columnStart = argument.ColumnOffset() 'The column of the start of the parsed string
+		columnStart = argument.BeginIndex() 'The column of the start of the parsed string
 		tokenLen = argument.LineNumber()
 
 		Dim done As Boolean = False
@@ -789,7 +789,7 @@ Class ExpressionParser
 		If result Is Nothing Then
 			Dim message As String = Strings.Assembler.ErrorsWarningsMessages.AsmError101
 
-			codeGen.ErrorList.Add(argument.SourceText(), argument.Displacement(), argument.ColumnOffset(), message)
+			codeGen.ErrorList.Add(argument.SourceText(), argument.Displacement(), argument.BeginIndex(), message)
 
 			' A missing value still returns a constant 1 so the caller always gets an
 			' ExpressionValue; the error is already in the list.

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace F2Y6p5RtFYjN9rig0FG
@@ -33,11 +33,11 @@ Namespace F2Y6p5RtFYjN9rig0FG
                 bytes = New Byte() {&HC0, &HE0, &HE5, low, &HB5, high, &H4, &HD0, &HE0, &H80, &H5, &HD0, &HE0, &H2, &H0, &H0}
                 ' Offset 14 is the two trailing zero bytes of this 16-byte array, so the array
                 ' length and offset must change together.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 14, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 14, condition.GetPosition())
             Else
                 bytes = New Byte() {&HC0, &HE0, &HE5, low, &HB5, high, &H4, &HD0, &HE0, &H80, &H4, &HD0, &HE0, &H80, &H0}
                 ' Here only the last byte, offset 14 of 15, is a placeholder.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 14, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 14, condition.GetPosition())
             End If
 
             _segment.LoadContent(bytes)

@@ -21,11 +21,11 @@ Namespace FixupProcessing
 					' A 2-byte value is written high byte first. For example, &H1234 puts &H12 at
 					' Address and &H34 at Address + 1.
 					If (lentry.Size = 2) Then
-						anCodeGenerator.Segment.SetByte(lentry.Address, CByte((lExpressionValue.Value >> 8) And 255))
-						anCodeGenerator.Segment.SetByte(lentry.Address + 1, CByte(lExpressionValue.Value And 255))
+						anCodeGenerator.Segment.SetByteAt(lentry.Address, CByte((lExpressionValue.Value >> 8) And 255))
+						anCodeGenerator.Segment.SetByteAt(lentry.Address + 1, CByte(lExpressionValue.Value And 255))
 					ElseIf (lentry.Size = 1) Then
 						' A 1-byte value keeps only the low 8 bits, so &H1234 writes &H34.
-						anCodeGenerator.Segment.SetByte(lentry.Address, CByte(lExpressionValue.Value And 255))
+						anCodeGenerator.Segment.SetByteAt(lentry.Address, CByte(lExpressionValue.Value And 255))
 					Else
 						Throw New NotSupportedException("BytesPerValueCount != 1 && BytesPerValueCount != 2")
 					End If

@@ -25,7 +25,7 @@ Friend Class JumpIfBitClearRule
         ' bit-address byte follows the opcode.
         If Not String.IsNullOrEmpty(OperationCode.PostExpression) Then
             If Not String.IsNullOrEmpty(OperationCode.PostExpression) Then
-                gen.Symbols.AddReference(gen.ProgramCounter, OperationCode.PostExpression, gen.ProgramCounter + 1, 1, lineNr, termToken.Location.ColumnNr, termToken.Location.OriginalFilePath)
+                gen.Symbols.AddFixup(gen.ProgramCounter, OperationCode.PostExpression, gen.ProgramCounter + 1, 1, lineNr, termToken.Location.ColumnNr, termToken.Location.OriginalFilePath)
             End If
         End If
         Select Case srcVal.Typ
@@ -37,7 +37,7 @@ Friend Class JumpIfBitClearRule
                 ' address; a result of 0 gives -3 And 255 = &HFD.
                 Code = {&H30, CByte(OperationCode.Value And 255), CByte((Me.ComputeRelativeOffset(srcVal.Value) - 3) And 255)}
             Case ExpressionType.UnknownIdentifier
-                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.GetCurrentAddress, srcVal.StringLiteral, termToken.Location.ToExactRawPosition))
+                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), srcVal.StringLiteral, termToken.Location.ToExactRawPosition))
                 Code = {&H30, CByte(OperationCode.Value And 255), 0}
             ' &HFD (-3) targets this instruction itself, so the code loops here while the bit
             ' stays clear.

@@ -29,7 +29,7 @@ Friend Class JumpIfCarryRule
                 Code = {&H40, CByte((Me.ComputeRelativeOffset(value.Value) - 2) And 255)}
 
             Case ExpressionType.UnknownIdentifier
-                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.GetCurrentAddress, value.StringLiteral, termToken.Location.ToExactRawPosition))
+                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), value.StringLiteral, termToken.Location.ToExactRawPosition))
                 ' Zero is a placeholder until the recorded fixup supplies the displacement.
                 Code = {&H40, 0}
             Case Else

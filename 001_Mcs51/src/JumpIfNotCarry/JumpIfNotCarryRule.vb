@@ -28,7 +28,7 @@ Friend Class JumpIfNotCarryRule
                 Code = {&H50, CByte((Me.ComputeRelativeOffset(value.Value) - 2) And 255)}
 
             Case ExpressionType.UnknownIdentifier
-                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.GetCurrentAddress, value.StringLiteral, termToken.Location.ToExactRawPosition))
+                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), value.StringLiteral, termToken.Location.ToExactRawPosition))
                 ' Placeholder byte until the pending fixup patches the displacement.
                 Code = {&H50, 0}
             Case Else

@@ -35,7 +35,7 @@ Friend Class LongCallRule
             Case ExpressionType.UnknownIdentifier
                 immd = 0
                 Dim id As String = value.Text
-                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.GetCurrentAddress, id, termToken.Location.ToExactRawPosition))
+                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), id, termToken.Location.ToExactRawPosition))
             ' immd keeps its initial 0, so three bytes are still emitted after the error.
             Case Else
                 gen.AddError(Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002, termToken.Location)

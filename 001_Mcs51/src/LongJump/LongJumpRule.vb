@@ -42,7 +42,7 @@ Friend Class LongJumpRule
             Case ExpressionType.UnknownIdentifier
                 ' Zero address placeholder until the recorded fixup supplies the target.
                 immd = 0
-                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.GetCurrentAddress, value.StringLiteral, termToken.Location.ToExactRawPosition))
+                gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), value.StringLiteral, termToken.Location.ToExactRawPosition))
             Case Else
                 ' immd keeps its initial 0, so three bytes are still emitted after the error.
                 gen.AddError(Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002, termToken.Location)

@@ -195,7 +195,7 @@ Friend Class ConditionGenerator
                          ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                          ExpressionType.DATA
                         e.SwapOperands()
-                        Return New WK3fmZmKReSXIBTFAd8.DirectImmediateCompareBranch(segment)
+                        Return New WK3fmZmKReSXIBTFAd8.DirectValueBranchEncoder(segment)
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
@@ -235,14 +235,14 @@ Friend Class ConditionGenerator
                         ExpressionType.Constant,
                         ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                         ExpressionType.DATA
-                        Return New o1Z3e9m42Tm3bO8u5I6.CompareAccumulatorDirectBranch(segment)
+                        Return New Mcs51.Emitters.CompareAccumulatorDirectBranch(segment)
 
                     Case ExpressionType.ConstantData
                         Return New Mcs51.Encoders.ConditionalBranch.ConditionalBranchEncoder(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
-                        Return New NghCI3mYP8n8NDXqFUP.PushCompareBranch(segment)
+                        Return New Mcs51.Emitters.PushCompareBranch(segment)
 
 
                     Case ExpressionType.AtR0, ExpressionType.AtR1
@@ -272,7 +272,7 @@ Friend Class ConditionGenerator
 
 
                     Case ExpressionType.ConstantData
-                        Return New qPJUKxmiGhkqk0PsWWV.PushDirectSubtractBranch(segment)
+                        Return New Mcs51.Emitters.PushDirectSubtractBranch(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
@@ -283,7 +283,7 @@ Friend Class ConditionGenerator
                     ' Same-kind direct pair; left as written.
                     Case ExpressionType.Constant,
                          ExpressionType.DATA
-                        Return New cdAH3MmuvhqJeKJcvxT.PushDirectSubtractDirectBranch(segment)
+                        Return New Mcs51.Emitters.PushDirectSubtractDirectBranch(segment)
 
 
                     Case Else
@@ -300,14 +300,14 @@ Friend Class ConditionGenerator
                     Case ExpressionType.Constant,
                          ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                          ExpressionType.DATA
-                        Return New TeDKyXmIxcXpZpiwFpX.PushIndirectCompareBranch(segment)
+                        Return New Mcs51.Emitters.PushIndirectCompareBranch(segment)
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
-                        Return New X5WKN5my9MmnFBURuOO.PushDoubleCompareBranch(segment)
+                        Return New Mcs51.Emitters.PushDoubleCompareBranch(segment)
 
                     Case ExpressionType.ConstantData
-                        Return New TLLDFbmssRhV3RIp5tS.CompareRegisterBranch(segment)
+                        Return New Mcs51.Emitters.CompareRegisterBranch(segment)
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
@@ -328,18 +328,18 @@ Friend Class ConditionGenerator
                     Case ExpressionType.Constant,
                          ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                          ExpressionType.DATA
-                        Return New vNiqeAmUehUGhkPA302.PushRegisterSubtractDirectBranch(segment)
+                        Return New Mcs51.Emitters.PushRegisterSubtractDirectBranch(segment)
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
-                        Return New iOXspLmgBviZspbqkwb.PushRegisterCompareBranch(segment)
+                        Return New Mcs51.Emitters.PushRegisterCompareBranch(segment)
 
                     Case ExpressionType.ConstantData
-                        Return New pOGG6em95RyaLEI2t2A.CompareRegisterImmediateBranch(segment)
+                        Return New Mcs51.Emitters.CompareRegisterImmediateBranch(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
-                        Return New JIPqjrmXY69GQt7q5EQ.PushRegisterSubtractRegisterBranch(segment)
+                        Return New Mcs51.Emitters.PushRegisterSubtractRegisterBranch(segment)
 
 
                     Case Else
@@ -434,7 +434,7 @@ Friend Class ConditionGenerator
 
 
                     Case ExpressionType.ConstantData
-                        Return New WK3fmZmKReSXIBTFAd8.DirectImmediateCompareBranch(segment)
+                        Return New WK3fmZmKReSXIBTFAd8.DirectValueBranchEncoder(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
@@ -591,13 +591,13 @@ Friend Class ConditionGenerator
                         ' Example: "X >= A" becomes "A <= X", which le handles with
                         ' CompareAccumulatorDirectBranch.
                         e.SwapOperands()
-                        Return New o1Z3e9m42Tm3bO8u5I6.CompareAccumulatorDirectBranch(segment)
+                        Return New Mcs51.Emitters.CompareAccumulatorDirectBranch(segment)
 
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
                         e.SwapOperands()
-                        Return New TeDKyXmIxcXpZpiwFpX.PushIndirectCompareBranch(segment)
+                        Return New Mcs51.Emitters.PushIndirectCompareBranch(segment)
 
 
                     Case ExpressionType.ConstantData
@@ -606,7 +606,7 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
-                        Return New vNiqeAmUehUGhkPA302.PushRegisterSubtractDirectBranch(segment)
+                        Return New Mcs51.Emitters.PushRegisterSubtractDirectBranch(segment)
 
 
                     Case ExpressionType.Constant,
@@ -642,7 +642,7 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
-                        Return New iOXspLmgBviZspbqkwb.PushRegisterCompareBranch(segment)
+                        Return New Mcs51.Emitters.PushRegisterCompareBranch(segment)
 
 
                     Case Else
@@ -653,7 +653,7 @@ Friend Class ConditionGenerator
                 Select Case e.GetRight().Typ
                     Case ExpressionType.Accu
                         e.SwapOperands()
-                        Return New NghCI3mYP8n8NDXqFUP.PushCompareBranch(segment)
+                        Return New Mcs51.Emitters.PushCompareBranch(segment)
 
 
                     Case ExpressionType.Constant,
@@ -691,13 +691,13 @@ Friend Class ConditionGenerator
                          ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                          ExpressionType.DATA
                         e.SwapOperands()
-                        Return New qPJUKxmiGhkqk0PsWWV.PushDirectSubtractBranch(segment)
+                        Return New Mcs51.Emitters.PushDirectSubtractBranch(segment)
 
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
                         e.SwapOperands()
-                        Return New TLLDFbmssRhV3RIp5tS.CompareRegisterBranch(segment)
+                        Return New Mcs51.Emitters.CompareRegisterBranch(segment)
 
 
                     ' Two ConstantData operands give Nothing.
@@ -706,7 +706,7 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
-                        Return New pOGG6em95RyaLEI2t2A.CompareRegisterImmediateBranch(segment)
+                        Return New Mcs51.Emitters.CompareRegisterImmediateBranch(segment)
 
 
                     Case Else
@@ -837,7 +837,7 @@ Friend Class ConditionGenerator
 
 
                     Case ExpressionType.ConstantData
-                        Return New Tgb6RibsSpba00CgEMr.BitRelocator(segment)
+                        Return New Mcs51.Relocation.Bit.BitRelocator(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
@@ -875,7 +875,7 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
-                        Return New Tgb6RibsSpba00CgEMr.BitRelocator(segment)
+                        Return New Mcs51.Relocation.Bit.BitRelocator(segment)
 
 
                     Case Else
@@ -932,7 +932,7 @@ Friend Class ConditionGenerator
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
-                        Return New GXjdXlRK6efwicZPOS1.AccumulatorRegisterCompareGenerator(segment)
+                        Return New GXjdXlRK6efwicZPOS1.RegisterCompareGenerator(segment)
 
 
                     Case ExpressionType.AtR0, ExpressionType.AtR1
@@ -1016,7 +1016,7 @@ Friend Class ConditionGenerator
                 Select Case e.GetRight().Typ
                     Case ExpressionType.Accu
                         e.SwapOperands()
-                        Return New GXjdXlRK6efwicZPOS1.AccumulatorRegisterCompareGenerator(segment)
+                        Return New GXjdXlRK6efwicZPOS1.RegisterCompareGenerator(segment)
 
 
                     Case ExpressionType.Constant,

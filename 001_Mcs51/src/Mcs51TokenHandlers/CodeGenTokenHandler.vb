@@ -2,7 +2,7 @@ Imports Bridalio.MCS51.Assembler
 Imports Bridalio.Parser
 Imports CodedErrors
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports riBHLBH7BApEoHOgSZm
 Imports tsAmP2buAlR0ghACEwX
 Imports ErrorMessages = Bridalio.Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages
@@ -180,7 +180,7 @@ Namespace Mcs51TokenHandlers
 
 			' The fixup is created before the two bytes are reserved: the cursor then still points
 			' at the first byte, and +1 targets the operand byte that gets patched later.
-			fixpoint = New BranchFixup(BranchKind.NewGotoFixup, codeGen.Segment.CursorPosition() + 1, posinfo)
+			fixpoint = New BranchFixup(BranchKind.BranchKind.Relative, codeGen.Segment.CursorPosition() + 1, posinfo)
 			Try
 				' add block for goto instruction
 				codeGen.Segment.LoadContent(New Byte() {128, 0})
@@ -241,7 +241,7 @@ Namespace Mcs51TokenHandlers
 			' encode then part
 			codeGen.DispatchNonterminal(e.Tokens(4))
 
-			fixpoint = New BranchFixup(BranchKind.NewGotoFixup, codeGen.Segment.CursorPosition() + 1, posinfo)
+			fixpoint = New BranchFixup(BranchKind.BranchKind.Relative, codeGen.Segment.CursorPosition() + 1, posinfo)
 			Try
 				' add block for goto instruction
 				codeGen.Segment.LoadContent(New Byte() {128, 0})
@@ -297,7 +297,7 @@ Namespace Mcs51TokenHandlers
 			' encode then part
 			codeGen.DispatchNonterminal(e.Tokens(5))
 
-			fixpoint = New BranchFixup(BranchKind.NewGotoFixup, codeGen.Segment.CursorPosition() + 1, Nothing)
+			fixpoint = New BranchFixup(BranchKind.BranchKind.Relative, codeGen.Segment.CursorPosition() + 1, Nothing)
 			Try
 				' add block for goto instruction
 				codeGen.Segment.LoadContent(New Byte() {128, 0})
@@ -378,7 +378,7 @@ Namespace Mcs51TokenHandlers
 							Dim posinfo As Bridalio.Shared.Text.BxRawTextPosition = tTok.Location.ToExactRawPosition()
 
 							' save end-of-block for later fixup
-							Dim endblock As New BranchFixup(BranchKind.LongGotoFixup, codeGen.Segment.CursorPosition() + 1, posinfo)
+							Dim endblock As New BranchFixup(BranchKind.BranchKind.Absolute, codeGen.Segment.CursorPosition() + 1, posinfo)
 							BlockendFixups.Add(endblock)
 							Try
 								' no code here
@@ -447,11 +447,11 @@ Namespace Mcs51TokenHandlers
 									Try
 										' generate code for compare_nt
 
-										StartLabel = codeGen.Writer.wksOaxLjGU(cond)
+										StartLabel = codeGen.Writer.Resolve(cond)
 									Catch ex As ArgumentException
 										msg = ErrorMessages.AsmError002
 										codeGen.AddError(msg, tTok.Location)
-										StartLabel = New BranchFixup(BranchKind.LongGotoFixup, 0, posinfo)
+										StartLabel = New BranchFixup(BranchKind.BranchKind.Absolute, 0, posinfo)
 									End Try
 
 							End Select
@@ -498,17 +498,17 @@ Namespace Mcs51TokenHandlers
 			Dim msg As String
 			Try
 				' Boolean ausdrucksvariable besorgen für die reset bedingung (muss von compare_nt komen)
-				StartLabel = codeGen.Writer.wksOaxLjGU(exp)
+				StartLabel = codeGen.Writer.Resolve(exp)
 			Catch ex As ArgumentException
 				msg = ErrorMessages.AsmError002
 				codeGen.AddError(msg, tnode.Location)
 				' A placeholder label at position 0 lets encoding continue after the error has
 				' been recorded.
-				StartLabel = New BranchFixup(BranchKind.LongGotoFixup, 0, posinfo)
+				StartLabel = New BranchFixup(BranchKind.BranchKind.Absolute, 0, posinfo)
 			Catch ex As CodedException
 				msg = ErrorMessages.OverwritingMemoryError
 				codeGen.AddError(msg, tnode.Location)
-				StartLabel = New BranchFixup(BranchKind.LongGotoFixup, 0, posinfo)
+				StartLabel = New BranchFixup(BranchKind.BranchKind.Absolute, 0, posinfo)
 			End Try
 
 			If EncodeSingleStatement(e, StartLabel) Then

@@ -41,14 +41,14 @@ Friend Class MovInstructionEncoder
       Select Case rightOperand.Typ
         ' A Constant or BIT source gives A2 bit (mov C,bit).
         Case ExpressionType.Constant, ExpressionType.BIT
-          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           Return New Byte() {&HA2, CByte(rightOperand.Value And &HFF)}
         Case ExpressionType.UnknownIdentifier 'label is processed later
           aIdentifier = rightOperand.StringLiteral
           If (rightOperand.PostExpression IsNot Nothing) Then
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           Else
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.StringLiteral, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           End If
           Return New Byte() {&HA2, CByte(rightOperand.Value And &HFF)}
         Case Else
@@ -75,20 +75,20 @@ Friend Class MovInstructionEncoder
           Return New Byte() {CByte(&HF6 + (CInt(leftToken.Typ) - CInt(ExpressionType.AtR0)))}
         Case ExpressionType.Constant, ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7, ExpressionType.Bool, ExpressionType.DATA
           Me.CheckDATAConstant(rightOperand.Value)
-          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           ' A6+i is mov @Ri,direct. mov @R1,30h gives A7 30.
           Return New Byte() {CByte(&HA6 + (CInt(leftToken.Typ) - CInt(ExpressionType.AtR0))), CByte(rightOperand.Value And &HFF)}
         Case ExpressionType.ConstantData
           Me.CheckDATAConstant(rightOperand.Value)
-          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           ' 76+i is mov @Ri,#data. mov @R0,#5 gives 76 05.
           Return New Byte() {CByte(&H76 + (CInt(leftToken.Typ) - CInt(ExpressionType.AtR0))), CByte(rightOperand.Value And &HFF)}
         Case ExpressionType.UnknownIdentifier 'label is processed later
           identifier = rightOperand.StringLiteral
           If (rightOperand.PostExpression Is Nothing) Then
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.StringLiteral, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           Else
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           End If
           ' The operand byte is emitted as 0. CastToConstData picks 76+i (mov @Ri,#data) over A6+i
           ' (mov @Ri,direct).
@@ -116,33 +116,33 @@ Friend Class MovInstructionEncoder
       aCodeLine = tk.Location.OriginalLineNumber
       Select Case rightOperand.Typ
         Case ExpressionType.Accu 'mov direct,A
-          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
           Return New Byte() {&HF5, CByte(leftOperand.Value And &HFF)}
 
         Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7 'mov direct,Rn
-          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
           ' 88+n is mov direct,Rn. For mov 30h,R3 the bytes are 8B 30.
           Return New Byte() {CByte(&H88 + (CInt(rightOperand.Typ) - CInt(ExpressionType.R0))), CByte(leftOperand.Value And &HFF)}
 
         Case ExpressionType.Constant, ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7, ExpressionType.Bool, ExpressionType.DATA
           value = rightOperand.Value
           Me.CheckDATAConstant(value)
-          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
-          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
           ' The 85 encoding puts the source address before the destination. For mov 30h,40h the
           ' bytes are 85 40 30. That is why the left operand's fix-up uses +2 and the right
           ' operand's uses +1.
           Return New Byte() {&H85, CByte(rightOperand.Value And &HFF), CByte(leftOperand.Value And &HFF)}
 
         Case ExpressionType.AtR0, ExpressionType.AtR1 'mov direct,@R0/R1
-          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
           Return New Byte() {CByte(&H86 + (CInt(rightOperand.Typ) - CInt(ExpressionType.AtR0))), CByte(leftOperand.Value And &HFF)}
 
         Case ExpressionType.ConstantData
           Me.CheckDATAConstant(rightOperand.Value)
-          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+          If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
           If (rightOperand.PostExpression IsNot Nothing) Then _
-              .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
           ' 75 dest data is mov direct,#data, with the immediate value last.
           Return New Byte() {&H75, CByte(leftOperand.Value And &HFF), CByte(rightOperand.Value And &HFF)}
 
@@ -154,15 +154,15 @@ Friend Class MovInstructionEncoder
             .AddError(msg, Me._currentToken.Location)
             Return New Byte() {0, 0}
           Else
-            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             Return New Byte() {&H92, CByte(leftOperand.Value And &HFF)}
           End If
         Case ExpressionType.BIT 'mov   bit,bit
           ' A5 bit bit is emitted only when SupportsMovBitBit is enabled. Otherwise the movbitbit
           ' error is reported.
           If CodeGenerator.SupportsMovBitBit Then
-            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
-            If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+            If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .ProgramCounter + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             Return New Byte() {&HA5, CByte(leftOperand.Value), CByte(rightOperand.Value)}
           Else
             Dim msg_movbitbit As String = Strings.Assembler.ErrorsWarningsMessages.movbitbit
@@ -177,19 +177,19 @@ Friend Class MovInstructionEncoder
           If rightOperand.CastToConstData Then
             'change the opcode
             If (rightOperand.PostExpression Is Nothing) Then
-              .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, rightOperand.StringLiteral, .Segment.CursorPosition() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             Else
-              .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             End If
-            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             Return New Byte() {&H75, CByte(leftOperand.Value And &HFF), CByte(rightOperand.Value And &HFF)}
           Else
             If (rightOperand.PostExpression Is Nothing) Then
-              .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, rightOperand.StringLiteral, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             Else
-              .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             End If
-            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.PostExpression, .Segment.JKwFBp5Kt9() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
+            If (leftOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, leftOperand.PostExpression, .Segment.CursorPosition() + 2, BxFixupType.byte_value, aCodeLine, tk.Location.ColumnNr, tk.Location.OriginalFilePath)
             Return New Byte() {&H85, CByte(rightOperand.Value And &HFF), CByte(leftOperand.Value And &HFF)}
           End If
         Case Else
@@ -215,21 +215,21 @@ Friend Class MovInstructionEncoder
         Case ExpressionType.Constant, ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7, ExpressionType.Bool, ExpressionType.DATA
           value = rightOperand.Value
           Me.CheckDATAConstant(value)
-          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           ' A8+n is mov Rn,direct.
           Return New Byte() {CByte(&HA8 + (CInt(leftToken.Typ) - CInt(ExpressionType.R0))), CByte(value And &HFF)}
         Case ExpressionType.ConstantData
           dataValue = rightOperand.Value
           Me.CheckDATAConstant(dataValue)
-          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+          If (rightOperand.PostExpression IsNot Nothing) Then .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           ' 78+n is mov Rn,#data. mov R7,#1 gives 7F 01.
           Return New Byte() {CByte(&H78 + (CInt(leftToken.Typ) - CInt(ExpressionType.R0))), CByte(dataValue And &HFF)}
         Case ExpressionType.UnknownIdentifier 'label is processed later
           identifier = rightOperand.StringLiteral
           If (rightOperand.PostExpression Is Nothing) Then
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.StringLiteral, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           Else
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
           End If
           ' The operand byte is 0. CastToConstData picks 78+n (mov Rn,#data) over A8+n (mov
           ' Rn,direct).
@@ -270,7 +270,7 @@ Friend Class MovInstructionEncoder
 
         Case ExpressionType.Constant, ExpressionType.Accu, ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7, ExpressionType.Bool, ExpressionType.DATA, ExpressionType.LABEL
           If (rightOperand.PostExpression IsNot Nothing) Then
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
           End If
           Dim value As Integer = rightOperand.Value
           Me.CheckDATAConstant(value)
@@ -292,7 +292,7 @@ Friend Class MovInstructionEncoder
         Case ExpressionType.ConstantData
           Dim value As Integer = rightOperand.Value
           If (rightOperand.PostExpression IsNot Nothing) Then
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
           End If
           Me.CheckDATAConstant(value)
           ' 74 is mov A,#data.
@@ -303,12 +303,12 @@ Friend Class MovInstructionEncoder
             ' Text is preferred over StringLiteral. If both are missing, no fix-up is recorded and
             ' the 0 placeholder byte stays.
             If ((rightOperand.Text IsNot Nothing) AndAlso (rightOperand.Text.Length > 0)) Then
-              .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.Text, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, rightOperand.Text, .Segment.CursorPosition() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
             ElseIf (rightOperand.StringLiteral IsNot Nothing) Then
-              .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, rightOperand.StringLiteral, .Segment.CursorPosition() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
             End If
           Else
-            .Symbols.kMLbeZNtoP(.ProgramCounter, rightOperand.PostExpression, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
+            .Symbols.AddFixup(.ProgramCounter, rightOperand.PostExpression, .Segment.CursorPosition() + 1, BxFixupType.byte_value, lineNumber, columnNumber, token.Location.OriginalFilePath)
           End If
           ' The operand byte is 0. CastToConstData picks 74 (mov A,#data) over E5 (mov A,direct).
           If rightOperand.CastToConstData Then
@@ -341,10 +341,10 @@ Friend Class MovInstructionEncoder
       ' +1, which is where HH sits.
       If (expressionValue.Typ = ExpressionType.UnknownIdentifier) Then
         'Relocate later
-        .PendingReferences.Add(New ForwardRefs.PendingFixup(.Segment.JKwFBp5Kt9(), expressionValue.StringLiteral, token.Location.ToExactRawPosition()))
+        .PendingReferences.Add(New ForwardRefs.PendingFixup(.Segment.CursorPosition(), expressionValue.StringLiteral, token.Location.ToExactRawPosition()))
       ElseIf (expressionValue.PostExpression IsNot Nothing) Then
-        .Symbols.kMLbeZNtoP(.ProgramCounter, expressionValue.PostExpression,
-            .Segment.JKwFBp5Kt9() + 1, BxFixupType.word_value,
+        .Symbols.AddFixup(.ProgramCounter, expressionValue.PostExpression,
+            .Segment.CursorPosition() + 1, BxFixupType.word_value,
             aCodeLine, token.Location.ColumnNr, token.Location.OriginalFilePath)
       End If
     End With
@@ -442,12 +442,12 @@ Friend Class MovInstructionEncoder
               Exit While
             End If
             If (rightOperand.Typ = ExpressionType.ConstantData) OrElse rightOperand.CastToConstData Then
-              .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 1, BxFixupType.byte_value, aCodeLine, tkc.Location.ColumnNr, tkc.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, leftOperand.StringLiteral, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tkc.Location.ColumnNr, tkc.Location.OriginalFilePath)
             Else
               ' The destination offset depends on the form. For mov direct,#data (75 dest data)
               ' the destination is byte 1, so the offset is +1. For mov direct,direct (85 src
               ' dest) the source comes first and the destination is byte 2, so the offset is +2.
-              .Symbols.kMLbeZNtoP(.ProgramCounter, leftOperand.StringLiteral, .Segment.JKwFBp5Kt9() + 2, BxFixupType.byte_value, aCodeLine, tkc.Location.ColumnNr, tkc.Location.OriginalFilePath)
+              .Symbols.AddFixup(.ProgramCounter, leftOperand.StringLiteral, .Segment.CursorPosition() + 2, BxFixupType.byte_value, aCodeLine, tkc.Location.ColumnNr, tkc.Location.OriginalFilePath)
             End If
             ' The operand stays a Constant with value 0. The next pass then dispatches to
             ' Generate_2Operand_Constant, and CheckDATAConstant accepts it, because the real

@@ -34,12 +34,12 @@ Namespace Movc
                 code.AddError(StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002, token.Location)
             End If
             Dim term As TerminalToken = DirectCast(nt.Tokens(5), TerminalToken)
-            ' The text of token 5 alone picks the encoding: "." gives 93 and "," gives 83.
+            ' The text of token 5 alone picks the encoding: DPTR gives 93 and PC gives 83.
             Select Case term.Text.ToUpper
-                Case "."
+                Case "DPTR"
                     ' MOVC A,@A+DPTR
                     ops = {&H93}
-                Case ","
+                Case "PC"
                     ' MOVC A,@A+PC
                     ops = {&H83}
                 Case Else

@@ -87,8 +87,8 @@ Namespace PreprocessorExpressions
       Dim msg As String = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError001
       ' The undefined symbol is logged as an error and evaluation goes on. The 1 returned below
       ' takes its place, so dividing by it cannot raise DivideByZeroException.
-      With Me.preprocessor.Ha9C5ghCI3
-        Me.preprocessor.Errors.Add(.S9vZ0B1Mld.uCyZy2T7Tv, .S9vZ0B1Mld.VmsZ6VwlMX, 0, msg)
+      With Me.preprocessor.GetContext()
+        Me.preprocessor.Errors.Add(.GetPosition().GetFile(), .GetPosition().GetLine(), 0, msg)
       End With
       'use 1 for a divbyzero problem
       Return 1
@@ -111,9 +111,9 @@ Namespace PreprocessorExpressions
       'Remove +- Combination 
       line = Regex.Replace(line, "(\+\-)|(\-\+)", "")
 
-      With Me.preprocessor.Ha9C5ghCI3
+      With Me.preprocessor.GetContext()
         'tokenize the preprocessor expression
-        tokenizer = New BxPreprocessorExpressionStringTokenizer(Me.preprocessor, .S9vZ0B1Mld.uCyZy2T7Tv, .S9vZ0B1Mld.VmsZ6VwlMX, line)
+        tokenizer = New BxPreprocessorExpressionStringTokenizer(Me.preprocessor, .GetPosition().GetFile(), .GetPosition().GetLine(), line)
 
         ' Finally closes the tokenizer even when a parse error throws. The field is replaced on
         ' each call, so Dispose only reaches the last tokenizer.

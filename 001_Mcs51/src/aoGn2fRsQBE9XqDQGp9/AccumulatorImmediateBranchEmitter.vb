@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace aoGn2fRsQBE9XqDQGp9
@@ -31,11 +31,11 @@ Namespace aoGn2fRsQBE9XqDQGp9
             If condition.IsNegated() Then
                 bytes = New Byte() {&HB4, low, &H2, &H80, &H5, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 8 is the two trailing zero bytes of this 10-byte array.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 8, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 8, condition.GetPosition())
             Else
                 bytes = New Byte() {&HB4, low, &H2, &H80, &H2, &H40, &H0}
                 ' The 7-byte form has one placeholder at offset 6.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 6, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 6, condition.GetPosition())
             End If
 
             _segment.LoadContent(bytes)

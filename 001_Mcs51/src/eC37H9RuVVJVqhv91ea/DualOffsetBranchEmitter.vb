@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace eC37H9RuVVJVqhv91ea
@@ -30,12 +30,12 @@ Namespace eC37H9RuVVJVqhv91ea
             If condition.IsNegated() Then
                 bytes = New Byte() {&HC0, &HE0, &HC3, low, high, &HD0, &HE0, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 10 is the two trailing zero bytes of this 12-byte array.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 10, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 10, condition.GetPosition())
             Else
                 bytes = New Byte() {&HC0, &HE0, &HC3, low, high, &HD0, &HE0, &H40, &H0}
                 ' The 9-byte form has one placeholder at offset 8. Keep each offset in step with
                 ' its array length.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 8, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 8, condition.GetPosition())
             End If
 
             _segment.LoadContent(bytes)

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace lChTN8RYYvOZkuRddmy
@@ -32,11 +32,11 @@ Namespace lChTN8RYYvOZkuRddmy
             If condition.IsNegated() Then
                 bytes = New Byte() {&HC0, &HE0, first, second, &H70, &H4, &HD0, &HE0, &H80, &H5, &HD0, &HE0, &H2, &H0, &H0}
                 ' Offset 13 is the two trailing zero bytes of this 15-byte array.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 13, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 13, condition.GetPosition())
             Else
                 bytes = New Byte() {&HC0, &HE0, first, second, &H70, &H4, &HD0, &HE0, &H80, &H4, &HD0, &HE0, &H80, &H0}
                 ' A single placeholder byte at offset 13 ends this 14-byte form.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 13, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 13, condition.GetPosition())
             End If
 
             _segment.LoadContent(bytes)

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace mPSUE8RgjdxsRmJUDPb
@@ -32,11 +32,11 @@ Namespace mPSUE8RgjdxsRmJUDPb
             If condition.IsNegated() Then
                 bytes = New Byte() {first, second, &H3, &H80, &H5, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 8 is the two trailing zero bytes of this 10-byte array.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 8, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 8, condition.GetPosition())
             Else
                 bytes = New Byte() {first, second, &H3, &H80, &H2, &H40, &H0}
                 ' The 7-byte form has one placeholder at offset 6.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 6, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 6, condition.GetPosition())
             End If
             ' The fixup positions were read before this load, so they count from the first emitted
             ' byte.

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace nD2UcIRin5YOMNTEoFI
@@ -31,11 +31,11 @@ Namespace nD2UcIRin5YOMNTEoFI
             If condition.IsNegated() Then
                 bytes = New Byte() {&HC0, &HE0, &HC3, low, &HD0, &HE0, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 9 is the two trailing zero bytes of this 11-byte array.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 9, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 9, condition.GetPosition())
             Else
                 bytes = New Byte() {&HC0, &HE0, &HC3, low, &HD0, &HE0, &H40, &H0}
                 ' The 8-byte form has one placeholder at offset 7.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 7, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 7, condition.GetPosition())
             End If
 
             _segment.LoadContent(bytes)

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace z3HV5jRIDHkXWx8xJ6m
@@ -31,11 +31,11 @@ Namespace z3HV5jRIDHkXWx8xJ6m
             If condition.IsNegated() Then
                 bytes = New Byte() {&HB5, low, &H2, &H80, &H5, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 8 addresses the two zero bytes ending this 10-byte array.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 8, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 8, condition.GetPosition())
             Else
                 bytes = New Byte() {&HB5, low, &H2, &H80, &H2, &H40, &H0}
                 ' The 7-byte form ends in a single placeholder at offset 6.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 6, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 6, condition.GetPosition())
             End If
 
             _segment.LoadContent(bytes)

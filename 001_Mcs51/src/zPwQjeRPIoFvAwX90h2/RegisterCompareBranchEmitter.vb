@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace zPwQjeRPIoFvAwX90h2
@@ -29,12 +29,12 @@ Namespace zPwQjeRPIoFvAwX90h2
             If condition.IsNegated() Then
                 bytes = New Byte() {first, second, &H2, &H80, &H3, &H2, &H0, &H0}
                 ' Offset 6 is the two trailing zero bytes of this 8-byte array.
-                ret = New BranchFixup(BranchKind.BranchKind.Word, _segment.CursorPosition() + 6, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 6, condition.GetPosition())
             Else
                 bytes = New Byte() {first, second, &H0}
                 ' The short 3-byte form has its single placeholder at offset 2, so the two offsets
                 ' differ.
-                ret = New BranchFixup(BranchKind.BranchKind.None, _segment.CursorPosition() + 2, condition.GetPosition())
+                ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 2, condition.GetPosition())
             End If
 
             _segment.LoadContent(bytes)

@@ -112,13 +112,13 @@ Namespace Assembler.Branches
             encoding.SetAddress(_code.Segment.CursorPosition())
 
             Try
-                fixup = _code.Writer.StartConditionalAssembly(condition)
+                fixup = _code.Writer.Resolve(condition)
             Catch ex As ArgumentException
                 ErrorText = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002
                 _code.AddError(ErrorText, startToken.Location)
                 ' A NotActive fixup is used so that EncodeBranch still receives a value and
                 ' assembly can continue after the error has been reported.
-                fixup = New BranchFixup(BranchKind.NotActive, 0, startExactLocation)
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, 0, startExactLocation)
             End Try
 
             'Statement separator
@@ -232,13 +232,13 @@ Namespace Assembler.Branches
             End If
 
             Try
-                fixup = _code.Writer.StartConditionalAssembly(condition)
+                fixup = _code.Writer.Resolve(condition)
             Catch ex As ArgumentException
                 ErrorText = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002
                 ' The condition error is reported at the condition keyword, but load errors below
                 ' are reported at the start keyword.
                 _code.AddError(ErrorText, conditionToken.Location)
-                fixup = New BranchFixup(BranchKind.NotActive, 0, conditionExactLocation)
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, 0, conditionExactLocation)
             End Try
 
             'Jump long
@@ -280,11 +280,11 @@ Namespace Assembler.Branches
             keyword = TryCast(e.Tokens(0), TerminalToken)
 
             Try
-                fixup = _code.Writer.StartConditionalAssembly(condition)
+                fixup = _code.Writer.Resolve(condition)
             Catch ex As ArgumentException
                 Dim ErrorText As String = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002
                 _code.AddError(ErrorText, keyword.Location)
-                fixup = New BranchFixup(BranchKind.NotActive, 0, startExactLocation)
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, 0, startExactLocation)
             End Try
 
             'Statement separator

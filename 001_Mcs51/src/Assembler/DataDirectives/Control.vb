@@ -83,7 +83,7 @@ Namespace Assembler.DataDirectives
             If e.PostExpression IsNot Nothing Then
                 ' The offset is the cursor plus the bytes already collected, which is where this
                 ' value lands once the block is written at the cursor.
-                program.Symbols.kMLbeZNtoP(program.ProgramCounter, e.PostExpression, program.Segment.CursorPosition() + bytelist.Count, 1, lineNr, colNumber, e.Filepath)
+                program.Symbols.AddFixup(program.ProgramCounter, e.PostExpression, program.Segment.CursorPosition() + bytelist.Count, 1, lineNr, colNumber, e.Filepath)
                 Select Case e.Typ
                     Case ExpressionType.Bool, ExpressionType.Constant
                         ' Only the low byte is kept: 0x1234 becomes 0x34.
@@ -224,7 +224,7 @@ Namespace Assembler.WordDirectives
                 If exprVal.PostExpression IsNot Nothing Then
                     ' The offset is the cursor plus the bytes collected so far; the list is
                     ' written from the cursor, so this is where this word's high byte goes.
-                    program.Symbols.kMLbeZNtoP(program.ProgramCounter, exprVal.PostExpression, program.Segment.CursorPosition() + byteList.Count, 2, lineNumber, tt.Location.ColumnNr, tt.Location.OriginalFilePath)
+                    program.Symbols.AddFixup(program.ProgramCounter, exprVal.PostExpression, program.Segment.CursorPosition() + byteList.Count, 2, lineNumber, tt.Location.ColumnNr, tt.Location.OriginalFilePath)
                 End If
 
                 Select Case exprVal.Typ
@@ -258,7 +258,7 @@ Namespace Assembler.WordDirectives
                             End If
                         Else
                             'add forward reference
-                            program.Symbols.kMLbeZNtoP(program.ProgramCounter, idf, program.Segment.CursorPosition() + byteList.Count, 2, lineNumber, tt.Location.ColumnNr, tt.Location.OriginalFilePath)
+                            program.Symbols.AddFixup(program.ProgramCounter, idf, program.Segment.CursorPosition() + byteList.Count, 2, lineNumber, tt.Location.ColumnNr, tt.Location.OriginalFilePath)
                             byteList.Add(0)
                             byteList.Add(0)
                         End If
@@ -280,7 +280,7 @@ Namespace Assembler.WordDirectives
             Loop
 
             For a = 0 To byteList.Count - 1
-                program.Segment.AFAFLG2EF0(program.Segment.CursorPosition(), byteList(a))
+                program.Segment.SetByteAt(program.Segment.CursorPosition(), byteList(a))
                 ' The mask wraps the cursor from 0xFFFF to 0 instead of leaving the 64 KB address
                 ' space.
                 program.Segment.SetCursorPosition((program.Segment.CursorPosition() + 1) And &HFFFF)

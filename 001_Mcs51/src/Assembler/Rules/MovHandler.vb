@@ -84,7 +84,7 @@ Friend Class MovHandler
                                                         False))
     End Sub
 
-    Private Sub HandleToken(ByVal nodeRule As NonterminalToken)
+    Private Overloads Sub HandleToken(ByVal nodeRule As NonterminalToken)
 
         Dim terminal As TerminalToken = TryCast(nodeRule.Tokens(0), TerminalToken)
         Dim pos As Location = terminal.Location
@@ -105,7 +105,7 @@ Friend Class MovHandler
         Try
             ' Written before the loop address is taken, so the initial value is assigned only
             ' once.
-            _CodeGenerator.Encoder.WriteToCommunityMemory(assignExpressionValue)
+            _CodeGenerator.Encoder.Handle(assignExpressionValue)
         Catch ex As ArgumentOutOfRangeException
             Dim msg = StringProvider.Strings.Assembler.ErrorsWarningsMessages.CommunityMemoryWarning
             _CodeGenerator.AddError(msg, terminal.Location)
@@ -162,7 +162,7 @@ Friend Class MovHandler
                                                   CompOperator.LessEqual, useTwoByteJump, rawPos)
 
 
-                    backJumpInfo = _CodeGenerator.Writer.RegisterJumpInfo(cv)
+                    backJumpInfo = _CodeGenerator.Writer.Resolve(cv)
 
 
                 Case < 0
@@ -170,7 +170,7 @@ Friend Class MovHandler
                                                   DirectCast(nodeRule.Tokens(5).UserObject, ExpressionValue),
                                                   CompOperator.GreaterEqual, useTwoByteJump, rawPos)
 
-                    backJumpInfo = _CodeGenerator.Writer.RegisterJumpInfo(cv)
+                    backJumpInfo = _CodeGenerator.Writer.Resolve(cv)
 
                 Case Else
 
@@ -182,7 +182,7 @@ Friend Class MovHandler
         Catch ex As ArgumentException
             Dim msg = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002
             _CodeGenerator.AddError(msg, terminal.Location)
-            backJumpInfo = New BranchFixup(BranchKind.BranchKind.Default, _
+            backJumpInfo = New BranchFixup(BranchKind.BranchKind.Absolute, _
                                      0, rawPos)
         End Try
 
@@ -283,7 +283,7 @@ Friend Class MovHandler
             End Select
             ' LJMP takes the high byte then the low byte. It must stay exactly 3 bytes directly
             ' after each JC +3.
-            _CodeGenerator.Segment.LoadContent(New Byte() {&H2, jumpAdr.GetHighByte(), jumpAdr.GetLowByte()})
+            _CodeGenerator.Segment.LoadContent(New Byte() {&H2, jumpAdr.HighByte(), jumpAdr.LowByte()})
         Catch ex As ArgumentOutOfRangeException
             Dim msg = StringProvider.Strings.Assembler.ErrorsWarningsMessages.CommunityMemoryWarning
             _CodeGenerator.AddError(msg, terminal.Location)

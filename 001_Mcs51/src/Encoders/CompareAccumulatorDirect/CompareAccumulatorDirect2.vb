@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace Encoders.CompareAccumulatorDirect
@@ -26,12 +26,12 @@ Implements IResolver
     If (anInstruction.IsNegated) Then
       bCode = New Byte() {&HB5, Op2Val, &H3, &H2, &H0, &H0}
       ' Offset 4 is the first of the two trailing zeros, which take the long target.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic2, m_CodeSegment.CursorPosition + 4, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Absolute, m_CodeSegment.CursorPosition + 4, anInstruction.GetPosition)
     Else
       bCode = New Byte() {&HB5, Op2Val, &H2, &H80, &H0}
       ' The offset is again 4, but here it is the last byte and the one-byte slot for the short
       ' target.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic0, m_CodeSegment.CursorPosition + 4, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Relative, m_CodeSegment.CursorPosition + 4, anInstruction.GetPosition)
     End If
 
     m_CodeSegment.LoadContent(bCode)

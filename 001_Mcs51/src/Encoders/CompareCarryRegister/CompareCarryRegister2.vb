@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace Encoders.CompareCarryRegister
@@ -29,11 +29,11 @@ Implements IResolver
     If (anInstruction.IsNegated) Then
       bCode = New Byte() {&HC0, &HE0, &HC3, Op1Reg, Op2Val, &HD0, &HE0, &H40, &H3, &H2, &H0, &H0}
       ' Offset 10 is the first of the two trailing zeros, which take the long target.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic2, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Absolute, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
     Else
       bCode = New Byte() {&HC0, &HE0, &HC3, Op1Reg, Op2Val, &HD0, &HE0, &H50, &H0}
       ' Offset 8 is the last byte, the one-byte slot for the short target.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic0, m_CodeSegment.CursorPosition + 8, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Relative, m_CodeSegment.CursorPosition + 8, anInstruction.GetPosition)
     End If
 
     m_CodeSegment.LoadContent(bCode)

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace Encoders.CompareDirectImmediate
@@ -29,12 +29,12 @@ Implements IResolver
       bCode = New Byte() {&HC0, &HE0, &HE5, Op1Dir, &HB4, Op2Val, &H5, &HD0, &HE0, &H2, &H0, &H0, &HD0, &HE0}
       ' Offset 10 is the first of two zeros that take the long target; two more bytes follow this
       ' slot, so it does not end the array.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic2, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Absolute, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
     Else
       bCode = New Byte() {&HC0, &HE0, &HE5, Op1Dir, &HB4, Op2Val, &H4, &HD0, &HE0, &H80, &H0, &HD0, &HE0}
       ' Offset 10 is the single zero that takes the short target, and it is again followed by two
       ' bytes.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic0, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Relative, m_CodeSegment.CursorPosition + 10, anInstruction.GetPosition)
     End If
 
     m_CodeSegment.LoadContent(bCode)

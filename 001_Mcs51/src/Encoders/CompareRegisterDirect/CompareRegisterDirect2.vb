@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace Encoders.CompareRegisterDirect
@@ -31,11 +31,11 @@ Implements IResolver
     If (anInstruction.IsNegated) Then
       bCode = New Byte() {&HC0, &HE0, regSrc, &HB5, Op2Val, &H0, &HD0, &HE0, &H40, &H3, &H2, &H0, &H0}
       ' Offset 11 is the first of the two trailing zeros, which hold the long target.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic2, m_CodeSegment.CursorPosition + 11, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Absolute, m_CodeSegment.CursorPosition + 11, anInstruction.GetPosition)
     Else
       bCode = New Byte() {&HC0, &HE0, regSrc, &HB5, Op2Val, &H0, &HD0, &HE0, &H50, &H0}
       ' Offset 9 is the single trailing zero, which holds the short target.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic0, m_CodeSegment.CursorPosition + 9, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Relative, m_CodeSegment.CursorPosition + 9, anInstruction.GetPosition)
     End If
 
     ' The cursor is read before this call, so the fixup offsets count from the first byte of

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace Encoders.MoveIndirectXorBranch
@@ -30,12 +30,12 @@ Implements IResolver
     If (anInstruction.IsNegated) Then
       bCode = New Byte() {&HC0, &HE0, Op1Reg, Op2Val, &H60, &H4, &HD0, &HE0, &H80, &H5, &HD0, &HE0, &H2, &H0, &H0}
       ' Offset 13 is the first of the two trailing zeros, which take the long target.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic2, m_CodeSegment.CursorPosition + 13, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Absolute, m_CodeSegment.CursorPosition + 13, anInstruction.GetPosition)
     Else
       bCode = New Byte() {&HC0, &HE0, Op1Reg, Op2Val, &H60, &H4, &HD0, &HE0, &H80, &H4, &HD0, &HE0, &H80, &H0}
       ' The offset is again 13, but here it is the final byte of an array that is one byte
       ' shorter.
-      addr = New BranchFixup(BranchKind.BranchKind.Mnemonic0, m_CodeSegment.CursorPosition + 13, anInstruction.GetPosition)
+      addr = New BranchFixup(BranchKind.BranchKind.Relative, m_CodeSegment.CursorPosition + 13, anInstruction.GetPosition)
     End If
 
     m_CodeSegment.LoadContent(bCode)

@@ -47,7 +47,7 @@ Namespace Mcs51.DecrementEncoding
           Data = New Byte() {&H15, CByte(Value.Value And &HFF)}
           If Not String.IsNullOrEmpty(Value.PostExpression) Then
             ' The operand byte sits at ProgramCounter + 1, one byte past the opcode.
-            Generator.Symbols.Add( _
+            Generator.Symbols.AddFixup( _
               Generator.ProgramCounter, Value.PostExpression, _
               Generator.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
           End If

@@ -43,12 +43,12 @@ Namespace Mcs51.DjnzEncoding
           Else
             ' Otherwise a fixup is queued at the current segment address, and 0 stands in as the
             ' offset until that fixup is resolved.
-            Generator.PendingReferences.Add(New PendingFixup(Generator.Segment.GetCurrentAddress(), Value.StringLiteral, TerminalToken.Location.ToExactRawPosition()))
+            Generator.PendingReferences.Add(New PendingFixup(Generator.Segment.CursorPosition(), Value.StringLiteral, TerminalToken.Location.ToExactRawPosition()))
             Value = New ExpressionValue(Addr, Constant, 0, Bridalio.Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmWarn004, Addr.Token)
           End If
         Case Constant
           If Not String.IsNullOrEmpty(Value.PostExpression) Then
-            Generator.PendingReferences.Add(New PendingFixup(Generator.Segment.GetCurrentAddress(), True, Value.PostExpression, TerminalToken.Location.ToExactRawPosition()))
+            Generator.PendingReferences.Add(New PendingFixup(Generator.Segment.CursorPosition(), True, Value.PostExpression, TerminalToken.Location.ToExactRawPosition()))
           End If
       End Select
 
@@ -79,7 +79,7 @@ Namespace Mcs51.DjnzEncoding
 
             If Not String.IsNullOrEmpty(Addr.PostExpression) Then
               ' The counter's direct address is the byte at ProgramCounter + 1.
-              Generator.Symbols.Add(Generator.ProgramCounter, Addr.PostExpression, Generator.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
+              Generator.Symbols.AddFixup(Generator.ProgramCounter, Addr.PostExpression, Generator.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
             End If
           End If
         Case StrLiteral
@@ -96,7 +96,7 @@ Namespace Mcs51.DjnzEncoding
           End If
         Case ExpressionType.UnknownIdentifier
           If Not String.IsNullOrEmpty(Addr.StringLiteral) Then
-            Generator.Symbols.Add(Generator.ProgramCounter, Addr.StringLiteral, Generator.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
+            Generator.Symbols.AddFixup(Generator.ProgramCounter, Addr.StringLiteral, Generator.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
           End If
           Data = New Byte() {&HD5, CByte(Addr.Value), CByte(Value.Value And &HFF)}
         Case Else
@@ -158,12 +158,12 @@ Namespace Mcs51.IncrementEncoding
 
             If Not String.IsNullOrEmpty(Value.PostExpression) Then
               ' The operand byte is one past the opcode at the current segment address.
-              GetCodeGenerator().Symbols.Add(Generator.ProgramCounter, Value.PostExpression, Generator.Segment.GetCurrentAddress() + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
+              GetCodeGenerator().Symbols.AddFixup(Generator.ProgramCounter, Value.PostExpression, Generator.Segment.CursorPosition() + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
             End If
 
           Case ExpressionType.Constant
             If Not String.IsNullOrEmpty(Value.PostExpression) Then
-              GetCodeGenerator().Symbols.Add(Generator.ProgramCounter, Value.PostExpression, Generator.Segment.GetCurrentAddress() + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
+              GetCodeGenerator().Symbols.AddFixup(Generator.ProgramCounter, Value.PostExpression, Generator.Segment.CursorPosition() + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
             End If
 
             Data = New Byte() {&H5, CByte(Value.Value And &HFF)}

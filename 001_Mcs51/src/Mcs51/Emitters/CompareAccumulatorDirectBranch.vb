@@ -26,12 +26,12 @@ Namespace Mcs51.Emitters
                 ' kann jedoch aufgrund der relativen Adressierung erst nach dem Hauptpass 
                 ' endgültig vervollständigt werden.
                 code = {&HB5, operand, &H2, &H80, &H5, &H40, &H3, &H2, 0, 0}
-                fixup = New BranchFixup(BranchKind.Absolute, segment.CursorPosition() + 8, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, segment.CursorPosition() + 8, e.GetPosition())
             Else
                 code = {&HB5, operand, &H2, &H80, &H2, &H50, 0}
                 ' Offset 6 is the JNC displacement, limited to -128..+127 from the next
                 ' instruction.
-                fixup = New BranchFixup(BranchKind.ResolvedAuto, segment.CursorPosition() + 6, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, segment.CursorPosition() + 6, e.GetPosition())
             End If
             segment.LoadContent(code)
             Return fixup

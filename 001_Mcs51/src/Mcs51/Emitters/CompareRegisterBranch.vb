@@ -22,10 +22,10 @@ Namespace Mcs51.Emitters
 
             If (e.IsNegated()) Then
                 code = {br, operand, &H2, &H80, &H5, &H40, &H3, &H2, 0, 0}
-                fixup = New BranchFixup(BranchKind.Absolute, segment.CursorPosition() + 8, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, segment.CursorPosition() + 8, e.GetPosition())
             Else
                 code = {br, operand, &H2, &H80, &H2, &H50, 0}
-                fixup = New BranchFixup(BranchKind.ResolvedAuto, segment.CursorPosition() + 6, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, segment.CursorPosition() + 6, e.GetPosition())
             End If
             segment.LoadContent(code)
             Return fixup

@@ -27,10 +27,10 @@ Namespace Mcs51.Emitters
                 ' Wir geben zwar hier auch das geforderte Symbol (die Adresse zurück) der Opcode
                 ' kann jedoch aufgrund der relativen Adressierung erst nach dem Hauptpass 
                 ' endgültig vervollständigt werden.
-                fixup = New BranchFixup(BranchKind.Absolute, segment.CursorPosition() + 9, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, segment.CursorPosition() + 9, e.GetPosition())
             Else
                 code = {&HC0, &HE0, &HD3, r2, &HD0, &HE0, &H50, 0}
-                fixup = New BranchFixup(BranchKind.ResolvedAuto, segment.CursorPosition() + 7, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, segment.CursorPosition() + 7, e.GetPosition())
             End If
             segment.LoadContent(code)
             Return fixup

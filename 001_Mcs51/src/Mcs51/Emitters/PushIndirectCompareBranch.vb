@@ -22,10 +22,10 @@ Namespace Mcs51.Emitters
             If (e.IsNegated()) Then
                 code = {&HC0, &HE0, &HD3, br, &H95, operand, &HD0, &HE0, &H40, &H3, &H2, 0, 0}
                 ' Offset 11 is the LJMP address, after the two-byte SUBB.
-                fixup = New BranchFixup(BranchKind.Absolute, segment.CursorPosition() + 11, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, segment.CursorPosition() + 11, e.GetPosition())
             Else
                 code = {&HC0, &HE0, &HD3, br, &H95, operand, &HD0, &HE0, &H50, 0}
-                fixup = New BranchFixup(BranchKind.ResolvedAuto, segment.CursorPosition() + 9, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, segment.CursorPosition() + 9, e.GetPosition())
             End If
             segment.LoadContent(code)
             Return fixup

@@ -27,12 +27,12 @@ Namespace Mcs51.Emitters
                 ' Wir geben zwar hier auch das geforderte Symbol (die Adresse zurück) der Opcode
                 ' kann jedoch aufgrund der relativen Adressierung erst nach dem Hauptpass 
                 ' endgültig vervollständigt werden.
-                fixup = New BranchFixup(BranchKind.Absolute, segment.CursorPosition() + 11, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, segment.CursorPosition() + 11, e.GetPosition())
             Else
                 code = {&HC0, &HE0, &HD3, registerOpcode, &H95, address, &HD0, &HE0, &H50, 0}
                 ' Offset 9 is the JNC displacement, which stays 0 here and is completed from the
                 ' fixup.
-                fixup = New BranchFixup(BranchKind.ResolvedAuto, segment.CursorPosition() + 9, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, segment.CursorPosition() + 9, e.GetPosition())
             End If
             segment.LoadContent(code)
             Return fixup

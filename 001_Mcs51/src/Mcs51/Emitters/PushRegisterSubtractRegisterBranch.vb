@@ -29,10 +29,10 @@ Namespace Mcs51.Emitters
                 ' Wir geben zwar hier auch das geforderte Symbol (die Adresse zurück) der Opcode
                 ' kann jedoch aufgrund der relativen Adressierung erst nach dem Hauptpass 
                 ' endgültig vervollständigt werden.
-                fixup = New BranchFixup(BranchKind.Absolute, segment.CursorPosition() + 10, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, segment.CursorPosition() + 10, e.GetPosition())
             Else
                 code = {&HC0, &HE0, &HD3, leftOpcode, rightOpcode, &HD0, &HE0, &H50, 0}
-                fixup = New BranchFixup(BranchKind.ResolvedAuto, segment.CursorPosition() + 8, e.GetPosition())
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, segment.CursorPosition() + 8, e.GetPosition())
             End If
             segment.LoadContent(code)
             Return fixup

@@ -7,7 +7,7 @@ Namespace Mcs51.InstructionEncoding
 ''' <summary>
 ''' Holds only Shared encoders. The private constructor prevents instances.
 ''' </summary>
-Friend NotInheritable Class InstructionEncoder
+Partial Friend NotInheritable Class InstructionEncoder
 
   Private Sub New()
   End Sub
@@ -79,7 +79,7 @@ Friend NotInheritable Class InstructionEncoder
           Dim address As New BranchEncoding
           address.SetAddress(.Value)
           ' MOV DPTR,#data16 takes the high byte first. DPTR is overwritten.
-          e.LoadContent(&H90, address.GetHighByte(), address.GetLowByte(), &HE0)
+          e.LoadContent(&H90, address.HighByte(), address.LowByte(), &HE0)
 
         Case Else
           Throw New ArgumentException(strGenericArgumentException)
@@ -147,7 +147,7 @@ Friend NotInheritable Class InstructionEncoder
           address.SetAddress(.Value)
           ' XCH A,direct around MOVX keeps A unchanged and leaves the external byte in the
           ' destination. DPTR is overwritten.
-          e.LoadContent(&HC5, zI, &H90, address.GetHighByte(), address.GetLowByte(), &HE0, &HC5, zI)
+          e.LoadContent(&HC5, zI, &H90, address.HighByte(), address.LowByte(), &HE0, &HC5, zI)
 
         Case Else : Throw New ArgumentException(strGenericArgumentException)
 
@@ -224,7 +224,7 @@ Friend NotInheritable Class InstructionEncoder
           Dim address As New BranchEncoding
           address.SetAddress(.Value)
           ' Rn holds A during the MOVX, and the second XCH puts the byte in Rn and A back.
-          e.LoadContent(CByte(&HC8 + bR), &H90, address.GetHighByte(), address.GetLowByte(), &HE0, CByte(&HC8 + bR))
+          e.LoadContent(CByte(&HC8 + bR), &H90, address.HighByte(), address.LowByte(), &HE0, CByte(&HC8 + bR))
 
         Case Else
           Throw New ArgumentException(strGenericArgumentException)

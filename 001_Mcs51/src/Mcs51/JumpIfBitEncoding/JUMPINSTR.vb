@@ -32,7 +32,7 @@ Namespace Mcs51.JumpIfBitEncoding
       Line = TerminalToken.Location.OriginalLineNumber
       If Not String.IsNullOrEmpty(FirstValue.PostExpression) AndAlso Not String.IsNullOrEmpty(FirstValue.PostExpression) Then
         ' The bit address is the byte at ProgramCounter + 1.
-        GeneratorCore.Symbols.Add(GeneratorCore.ProgramCounter, FirstValue.PostExpression, GeneratorCore.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
+        GeneratorCore.Symbols.AddFixup(GeneratorCore.ProgramCounter, FirstValue.PostExpression, GeneratorCore.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
       End If
 
       Select Case SecondValue.Typ
@@ -52,7 +52,7 @@ Namespace Mcs51.JumpIfBitEncoding
           Position = TerminalToken.Location.ToExactRawPosition()
           ' The target is not yet known, so a fixup is queued at the current address and the
           ' offset byte stays 0 until it is patched.
-          GeneratorCore.PendingReferences.Add(New PendingFixup(GeneratorCore.Segment.GetCurrentAddress(), SecondValue.StringLiteral, Position))
+          GeneratorCore.PendingReferences.Add(New PendingFixup(GeneratorCore.Segment.CursorPosition(), SecondValue.StringLiteral, Position))
           Data = New Byte() {&H20, CByte(FirstValue.Value And &HFF), 0}
 
         Case ExpressionType.CURRENT_ADR
@@ -98,7 +98,7 @@ Namespace Mcs51.JumpIfBitClearEncoding
       Dim Generator = GetCodeGenerator()
       Line = TerminalToken.Location.OriginalLineNumber
       If Not String.IsNullOrEmpty(FirstValue.PostExpression) AndAlso Not String.IsNullOrEmpty(FirstValue.PostExpression) Then
-        Generator.Symbols.Add(Generator.ProgramCounter, FirstValue.PostExpression, Generator.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
+        Generator.Symbols.AddFixup(Generator.ProgramCounter, FirstValue.PostExpression, Generator.ProgramCounter + 1, 1, Line, TerminalToken.Location.ColumnNr, TerminalToken.Location.OriginalFilePath)
       End If
 
       Select Case SecondValue.Typ
@@ -113,7 +113,7 @@ Namespace Mcs51.JumpIfBitClearEncoding
           Data = New Byte() {&H10, CByte(FirstValue.Value And &HFF), CByte(ComputeRelativeOffset(SecondValue.Value) - 3 And &HFF)}
         Case ExpressionType.UnknownIdentifier
           ' The unresolved target is recorded at the current segment address for later patching.
-          Generator.PendingReferences.Add(New PendingFixup(Generator.Segment.GetCurrentAddress(), SecondValue.StringLiteral, TerminalToken.Location.ToExactRawPosition()))
+          Generator.PendingReferences.Add(New PendingFixup(Generator.Segment.CursorPosition(), SecondValue.StringLiteral, TerminalToken.Location.ToExactRawPosition()))
           Data = New Byte() {&H10, CByte(FirstValue.Value And &HFF), 0}
         Case Else
           Generator.AddError(Bridalio.Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002, TerminalToken.Location)

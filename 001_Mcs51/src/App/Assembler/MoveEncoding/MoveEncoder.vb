@@ -55,7 +55,7 @@ Friend Class MoveEncoder
                         ' A PostExpression means the value is resolved later. ProgramCounter + 1
                         ' is the address byte that follows the opcode, and it is one byte wide.
                         If source.PostExpression IsNot Nothing Then
-                            codeGen.Symbols.kMLbeZNtoP(codeGen.ProgramCounter, source.PostExpression,
+                            codeGen.Symbols.AddFixup(codeGen.ProgramCounter, source.PostExpression,
                                      codeGen.ProgramCounter + 1, 1, fileLine,
                                      mnemonic.Location.ColumnNr,
                                      mnemonic.Location.OriginalFilePath)
@@ -80,7 +80,7 @@ Friend Class MoveEncoder
                         'XRL  A, #Byte  0110 0100 |DDDD DDDD
                         opcodes = New Byte() {&H64, CByte(source.Value And &HFF)}
                         If source.PostExpression IsNot Nothing Then
-                            codeGen.Symbols.kMLbeZNtoP(codeGen.ProgramCounter, source.PostExpression,
+                            codeGen.Symbols.AddFixup(codeGen.ProgramCounter, source.PostExpression,
                                      codeGen.ProgramCounter + 1, 1, fileLine,
                                      mnemonic.Location.ColumnNr,
                                      mnemonic.Location.OriginalFilePath)
@@ -104,7 +104,7 @@ Friend Class MoveEncoder
                     ' there is no PostExpression.
                     Case ExpressionType.UnknownIdentifier
                         If source.PostExpression IsNot Nothing Then
-                            codeGen.Symbols.kMLbeZNtoP(codeGen.ProgramCounter, source.PostExpression,
+                            codeGen.Symbols.AddFixup(codeGen.ProgramCounter, source.PostExpression,
                                      codeGen.ProgramCounter + 1, 1, fileLine,
                                      mnemonic.Location.ColumnNr,
                                      mnemonic.Location.OriginalFilePath)
@@ -124,7 +124,7 @@ Friend Class MoveEncoder
             Case ExpressionType.Constant, ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7, ExpressionType.Bool, ExpressionType.DATA
                 'P = const, b
                 If target.PostExpression IsNot Nothing Then
-                    codeGen.Symbols.kMLbeZNtoP(codeGen.ProgramCounter, target.PostExpression,
+                    codeGen.Symbols.AddFixup(codeGen.ProgramCounter, target.PostExpression,
                              codeGen.ProgramCounter + 1, 1, fileLine,
                              mnemonic.Location.ColumnNr,
                              mnemonic.Location.OriginalFilePath)
@@ -141,7 +141,7 @@ Friend Class MoveEncoder
                         'XRL  P, #byte 0110 0011 |PPPP PPPP |DDDD DDDD
                         opcodes = New Byte() {&H63, CByte(target.Value And &HFF), CByte(source.Value And &HFF)}
                         If source.PostExpression IsNot Nothing Then
-                            codeGen.Symbols.kMLbeZNtoP(codeGen.ProgramCounter, source.PostExpression,
+                            codeGen.Symbols.AddFixup(codeGen.ProgramCounter, source.PostExpression,
                                      codeGen.ProgramCounter + 2, 1, fileLine,
                                      mnemonic.Location.ColumnNr,
                                      mnemonic.Location.OriginalFilePath)
@@ -158,7 +158,7 @@ Friend Class MoveEncoder
             Case ExpressionType.UnknownIdentifier
                 'P = const, b
                 If target.PostExpression IsNot Nothing Then
-                    codeGen.Symbols.kMLbeZNtoP(codeGen.ProgramCounter, target.PostExpression,
+                    codeGen.Symbols.AddFixup(codeGen.ProgramCounter, target.PostExpression,
                              codeGen.ProgramCounter + 1, 1, fileLine,
                              mnemonic.Location.ColumnNr,
                              mnemonic.Location.OriginalFilePath)
@@ -175,7 +175,7 @@ Friend Class MoveEncoder
                         'XRL  P, #byte 0110 0011 |PPPP PPPP |DDDD DDDD
                         opcodes = New Byte() {&H63, CByte(target.Value And &HFF), CByte(source.Value And &HFF)}
                         If source.PostExpression IsNot Nothing Then
-                            codeGen.Symbols.kMLbeZNtoP(codeGen.ProgramCounter, source.PostExpression,
+                            codeGen.Symbols.AddFixup(codeGen.ProgramCounter, source.PostExpression,
                                      codeGen.ProgramCounter + 2, 1, fileLine,
                                      mnemonic.Location.ColumnNr,
                                      mnemonic.Location.OriginalFilePath)

@@ -1,6 +1,6 @@
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 Imports Mcs51.Emitters
 
 Namespace App.Codegen.CompareImmediate

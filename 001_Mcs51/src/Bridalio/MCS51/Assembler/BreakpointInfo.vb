@@ -7,5 +7,7 @@ Namespace Bridalio.MCS51.Assembler
         None = 0
         HardCoded = 1
         Temporary = 2
+        IsBreakPoint = 4
+        Enabled = 8
     End Enum
 End Namespace

@@ -327,14 +327,14 @@ Public Class CodeGenerator
                     ParserResult.ErrorList.Add(en.SourceTokenPosition().FilePath, en.SourceTokenPosition().LineNumber, en.SourceTokenPosition().ColumnNumber, message)
                 End If
                 ' An out of range offset is reported but still written, cut to 8 bits.
-                Segment.SetByte(en.Location(), CByte(addrValue And &HFF))
+                Segment.SetByteAt(en.Location(), CByte(addrValue And &HFF))
             Else
                 ' Absolute targets are stored high byte first, and the address of the second byte
                 ' wraps at FFFFh.
                 Dim encoding As New BranchEncodings.BranchEncoding()
-                encoding.SetTarget(Segment.CursorPosition())
-                Segment.SetByte(en.Location(), encoding.HighByte())
-                Segment.SetByte((en.Location() + 1) And &HFFFF, encoding.LowByte())
+                encoding.SetAddress(Segment.CursorPosition())
+                Segment.SetByteAt(en.Location(), encoding.HighByte())
+                Segment.SetByteAt((en.Location() + 1) And &HFFFF, encoding.LowByte())
             End If
         Catch e1 As ArgumentOutOfRangeException
             ' Notify user, that memory is full
@@ -355,7 +355,7 @@ Public Class CodeGenerator
 
     Private Sub InitializeRuleHandler()
 
-        myRuleHandlers(0) = New Rule84.NonterminalRule84Handler(Me)
+        myRuleHandlers(0) = New Global.Mcs51.Rules.AbsoluteCall.NonterminalRule84Handler(Me)
         myRuleHandlers(1) = New Global.Mcs51.Rules.PageCallOperand.PageCallOperandRule(Me)
         myRuleHandlers(2) = New Global.Mcs51.Rules.AddAccumulator.AddAccumulatorRule(Me)
         myRuleHandlers(3) = New Global.Mcs51.Rules.AddWithCarry.AddWithCarryRule(Me)
@@ -396,7 +396,7 @@ Public Class CodeGenerator
         myRuleHandlers(38) = New Global.Mcs51.Encoding.RotateRightCarry.RotateRightCarryInstruction(Me)
         myRuleHandlers(39) = New Global.Mcs51.Encoding.SetBit.SetBitInstruction(Me)
         myRuleHandlers(40) = New Global.Mcs51.Encoding.ShortJump.ShortJumpInstruction(Me)
-        myRuleHandlers(41) = New Rule47.NonterminalRule47Handler(Me)
+        myRuleHandlers(41) = New Global.Mcs51.Encoding.SubtractWithBorrow.NonterminalRule47Handler(Me)
         myRuleHandlers(42) = New Global.Mcs51.Encoding.SwapNibbles.SwapNibblesInstruction(Me)
         myRuleHandlers(43) = New Global.Mcs51.Encoding.Exchange.ExchangeInstruction(Me)
         myRuleHandlers(44) = New App.Assembler.IndirectEncoding.IndirectRegisterMoveEncoder(Me)
@@ -495,8 +495,8 @@ Public Class CodeGenerator
                         Dim highByte As Byte = (dwordValue(1) << 5 And &HE0) Or &H11
                         Dim lowByte As Byte = CType(value And &HFF, Byte)
                         Try
-                            Segment.SetByte(Segment.CursorPosition(), highByte)
-                            Segment.SetByte(Segment.CursorPosition() + 1, lowByte)
+                            Segment.SetByteAt(Segment.CursorPosition(), highByte)
+                            Segment.SetByteAt(Segment.CursorPosition() + 1, lowByte)
                         Catch e As ArgumentOutOfRangeException
                             ' Notify user, that memory is full
                             Dim position = fcallAsJmpOrCall.Position()
@@ -512,8 +512,8 @@ Public Class CodeGenerator
                     ' 1234h is written as 12h, 34h. Bits above 16 are dropped.
                     Case &H12
                         Try
-                            Segment.SetByte(Segment.CursorPosition() + 1, CType((value >> 8) And &HFF, Byte))
-                            Segment.SetByte(Segment.CursorPosition() + 2, CType(value And &HFF, Byte))
+                            Segment.SetByteAt(Segment.CursorPosition() + 1, CType((value >> 8) And &HFF, Byte))
+                            Segment.SetByteAt(Segment.CursorPosition() + 2, CType(value And &HFF, Byte))
                         Catch e As ArgumentOutOfRangeException
                             ' Notify user, that memory is full
                             Dim position = fcallAsJmpOrCall.Position()
@@ -541,8 +541,8 @@ Public Class CodeGenerator
                         Dim highByte As Byte = (dwordValue(1) << 5 And &HE0) Or &H1
                         Dim lowByte As Byte = CType(value And &HFF, Byte)
                         Try
-                            Segment.SetByte(Segment.CursorPosition(), highByte)
-                            Segment.SetByte(Segment.CursorPosition() + 1, lowByte)
+                            Segment.SetByteAt(Segment.CursorPosition(), highByte)
+                            Segment.SetByteAt(Segment.CursorPosition() + 1, lowByte)
                         Catch e As ArgumentOutOfRangeException
                             ' Notify user, that memory is full
                             Dim position = fcallAsJmpOrCall.Position()
@@ -557,8 +557,8 @@ Public Class CodeGenerator
                     ' LJMP and MOV DPTR,#data16 share the big-endian 16-bit layout of LCALL.
                     Case &H2, &H90
                         Try
-                            Segment.SetByte(Segment.CursorPosition() + 1, CType((value >> 8) And &HFF, Byte))
-                            Segment.SetByte(Segment.CursorPosition() + 2, CType(value And &HFF, Byte))
+                            Segment.SetByteAt(Segment.CursorPosition() + 1, CType((value >> 8) And &HFF, Byte))
+                            Segment.SetByteAt(Segment.CursorPosition() + 2, CType(value And &HFF, Byte))
                         Catch e As ArgumentOutOfRangeException
                             ' Notify user, that memory is full
                             Dim position = fcallAsJmpOrCall.Position()
@@ -582,7 +582,7 @@ Public Class CodeGenerator
                         End If
                         ' An out of range offset is reported, but its low 8 bits are still
                         ' written. A failure of this write is caught by the outer handlers.
-                        Segment.SetByte(Segment.CursorPosition() + 1, CType(dist And &HFF, Byte))
+                        Segment.SetByteAt(Segment.CursorPosition() + 1, CType(dist And &HFF, Byte))
                     ' JBC, JB, JNB, CJNE and DJNZ direct are three bytes long with the offset in
                     ' the last byte, so the distance is measured from the address after the third
                     ' byte.
@@ -594,7 +594,7 @@ Public Class CodeGenerator
                             ParserResult.ErrorList.Add(position.FilePath, position.LineNumber, position.ColumnNumber, errorMessage)
                         End If
                         Try
-                            Segment.SetByte(Segment.CursorPosition() + 2, CType(dist And &HFF, Byte))
+                            Segment.SetByteAt(Segment.CursorPosition() + 2, CType(dist And &HFF, Byte))
                         Catch e As ArgumentOutOfRangeException
                             ' Notify user, that memory is full
                             Dim position = fcallAsJmpOrCall.Position()

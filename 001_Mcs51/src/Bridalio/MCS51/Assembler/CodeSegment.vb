@@ -15,7 +15,7 @@ Namespace Bridalio.MCS51.Assembler
     ''' <summary>
     ''' Holds the write cursor. CursorPosition and SetCursorPosition both go through it.
     ''' </summary>
-    Private _itsMemory As hLt7StbXwPvMRKMy09f.BranchEncoding
+    Private _itsMemory As BranchEncodings.BranchEncoding
     ''' <summary>
     ''' Datenbereich des Programmcodes
     ''' </summary>
@@ -116,7 +116,7 @@ Namespace Bridalio.MCS51.Assembler
       _bereichUnterGrenze = 0
       _highestUsedAddress = -1
       _lowestUsedAddress = -1
-      _itsMemory = New hLt7StbXwPvMRKMy09f.BranchEncoding()
+      _itsMemory = New BranchEncodings.BranchEncoding()
       ClearSegment()
       ' The bounds are set after ClearSegment, which always clears all 64K.
       _bereichUnterGrenze = lowerBound
@@ -131,7 +131,7 @@ Namespace Bridalio.MCS51.Assembler
       _bereichUnterGrenze = 0
       _highestUsedAddress = -1
       _lowestUsedAddress = -1
-      _itsMemory = New hLt7StbXwPvMRKMy09f.BranchEncoding()
+      _itsMemory = New BranchEncodings.BranchEncoding()
       ClearSegment()
       _bereichUnterGrenze = 0
       ' The upper bound becomes the last index of content, for example 0x7FF for a 2 KB image.
@@ -143,14 +143,14 @@ Namespace Bridalio.MCS51.Assembler
     ''' Liest den Dateninhaltspointer.
     ''' </summary>
     Friend Function CursorPosition() As Integer
-      Return _itsMemory.ReadValue()
+      Return _itsMemory.Address
     End Function
 
     ''' <summary>
     ''' Verändert den Dateninhaltspointer.
     ''' </summary>
     Friend Sub SetCursorPosition(ByVal value As Integer)
-      _itsMemory.WriteValue(value)
+      _itsMemory.SetAddress(value)
     End Sub
 
     Friend Function ByteAt(ByVal index As Integer) As Byte
@@ -185,7 +185,7 @@ Namespace Bridalio.MCS51.Assembler
     ''' Neue Daten in Speicherbereich schreiben.
     ''' </summary>
     ''' <param name="dataBytes">Zu beschreibende Speicherinformation.</param>
-    Friend Sub LoadContent(dataBytes As Byte())
+    Friend Sub LoadContent(ParamArray dataBytes As Byte())
       WriteBytes(dataBytes, 0, dataBytes.Length)
     End Sub
 

@@ -42,5 +42,13 @@ Namespace Bridalio.MCS51.Assembler
         LABEL = 32
         CURRENT_ADR = 33
         REL_ADR = 34
+        ADR2K = 35
+        STACK_UP = 36
+        STACK_DOWN = 37
+        BxVariable = 38
+        ''' <summary>
+        ''' A label's value is a code address.
+        ''' </summary>
+        Address = LABEL
     End Enum
 End Namespace

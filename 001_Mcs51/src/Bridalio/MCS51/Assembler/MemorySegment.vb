@@ -8,5 +8,15 @@ Namespace Bridalio.MCS51.Assembler
         Data = 2
         IData = 3
         XData = 4
+        SfrSegment = 5
+        ''' <summary>
+        ''' Further names of the segments above.
+        ''' </summary>
+        BitSegment = Bit
+        DataSegment = Data
+        SegData = Data
+        XDataSegment = XData
+        SegXData = XData
+        External = XData
     End Enum
 End Namespace

@@ -119,7 +119,7 @@ Public Class PreprocessorOutput
         Dim info As LineFileInfo = Nothing
 
         While s IsNot Nothing
-            If s.StartsWith("") Then
+            If s.StartsWith("$line") Then
                 Dim pp() As String = s.Split(New Char() {" "c})
 
                 ' The marker line gets the second space-separated field minus one, so the next

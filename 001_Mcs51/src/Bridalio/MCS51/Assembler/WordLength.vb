@@ -4,6 +4,7 @@ Namespace Bridalio.MCS51.Assembler
     ''' </summary>
     Public Enum WordLength
         Unknown = 0
+        None = Unknown
         Bit = 1
         [Byte] = 8
         Word = 16

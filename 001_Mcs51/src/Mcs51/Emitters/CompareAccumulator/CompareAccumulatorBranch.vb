@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.CompareAccumulator
 	Friend Class CompareAccumulatorBranch
@@ -37,12 +37,12 @@ Namespace Mcs51.Emitters.CompareAccumulator
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 12 is the LJMP address. JNC 3 lets the far jump run only when carry is
 				' set.
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 12, aNode.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 12, aNode.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 10, aNode.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 10, aNode.GetPosition())
 
 			End If
 

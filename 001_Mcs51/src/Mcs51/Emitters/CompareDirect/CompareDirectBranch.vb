@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.CompareDirect
 	Friend Class CompareDirectBranch
@@ -29,14 +29,14 @@ Namespace Mcs51.Emitters.CompareDirect
 				' CJNE A,direct sets carry when the byte at Opcode1 is below the byte at Opcode2.
 				' POP ACC restores A and keeps that carry.
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB5, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 12, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 12, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB5, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
 				' Offset 10 is the JC displacement byte. Any change to Result must move this
 				' offset with it.
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
 
 			End If
 

@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.CompareDirectValue
 	Friend Class CompareDirectValueBranch
@@ -28,14 +28,14 @@ Namespace Mcs51.Emitters.CompareDirectValue
 				' When unequal, CJNE A,direct jumps 3 to JC. On equality it falls into the LJMP,
 				' and JC -5 returns to it, so the branch is taken when A <= the byte at Opcode2.
 				Result = New Byte() {&HB5, Opcode2, 3, 2, &H0, &H0, &H40, &HFB}
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			Else
 
 				' JC -4 reuses the SJMP, whose displacement at offset 4 is patched later. These
 				' displacements must stay in step with the layout.
 				Result = New Byte() {&HB5, Opcode2, 2, &H80, &H0, &H40, &HFC}
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			End If
 

@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.CompareImmediate
 	Friend Class CompareImmediateBranch
@@ -29,14 +29,14 @@ Namespace Mcs51.Emitters.CompareImmediate
 				' jumps back to that LJMP, so the branch is taken when A <= Opcode2.
 				Result = New Byte() {&HB4, Opcode2, 3, 2, &H0, &H0, &H40, &HFB}
 				' Offset 4 is where the LJMP address bytes sit.
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			Else
 
 				' Same shape with SJMP, where JC -4 reuses the SJMP. Inserting bytes would break
 				' these backward displacements.
 				Result = New Byte() {&HB4, Opcode2, 2, &H80, &H0, &H40, &HFC}
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			End If
 

@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.CompareRegister
 	Friend Class CompareRegisterBranch
@@ -31,14 +31,14 @@ Namespace Mcs51.Emitters.CompareRegister
 				' register below Opcode2 reaches the LJMP. A is never touched, so nothing is
 				' pushed.
 				Result = New Byte() {Opcode, Opcode2, 2, &H80, 5, &H50, 3, 2, &H0, &H0}
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
 
 			Else
 
 				' Same layout, where SJMP 2 skips the JC on equality. Offset 6 is the JC
 				' displacement.
 				Result = New Byte() {Opcode, Opcode2, 2, &H80, 2, &H40, &H0}
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 6, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 6, aInstruction.GetPosition())
 
 			End If
 

@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.CompareRegisterToDirect
 	Friend Class CompareRegisterToDirectBranch
@@ -31,12 +31,12 @@ Namespace Mcs51.Emitters.CompareRegisterToDirect
 				' only sets carry, and POP ACC leaves carry as it is.
 				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 11 is the LJMP address. JNC 3 skips the LJMP unless carry is set.
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			End If
 

@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.SetCarryRegister
 	Friend Class SetCarryRegisterBranch
@@ -30,12 +30,12 @@ Namespace Mcs51.Emitters.SetCarryRegister
 				' with reg 5 gives -1 and borrows, while A 6 gives 0.
 				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 9 is the LJMP address bytes.
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H40, &H0}
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 7, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 7, aInstruction.GetPosition())
 
 			End If
 

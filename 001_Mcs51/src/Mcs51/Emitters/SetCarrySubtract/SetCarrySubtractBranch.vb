@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.SetCarrySubtract
 	Friend Class SetCarrySubtractBranch
@@ -29,14 +29,14 @@ Namespace Mcs51.Emitters.SetCarrySubtract
 				' SETB C turns SUBB into A - value - 1, so carry is set when A <= value. Equal
 				' values borrow 1.
 				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H40, &H0}
 				' Offset 7 is the JC displacement, counted from the cursor as it stood before
 				' LoadContent.
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 7, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 7, aInstruction.GetPosition())
 
 			End If
 

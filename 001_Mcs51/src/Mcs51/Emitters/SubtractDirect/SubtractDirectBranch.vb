@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.SubtractDirect
 	Friend Class SubtractDirectBranch
@@ -31,13 +31,13 @@ Namespace Mcs51.Emitters.SubtractDirect
 				' byte is below the byte at Opcode2. A is pushed because SUBB overwrites it, and
 				' POP keeps the carry.
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, &H95, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, &H95, Opcode2, &HD0, &HE0, &H40, 0}
 				' Offset 9 is the JC displacement byte.
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			End If
 

@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Bridalio.Parser
 Imports Bridalio.MCS51.Assembler
 Imports Conditions
-Imports DAlt9SbgcrlA5p4PLm1
+Imports BranchFixups
 
 Namespace Mcs51.Emitters.SubtractWord
 	Friend Class SubtractWordBranch
@@ -30,13 +30,13 @@ Namespace Mcs51.Emitters.SubtractWord
 				' CLR C comes first, or a stale carry would also be subtracted. The branch fires
 				' when SUBB borrows, that is, when the first value is below the second.
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.LongJump, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, Opcode2, &HD0, &HE0, &H40, 0}
 				' Offset 8 is the JC displacement byte.
-				Range = New BranchFixup(BranchKind.BranchKind.RelativeJump, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
+				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
 
 			End If
 

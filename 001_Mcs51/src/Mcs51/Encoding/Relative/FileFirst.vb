@@ -18,7 +18,7 @@ Friend MustInherit Class RelativeInstructionBase
   ''' </summary>
   Protected Function ComputeRelativeOffset(ByVal targetAddress As Integer) As Integer
     Dim nbCurrentPc As Integer, nbNewAdr As Integer
-    nbCurrentPc = Me.GetCodeGenerator().Segment.CurrentAddress()
+    nbCurrentPc = Me.GetCodeGenerator().Segment.CursorPosition()
     ' The result is the signed distance from the current segment address to the target, with no
     ' range check. Callers add any instruction-length adjustment and narrow it to a byte.
     nbNewAdr = targetAddress - nbCurrentPc
@@ -266,7 +266,7 @@ Friend Class ShortJumpInstruction
         Case ExpressionType.UnknownIdentifier
           ' The placeholder offset is 0. The pending fixup is keyed to the current segment address
           ' rather than ProgramCounter, unlike the Constant case above.
-          .PendingReferences.Add(New ForwardRefs.PendingFixup(.Segment.CurrentAddress(), exp.StringLiteral, term.Location.ToExactRawPosition()))
+          .PendingReferences.Add(New ForwardRefs.PendingFixup(.Segment.CursorPosition(), exp.StringLiteral, term.Location.ToExactRawPosition()))
           rVal = New Byte() {&H80, CByte(0)}
         Case ExpressionType.CURRENT_ADR
           ' 0xFE is -2, so the jump lands on its own opcode. This is the usual form for a jump to

@@ -49,7 +49,7 @@ Namespace Mcs51.Instructions.Anl
                             ' The fix-up targets ProgramCounter + 1, the operand byte after the
                             ' opcode, with a width of 1.
                             If String.IsNullOrEmpty(val.PostExpression) = False Then
-                                gen.Symbols.kMLbeZNtoP(gen.ProgramCounter, val.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
+                                gen.Symbols.AddFixup(gen.ProgramCounter, val.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
                             End If
                         Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                             ' Relies on R0..R7 being consecutive enum members, so R0 gives 0x58
@@ -61,7 +61,7 @@ Namespace Mcs51.Instructions.Anl
                         Case ExpressionType.ConstantData
                             fx = New Byte() {&H54, CByte(val.Value And 255)}
                             If String.IsNullOrEmpty(val.PostExpression) = False Then
-                                gen.Symbols.kMLbeZNtoP(gen.ProgramCounter, val.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
+                                gen.Symbols.AddFixup(gen.ProgramCounter, val.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
                             End If
                         Case ExpressionType.StrLiteral
                             ' A character literal must be exactly one character long. Its
@@ -85,7 +85,7 @@ Namespace Mcs51.Instructions.Anl
                     ' The destination's fix-up is registered before the source is checked, so it
                     ' is recorded even when the source is then rejected.
                     If (String.IsNullOrEmpty(rsl.PostExpression) = False) Then
-                        gen.Symbols.kMLbeZNtoP(gen.ProgramCounter, rsl.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
+                        gen.Symbols.AddFixup(gen.ProgramCounter, rsl.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
                     End If
                     Select Case val.Typ
                         Case ExpressionType.Accu
@@ -95,7 +95,7 @@ Namespace Mcs51.Instructions.Anl
                             fx = New Byte() {&H53, CByte(rsl.Value And 255), CByte(val.Value And 255)}
                             ' The immediate is the third byte, hence ProgramCounter + 2.
                             If String.IsNullOrEmpty(val.PostExpression) = False Then
-                                gen.Symbols.kMLbeZNtoP(gen.ProgramCounter, val.PostExpression, gen.ProgramCounter + 2, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
+                                gen.Symbols.AddFixup(gen.ProgramCounter, val.PostExpression, gen.ProgramCounter + 2, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
                             End If
                         Case ExpressionType.UnknownIdentifier
                             gen.AddError(Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError001 & val.Text, term.Location)

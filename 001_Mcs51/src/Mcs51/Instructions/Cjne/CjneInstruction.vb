@@ -34,7 +34,7 @@ Namespace Mcs51.Instructions.Cjne
                 Case ExpressionType.UnknownIdentifier
                     ' An unknown target is queued as a pending fix-up at the current segment
                     ' position and encoded with offset 0 until then.
-                    gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.JKwFBp5Kt9(), val.StringLiteral, term.Location.ToExactRawPosition()))
+                    gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), val.StringLiteral, term.Location.ToExactRawPosition()))
                     val = New ExpressionValue(nameIdent, ExpressionType.Constant, 0, nameIdent.Text, nameIdent.Token)
                 Case ExpressionType.CURRENT_ADR
                     ' An offset of -3 lands on the start of this three-byte instruction.
@@ -46,11 +46,11 @@ Namespace Mcs51.Instructions.Cjne
                     ' The constant keeps its value. Any unresolved part is queued for a later
                     ' fix-up.
                     If (String.IsNullOrEmpty(val.PostExpression) = False) Then
-                        gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.JKwFBp5Kt9(), True, val.PostExpression, term.Location.ToExactRawPosition()))
+                        gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), True, val.PostExpression, term.Location.ToExactRawPosition()))
                     End If
                 Case Else
                     If (String.IsNullOrEmpty(val.PostExpression) = False) Then
-                        gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.JKwFBp5Kt9(), True, val.PostExpression, term.Location.ToExactRawPosition()))
+                        gen.PendingReferences.Add(New ForwardRefs.PendingFixup(gen.Segment.CursorPosition(), True, val.PostExpression, term.Location.ToExactRawPosition()))
                     End If
             End Select
             ' The first operand selects the opcode family.

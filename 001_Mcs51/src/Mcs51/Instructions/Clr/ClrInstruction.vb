@@ -33,7 +33,7 @@ Namespace Mcs51.Instructions.Clr
                     ' An unresolved bit address is fixed up at ProgramCounter + 1, the byte after
                     ' the opcode.
                     If String.IsNullOrEmpty(nameIdent.PostExpression) = False Then
-                        gen.Symbols.kMLbeZNtoP(gen.ProgramCounter, nameIdent.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
+                        gen.Symbols.AddFixup(gen.ProgramCounter, nameIdent.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
                     End If
                 Case ExpressionType.Carry
                     fx = New Byte() {&HC3}

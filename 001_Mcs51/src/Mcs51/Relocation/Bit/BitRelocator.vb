@@ -31,11 +31,11 @@ Namespace Mcs51.Relocation.Bit
             If code.IsNegated() Then
                 operand = New Byte() {REG_LEFT, defVal, &H3, &H2, &H0, &H0} 'label without byte
                 ' The two-byte zero target sits at indices 4 and 5, the last two of six bytes.
-                result = New BranchFixup(BranchKind.BranchKind._16BitAbsolute, _codeSegment.CursorPosition() + 4, code.GetPosition())
+                result = New BranchFixup(BranchKind.BranchKind.Absolute, _codeSegment.CursorPosition() + 4, code.GetPosition())
             Else
                 operand = New Byte() {REG_LEFT, defVal, &H2, &H80, &H0} 'label is byte
                 ' The one-byte zero target is at index 4, the last of five bytes.
-                result = New BranchFixup(BranchKind.BranchKind._8BitJcQueeze, _codeSegment.CursorPosition() + 4, code.GetPosition())
+                result = New BranchFixup(BranchKind.BranchKind.Relative, _codeSegment.CursorPosition() + 4, code.GetPosition())
             End If
 
             _codeSegment.LoadContent(operand)

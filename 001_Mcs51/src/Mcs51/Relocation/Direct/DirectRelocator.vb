@@ -35,12 +35,12 @@ Namespace Mcs51.Relocation.Direct
                 operand = New Byte() {192, 224, REG_RIGHT, REG_LEFT, 96, 4, 208, 224, 128, 5, &HD0, &HE0, &H2, &H0, &H0} 'label without byte
                 ' The cursor is read before LoadContent, so +13 points at the two trailing zero
                 ' bytes of this 15-byte array.
-                result = New BranchFixup(BranchKind.BranchKind._16BitAbsolute, _codeSegment.CursorPosition() + 13, code.GetPosition())
+                result = New BranchFixup(BranchKind.BranchKind.Absolute, _codeSegment.CursorPosition() + 13, code.GetPosition())
             Else
                 operand = New Byte() {192, 224, REG_RIGHT, REG_LEFT, 96, 4, 208, 224, 128, 4, &HD0, &HE0, &H80, &H0} 'label is byte
                 ' Here the single zero byte at index 13 ends the 14-byte array, and the fixup kind
                 ' must match that one-byte width.
-                result = New BranchFixup(BranchKind.BranchKind._8BitJcQueeze, _codeSegment.CursorPosition() + 13, code.GetPosition())
+                result = New BranchFixup(BranchKind.BranchKind.Relative, _codeSegment.CursorPosition() + 13, code.GetPosition())
             End If
 
             _codeSegment.LoadContent(operand)

@@ -35,11 +35,11 @@ Namespace Mcs51.Relocation.Indirect
             If code.IsNegated() Then
                 operand = New Byte() {192, 224, REG_LEFT, REG_RIGHT, 96, 4, 208, 224, 128, 5, &HD0, &HE0, &H2, &H0, &H0} 'label without byte
                 ' Offset 13 is the start of the two trailing zero bytes of this 15-byte array.
-                result = New BranchFixup(BranchKind.BranchKind._16BitAbsolute, _codeSegment.CursorPosition() + 13, code.GetPosition())
+                result = New BranchFixup(BranchKind.BranchKind.Absolute, _codeSegment.CursorPosition() + 13, code.GetPosition())
             Else
                 operand = New Byte() {192, 224, REG_LEFT, REG_RIGHT, 96, 4, 208, 224, 128, 4, &HD0, &HE0, &H80, &H0} 'label is byte
                 ' Offset 13 is the trailing zero byte of this 14-byte array.
-                result = New BranchFixup(BranchKind.BranchKind._8BitJcQueeze, _codeSegment.CursorPosition() + 13, code.GetPosition())
+                result = New BranchFixup(BranchKind.BranchKind.Relative, _codeSegment.CursorPosition() + 13, code.GetPosition())
             End If
 
             _codeSegment.LoadContent(operand)

@@ -45,7 +45,7 @@ Namespace Mcs51.Rules.AbsoluteCall '' ACALL addr11
                     ' -1 marks a name that is not yet known: the page check is skipped and zeros
                     ' are emitted until the fixup runs.
                     adr = -1
-                    cg.PendingReferences.Add(New PendingFixup(cg.Segment.ProgramCounter(), ev.StringLiteral, mnToken.Location.ToExactRawPosition))
+                    cg.PendingReferences.Add(New PendingFixup(cg.Segment.CursorPosition(), ev.StringLiteral, mnToken.Location.ToExactRawPosition))
                 Case Else
                     cg.AddError(ErrorsWarningsMessages.AsmError002, mnToken.Location)
                     Return
@@ -57,7 +57,7 @@ Namespace Mcs51.Rules.AbsoluteCall '' ACALL addr11
                 ' The target must be in the same 2 KB block as the address after this 2-byte
                 ' instruction. With PC 0x07FE that address is 0x0800, so a target of 0x0700 is
                 ' reported.
-                Dim pc = (GetCodeGenerator().Segment.ProgramCounter() + 2) And &HF800
+                Dim pc = (GetCodeGenerator().Segment.CursorPosition() + 2) And &HF800
                 Dim a = adr And &HF800
                 If pc <> a Then
                     Dim s As String = ErrorsWarningsMessages.AsmError015

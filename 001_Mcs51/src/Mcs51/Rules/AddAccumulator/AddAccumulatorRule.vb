@@ -63,7 +63,7 @@ Namespace Mcs51.Rules.AddAccumulator
                         ' width 1, so it is patched after symbols resolve.
                         If Not String.IsNullOrEmpty(op2.PostExpression) Then
                             Dim orgLineNr = t.Location.OriginalLineNumber
-                            cg.Symbols.AddPostExpression(cg.ProgramCounter, op2.PostExpression, cg.ProgramCounter + 1, 1, orgLineNr, t.Location.ColumnNr, t.Location.OriginalFilePath)
+                            cg.Symbols.AddFixup(cg.ProgramCounter, op2.PostExpression, cg.ProgramCounter + 1, 1, orgLineNr, t.Location.ColumnNr, t.Location.OriginalFilePath)
                         End If
                     Case ExpressionType.StrLiteral
                         If op2.StringLiteral.Length <> 1 Then

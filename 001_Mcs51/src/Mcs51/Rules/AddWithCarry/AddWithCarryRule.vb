@@ -40,7 +40,7 @@ Namespace Mcs51.Rules.AddWithCarry
                         ' masked to its low byte.
                         opcode_2 = New Byte() {&H35, CByte(op2.Value And &HFF)}
                         If Not String.IsNullOrEmpty(op2.PostExpression) Then
-                            cg.Symbols.AddPostExpression(cg.ProgramCounter, op2.PostExpression, cg.ProgramCounter + 1, 1, orgLineNr, t.Location.ColumnNr, t.Location.OriginalFilePath)
+                            cg.Symbols.AddFixup(cg.ProgramCounter, op2.PostExpression, cg.ProgramCounter + 1, 1, orgLineNr, t.Location.ColumnNr, t.Location.OriginalFilePath)
                         End If
 
                     Case ExpressionType.R0 To ExpressionType.R7
@@ -57,7 +57,7 @@ Namespace Mcs51.Rules.AddWithCarry
                         ' patches the byte at PC+1.
                         opcode_2 = New Byte() {&H34, CByte(op2.Value And &HFF)}
                         If Not String.IsNullOrEmpty(op2.PostExpression) Then
-                            cg.Symbols.AddPostExpression(cg.ProgramCounter, op2.PostExpression, cg.ProgramCounter + 1, 1, orgLineNr, t.Location.ColumnNr, t.Location.OriginalFilePath)
+                            cg.Symbols.AddFixup(cg.ProgramCounter, op2.PostExpression, cg.ProgramCounter + 1, 1, orgLineNr, t.Location.ColumnNr, t.Location.OriginalFilePath)
                         End If
 
                     Case ExpressionType.StrLiteral

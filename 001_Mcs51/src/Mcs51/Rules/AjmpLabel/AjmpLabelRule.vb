@@ -45,7 +45,7 @@ Namespace Mcs51.Rules.AjmpLabel '' AJMP addr11
                     ' -1 skips the page check and emits zeros until the fixup fills in the
                     ' address.
                     adr = -1
-                    cg.PendingReferences.Add(New PendingFixup(cg.Segment.ProgramCounter(), op.StringLiteral, mnToken.Location.ToExactRawPosition))
+                    cg.PendingReferences.Add(New PendingFixup(cg.Segment.CursorPosition(), op.StringLiteral, mnToken.Location.ToExactRawPosition))
                 Case Else
                     ' There is no return here, so the address stays 0 and the page check still
                     ' runs.
@@ -58,7 +58,7 @@ Namespace Mcs51.Rules.AjmpLabel '' AJMP addr11
             Else
                 ' The target must be in the 2 KB block of the address after this 2-byte
                 ' instruction.
-                Dim pc = (GetCodeGenerator().Segment.ProgramCounter() + 2) And &HF800
+                Dim pc = (GetCodeGenerator().Segment.CursorPosition() + 2) And &HF800
                 Dim a = adr And &HF800
                 If pc <> a Then
                     Dim s As String = ErrorsWarningsMessages.AsmError015

@@ -64,7 +64,7 @@ Namespace Mcs51.Rules.PageCallOperand '' acall addr11
                 ' in later.
                 Case ExpressionType.UnknownIdentifier
                     Dim loc = mnToken.Location
-                    cg.PendingReferences.Add(New PendingFixup(cg.Segment.ProgramCounter(), op2.StringLiteral, loc.ToExactRawPosition))
+                    cg.PendingReferences.Add(New PendingFixup(cg.Segment.CursorPosition(), op2.StringLiteral, loc.ToExactRawPosition))
                 Case Else
                     cg.AddError(ErrorsWarningsMessages.AsmError002, mnToken.Location)
             End Select
