@@ -21,7 +21,7 @@ Friend Class BxAstRedefinitionValidation
             If Not String.IsNullOrEmpty(fn.Name) Then
                 If checkList.ContainsKey(fn.Name) Then
                     Dim precedingFunction As BxAstFunctionDefinition = checkList(fn.Name)
-                    BxCompiler.AddError(String.Format("The instrinsic function '{0}' was redefined. The first definition was at {1}.", fn.Name, precedingFunction.DeclaredNameToken.Position.ToString([Shared].Text.BxRawTextStringFormat.LineColumn)), fn.DeclaredNameToken)
+                    BxCompiler.AddError(String.Format("The instrinsic function '{0}' was redefined. The first definition was at {1}.", fn.Name, precedingFunction.DeclaredNameToken.Position.ToString([Shared].Text.BxRawTextStringFormat.None)), fn.DeclaredNameToken)
                 Else
                     checkList.Add(fn.Name, fn)
                 End If

@@ -149,12 +149,12 @@ Public NotInheritable Class BxCompiler
             End If
 
             txt = Application.StartupPath
-            txt = txt.Substring(0, txt.LastIndexOf("\"))
-            txt = txt.Substring(0, txt.LastIndexOf("\"))
-            txt = txt.Substring(0, txt.LastIndexOf("\"))
-            txt = txt.Substring(0, txt.LastIndexOf("\"))
-            txt = txt.Substring(0, txt.LastIndexOf("\"))
-            txt &= "\Compiled.egt"
+            txt = txt.Substring(0, txt.LastIndexOf(Path.DirectorySeparatorChar))
+            txt = txt.Substring(0, txt.LastIndexOf(Path.DirectorySeparatorChar))
+            txt = txt.Substring(0, txt.LastIndexOf(Path.DirectorySeparatorChar))
+            txt = txt.Substring(0, txt.LastIndexOf(Path.DirectorySeparatorChar))
+            txt = txt.Substring(0, txt.LastIndexOf(Path.DirectorySeparatorChar))
+            txt &= Path.DirectorySeparatorChar & "Compiled.egt"
 
             If Not File.Exists(txt) Then
                 Throw New FileNotFoundException("Die Grammatik konnte nicht geladen werden! Bitte überprüfen Sie den Dateisystem von ""Compiler.egt"".", "Compiled.egt")
@@ -770,6 +770,9 @@ Public NotInheritable Class BxCompiler
     Private Sub Reset()
         ' Empty rather than Nothing, so ParseTree is not Nothing after a preprocess-only run.
         m_parseTree = CalleVioReduction.Empty
+        ' The tree of the previous run is dropped too, so a run whose parse fails writes no object
+        ' file from it.
+        m_abstractSyntaxTree = Nothing
         ' Errors from the previous run are dropped at the start of every Run.
         m_errorList.Clear()
         m_objectFilePath = Nothing

@@ -206,5 +206,25 @@ Public Enum BxErrorID
 
 #End Region
 
+#Region " OTHER NAMES "
+    ''' <summary>
+    ''' Names some callers use for the errors above; each has the value of the error it names.
+    ''' </summary>
+    CharacterNotReconginizedInTextmode = UnprintableCharacter0xnnSkipped
+    FloatNumberNotValidForPreprocessorConstant = FloatingPointConstantInPreprocessorExpression
+    StringLiteralsNotValidForPreprocessorConstant = StringLiteralInPreprocessorExpression
+    IdentifierMissing = UnknownIdentifierX
+    MissedClosingBracket = MissingClosingParenthesis
+    LiteralOrOperatorExpectedInPreprocessorExpression = SyntaxErrorInPreprocessorExpression
+    OperatorXSHouldNotBeUsedHere = PointerOperatorsArentAllowedInPreprocessorExpressions
+    ExpressionDividedByZero = DivisionByZero
+    OverflowInIntegerConstantExpression = ArithmeticOverflow
+    ExpectedColonX = MissingFalsePartOfConditionalExpression
+    InvalidLineDirective = SyntaxErrorInLineDirective
+    UnableToDetectTheFileNameToImportViaTheGivenMacroOrIncludeDirective = SyntaxErrorInIncludeDirective
+    NotImplementedYet = NotImpementedError
+    TypeMissing = UnableToResolveType
+#End Region
+
 
 End Enum

@@ -76,4 +76,12 @@ Public Class BxFunctionParameter
 
 #End Region
 
+#Region " Konstruktor "
+
+    Public Sub New(ByVal declaration As DeclaratorInfo, ByVal typ As BxTypeNode)
+        m_parameter = New KeyValuePair(Of DeclaratorInfo, BxTypeNode)(declaration, typ)
+    End Sub
+
+#End Region
+
 End Class

@@ -48,8 +48,8 @@ Friend Class BxOmf51BackendStep2
         'Catch public symbols -> declaration
         If decl.Name.Length > 0 Then
 
-            'Compile only complete and named declarations.
-            If decl.TypeInformation.IsComplete() = True Then
+            'Compile only complete and named declarations; a function declaration is no data.
+            If decl.TypeInformation.IsComplete() = True AndAlso Not decl.TypeInformation.IsFunction() Then
 
                 'complete
                 mod51.PublicSymbols.Add(New Omf51PublicSymbolItem(mSymbolStartAdress,

@@ -550,7 +550,7 @@ Public Class BxPreprocessor
 
     Public Function ProcessInput(ByVal filePath As String) As BxTokenQueue
         If filePath Is Nothing Then Throw New ArgumentNullException("filePath")
-        Return Run(New BxRawDataStream(filePath))
+        Return Run(New BxRawDataStream(New BxRawText(filePath, True)))
     End Function
     Private Function Run(ByVal stream As BxRawDataStream) As BxTokenQueue
         ResetState()
@@ -582,7 +582,7 @@ Public Class BxPreprocessor
     End Function
     Public Function ProcessInput(ByVal filePath As String, ByVal content As String) As BxTokenQueue
         If filePath Is Nothing Then Throw New ArgumentNullException("filePath")
-        Return Run(New BxRawDataStream(filePath, content))
+        Return Run(New BxRawDataStream(New BxRawText(filePath, content, True)))
     End Function
 
     Public Shared Function Process(ByVal filePath As String, ByVal fileContent As String) As BxTokenQueue
@@ -1374,7 +1374,7 @@ Public Class BxPreprocessor
 
         If String.IsNullOrEmpty(includeFile) = False Then
             If includeFile.Length > 2 Then
-                If includeFile(0) = "\"c OrElse includeFile(0) = "/"c Then
+                If (includeFile(0) = "\"c OrElse includeFile(0) = "/"c) AndAlso System.IO.Path.DirectorySeparatorChar = "\"c Then
                     If includeFile(1) <> "\"c AndAlso includeFile(1) <> "/"c Then
                         includeFile = includeFile.Substring(1)
                     End If
@@ -1400,7 +1400,7 @@ Public Class BxPreprocessor
                                 If System.IO.Directory.Exists(d) = True Then
 
                                     tmp = System.IO.Path.Combine(d, includeFile)
-                                    tmp = tmp.Replace("\.\", "\")
+                                    tmp = tmp.Replace(System.IO.Path.DirectorySeparatorChar & "." & System.IO.Path.DirectorySeparatorChar, System.IO.Path.DirectorySeparatorChar)
                                     If System.IO.File.Exists(tmp) = True Then
                                         includeFile = tmp
                                         c_search = True

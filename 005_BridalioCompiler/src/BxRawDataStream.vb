@@ -60,7 +60,7 @@ Friend Class BxRawDataStream
         If AllowTrigraphs AndAlso cur = AscW("?"c) AndAlso idx_char + 2 < gBridalio.Text.Length Then
             Dim word As String = gBridalio.Text.Substring(idx_char, 3)
             If tridic.ContainsKey(word) = True Then
-                cur = tridic(word)
+                cur = AscW(tridic(word))
                 idx_char += 2
                 idx_col += 2
             End If

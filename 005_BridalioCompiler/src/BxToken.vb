@@ -12,7 +12,7 @@ Public Class BxToken
         "double", "else", "enum", "extern", "float", "for", "goto", "if", "inline", _
         "int", "long", "register", "restrict", "return", "short", "signed", "sizeof", "static", _
         "struct", "switch", "typedef", "union", "unsigned", "void", "volatile", "while", "_Bool", "_Complex", _
-        "_Atomic"}
+        "_Atomic", "_at_", "bdata", "bit", "code", "data", "idata", "pdata", "sbit", "sfr", "xdata"}
 
     ''' <summary>
     ''' Ein EOF Token, was nie erzeugt wird
@@ -194,9 +194,10 @@ Public Class BxToken
     End Sub
 
     Friend Sub ConvertToKeyword()
-        ' Only identifiers can become keywords. The lookup matches the exact text.
+        ' Only identifiers can become keywords. The lookup matches the exact text; the list is not
+        ' sorted, so it is searched in order.
         If Me._ID = BxTokenID.Identifer Then
-            If Array.BinarySearch(Of String)(KeyWords, _text) >= 0 Then
+            If Array.IndexOf(Of String)(KeyWords, _text) >= 0 Then
                 Me._ID = BxTokenID.Keyword
             End If
         End If

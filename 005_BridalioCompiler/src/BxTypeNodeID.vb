@@ -48,6 +48,13 @@ Public Enum BxTypeNodeID
     ' anotymous struck, global adress
     Absolute = (1 << 25)
 
+    ''' <summary>
+    ''' Flags that array and function types clear from the flags their pointer base gives them;
+    ''' no type is created with them.
+    ''' </summary>
+    WA = (1 << 26)
+    GlobalRegister = (1 << 27)
+
     BaseTypeMask = (Void Or [Integer] Or Character Or [Float])
     ''' <summary>
     ''' UnsignedInteger is 64 Or 2 = 66.

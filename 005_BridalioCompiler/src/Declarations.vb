@@ -239,7 +239,7 @@ Public Class StructUnionElementInfo
     Public Function ToNameTypeNodes() As KeyValuePair(Of String, BxTypeNode)()
         Dim DeclaratorName As String = String.Empty
         Dim Result As New List(Of KeyValuePair(Of String, BxTypeNode))
-        Dim NodeRoot As BxTypeNode, NodeDerived As BxTypeNode, NodeDerivedInner As BxTypeNode
+        Dim NodeRoot As BxTypeNode, NodeDerived As BxTypeNode, NodeDerivedInner As BxPointerTypeNode
 
         NodeRoot = Me._TypeInfo.GetBaseType()
 
@@ -376,38 +376,43 @@ Public Class TypeSpecifierInfo
     Public ReadOnly Property PhysicalToken As BxToken
 
     Public Sub Visit(ByVal node As Parser.CalleVioReduction) Implements Parser.IBxParseTreeVisitor.Visit
+        ' Rule numbers as in RuleConstants (Rule_Typespecifier_Void = 118 to Rule_Typespecifier_Bit = 129).
         Select Case node.ReducedRule.TableIndex
 
-            Case 127 'G0017: void 
+            Case 118 'G0017: void 
                 Me._Typename = "void"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 128 'G0018: char 
+            Case 119 'G0018: char 
                 Me._Typename = "char"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 129 'G0019: short 
+            Case 120 'G0019: short 
                 Me._Typename = "short"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 119 'G0009: int 
+            Case 121 'G0009: int 
                 Me._Typename = "int"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 124 'G0014: unsigned 
+            Case 126 'G0014: unsigned 
                 Me._Typename = "unsigned"
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
-            Case 123 'G0013: signed 
+            Case 125 'G0013: signed 
                 Me._Typename = "signed"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 121 'G0011: float 
+            Case 123 'G0011: float 
                 Me._Typename = "float"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 122 'G0012: double 
+            Case 124 'G0012: double 
                 Me._Typename = "double"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 120 'G0010: long 
+            Case 122 'G0010: long 
                 Me._Typename = "long"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 125 'G0015: long 
+            Case 122 'G0015: long 
                 Me._Typename = "long"
+                Me._PhysicalToken = node.Tokens(0).BxToken
+
+            Case 129 ' <type-specifier> ::= bit
+                Me._Typename = "bit"
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
             Case 132 'G0020: <type name> 

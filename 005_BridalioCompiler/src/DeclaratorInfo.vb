@@ -336,12 +336,12 @@ Public Class DeclaratorInfo
             BxCompiler.Singleton.ErrorList.Add(90, Me.NameToken, BxErrorType.Error)
         End If
 
-        Dim lastDeep As AST.BxTypeNode = Nothing
-        Dim topDeep As AST.BxTypeNode = Nothing
+        Dim lastDeep As BxPointerTypeNode = Nothing
+        Dim topDeep As BxPointerTypeNode = Nothing
         Dim result As DerivedTypeTree = Nothing
         If (Me._tokenList.Count > 0) Then
             'Der TypeInfo erhält die Information über eventuelle Arrays, Pointer und Funktionen!
-            Dim arrayNode As New AST.BxArrayTypeNode
+            Dim arrayNode As New BxArrayTypeNode
             arrayNode.SetFlags(BxTypeNodeID.Array Or BxTypeNodeID.Derived Or BxTypeNodeID.Aggregate)
             ' The top array node takes the size of the last rank and the loop walks backwards.
             ' Example: ranks [3][4] give a top node of size 4 referencing a node of size 3.
@@ -353,7 +353,7 @@ Public Class DeclaratorInfo
             End If
 
             For index = Me._tokenList.Count - 2 To 0 Step -1
-                Dim newDeep As New AST.BxArrayTypeNode
+                Dim newDeep As New BxArrayTypeNode
                 newDeep.SetFlags(BxTypeNodeID.Array Or BxTypeNodeID.Derived Or BxTypeNodeID.Aggregate)
                 newDeep.Size = Me._tokenList(index).ArraySize
                 arrayNode.ReferencedType = newDeep
@@ -363,7 +363,7 @@ Public Class DeclaratorInfo
             'Würde nämlich oben bei ReferenceType zugewiesen werden
             lastDeep = arrayNode
         ElseIf (Me._isFunction) Then
-            Dim functionType = New AST.BxFunctionTypeNode
+            Dim functionType = New BxFunctionTypeNode
 
             If (topDeep Is Nothing) Then
                 topDeep = functionType
@@ -377,7 +377,7 @@ Public Class DeclaratorInfo
 
             lastDeep = functionType
         ElseIf (Me._structUnion IsNot Nothing) Then
-            Dim su2 = New AST.BxStructUnionTypeNode(StructType.Structure)
+            Dim su2 = New BxStructUnionTypeNode(StructType.Structure)
             su2.Name = Me._structUnion.m_Name
         End If
 

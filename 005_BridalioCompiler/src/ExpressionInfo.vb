@@ -437,7 +437,7 @@ Public Class ExpressionInfo
         If Not Me.mExpressionInfo_ Is Nothing Then
             op = Me.mExpressionInfo_.Typ
         End If
-        Dim applyingSynthesizer As BxExpressionSynthesizerBase = synthesizerFactory.CreateSynthesizer(op)
+        Dim applyingSynthesizer As IBxExpressionSynthesizer = synthesizerFactory.CreateSynthesizer(op)
         applyingSynthesizer.Synthesize(Me)
         Me.mSynthesized = True
     End Sub

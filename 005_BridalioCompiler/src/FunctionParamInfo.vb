@@ -48,9 +48,8 @@ Public Class FunctionParamInfo
         node.Tokens(0).Reduction.Visit(mSpecifier)
         m_iType.AddSpecifier(mSpecifier)
         node.Tokens(1).Reduction.Visit(Me)
-      Case 95 ' Specifier_and_qualifier_list( 102): <specifier_and_qualifier_list> ::= <type_qualifier> <specifier_and_qualifier_list> 	(2)
-        node.Tokens(0).Reduction.Visit(Me)
-        node.Tokens(1).Reduction.Visit(Me)
+      Case 95 ' <declaration-specifiers opt> ::= (empty)
+        ' NOP
       Case 98
         node.Tokens(0).Reduction.Visit(Me)
         node.Tokens(1).Reduction.Visit(Me)

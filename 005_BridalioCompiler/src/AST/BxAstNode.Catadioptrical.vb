@@ -112,9 +112,11 @@ Namespace AST
                 Dim declarationNode As BxAstDeclaration
                 Dim functionDeclarationNode As BxAstFunctionDefinition
 
-                ' A node at index 0, or one missing from its parent's list (-1), skips the sibling
-                ' scan and goes straight to the parent.
-                If idx > 0 Then
+                ' A node missing from its parent's list (-1) is being built as the parent's next
+                ' node (an expression statement looks up its names before its block adds it), so
+                ' every node of the list precedes it.
+                If idx < 0 Then idx = Parent.Subnodes.Count - 1
+                If idx >= 0 Then
 
                     While (result Is Nothing AndAlso idx >= 0)
                         declarationNode = TryCast(Parent.Subnodes(idx), BxAstDeclaration)

@@ -172,7 +172,7 @@ Namespace AST
 
                     dclr = e.Tokens(0).Reduction
 
-                    Me.Subnodes.AddRange(Ast.BxAstHilfsfunktionen.GetAllDeclarations(dclr))
+                    Me.Subnodes.AddRange(BxAstHilfsfunktionen.GetAllDeclarations(dclr))
 
                 Case 241 'function definition
                     Dim fct As New BxAstFunctionDefinition

@@ -1,0 +1,100 @@
+Imports System.IO
+Imports Bridalio.Compiler
+Imports Bridalio.Compiler.Omf51
+Imports Bridalio.Compiler.Omf51.Nodes
+Imports Xunit
+
+Public Class CompilerTests
+
+    ''' <summary>
+    ''' Globals in data and xdata and a local, assignments and a call compile to an OMF-51 object:
+    ''' every statement starts with a NOP, a data variable is written with MOV direct,#data, an
+    ''' xdata one through A, DPTR and MOVX, a call is an LCALL to an external symbol, and each
+    ''' function ends with RET. Addresses are 0-based in their segment and fixed up by the linker.
+    ''' </summary>
+    <Fact>
+    Public Sub FunctionsWithGlobalsCompileToMcs51Code()
+        Dim obj As String = Compile("units.c",
+            "data unsigned char counter;" & vbLf &
+            "xdata unsigned char buffer;" & vbLf &
+            "void reset(void)" & vbLf &
+            "{" & vbLf &
+            "    counter = 0x12;" & vbLf &
+            "}" & vbLf &
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    unsigned char local;" & vbLf &
+            "    local = 3;" & vbLf &
+            "    reset();" & vbLf &
+            "    buffer = local;" & vbLf &
+            "}" & vbLf)
+        Assert.Empty(Errors())
+        Assert.EndsWith(".omf", obj)
+
+        Dim m As Omf51Module = LoadModule(obj)
+        Assert.True(m.IsRelocateable)
+        Assert.Equal(New Byte() {&H0, &H75, &H0, &H12, &H22}, Code(m, "reset"))
+        Assert.Equal(New Byte() {&H0, &H75, &H0, &H3,
+                                 &H0, &H12, &H0, &H0,
+                                 &H0, &HE5, &H0, &H90, &H0, &H1, &HF0,
+                                 &H22}, Code(m, "main"))
+
+        ' The call refers to the external symbol reset; the global buffer is the second byte of the
+        ' module's data segment, the local the first byte of main's own data segment.
+        Dim mainCode As Omf51SegmentItem = Segment(m, "main", Omf51SegmentTyp.Code)
+        Dim fixups As Omf51Fixup = mainCode.GetFixup()
+        Dim callFixup As Omf51FixupItem = fixups.Single(Function(f) f.ReferenceLocation = 6)
+        Assert.Equal(Omf51BlockID.External, callFixup.BlockID)
+        Assert.Equal("reset", m.ExternSymbols(m.ExternSymbols.IndexOfID(callFixup.ID)).Name)
+        Dim buffer As Omf51PublicSymbolItem = m.PublicSymbols.Single(Function(p) p.Name = "buffer")
+        Assert.Equal(1, buffer.Offset)
+        Assert.Contains(fixups, Function(f) f.ReferenceLocation = 12 AndAlso f.ID = buffer.ForeignID AndAlso f.Offset = 1)
+        Assert.Contains(fixups, Function(f) f.ReferenceLocation = 2 AndAlso f.ID = Segment(m, "main", Omf51SegmentTyp.Data).ID AndAlso f.Offset = 0)
+    End Sub
+
+    ''' <summary>
+    ''' An included header's macro and a function macro expand before parsing.
+    ''' </summary>
+    <Fact>
+    Public Sub MacroAndIncludeExpand()
+        WriteSource("limits.h", "#define LIMIT 0x2A" & vbLf)
+        Dim obj As String = Compile("levels.c",
+            "#include ""limits.h""" & vbLf &
+            "#define STORE(v) level = v" & vbLf &
+            "data unsigned char level;" & vbLf &
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    STORE(LIMIT);" & vbLf &
+            "}" & vbLf)
+        Assert.Empty(Errors())
+        Assert.Equal(New Byte() {&H0, &H75, &H0, &H2A, &H22}, Code(LoadModule(obj), "main"))
+    End Sub
+
+    ''' <summary>
+    ''' A syntax error and an undefined identifier are reported with their error's text at the
+    ''' line and column (both counted from 1) of the token.
+    ''' </summary>
+    <Fact>
+    Public Sub SyntaxErrorAndUndefinedIdentifierAreReportedAtTheirToken()
+        Compile("broken.c",
+            "data unsigned char level;" & vbLf &
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    level = ;" & vbLf &
+            "}" & vbLf)
+        Dim syntax As BxCompilerErrorItem = Assert.Single(Errors())
+        Assert.Equal(MessageOf(BxErrorID.SyntaxError), syntax.Description)
+        Assert.Equal(4, syntax.Line)
+        Assert.Equal(13, syntax.Column)
+
+        Compile("unknown.c",
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    missing = 1;" & vbLf &
+            "}" & vbLf)
+        Dim undefined As BxCompilerErrorItem = Assert.Single(Errors(), Function(e) e.Description = MessageOf(BxErrorID.IdentifierMissing))
+        Assert.Equal(3, undefined.Line)
+        Assert.Equal(5, undefined.Column)
+    End Sub
+
+End Class
