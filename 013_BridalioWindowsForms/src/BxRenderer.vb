@@ -4,4 +4,6 @@
 Public Enum BxRenderer
     Vista
     ProgExpress
+    Flat
+    Blue
 End Enum

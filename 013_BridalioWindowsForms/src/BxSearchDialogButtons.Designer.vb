@@ -1,7 +1,7 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 <Global.System.ComponentModel.Designer(GetType(BxSearchDialogLocationDesigner))> _
 <ComponentModel.ToolboxItem(False)>
-Friend Class BxSearchDialogButtons
+Partial Friend Class BxSearchDialogButtons
     Inherits System.Windows.Forms.UserControl
 
     'UserControl1 overrides dispose to clean up the component list.

@@ -1,4 +1,4 @@
-Friend Class BxSearchDialogButtons
+Partial Friend Class BxSearchDialogButtons
 
 
 #Region "Ereignisse"

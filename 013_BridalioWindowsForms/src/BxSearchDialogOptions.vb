@@ -103,7 +103,7 @@ Friend Class BxSearchDialogOptions
     End Property
 
     Private Sub PaintExpanderButton(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles BtnExpander.Paint
-        Dim center As New Drawing.Point(BtnExpander.Width \ 2, BtnExpander.Height \ 2)
+        Dim center As New System.Drawing.Point(BtnExpander.Width \ 2, BtnExpander.Height \ 2)
         e.Graphics.DrawLine(SystemPens.ControlText, center.X - 3, center.Y, center.X + 3, center.Y)
         ' A minus is always drawn; adding the vertical bar when collapsed turns it into a plus.
         ' The 3-pixel arms fit a 17-pixel button, centre 8.
@@ -159,11 +159,11 @@ Friend Class BxSearchDialogOptions
     End Sub
 
     Private Sub BxLabel1_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles BxLabel1.MouseEnter
-        BxLabel1.Font = New Drawing.Font(Font, Drawing.FontStyle.Underline)
-        BxLabel1.ForeColor = Drawing.Color.Blue
+        BxLabel1.Font = New System.Drawing.Font(Font, System.Drawing.FontStyle.Underline)
+        BxLabel1.ForeColor = System.Drawing.Color.Blue
     End Sub
     Private Sub BxLabel1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles BxLabel1.MouseLeave
-        BxLabel1.Font = New Drawing.Font(Font, Drawing.FontStyle.Regular)
+        BxLabel1.Font = New System.Drawing.Font(Font, System.Drawing.FontStyle.Regular)
         BxLabel1.ForeColor = SystemColors.ControlText
     End Sub
     Private Sub BxLabel1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BxLabel1.MouseDown

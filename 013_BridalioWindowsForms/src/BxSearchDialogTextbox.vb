@@ -38,12 +38,12 @@ Friend Class BxSearchDialogTextbox
             If value <> _SearchAlgorithm Then
                 _SearchAlgorithm = value
                 For Each p In New Control() {Button1}
-                    ' Search box: enabled for ExtendedSearch or ComplexSearchExpressions. Replace
-                    ' box: only for ExtendedSearch, the same cases where GetActiveContextMenu
+                    ' Search box: enabled for RegularExpressions or Wildcards. Replace
+                    ' box: only for RegularExpressions, the same cases where GetActiveContextMenu
                     ' returns a menu. This runs only when Mode changes, so IsReplaceTextbox must
                     ' be set first.
-                    p.Enabled = Not _IsReplaceTextbox AndAlso (value = SearchAlgorithm.ExtendedSearch OrElse value = SearchAlgorithm.ComplexSearchExpressions) OrElse
-                                _IsReplaceTextbox AndAlso value = SearchAlgorithm.ExtendedSearch
+                    p.Enabled = Not _IsReplaceTextbox AndAlso (value = SearchAlgorithm.RegularExpressions OrElse value = SearchAlgorithm.Wildcards) OrElse
+                                _IsReplaceTextbox AndAlso value = SearchAlgorithm.RegularExpressions
                 Next
             End If
         End Set
@@ -94,13 +94,13 @@ Friend Class BxSearchDialogTextbox
     ''' </summary>
     Private Function GetActiveContextMenu() As TD.SandBar.MenuBarItem
         Dim c As TD.SandBar.MenuBarItem = Nothing
-        If Mode = SearchAlgorithm.ExtendedSearch Then
+        If Mode = SearchAlgorithm.RegularExpressions Then
             If _IsReplaceTextbox Then
                 c = ContextmenuReplace
             Else
                 c = ContextMenuRegular
             End If
-        ElseIf Mode = SearchAlgorithm.ComplexSearchExpressions AndAlso Not _IsReplaceTextbox Then
+        ElseIf Mode = SearchAlgorithm.Wildcards AndAlso Not _IsReplaceTextbox Then
             c = ContextmenuWildcards
         End If
         Return c

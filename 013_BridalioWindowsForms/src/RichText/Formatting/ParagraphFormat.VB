@@ -10,7 +10,7 @@ Namespace Global.RichText.Formatting
 		'how much space the structure uses
 		Public Size As Int32
 		'Property mask
-		Public Mask As ParagraphMask
+		Public Mask As Paraformat2Mask
 		Public Numbering As Int16
 		Public Effects As Int16
 		'start indent in twips
