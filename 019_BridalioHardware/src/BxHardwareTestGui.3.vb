@@ -184,9 +184,9 @@ Partial Public Class BxHardwareTestGui
         UpdatePinTableValues()
 
         txtTestResults.Text &= "Programmiergerät: " & UC_Programmer.SelectedBxProgrammer.SerialNumber
-        If TestOK = False Then txtTestResults.Text &= " DAS GERÄT IST FEHLERHAFT!" & Environment.NewLine Else txtTestResults.Text &= " Das Gerät ist in Ordnung!" & Environment.NewLine
+        If TestOK = False Then txtTestResults.Text &= " DAS GERÄT IST FEHLERHAFT!" & System.Environment.NewLine Else txtTestResults.Text &= " Das Gerät ist in Ordnung!" & System.Environment.NewLine
         ' 24-hour time only, for example 14:05:09, with no date.
-        txtTestResults.Text &= "Test beendet um: " & Format(Date.Now, "HH:mm:ss") & Environment.NewLine
+        txtTestResults.Text &= "Test beendet um: " & Format(Date.Now, "HH:mm:ss") & System.Environment.NewLine
 
         If TestOK = False Then BxMsgBox.ShowDialog("Es sind Fehler während des Tests aufgetreten!", MessageBoxButtons.OK, Nothing, MessageBoxDefaultButton.Button1, Nothing, Nothing, Nothing)
 

@@ -50,10 +50,10 @@ Partial Public Class BxHexDataControl
          If ActiveHexEditor.BytesPerWord > 1 Then
             newDoc.HexEditor.ByteOrder = ActiveHexEditor.ByteOrder
          Else
-            newDoc.HexEditor.ByteOrder = BxByteOrder.LittleEndianOrder
+            newDoc.HexEditor.ByteOrder = BxByteOrder.LittleEndian
          End If
       Else
-         newDoc.HexEditor.ByteOrder = BxByteOrder.LittleEndianOrder
+         newDoc.HexEditor.ByteOrder = BxByteOrder.LittleEndian
       End If
 
       aContainer.Controls.Add(newDoc)
@@ -610,9 +610,9 @@ Partial Public Class BxHexDataControl
 
             Select Case True
                Case ChecksumSumButton.Checked
-                  algorithm = ChecksumProvider.HashAlgorithm.CheckSum
+                  algorithm = ChecksumProvider.HashAlgorithm.Sum
                Case ChecksumSum32Button.Checked
-                  algorithm = ChecksumProvider.HashAlgorithm.CheckSum32
+                  algorithm = ChecksumProvider.HashAlgorithm.Sum32
                Case ChecksumMD5Button.Checked
                   algorithm = ChecksumProvider.HashAlgorithm.MD5
                Case ChecksumSha1Button.Checked

@@ -459,7 +459,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub AutoIdentifyChipButton_Click(sender As Object,
-                                             e As EventArgs) Handles AutoIdentifyChipButton.Click
+                                             e As EventArgs) Handles AutoIdentifyChipButton.Click, AutoIdentifyChipButton2.Click
 
         ' The wait cursor is restored in Finally, so an exception from the hardware does not leave
         ' it showing.
@@ -492,7 +492,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub ChipOptionsButton_Click(sender As Object,
-                                        e As EventArgs) Handles ChipOptionsButton.Click
+                                        e As EventArgs) Handles ChipOptionsButton.Click, ChipOptionsButton2.Click
 
         ' Without a selected programmer, the chip options form is opened as if code snippets are
         ' not supported.
@@ -513,7 +513,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub SerialNumbersButton_Click(sender As Object,
-                                          e As EventArgs)
+                                          e As EventArgs) Handles SerialNumbersButton.Click, SerialNumbersButton2.Click
 
         Dim serialNumbersForm As SerialNumbers =
             New SerialNumbers()
@@ -528,31 +528,31 @@ Partial Public Class BxHexDataControl
 
     End Sub
 
-    Private Sub VerifySignatureButton_Click(sender As Object, e As EventArgs) Handles VerifySignatureButton.Click
+    Private Sub VerifySignatureButton_Click(sender As Object, e As EventArgs) Handles VerifySignatureButton.Click, VerifySignatureButton2.Click
 
         DoSingleProcessJob(BxProcessJob.VerifyDestinationChipSignature)
 
     End Sub
 
-    Private Sub EraseButton_Click(sender As Object, e As EventArgs) Handles EraseButton.Click
+    Private Sub EraseButton_Click(sender As Object, e As EventArgs) Handles EraseButton.Click, EraseButton2.Click
 
         DoSingleProcessJob(BxProcessJob.EraseChip)
 
     End Sub
 
-    Private Sub EmptyCheckButton_Click(sender As Object, e As EventArgs) Handles EmptyCheckButton.Click
+    Private Sub EmptyCheckButton_Click(sender As Object, e As EventArgs) Handles EmptyCheckButton.Click, EmptyCheckButton2.Click
 
         DoSingleProcessJob(BxProcessJob.CheckChipIsEmpty)
 
     End Sub
 
-    Private Sub ReadButton_Click(sender As Object, e As EventArgs) Handles ReadButton.Click
+    Private Sub ReadButton_Click(sender As Object, e As EventArgs) Handles ReadButton.Click, ReadButton2.Click
 
         DoSingleProcessJob(BxProcessJob.ReadChipDataIntoBuffer)
 
     End Sub
 
-    Private Sub WriteButton_Click(sender As Object, e As EventArgs) Handles WriteButton.Click
+    Private Sub WriteButton_Click(sender As Object, e As EventArgs) Handles WriteButton.Click, WriteButton2.Click
 
         ' Programming needs buffer data from an open editor. Jobs that only touch the chip do not
         ' check for one.
@@ -564,7 +564,7 @@ Partial Public Class BxHexDataControl
 
     End Sub
 
-    Private Sub CompareButton_Click(sender As Object, e As EventArgs) Handles CompareButton.Click
+    Private Sub CompareButton_Click(sender As Object, e As EventArgs) Handles CompareButton.Click, CompareButton2.Click
 
         ' Comparing needs an open editor buffer as the reference.
         If ActiveHexEditor IsNot Nothing Then
@@ -575,13 +575,13 @@ Partial Public Class BxHexDataControl
 
     End Sub
 
-    Private Sub SetProtectionBitsButton_Click(sender As Object, e As EventArgs) Handles SetProtectionBitsButton.Click
+    Private Sub SetProtectionBitsButton_Click(sender As Object, e As EventArgs) Handles SetProtectionBitsButton.Click, SetProtectionBitsButton2.Click
 
         DoSingleProcessJob(BxProcessJob.SetProtectionBits)
 
     End Sub
 
-    Private Sub DeleteProtectionBitsButton_Click(sender As Object, e As EventArgs) Handles DeleteProtectionBitsButton.Click
+    Private Sub DeleteProtectionBitsButton_Click(sender As Object, e As EventArgs) Handles DeleteProtectionBitsButton.Click, DeleteProtectionBitsButton2.Click
 
         DoSingleProcessJob(BxProcessJob.RemoveProtectionBits)
 
@@ -722,7 +722,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
 
-    Private Sub ReadProcessButton_ButtonClick(sender As Object, e As EventArgs)
+    Private Sub ReadProcessButton_ButtonClick(sender As Object, e As EventArgs) Handles ReadProcessButton.ButtonClick
         ' The list is rebuilt from the checked menu items in a fixed order, so signature checks
         ' always run before data reads or writes.
         _processJobList.Clear() ' always use a new job list
@@ -741,11 +741,11 @@ Partial Public Class BxHexDataControl
         _stopRepeatingJobs = False
         Me.DoProcessJob(_processJobList)
     End Sub
-    Public Sub RemoteControlRunCommand() Implements IObserver.RemoteControlRunCommand
+    Public Sub RemoteControlRunCommand()
         ProgramProcessStart()
     End Sub
 
-    Private Sub ProgramProcessButton_ButtonClick(sender As Object, e As EventArgs)
+    Private Sub ProgramProcessButton_ButtonClick(sender As Object, e As EventArgs) Handles ProgramProcessButton.ButtonClick
         ProgramProcessStart()
     End Sub
 
@@ -778,7 +778,7 @@ Partial Public Class BxHexDataControl
         End If
     End Sub
 
-    Private Sub StopButton_Click(sender As Object, e As EventArgs)
+    Private Sub StopButton_Click(sender As Object, e As EventArgs) Handles StopButton.Click
         ' Stopping has two parts: the programmer's queue is cancelled and the flag blocks further
         ' repetitions. Either part alone leaves the other path running.
         If Me.SelectedProgrammer IsNot Nothing Then Me.SelectedProgrammer.JobQueue.CancelJobQueueByStopButton(True) ' always abort if stop button is pressed
@@ -824,7 +824,7 @@ Partial Public Class BxHexDataControl
         Me.FillComboBoxWithActiveProgrammers()
     End Sub
 
-    Private Sub UserSelectAutomatedProcessSteps(sender As Object, e As EventArgs)
+    Private Sub UserSelectAutomatedProcessSteps(sender As Object, e As EventArgs) Handles ReadJobVerifySignatureButton.Click, ReadJobReadChipButton.Click, ReadJobVerifyDataButton.Click, WriteJobVerifySignatureButton.Click, WriteJobRemoveProtectionBitsButton.Click, WriteJobEraseButton.Click, WriteJobEmptyCheckButton.Click, WriteJobProgramButton.Click, WriteJobVerifyDataButton.Click, WriteJobSetProtectionBits.Click, WriteJobVerifyChipOptions.Click
         ' The tag mirrors the checked state; any sender other than a BxToolStripMenuItem is
         ' ignored.
         Dim itm = TryCast(sender, BxToolStripMenuItem)
@@ -949,9 +949,9 @@ Partial Public Class BxHexDataControl
     Private Sub DocumentsPanel_DragDrop(sender As Object, e As DragEventArgs) Handles DocumentsPanel.DragDrop
         Dim files As String() = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
 
-        ' Each dropped file is opened with HexFileFormat.Intel_Hex, whatever its extension.
+        ' Each dropped file is opened with HexFileFormat.Intel, whatever its extension.
         For Each filePath As String In files
-            OpenFile(filePath, HexFileFormat.Intel_Hex)
+            OpenFile(filePath, HexFileFormat.Intel)
         Next
     End Sub
 

@@ -50,20 +50,20 @@ Partial Public Class BxHexDataControl
         FindReplaceButton2.Visible = HexEditorVisible
 
         'Default
-        DefaultToolbarModeButtonSeparator.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
+        DefaultToolbarModeButtonSeparator.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
         ' Mode switches, their separators and delta columns are shown only for the Tuner
         ' product. Other products keep the hex view only.
-        ViewSeparator1.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        DefaultToolbarSeparator1.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
+        ViewSeparator1.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        DefaultToolbarSeparator1.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
         ' This separator is shown only in the 3D view.
         DefaultToolbarSeparator5.Visible = mode = BxTunerViewMode.Chart3D
 
-        ModeHexButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        ModeHexButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        Mode2DButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        Mode2DButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        Mode3DButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        Mode3DButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
+        ModeHexButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        ModeHexButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        Mode2DButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        Mode2DButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        Mode3DButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        Mode3DButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
 
         ' The check state follows the mode even when the mode buttons are hidden. Each plain
         ' button copies its "2" twin, so the toolbar and menu stay in step.
@@ -74,14 +74,14 @@ Partial Public Class BxHexDataControl
         Mode3DButton2.Checked = mode = BxTunerViewMode.Chart3D
         Mode3DButton.Checked = Mode3DButton2.Checked
 
-        LeftDeltaButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        LeftDeltaButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        LeftDeltaPercentButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        LeftDeltaPercentButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        RightDeltaButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        RightDeltaButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        RightDeltaPercentButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
-        RightDeltaPercentButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.Tuner
+        LeftDeltaButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        LeftDeltaButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        LeftDeltaPercentButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        LeftDeltaPercentButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        RightDeltaButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        RightDeltaButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        RightDeltaPercentButton2.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
+        RightDeltaPercentButton.Visible = _softwareProduct = Bridalio.Shared.BxTypes.BxSoftwareProduct.ProgTuner
 
         UndoButton2.Visible = HexEditorVisible
         RedoButton2.Visible = HexEditorVisible
@@ -333,7 +333,7 @@ Partial Public Class BxHexDataControl
             ' A single-byte word has no byte order, so it shows the little-endian look, and
             ' the toggle is disabled further down.
             If (ActiveHexEditor.BytesPerWord > 1) Then
-                If (ActiveHexEditor.ByteOrder = Bridalio.Shared.BxTypes.BxByteOrder.AddresseLittleEndian) Then
+                If (ActiveHexEditor.ByteOrder = Bridalio.Shared.BxTypes.BxByteOrder.LittleEndian) Then
                     ToggleEndinessButton.Image = My.Resources.little_endian_16x16_32
                     ToggleEndinessButton.Text = StringProvider.Strings.Numbers.Endian.LittleEndianIntel
                 Else
@@ -348,8 +348,8 @@ Partial Public Class BxHexDataControl
 
             ' These checks follow ByteOrder even for one-byte words, where the buttons are
             ' disabled.
-            LittleEndianButton.Checked = (ActiveHexEditor.ByteOrder = Bridalio.Shared.BxTypes.BxByteOrder.AddresseLittleEndian)
-            BigEndianButton.Checked = (ActiveHexEditor.ByteOrder = Bridalio.Shared.BxTypes.BxByteOrder.AddresseBigEndian)
+            LittleEndianButton.Checked = (ActiveHexEditor.ByteOrder = Bridalio.Shared.BxTypes.BxByteOrder.LittleEndian)
+            BigEndianButton.Checked = (ActiveHexEditor.ByteOrder = Bridalio.Shared.BxTypes.BxByteOrder.BigEndian)
             ' Byte order can be changed only for words wider than one byte.
             ToggleEndinessButton.Enabled = (ActiveHexEditor.BytesPerWord > 1)
             ByteOrderButton.Enabled = ToggleEndinessButton.Enabled
@@ -387,39 +387,39 @@ Partial Public Class BxHexDataControl
         ' Without a document the check marks are left as they were, not cleared.
         If ActiveHexDataDocument Is Nothing Then Exit Sub
         'Editor Types Barbutton at left
-        LeftHexNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Hex))
+        LeftHexNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.ByteEdit))
         LeftHexNumbersButton.Checked = LeftHexNumbersButton2.Checked
-        LeftDecimalNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Decimal))
+        LeftDecimalNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.DecimalEdit))
         LeftDecimalNumbersButton.Checked = LeftDecimalNumbersButton2.Checked
-        LeftTextButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Text))
+        LeftTextButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.TextByte))
         LeftTextWordButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.TextWord))
         LeftTextWord2Button.Checked = LeftTextWordButton2.Checked
         LeftTextButton.Checked = LeftTextButton2.Checked
-        LeftBitNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Binary))
+        LeftBitNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Bit))
         LeftBitNumbersButton.Checked = LeftBitNumbersButton2.Checked
-        LeftBarsButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Bar))
+        LeftBarsButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Bars))
         LeftBarsButton.Checked = LeftBarsButton2.Checked
-        LeftDeltaButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.DeltaValue))
+        LeftDeltaButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Delta))
         LeftDeltaButton.Checked = LeftDeltaButton2.Checked
-        LeftDeltaPercentButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.DeltaPercent))
+        LeftDeltaPercentButton2.Checked = ((ActiveHexDataDocument.HexEditor.LeftEditorType = Bridalio.Windows.Forms.UIViewType.Procent))
         LeftDeltaPercentButton.Checked = LeftDeltaPercentButton2.Checked
 
         'Editor Types Barbutton at right
-        RightHexNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Hex))
+        RightHexNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.ByteEdit))
         RightHexNumbersButton.Checked = RightHexNumbersButton2.Checked
-        RightDecimalNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Decimal))
+        RightDecimalNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.DecimalEdit))
         RightDecimalNumbersButton.Checked = RightDecimalNumbersButton2.Checked
-        RightTextButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Text))
+        RightTextButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.TextByte))
         RightTextWordButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.TextWord))
         RightTextWord2Button.Checked = RightTextWordButton2.Checked
         RightTextButton.Checked = RightTextButton2.Checked
-        RightBitNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Binary))
+        RightBitNumbersButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Bit))
         RightBitNumbersButton.Checked = RightBitNumbersButton2.Checked
-        RightBarsButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Bar))
+        RightBarsButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Bars))
         RightBarsButton.Checked = RightBarsButton2.Checked
-        RightDeltaButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.DeltaValue))
+        RightDeltaButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Delta))
         RightDeltaButton.Checked = RightDeltaButton2.Checked
-        RightDeltaPercentButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.DeltaPercent))
+        RightDeltaPercentButton2.Checked = ((ActiveHexDataDocument.HexEditor.RightEditorType = Bridalio.Windows.Forms.UIViewType.Procent))
         RightDeltaPercentButton.Checked = RightDeltaPercentButton2.Checked
     End Sub
 
@@ -465,7 +465,7 @@ Partial Public Class BxHexDataControl
 
 
     ''' <summary>Use this function to receive updates of the progMaster database.</summary>
-    Public Sub ProgProductionDataBaseChanged() Implements ILanguageObserver.ProgProductionDataBaseChanged
+    Public Sub ProgProductionDataBaseChanged()
         ' The current id and name are copied first because the clearing call below overwrites
         ' both fields.
         Dim chipVariantId As Integer = _chipVariantID

@@ -66,14 +66,14 @@ Public Class BxHexDataFile
         ' index 0 afterwards means every language change resets the choice to the first format,
         ' SREC.
         btnFileFormat.Items.Clear()
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.SREC))
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.IHEX))
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.HEX))
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.TEK))
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.BIN))
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.S19))
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.S28))
-        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.S37))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Motorola))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Intel))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Intel))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Tektronix))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Binary))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Motorola))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Motorola))
+        btnFileFormat.Items.Add(New BxHexFileFormat(HexFileFormat.Motorola))
         btnFileFormat.SelectedIndex = 0
         btnFileFormat.EndUpdate()
     End Sub

@@ -3,4 +3,8 @@
 ''' </summary>
 Public Class BxHexDataProgrammer
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
 End Class

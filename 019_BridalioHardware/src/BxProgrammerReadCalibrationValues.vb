@@ -22,13 +22,13 @@ Public Class BxProgrammerReadCalibrationValues
         Programmer.UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, InData, InData.Length)
 
         ' The version byte is appended as decimal text, so a byte of 5 gives "1.5".
-        ReadCalibrationValues = "Internal calibration information: " & Environment.NewLine _
-                                & "Calibration version: 1." & InData(2) & Environment.NewLine _
-                                & "V1: " & CStr(InData(4)) & Environment.NewLine _
-                                & "V2: " & CStr(InData(5)) & Environment.NewLine _
-                                & "VCCIO: " & CStr(InData(6)) & Environment.NewLine _
-                                & "VCC offset: " & CStr(InData(7) * 256 + InData(8)) & Environment.NewLine _
-                                & "VCCIO offset: " & CStr(InData(9) * 256 + InData(10)) & Environment.NewLine
+        ReadCalibrationValues = "Internal calibration information: " & System.Environment.NewLine _
+                                & "Calibration version: 1." & InData(2) & System.Environment.NewLine _
+                                & "V1: " & CStr(InData(4)) & System.Environment.NewLine _
+                                & "V2: " & CStr(InData(5)) & System.Environment.NewLine _
+                                & "VCCIO: " & CStr(InData(6)) & System.Environment.NewLine _
+                                & "VCC offset: " & CStr(InData(7) * 256 + InData(8)) & System.Environment.NewLine _
+                                & "VCCIO offset: " & CStr(InData(9) * 256 + InData(10)) & System.Environment.NewLine
 
 
         ' This buffer is reused for all three tables; each copy fills all 48 bytes, so nothing
@@ -37,13 +37,13 @@ Public Class BxProgrammerReadCalibrationValues
 
         ' The VCC, VHH and VPP tables lie back to back at 11, 59 and 107.
         Array.Copy(InData, 11, sData, 0, 48)
-        ReadCalibrationValues = ReadCalibrationValues & "VCC: " & Formating.GetStringFromByteArray(sData, "{0:X2}, ", 48) & Environment.NewLine
+        ReadCalibrationValues = ReadCalibrationValues & "VCC: " & Formating.GetStringFromByteArray(sData, "{0:X2}, ", 48) & System.Environment.NewLine
 
         Array.Copy(InData, 59, sData, 0, 48)
-        ReadCalibrationValues = ReadCalibrationValues & "VHH: " & Formating.GetStringFromByteArray(sData, "{0:X2}, ", 48) & Environment.NewLine
+        ReadCalibrationValues = ReadCalibrationValues & "VHH: " & Formating.GetStringFromByteArray(sData, "{0:X2}, ", 48) & System.Environment.NewLine
 
         Array.Copy(InData, 107, sData, 0, 48)
-        ReadCalibrationValues = ReadCalibrationValues & "VPP: " & Formating.GetStringFromByteArray(sData, "{0:X2}, ", 48) & Environment.NewLine
+        ReadCalibrationValues = ReadCalibrationValues & "VPP: " & Formating.GetStringFromByteArray(sData, "{0:X2}, ", 48) & System.Environment.NewLine
 
     End Function
 

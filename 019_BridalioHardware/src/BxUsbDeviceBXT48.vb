@@ -233,7 +233,7 @@ Public MustInherit Class BxUsbDeviceBXT48
     ''' rewrapped in an AT89C5130 connection on the raw handle and returns early, which skips
     ''' the reset and the WINUSB setup.
     ''' </summary>
-    Private Sub InitializeDevice(usbConn As Nix.BxNixUsbConnection)
+    Friend Sub InitializeDevice(usbConn As Nix.BxNixUsbConnection)
         mController = BxUsbController.libusb
         mDeviceModel = usbConn.DeviceModel
 
@@ -278,6 +278,25 @@ Public MustInherit Class BxUsbDeviceBXT48
     End Sub
 
     Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' Sets up a device reached through any other connection (the simulated programmer): the model
+    ''' comes from the product ID of its descriptor, the identity from the same queries as
+    ''' SetupUsbDevice.
+    ''' </summary>
+    Friend Sub SetupUsbConnection(connection As IBxUsbConnection)
+        myUsbConnection = connection
+        mDeviceModel = BxUsbDeviceUtilities.GetDeviceModelFromProductId(connection.DEVGetDesc().ProdId)
+        mController = BxUsbController.Simulated
+        mUsbDriverName = "Simulated"
+        mDeviceSeries = If(mDeviceModel = BxDeviceModel.BXT48 Or mDeviceModel = BxDeviceModel.BXT1, BxDeviceSeries.BxTester, BxDeviceSeries.BxProgrammerSeries)
+        mProgrammerId = BxProgrammerUtilities.GetProgrammerIDFromModel(mDeviceModel)
+        mConnected = True
+        mSerialNumber = GetDeviceSerialNumber()
+        HardwareVersion = GetDeviceHardwareVersionNumber()
+        FirmwareVersion = GetDeviceFirmwareVersionNumber()
+        mName = BxProgrammerUtilities.GetBxProgrammerNameFromModel(mDeviceModel, HardwareVersion)
     End Sub
 
     Friend Function GetDeviceSerialNumber() As String
@@ -508,7 +527,7 @@ Public MustInherit Class BxUsbDeviceBXT48
 
         'Open firmware image hexfile for Bx48 memory controller (MC)
         Dim FirmwareByteSourceArray() As Byte = {}
-        CALTAVEX.BxFileIO.LoadFile(FirmwareFilePath, HexFileFormat.IntelHex32, FirmwareByteSourceArray)
+        CALTAVEX.BxFileIO.LoadFile(FirmwareFilePath, HexFileFormat.Intel, FirmwareByteSourceArray)
 
         BX48MainMCStartBootloader()
 
@@ -529,8 +548,8 @@ Public MustInherit Class BxUsbDeviceBXT48
             UsbConnection.usb_send_bulk(BxUsbPipes.MethodDataOut, Send_Cmd, 6)
             ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Command, Command.Length)
             If ReceiveByteCount <> 2 OrElse Command(0) <> 1 Then
-                Throw New Exception("Error while erasing main controller flash!" & Environment.NewLine &
-                                    "Send: " & Bridalio.Shared.Formating.GetStringFromByteArray(Send_Cmd, "{0:X2}, ", 6) & Environment.NewLine &
+                Throw New Exception("Error while erasing main controller flash!" & System.Environment.NewLine &
+                                    "Send: " & Bridalio.Shared.Formating.GetStringFromByteArray(Send_Cmd, "{0:X2}, ", 6) & System.Environment.NewLine &
                                     "Received: " & Bridalio.Shared.Formating.GetStringFromByteArray(Command, "{0:X2}, ", ReceiveByteCount))
             End If
             ByteCount = ByteCount - 1024
@@ -551,8 +570,8 @@ Public MustInherit Class BxUsbDeviceBXT48
             UsbConnection.usb_send_bulk(BxUsbPipes.MethodDataOut, Send_Cmd, Send_Cmd.Length)    'Send send_cmd array to hardware
             ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Command, Command.Length)
             If ReceiveByteCount <> 2 OrElse Command(0) <> 2 Then
-                Throw New Exception("Error while programming main controller flash!" & Environment.NewLine &
-                                    "Send: " & Bridalio.Shared.Formating.GetStringFromByteArray(Send_Cmd, "{0:X2}, ", 7) & Environment.NewLine &
+                Throw New Exception("Error while programming main controller flash!" & System.Environment.NewLine &
+                                    "Send: " & Bridalio.Shared.Formating.GetStringFromByteArray(Send_Cmd, "{0:X2}, ", 7) & System.Environment.NewLine &
                                     "Received: " & Bridalio.Shared.Formating.GetStringFromByteArray(Command, "{0:X2}, ", ReceiveByteCount))
             End If
             Offset = Offset + CommandRepeatCount

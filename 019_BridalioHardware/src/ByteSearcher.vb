@@ -91,7 +91,7 @@ Friend Class ByteSearcher
     Friend Shared Function GetByteArrayFromSearchPattern(Text As String, options As BxFindReplaceOptions) As Byte()
         Dim bytes As Byte()
 
-        If options.FindReplaceMethod = SearchAlgorithm.HexString Then
+        If options.FindReplaceMethod = SearchAlgorithm.Binary Then
 
             bytes = Formating.GetByteArrayFromHexString(Text)
             If (bytes Is Nothing) Then
@@ -119,12 +119,12 @@ Friend Class ByteSearcher
     ''' <summary>
     ''' Stores options for later calls and searches from offset 0.
     ''' </summary>
-    Function Find(options As BxFindReplaceOptions) As BxFindReplaceResult
+    Function Find(options As BxFindReplaceOptions) As BxFindReplaceResult Implements ISupportTextSearch.Find
         myOptions = options
         Return FindFunction(0)
     End Function
 
-    Public Function Find(options As BxFindReplaceOptions, startOffset As Long) As BxFindReplaceResult
+    Public Function Find(options As BxFindReplaceOptions, startOffset As Long) As BxFindReplaceResult Implements ISupportTextSearch.Find
 
 
         myOptions = options
@@ -402,7 +402,7 @@ Friend Class ByteSearcher
                 Dim pattern = options.SearchPattern
 
                 Dim HelpLookupDefault As Byte()
-                If options.FindReplaceMethod = SearchAlgorithm.HexString Then
+                If options.FindReplaceMethod = SearchAlgorithm.Binary Then
 
                     HelpLookupDefault = Formating.GetByteArrayFromHexString(pattern)
                     If HelpLookupDefault Is Nothing Then
@@ -410,9 +410,9 @@ Friend Class ByteSearcher
                     End If
 
                 Else
-                    If options.FindReplaceMethod = SearchAlgorithm.WinFindReplace Then
+                    If options.FindReplaceMethod = SearchAlgorithm.FullText Then
 
-                        HelpLookupDefault = Text.Encoding.Default.GetBytes(options.SearchPattern)
+                        HelpLookupDefault = System.Text.Encoding.Default.GetBytes(options.SearchPattern)
 
                     Else
                         ' Any other search method is rejected in this path.
@@ -586,7 +586,7 @@ nextPriority:
                                 If vArray_Search_cmp = SearchPatternBytes.Length - 1 Then
 
                                     Dim newMatchStartOffset = vAaray_Word_cmp - vArray_Search_cmp + 1
-                                    Dim searchReturnString = Text.Encoding.Default.GetString(vWord, newMatchStartOffset, SearchPatternBytes.Length)
+                                    Dim searchReturnString = System.Text.Encoding.Default.GetString(vWord, newMatchStartOffset, SearchPatternBytes.Length)
 
                                     ' True when this hit is at the first position ever found,
                                     ' telling the caller the search has come round to it
@@ -636,7 +636,7 @@ nextPriority:
     End Function
 
 
-    Public Function Replace(options As BxFindReplaceOptions, offset As Long) As BxFindReplaceResult
+    Public Function Replace(options As BxFindReplaceOptions, offset As Long) As BxFindReplaceResult Implements ISupportTextSearch.Replace
         Return Nothing
     End Function
 
@@ -644,12 +644,12 @@ nextPriority:
         Return Replace(options, CLng(offset))
     End Function
 
-    Function ReplaceAll(options As BxFindReplaceOptions) As Integer
+    Function ReplaceAll(options As BxFindReplaceOptions) As Integer Implements ISupportTextSearch.ReplaceAll
         Return 0
     End Function
 
 
-    Function ReplaceNext(Options As BxFindReplaceOptions) As BxFindReplaceResult
+    Function ReplaceNext(Options As BxFindReplaceOptions) As BxFindReplaceResult Implements ISupportTextSearch.ReplaceNext
         Return Nothing
     End Function
 
