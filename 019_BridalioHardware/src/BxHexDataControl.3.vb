@@ -246,12 +246,12 @@ Partial Public Class BxHexDataControl
         End With
     End Sub
 
-    Private Sub SelectionEndNumberbox_GotFocus(sender As Object, e As EventArgs)
+    Private Sub SelectionEndNumberbox_GotFocus(sender As Object, e As EventArgs) Handles StatusSelectionEndNumberbox.GotFocus
         ' Selecting all lets a typed value replace the old one.
         StatusSelectionEndNumberbox.SelectAll()
     End Sub
 
-    Private Sub ManualSelection_ValueChangedByUser(sender As Object, e As EventArgs)
+    Private Sub ManualSelection_ValueChangedByUser(sender As Object, e As EventArgs) Handles StatusSelectionStartNumberbox.ValueChanged, StatusSelectionEndNumberbox.ValueChanged
         Dim hexedit As BxHexeditor = ActiveHexEditor
         If hexedit Is Nothing Then Return
         hexedit.BeginUpdate()

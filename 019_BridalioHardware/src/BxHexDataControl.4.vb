@@ -42,7 +42,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub Wordlen8BitButton_Click(sender As Object,
-                                        e As EventArgs) Handles Wordlen8BitButton.Click
+                                        e As EventArgs) Handles Wordlen8BitButton.Click, WordLen8BitButton2.Click
 
         ' BytesPerBlock is the word size in bytes: 1, 2, 3, 4 or 8 for 8, 16, 24, 32 or 64 bits.
         ' The buttons are refreshed so the checked state matches.
@@ -53,7 +53,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub Wordlen16BitButton_Click(sender As Object,
-                                         e As EventArgs) Handles Wordlen16BitButton.Click
+                                         e As EventArgs) Handles Wordlen16BitButton.Click, WordLen16BitButton2.Click
 
         Me.ActiveHexDataDocument.BytesPerBlock = 2
 
@@ -62,7 +62,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub Wordlen32BitButton_Click(sender As Object,
-                                         e As EventArgs) Handles Wordlen32BitButton.Click
+                                         e As EventArgs) Handles Wordlen32BitButton.Click, WordLen32BitButton2.Click
 
         Me.ActiveHexDataDocument.BytesPerBlock = 4
 
@@ -71,7 +71,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub Wordlen64BitButton_Click(sender As Object,
-                                         e As EventArgs) Handles Wordlen64BitButton.Click
+                                         e As EventArgs) Handles Wordlen64BitButton.Click, WordLen64BitButton2.Click
 
         Me.ActiveHexDataDocument.BytesPerBlock = 8
 
@@ -99,28 +99,28 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub LesserWordsButton_Click(sender As Object,
-                                        e As EventArgs) Handles LesserWordsButton.Click
+                                        e As EventArgs) Handles LesserWordsButton.Click, LesserWordsPerLineButton.Click, LesserWordsPerLineButton2.Click
 
         ActiveHexEditor().DecreaseWidth()
 
     End Sub
 
     Private Sub MoreWordsButton_Click(sender As Object,
-                                      e As EventArgs) Handles MoreWordsButton.Click
+                                      e As EventArgs) Handles MoreWordsButton.Click, MoreWordsPerLineButton.Click, MoreWordsPerLineButton2.Click
 
         ActiveHexEditor().IncreaseWidth()
 
     End Sub
 
     Private Sub LesserIndentButton_Click(sender As Object,
-                                         e As EventArgs) Handles LesserIndentButton.Click
+                                         e As EventArgs) Handles LesserIndentButton.Click, LesserIndentButton2.Click
 
         ActiveHexEditor().ChangeLineIndent(False)
 
     End Sub
 
     Private Sub MoreIndentButton_Click(sender As Object,
-                                       e As EventArgs) Handles MoreIndentButton.Click
+                                       e As EventArgs) Handles MoreIndentButton.Click, MoreIndentButton2.Click
 
         ActiveHexEditor().ChangeLineIndent(True)
 
@@ -149,7 +149,7 @@ Partial Public Class BxHexDataControl
 
     End Sub
 
-    Private Sub LeftTextWordButton2_Click(sender As Object, e As EventArgs) Handles LeftTextWordButton.Click, LeftTextWordButton2.Click
+    Private Sub LeftTextWordButton2_Click(sender As Object, e As EventArgs) Handles LeftTextWordButton.Click, LeftTextWordButton2.Click, LeftTextWord2Button.Click
 
         LeftEditorTypeButton(LeftTextWordButton2)
 
@@ -184,7 +184,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub LeftActualValuesButton_Click(sender As Object,
-                                             e As EventArgs) Handles LeftActualValuesButton.Click, LeftActualValuesButton2.Click
+                                             e As EventArgs) Handles LeftActualValuesButton.Click, LeftActualValuesButton2.Click, LeftCurrentValuesButton.Click
 
         ' Shared by the left and right handlers; the button passed tells which values are shown.
         EditorShowButton(LeftActualValuesButton2)
@@ -219,7 +219,7 @@ Partial Public Class BxHexDataControl
 
     End Sub
 
-    Private Sub RightTextWordButton2_Click(sender As Object, e As EventArgs) Handles RightTextWordButton.Click, RightTextWordButton2.Click
+    Private Sub RightTextWordButton2_Click(sender As Object, e As EventArgs) Handles RightTextWordButton.Click, RightTextWordButton2.Click, RightTextWord2Button.Click
 
         RightEditorTypeButton(RightTextWordButton2)
 
@@ -254,7 +254,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
     Private Sub RightActualValuesButton_Click(sender As Object,
-                                              e As EventArgs) Handles RightActualValuesButton.Click, RightActualValuesButton2.Click
+                                              e As EventArgs) Handles RightActualValuesButton.Click, RightActualValuesButton2.Click, RightCurrentValuesButton.Click
 
         EditorShowButton(RightActualValuesButton2)
 
@@ -607,7 +607,7 @@ Partial Public Class BxHexDataControl
         CloseActiveDocument()
     End Sub
 
-    Private Sub ContextMenuStrip1_Opening(sender As Object, e As CancelEventArgs) Handles ContextMenuStrip1.Opening
+    Private Sub ContextMenuStrip1_Opening(sender As Object, e As CancelEventArgs) Handles ContextMenuStrip1.Opening, TabContextMenuStrip.Opening
         ' The document is captured before the cancel check, so it is set even when the menu does
         ' not open.
         _tabContextMenuDocument = ActiveHexDataDocument()
@@ -623,7 +623,7 @@ Partial Public Class BxHexDataControl
         End If
     End Sub
 
-    Private Sub CloseAllDocumentsButton_Click(sender As Object, e As EventArgs) Handles CloseAllDocumentsButton.Click
+    Private Sub CloseAllDocumentsButton_Click(sender As Object, e As EventArgs) Handles CloseAllDocumentsButton.Click, CloseAllDocumentsButton2.Click
         CloseAllDocuments()
     End Sub
 
@@ -633,7 +633,7 @@ Partial Public Class BxHexDataControl
             CType(documnet.DockPage, System.Windows.Forms.Form).Close()
         Next
     End Sub
-    Private Sub CloseAllOtherDocumentsButton_Click(sender As Object, e As EventArgs) Handles CloseAllOtherDocumentsButton.Click
+    Private Sub CloseAllOtherDocumentsButton_Click(sender As Object, e As EventArgs) Handles CloseAllOtherDocumentsButton.Click, CloseAllOtherDocumentsButton2.Click
         If ActiveHexEditor() IsNot Nothing Then
             ' Falls back to the active document when the command did not come from the tab context
             ' menu.
@@ -652,7 +652,7 @@ Partial Public Class BxHexDataControl
     End Sub
 
 
-    Private Sub ChecksumAlgoButton_Click(sender As Object, e As EventArgs) Handles CRC16CCITTFAlsetFFFFMenuItem.Click, SumMenuItem.Click, CRC32MenuItem.Click, CRC16CCITTFAlsetFFFFMenuItem3.Click, CRC16CCITTFAlsetFFFFMenuItem4.Click, CRC16MenuItem.Click, CRC16CCITTFAlsetFFFFMenuItem2.Click
+    Private Sub ChecksumAlgoButton_Click(sender As Object, e As EventArgs) Handles CRC16CCITTFAlsetFFFFMenuItem.Click, SumMenuItem.Click, CRC32MenuItem.Click, CRC16CCITTFAlsetFFFFMenuItem3.Click, CRC16CCITTFAlsetFFFFMenuItem4.Click, CRC16MenuItem.Click, CRC16CCITTFAlsetFFFFMenuItem2.Click, ChecksumOffButton.Click, ChecksumSumButton.Click, ChecksumSum32Button.Click, ChecksumMD5Button.Click, ChecksumSha1Button.Click, ChecksumCRC32Button.Click, ChecksumEPT1CRC16Button.Click
         Me.ChecksumButton(sender)
     End Sub
 
@@ -692,15 +692,15 @@ Partial Public Class BxHexDataControl
         UpdateButtonProperties()
     End Sub
 
-    Private Sub GotoFirstNotFFButton_Click(sender As Object, e As EventArgs) Handles GotoFirstNotFFButton.Click
+    Private Sub GotoFirstNotFFButton_Click(sender As Object, e As EventArgs) Handles GotoFirstNotFFButton.Click, GotoFirstNotFFButton2.Click
         ActiveHexEditor().SetCaretToFirstNotFFPos()
     End Sub
 
-    Private Sub GotoNextNotFFButton_Click(sender As Object, e As EventArgs) Handles GotoNextNotFFButton.Click
+    Private Sub GotoNextNotFFButton_Click(sender As Object, e As EventArgs) Handles GotoNextNotFFButton.Click, GotoNextNotFFButton2.Click
         ActiveHexEditor().SetCaretToNextNotFFPos()
     End Sub
 
-    Private Sub GotoLastNotFFButton_Click(sender As Object, e As EventArgs) Handles GotoLastNotFFButton.Click
+    Private Sub GotoLastNotFFButton_Click(sender As Object, e As EventArgs) Handles GotoLastNotFFButton.Click, GotoLastNotFFButton2.Click
         ActiveHexEditor().SetCaretToLastNotFFPos()
     End Sub
 
@@ -818,7 +818,7 @@ Partial Public Class BxHexDataControl
 
     End Sub
 
-    Private Sub ProgrammerInformation_DropDownOpening(sender As Object, e As EventArgs) Handles ProgrammerInformation.DropDownOpening
+    Private Sub ProgrammerInformation_DropDownOpening(sender As Object, e As EventArgs) Handles ProgrammerInformation.DropDownOpening, ProgrammerInformationToolStripMenuItem.DropDownOpening
         ' Refreshes the connected programmers each time the information menu opens.
         BxUsbDeviceManager.Singleton.UpdateProgrammerCollection()
         Me.FillComboBoxWithActiveProgrammers()
@@ -845,7 +845,7 @@ Partial Public Class BxHexDataControl
         ActiveHexEditor().Print(True, ActiveHexDataDocument().Title)
     End Sub
 
-    Private Sub BxToolStripButton1_Click(sender As Object, e As EventArgs) Handles Wordlen24BitButton.Click
+    Private Sub BxToolStripButton1_Click(sender As Object, e As EventArgs) Handles Wordlen24BitButton.Click, WordLen24BitButton2.Click
         ' Three bytes per block gives the 24-bit word length.
         ActiveHexDataDocument().BytesPerBlock = 3
         UpdateButtonProperties()
@@ -902,7 +902,7 @@ Partial Public Class BxHexDataControl
         BxPanel1.ResumeLayout()
     End Sub
 
-    Private Sub TestEnvironmentSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TVDTestEnvironmentSettingsToolStripMenuItem.Click
+    Private Sub TestEnvironmentSettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TVDTestEnvironmentSettingsToolStripMenuItem.Click, TestEnvironmentSettingsToolStripMenuItem.Click
         Using settings As New TestSettings
             settings.ShowDialog()
         End Using
@@ -930,7 +930,7 @@ Partial Public Class BxHexDataControl
 
     End Sub
 
-    Private Sub RunGarbageCollectionToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TVDRunGarbageCollectionToolStripMenuItem.Click
+    Private Sub RunGarbageCollectionToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TVDRunGarbageCollectionToolStripMenuItem.Click, RunGarbageCollectionToolStripMenuItem.Click
 
         ' WaitForPendingFinalizers blocks until the finalizers queued by this collection have run.
         GC.Collect()

@@ -7,8 +7,8 @@ Imports WeifenLuo.WinFormsUI.Docking
 
 ' The parts of BxHexDataControl that its other files use and that stand nowhere else: the
 ' constructor, the fields, the documents, and the programmer side (selected programmer, job queue
-' observer). The programmer side is complete; the editing side is in its minimal compiling form
-' (issue 14 completes it: charts, editor view, file import and compare).
+' observer). The handlers of the buttons that had none, and the side panels, are in
+' BxHexDataControl.Handlers.vb.
 Partial Public Class BxHexDataControl
 
     ''' <summary>The hex editor mode's part of a project: its files, chip and options.</summary>
@@ -92,6 +92,7 @@ Partial Public Class BxHexDataControl
             ' The Tag keeps the user's choice of the step; removing and setting protection are off until chosen.
             item.Tag = Not (item Is WriteJobRemoveProtectionBitsButton OrElse item Is WriteJobSetProtectionBits OrElse item Is WriteJobVerifyChipOptions)
         Next
+        JoinDesignerParts()
         BxUsbDeviceManager.Singleton.AddObserver(Me)
         StringProvider.AddLanguageObserver(Me)
         UpdateControls()
@@ -283,6 +284,8 @@ Partial Public Class BxHexDataControl
         OpenAndActivateHexeditorDocument(IO.Path.GetFileName(fileName), False)
         ActiveHexEditor.Document = New HugeFileDocument(fileName, If(format = HexFileFormat.Unknown, HexFileFormat.Auto, format))
         ActiveHexEditor.Filename = fileName
+        ' The Tuner compares the data with the values it had when it was opened (delta views, original values chart).
+        If _softwareProduct = BxSoftwareProduct.ProgTuner Then ActiveHexEditor.OriginalDocument = New HugeFileDocument(fileName, If(format = HexFileFormat.Unknown, HexFileFormat.Auto, format))
         LastUsed.LastUsedFiles.GetInstance().SetIntoLastUsed(fileName)
         FillComboBoxWithLastUsedFiles()
         TriggerChecksumCalc()
@@ -349,6 +352,7 @@ Partial Public Class BxHexDataControl
 
     Private Sub UpdateEditorInfoToolBar()
         UpdateButtonProperties()
+        UpdateDataView()
     End Sub
 
     Private Sub ReadonlyChanged(sender As Object, e As EventArgs)
@@ -426,21 +430,36 @@ Partial Public Class BxHexDataControl
         If item IsNot Nothing Then item.Checked = Not item.Checked
     End Sub
 
+    ''' <summary>What the mouse does in the 3D chart: move (pan), rotate or zoom.</summary>
     Private Sub ChartCursorMode(button As Object)
         For Each b In New ToolStripButton() {ChartModeMoveButton2, ChartModeRotateButton2, ChartModeZoomButton2}
             b.Checked = b Is button
         Next
+        ChartModeMoveButton.Checked = ChartModeMoveButton2.Checked
+        ChartModeRotateButton.Checked = ChartModeRotateButton2.Checked
+        ChartModeZoomButton.Checked = ChartModeZoomButton2.Checked
+        If ActiveHexDataDocument Is Nothing Then Return
+        ActiveHexDataDocument.Chart3D.CursorMode = If(button Is ChartModeRotateButton2, 1, If(button Is ChartModeZoomButton2, 2, 3))
     End Sub
 
     Private Sub ChartCurrentValuesViewMode(mode As BxChart3DViewMode)
         _chartCurrentValuesViewMode = mode
+        If ActiveHexDataDocument IsNot Nothing Then ActiveHexDataDocument.Chart3D.CurrentValuesViewMode = mode
     End Sub
 
     Private Sub ChartOriginalValuesViewMode(mode As BxChart3DViewMode)
         _chartOriginalValuesViewMode = mode
+        If ActiveHexDataDocument IsNot Nothing Then ActiveHexDataDocument.Chart3D.OriginalValuesViewMode = mode
     End Sub
 
+    ''' <summary>The 3D chart shows a map of the words per row (X) and rows (Y) the dimension boxes give.</summary>
     Private Sub Chart3DDimensionChanged(sender As Object, e As EventArgs)
+        If ActiveHexDataDocument Is Nothing Then Return
+        Dim chart = ActiveHexDataDocument.Chart3D
+        chart.CurrentValuesViewMode = _chartCurrentValuesViewMode
+        chart.OriginalValuesViewMode = _chartOriginalValuesViewMode
+        chart.SetDimensions(If(Chart3DDimensionX.Value < 2, chart.DimensionX, CInt(Math.Min(256, Chart3DDimensionX.Value))),
+                            If(Chart3DDimensionY.Value < 2, chart.DimensionY, CInt(Math.Min(256, Chart3DDimensionY.Value))))
     End Sub
 
     ''' <summary>Chooses the checksum a menu entry stands for and calculates it.</summary>

@@ -1,18 +1,22 @@
-' Minimal form of a hex data document (issue 14 completes it with its table and chart views).
 Imports Bridalio.Shared
 Imports Bridalio.Shared.BxTypes
 
 ''' <summary>
 ''' One open document of the hex data control: its hex editor, the word length (BytesPerBlock) and
-''' byte order it is shown with, and the view mode (hex, table, 2D or 3D chart). It sits in a tab
-''' (DockPage) of the control's dock panel.
+''' byte order it is shown with, and the view mode: the hex editor (also for the table mode), the
+''' 2D chart of its words or the 3D chart of a map of its words. It sits in a tab (DockPage) of the
+''' control's dock panel.
 ''' </summary>
 Public Class BxHexDataDocument
     Inherits UserControl
 
     Private ReadOnly mHexEditor As New BxHexeditor With {.Dock = DockStyle.Fill}
+    Private ReadOnly mChart2D As New BxHexChart2D With {.Dock = DockStyle.Fill, .Visible = False}
+    Private ReadOnly mChart3D As New BxHexChart3D With {.Dock = DockStyle.Fill, .Visible = False}
     Private ReadOnly mDockPage As Control
     Private mBytesPerBlock As Integer = 1
+    Private mViewMode As BxTunerViewMode = BxTunerViewMode.HexEditor
+    Private mChartAutoHeight As Boolean
 
     ''' <summary>Raised when the data changed so that the checksums are calculated again.</summary>
     Public Event UpdateChecksumEvent As EventHandler
@@ -21,7 +25,17 @@ Public Class BxHexDataDocument
         mDockPage = dockPage
         Dock = DockStyle.Fill
         Controls.Add(mHexEditor)
-        AddHandler mHexEditor.UndoRedoManager.UndoRedoStackChanged, Sub() RaiseEvent UpdateChecksumEvent(Me, EventArgs.Empty)
+        Controls.Add(mChart2D)
+        Controls.Add(mChart3D)
+        mChart2D.Editor = mHexEditor
+        mChart3D.Editor = mHexEditor
+        AddHandler mHexEditor.UndoRedoManager.UndoRedoStackChanged, AddressOf DataChanged
+    End Sub
+
+    Private Sub DataChanged(sender As Object, e As EventArgs)
+        If mChart2D.Visible Then mChart2D.RefreshData()
+        If mChart3D.Visible Then mChart3D.RefreshData()
+        RaiseEvent UpdateChecksumEvent(Me, EventArgs.Empty)
     End Sub
 
     Public ReadOnly Property HexEditor As BxHexeditor
@@ -43,7 +57,7 @@ Public Class BxHexDataDocument
         End Get
     End Property
 
-    ''' <summary>The bytes of one word; the editor shows words of this length.</summary>
+    ''' <summary>The bytes of one word; the editor and the charts show words of this length.</summary>
     Public Property BytesPerBlock As Integer
         Get
             Return mBytesPerBlock
@@ -51,6 +65,7 @@ Public Class BxHexDataDocument
         Set(value As Integer)
             mBytesPerBlock = Math.Max(1, value)
             mHexEditor.BytesPerWord = mBytesPerBlock
+            RefreshCharts()
         End Set
     End Property
 
@@ -60,30 +75,57 @@ Public Class BxHexDataDocument
         End Get
         Set(value As BxByteOrder)
             mHexEditor.ByteOrder = value
+            RefreshCharts()
         End Set
     End Property
 
-    Public Property HexDataViewMode As BxTunerViewMode = BxTunerViewMode.HexEditor
-
-    ''' <summary>The 2D chart view (SetOffsetAndLength, ZoomIn, ZoomOut); Nothing until the chart views exist.</summary>
-    Public ReadOnly Property Chart2D As Object
+    ''' <summary>The view shown: the hex editor (HexEditor, Tabular), the 2D or the 3D chart.</summary>
+    Public Property HexDataViewMode As BxTunerViewMode
         Get
-            Return Nothing
+            Return mViewMode
+        End Get
+        Set(value As BxTunerViewMode)
+            mViewMode = value
+            mChart2D.Visible = value = BxTunerViewMode.Chart2D
+            mChart3D.Visible = value = BxTunerViewMode.Chart3D
+            mHexEditor.Visible = Not (mChart2D.Visible OrElse mChart3D.Visible)
+            RefreshCharts()
+        End Set
+    End Property
+
+    ''' <summary>The 2D chart view (SetOffsetAndLength, ZoomIn, ZoomOut).</summary>
+    Public ReadOnly Property Chart2D As BxHexChart2D
+        Get
+            Return mChart2D
         End Get
     End Property
 
-    ''' <summary>The 3D chart view (SetOffset); Nothing until the chart views exist.</summary>
-    Public ReadOnly Property Chart3D As Object
+    ''' <summary>The 3D chart view (SetOffset, SetDimensions, view modes).</summary>
+    Public ReadOnly Property Chart3D As BxHexChart3D
         Get
-            Return Nothing
+            Return mChart3D
         End Get
     End Property
 
-    ''' <summary>Whether the chart scales its height to the data.</summary>
+    ''' <summary>Whether the charts scale their height to the data shown (else to the word's whole range).</summary>
     Public Property ChartAutoHeight As Boolean
+        Get
+            Return mChartAutoHeight
+        End Get
+        Set(value As Boolean)
+            mChartAutoHeight = value
+            mChart2D.AutoHeight = value
+            mChart3D.AutoHeight = value
+        End Set
+    End Property
 
     Public Sub AutoSizeHeight(enabled As Boolean)
         ChartAutoHeight = enabled
+    End Sub
+
+    Private Sub RefreshCharts()
+        If mChart2D.Visible Then mChart2D.RefreshData()
+        If mChart3D.Visible Then mChart3D.RefreshData()
     End Sub
 
 End Class

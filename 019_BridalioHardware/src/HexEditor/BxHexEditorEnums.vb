@@ -1,7 +1,10 @@
-''' <summary>How the hex data control shows a document: as hex editor, table or 2D/3D chart.</summary>
+''' <summary>
+''' How the hex data control shows a document: as hex editor (the table of its words, also named
+''' Tabular) or as 2D/3D chart.
+''' </summary>
 Public Enum BxTunerViewMode
     HexEditor = 0
-    Tabular
+    Tabular = HexEditor
     Chart2D
     Chart3D
 End Enum
