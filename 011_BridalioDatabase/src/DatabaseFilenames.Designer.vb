@@ -13,5 +13,6 @@ Public Class DatabaseFilenames
         Me.Add(DataBaseEnum.SettingsDB, "®¥·µþþ®‰§¨¤")
         Me.Add(DataBaseEnum.NotSpecified, String.Empty)
         Me.Add(DataBaseEnum.BusinessManager, "§··³«‰¹¦«¤þ‰§¨¤")
+        Me.Add(DataBaseEnum.SoftwareTests, "SoftwareTests")
     End Sub
 End Class

@@ -25,7 +25,7 @@ Public Class BXT48 : Inherits Hardware.BxUsbDeviceBXT48
     ''' </remarks>
     ''' <returns>A zero-based array with the returning values as <see cref="Double"/> in Ampere.</returns>
     Friend Function MeasureValue(Channels As Byte(), Speed As Byte) As Double()
-        Dim C As Integer = Channels.GetLength(0), b(0) As Byte, rc(C - 1) As Double
+        Dim C As Integer = Channels.GetLength(0), b(127) As Byte, rc(C - 1) As Double
 
         Dim cx As Integer = 0
         Do

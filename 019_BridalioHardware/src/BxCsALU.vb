@@ -73,7 +73,7 @@ Public Class BxCsALU
                     ' Do not Use BxcsSdCall.CompileFunktionCall, because sideeffects of return value are wanted!
                     Dim PositionAfterToken As Integer = BxCsCall.Compile(CsDs, TokenPosition + 1, True)
                     If CsDs.CompilerError <> BxCsCompilerErrors.NoError Then Exit Function
-                    TokenPosition += PositionAfterToken - 3
+                    TokenPosition = PositionAfterToken - 2
                 End If
 
         End Select

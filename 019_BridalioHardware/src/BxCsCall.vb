@@ -45,7 +45,7 @@ Public Class BxCsCall
           FunctionCallCommand.InsertRegister1(FunctionParameter)
           FunctionCallCommand.InsertRegister2(CsDs.GetVariable("CompilerWorkingRegister"))
 
-          TokenPosition += TempTokenPosition - 3
+          TokenPosition = TempTokenPosition - 1
         Case BxCsOperandType.Variable
           FunctionCallCommand = CsDs.GetNewSnippetCommand(BxCsCommands.MOVR, BxCsSpecialCommands.NONE)
           FunctionCallCommand.InsertRegister1(FunctionParameter)

@@ -108,7 +108,7 @@ Public Class BxCsSpecials
           If (CsDs.Token(6) <> ";") Then
             ' BxCsALU.Compile returns the index of the token that must be the closing semicolon.
             ' The result is left in ACC.
-            result = BxCsALU.Compile(CsDs, 0, CsDs.GetVariable(BxCsRegister.ACC.ToString))
+            result = BxCsALU.Compile(CsDs, 4, CsDs.GetVariable(BxCsRegister.ACC.ToString))
             If (CsDs.CompilerError <> BxCsCompilerErrors.NoError) Then Return
             CsDs.GetVariable(BxCsRegister.ACC.ToString)
           Else
@@ -144,6 +144,7 @@ Public Class BxCsSpecials
             Exit Sub
           End If
           CsDs.TokenCompiled = True : CsDs.TokenConsumed = result
+          Exit Sub
         End If
       Case Keywords.Special.DriveChip
         'DriveChip;
@@ -369,12 +370,14 @@ Public Class BxCsSpecials
             ' OverflowException for larger values.
             CsCmd.Insert8BitValue(CByte(DataValue(1)))
           Case 34 '12 bit daten
-            Select Case DataType(1)
+            Select Case DataType(2)
               Case BxCsOperandType.Variable
                 CsCmd = CsDs.GetNewSnippetCommand(BxCsCommands.MOVR, BxCsSpecialCommands.NONE)
-                CsCmd.InsertRegister1(DataVariable(2))
+                CsCmd.InsertRegister1(CsDs.GetVariable(BxCsRegister.ACC.ToString))
+                CsCmd.InsertRegister2(DataVariable(2))
               Case BxCsOperandType.Number
                 CsCmd = CsDs.GetNewSnippetCommand(BxCsCommands.MOVD, BxCsSpecialCommands.NONE)
+                CsCmd.InsertRegister1(CsDs.GetVariable(BxCsRegister.ACC.ToString))
                 CsCmd.Insert32BitDataValue(DataValue(2))
             End Select
 

@@ -124,12 +124,12 @@ Partial Public Class BxHardwareTestGui
     ' 1 und 36	    VCC	                3,33
     ' =========================================
 
-    Private BX32Messinfo() As String
+    Private BX32Messinfo(24) As String
     ''' <summary>
     ''' Both Messinfo arrays hold display text for the matching list entry. Nothing here compares a
     ''' reading against them.
     ''' </summary>
-    Private BX40Messinfo() As String
+    Private BX40Messinfo(63) As String
 
     ''' <summary>
     ''' Each Items.Add is paired with the Messinfo entry at the same index z, so the list index of a
@@ -512,19 +512,19 @@ Partial Public Class BxHardwareTestGui
     End Sub
 
     ' Die Spannungen werden nur im LIVE-Modus gesendet
-    Private Sub C_BX32VPP_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub C_BX32VPP_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles C_BX32VPP.SelectedIndexChanged
         BX32SetVoltages()
     End Sub
 
-    Private Sub C_BX32VCC_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub C_BX32VCC_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles C_BX32VCC.SelectedIndexChanged
         BX32SetVoltages()
     End Sub
 
-    Private Sub C_BX40VPP_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub C_BX40VPP_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles C_BX40VPP.SelectedIndexChanged
         BX40SetVoltages()
     End Sub
 
-    Private Sub C_BX40VCC_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub C_BX40VCC_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles C_BX40VCC.SelectedIndexChanged
         BX40SetVoltages()
     End Sub
 
@@ -554,7 +554,7 @@ Partial Public Class BxHardwareTestGui
     End Sub
 
 
-    Private Sub BxHardwareTest_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BxHardwareTest_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The start indexes must exist in each combo's item list, or the assignment throws
         ' ArgumentOutOfRangeException. The step lists are filled before the device list is
         ' refreshed.
@@ -572,19 +572,19 @@ Partial Public Class BxHardwareTestGui
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vpp 1
-    Private Sub R_BX40_Pin1VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin1VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin1VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vpp 5
-    Private Sub R_BX40_Pin5VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin5VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin5VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vpp 7
-    Private Sub R_BX40_Pin7VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin7VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin7VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
@@ -592,71 +592,71 @@ Partial Public Class BxHardwareTestGui
     ' 11
     ' 30
     ' gnd
-    Private Sub R_BX40_Pin1130GND_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin1130GND_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin1130GND.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' 20
     ' gnd
-    Private Sub R_BX40_Pin20GND_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin20GND_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin20GND.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' 21
     ' gnd
-    Private Sub R_BX40_Pin21GND_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin21GND_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin21GND.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' 24
-    Private Sub R_BX40_Pin24VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin24VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin24VCC.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
-    Private Sub R_BX40_Pin28VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin28VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin28VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
-    Private Sub R_BX40_Pin30VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin30VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin30VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vpp 31
-    Private Sub R_BX40_Pin31VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin31VPP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin31VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vcc 32
-    Private Sub R_BX40_Pin32VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin32VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin32VCC.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vcc 34
-    Private Sub R_BX40_Pin34VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin34VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin34VCC.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vcc 36
-    Private Sub R_BX40_Pin36VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin36VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin36VCC.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
     ' Radio Buttons nur zulassen wenn BX40 aktiv
     ' vcc 40
-    Private Sub R_BX40_Pin40VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub R_BX40_Pin40VCC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles R_BX40_Pin40VCC.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
-    Private Sub B_AccessSend_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub B_AccessSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles B_AccessSend.Click
         Dim buffer1 As Byte
         Dim buffer2 As Byte
         Dim damidas As Boolean
@@ -678,7 +678,7 @@ Partial Public Class BxHardwareTestGui
     End Sub
 
 
-    Private Sub C_DigitalHigh_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub C_DigitalHigh_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles C_DigitalHigh.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
@@ -867,7 +867,7 @@ Partial Public Class BxHardwareTestGui
         End If
     End Sub
 
-    Private Sub btnTestStepAdd_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnTestStepAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AddStepButton.Click
         ' Without a programmer the pin count is unknown, so no step can be created.
         If mTestProgrammer Is Nothing Then
             BxMsgBox.ShowDialog("Bitte zuerst den Programmiergerätetypen auswählen!")
@@ -881,7 +881,7 @@ Partial Public Class BxHardwareTestGui
         lstTestSteps.SelectedItem = newTestStep
     End Sub
 
-    Private Sub DeleteButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DeleteButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteButton.Click
         Dim indexToSelect As Integer
 
         indexToSelect = lstTestSteps.SelectedIndex
@@ -896,7 +896,7 @@ Partial Public Class BxHardwareTestGui
         End If
     End Sub
 
-    Private Sub lstTestSteps_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub lstTestSteps_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lstTestSteps.SelectedIndexChanged
         ShowTestStep(TryCast(lstTestSteps.SelectedItem, BxHardwareTestStep))
     End Sub
 

@@ -60,6 +60,10 @@ Partial Public Class BxHardwareTestGui
         mActualTestStep = TestStep
 
         UpdatePinTableValues()
+        ' The step's settings can be edited while a step is shown.
+        txtTestStepName.Enabled = TestStep IsNot Nothing
+        numWaitTime.Enabled = TestStep IsNot Nothing
+        cboBX40Mode.Enabled = TestStep IsNot Nothing
 
     End Sub
 
@@ -97,16 +101,16 @@ Partial Public Class BxHardwareTestGui
 
     End Sub
 
-    Private Sub txtTestStepName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtTestStepName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTestStepName.TextChanged
         mModifiedStep = True
     End Sub
 
-    Private Sub cboVpp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboVpp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboVpp.SelectedIndexChanged
         mModifiedStep = True
     End Sub
 
 
-    Private Sub cboVcc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboVcc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboVcc.SelectedIndexChanged
         mModifiedStep = True
     End Sub
 
@@ -114,7 +118,7 @@ Partial Public Class BxHardwareTestGui
 
 #Region "Perform Test"
 
-    Private Sub btnTestStepPerform_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTestStepPerform_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PerformTestButton.Click
 
         Dim TestStep As BxHardwareTestStep
         Dim TestOK As Boolean
@@ -140,7 +144,7 @@ Partial Public Class BxHardwareTestGui
 
     End Sub
 
-    Private Sub btnStartAutomaticTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnStartAutomaticTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStartAutomaticTest.Click
 
         Dim TestStep As BxHardwareTestStep
         ' Starts as passed. Any failed step clears it, but the loop still runs every step.

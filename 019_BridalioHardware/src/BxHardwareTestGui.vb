@@ -88,7 +88,7 @@ Partial Public Class BxHardwareTestGui
     ''' Maps a preset name to radio buttons and combo indices. Any combo box that a preset does not
     ''' mention keeps its current selection.
     ''' </summary>
-    Private Sub L_BX32_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub L_BX32_SelectedIndexChanged(sender As Object, e As EventArgs) Handles L_BX32.SelectedIndexChanged
 
         C_LiveMode.Checked = True
         Select Case L_BX32.Text
@@ -147,7 +147,7 @@ Partial Public Class BxHardwareTestGui
         L_MessInfoBx32.Text = BX32Messinfo(L_BX32.SelectedIndex)
     End Sub
 
-    Private Sub L_BX40_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub L_BX40_SelectedIndexChanged(sender As Object, e As EventArgs) Handles L_BX40.SelectedIndexChanged
 
         C_LiveMode.Checked = True
         Select Case L_BX40.Text

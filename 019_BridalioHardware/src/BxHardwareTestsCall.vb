@@ -22,7 +22,7 @@ Partial Public Class BxHardwareTestGui
 
     Dim mTestFileName As String
 
-    Private Sub btnTestSave_Activate(sender As Object, e As System.EventArgs)
+    Private Sub btnTestSave_Activate(sender As Object, e As System.EventArgs) Handles SaveButton.Click
 
         Dim PinCount As Integer
         ' The dialog appears only while no file name is set. Later saves overwrite that same
@@ -52,6 +52,7 @@ Partial Public Class BxHardwareTestGui
             PinCount += 1
         Next
         writer.Close()
+        AddRecentTestFile(mTestFileName)
 
     End Sub
 
@@ -62,6 +63,8 @@ Partial Public Class BxHardwareTestGui
     End Sub
 
     Private Sub btnTestOpen_Activate(sender As Object, e As System.EventArgs)
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+        OpenFile(OpenFileDialog1.FileName)
     End Sub
 
     Private Sub OpenFile(Filename As String)
@@ -142,16 +145,17 @@ Partial Public Class BxHardwareTestGui
         mModifiedStep = False
         If lstTestSteps.Items.Count > 0 Then lstTestSteps.SelectedIndex = 0
         FileReader.Close()
+        AddRecentTestFile(Filename)
     End Sub
 
-    Private Sub cboTestProgrammerType_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboTestProgrammerType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboTestProgrammerType.SelectedIndexChanged
         ' TryCast yields Nothing when nothing is selected or the item is of another type, and
         ' the save then fails.
         mTestProgrammer = TryCast(cboTestProgrammerType.SelectedItem, Bridalio.Hardware.BxProgrammerHardwareInfo)
         UpdateComboboxes()
     End Sub
 
-    Private Sub btnTestStepCopy_Activate(sender As Object, e As System.EventArgs)
+    Private Sub btnTestStepCopy_Activate(sender As Object, e As System.EventArgs) Handles CopyButton.Click
         If lstTestSteps.SelectedItem Is Nothing Then Exit Sub
         ' This runs before the clone, so anything it commits to the selected step is part of
         ' the copy.
@@ -162,7 +166,7 @@ Partial Public Class BxHardwareTestGui
         lstTestSteps.SelectedItem = newtestStep
     End Sub
 
-    Private Sub btnTestStepUp_Activate(sender As Object, e As System.EventArgs)
+    Private Sub btnTestStepUp_Activate(sender As Object, e As System.EventArgs) Handles TestUpButton.Click
         ' Unlike copy, this check runs before the test for a selected step.
         CheckForModifiedSteps()
         If lstTestSteps.SelectedItem Is Nothing Then Exit Sub
@@ -178,7 +182,7 @@ Partial Public Class BxHardwareTestGui
 
     End Sub
 
-    Private Sub btnTestStepDown_Activate(sender As Object, e As System.EventArgs)
+    Private Sub btnTestStepDown_Activate(sender As Object, e As System.EventArgs) Handles TestStepDownButton.Click
         CheckForModifiedSteps()
         If lstTestSteps.SelectedItem Is Nothing Then Exit Sub
         Dim index As Integer = lstTestSteps.SelectedIndex
@@ -193,7 +197,7 @@ Partial Public Class BxHardwareTestGui
         lstTestSteps.SelectedItem = itm
     End Sub
 
-    Private Sub btnDirectLatchAccess_Click(sender As Object, e As EventArgs)
+    Private Sub btnDirectLatchAccess_Click(sender As Object, e As EventArgs) Handles btnDirectLatchAccess.Click
         If UC_Programmer.SelectedBxProgrammer Is Nothing Then
             MsgBox("Bitte erst ein Programmiergerät auswählen!")
             Exit Sub
@@ -217,44 +221,44 @@ Partial Public Class BxHardwareTestGui
         UC_Programmer.SelectedBxProgrammer.DirectLatchAccess(LatchData)
     End Sub
 
-    Private Sub numWaitTime_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub numWaitTime_ValueChanged(sender As Object, e As EventArgs) Handles numWaitTime.ValueChanged
         mModifiedStep = True
     End Sub
 
-    Private Sub cboBX40Mode_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboBX40Mode_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboBX40Mode.SelectedIndexChanged
         mModifiedStep = True
     End Sub
 
-    Private Sub UC_Programmer_ProgrammerSelectionChanged(sender As Object, BxProgrammer As BXProgrammer)
+    Private Sub UC_Programmer_ProgrammerSelectionChanged(sender As Object, BxProgrammer As BXProgrammer) Handles UC_Programmer.ProgrammerSelectionChanged
         ' The BX48 test control follows the programmer chosen in the selector.
         BX48HardwareTest1.SelectedProgrammer = UC_Programmer.SelectedBxProgrammer
     End Sub
 
-    Private Sub R_BX40_Pin28Dig_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub R_BX40_Pin28Dig_CheckedChanged(sender As Object, e As EventArgs) Handles R_BX40_Pin28Dig.CheckedChanged
 
     End Sub
 
-    Private Sub R_BX40_Pin26VPP_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub R_BX40_Pin26VPP_CheckedChanged(sender As Object, e As EventArgs) Handles R_BX40_Pin26VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
-    Private Sub R_BX40_Pin29VPP_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub R_BX40_Pin29VPP_CheckedChanged(sender As Object, e As EventArgs) Handles R_BX40_Pin29VPP.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 
-    Private Sub R_BX40_Pin1Dig_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub R_BX40_Pin1Dig_CheckedChanged(sender As Object, e As EventArgs) Handles R_BX40_Pin1Dig.CheckedChanged
 
     End Sub
 
-    Private Sub R_BX40_Pin20Dig_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub R_BX40_Pin20Dig_CheckedChanged(sender As Object, e As EventArgs) Handles R_BX40_Pin20Dig.CheckedChanged
 
     End Sub
 
-    Private Sub R_BX40_Pin29Dig_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub R_BX40_Pin29Dig_CheckedChanged(sender As Object, e As EventArgs) Handles R_BX40_Pin29Dig.CheckedChanged
 
     End Sub
 
-    Private Sub R_BX40_Pin29VCC_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub R_BX40_Pin29VCC_CheckedChanged(sender As Object, e As EventArgs) Handles R_BX40_Pin29VCC.CheckedChanged
         BX40RadioButtonChanged()
     End Sub
 

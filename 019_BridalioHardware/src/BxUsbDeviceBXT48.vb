@@ -282,12 +282,14 @@ Public MustInherit Class BxUsbDeviceBXT48
 
     ''' <summary>
     ''' Sets up a device reached through any other connection (the simulated programmer): the model
-    ''' comes from the product ID of its descriptor, the identity from the same queries as
+    ''' comes from its descriptor (product ID, or the boot loader), the identity from the same queries as
     ''' SetupUsbDevice.
     ''' </summary>
     Friend Sub SetupUsbConnection(connection As IBxUsbConnection)
         myUsbConnection = connection
-        mDeviceModel = BxUsbDeviceUtilities.GetDeviceModelFromProductId(connection.DEVGetDesc().ProdId)
+        Dim desc = connection.DEVGetDesc()
+        ' The Atmel boot loader of the USB controller (03EB:2FFD) as the manager names it.
+        mDeviceModel = If(desc.VendId = &H3EB AndAlso desc.ProdId = &H2FFD, BxDeviceModel.AT89C5130Bootloader, BxUsbDeviceUtilities.GetDeviceModelFromProductId(desc.ProdId))
         mController = BxUsbController.Simulated
         mUsbDriverName = "Simulated"
         mDeviceSeries = If(mDeviceModel = BxDeviceModel.BXT48 Or mDeviceModel = BxDeviceModel.BXT1, BxDeviceSeries.BxTester, BxDeviceSeries.BxProgrammerSeries)
@@ -732,8 +734,28 @@ Public MustInherit Class BxUsbDeviceBXT48
 
     End Function
 
+    ''' <summary>
+    ''' Reads the FPGA configuration memory in 32-byte packets: &amp;HE3, a 4-byte big-endian
+    ''' address and the length, answered by &amp;HE3 and the bytes. The bytes are bit-reversed
+    ''' back, so they compare with the image file Bx48FpgaConfigurationMemoryProgram took. A bad
+    ''' reply throws.
+    ''' </summary>
     Public Function Bx48FpgaConfigurationMemoryRead(Optional Offset As Integer = 0, Optional ByteCount As Integer = &H80000) As Byte()
         Dim str(ByteCount - 1) As Byte
+        Dim Response(63) As Byte
+        Dim Done As Integer
+
+        Do While Done < ByteCount
+            Dim Length As Integer = Math.Min(32, ByteCount - Done)
+            Dim Address As Integer = Offset + Done
+            UsbConnection.usb_send_bulk(BxUsbPipes.HardwareDataOut, {&HE3, CByte(Address >> 24 And &HFF), CByte(Address >> 16 And &HFF), CByte(Address >> 8 And &HFF), CByte(Address And &HFF), CByte(Length)}, 6)
+            If UsbConnection.usb_get_bulk(BxUsbPipes.HardwareDataIn, Response, Response.Length) <> Length + 1 OrElse Response(0) <> &HE3 Then
+                Throw New Exception("Error while reading the FPGA configuration memory at " & Address.ToString("X") & "!")
+            End If
+            Array.Copy(Response, 1, str, Done, Length)
+            Done += Length
+        Loop
+        Utitilities.BxArrayUtil.BitReverser(str)
 
         Return str
 

@@ -21,13 +21,16 @@
 ' E0 without supply voltage, E1 without chip, E2 on a protected chip, E3 outside the chip. A0 answers
 ' the calibration table (258 bytes). After D2 the main controller boot loader takes 01 (erase page),
 ' 02 (program) and 0F (leave). A BXT48 measures: 20 speed channels... AA answers 5A and two bytes per
-' channel.
+' channel. 55 (no answer) starts the USB controller's boot loader: the device then shows as the Atmel
+' boot loader (03EB:2FFD) until it is reset; 56/57 (no answer) set and clear the X2 bit. E3 address(4)
+' n reads n bytes of the FPGA configuration memory (E3 and the bytes). 90/91 load and run a code
+' snippet (SimulatedSnippetMachine.vb).
 
 Imports System.Text
 
 Namespace Bridalio.Hardware.Simulation
 
-    Public Class SimulatedProgrammerConnection
+    Partial Public Class SimulatedProgrammerConnection
         Implements IBxUsbConnection
 
         Public Const DevicesVariable As String = "BXPROG_SIMULATOR_DEVICES"
@@ -108,6 +111,12 @@ Namespace Bridalio.Hardware.Simulation
         Public ReadOnly Property Fpga As Byte() = Filled(&H80000)
         ''' <summary>Every command byte received, in order (for tests of the command sequence).</summary>
         Public ReadOnly Property CommandLog As New List(Of Byte)
+        ''' <summary>Whether the USB controller runs its boot loader (after 55, until a reset).</summary>
+        Public Property UsbBootloader As Boolean
+        ''' <summary>The bytes last shifted into the pin latches (76).</summary>
+        Public Property LatchData As Byte() = {}
+        ''' <summary>The X2 bit (56 sets, 57 clears it).</summary>
+        Public Property X2Bit As Boolean
 
         Private Shared Function Filled(size As Integer) As Byte()
             Dim a(size - 1) As Byte
@@ -133,6 +142,7 @@ Namespace Bridalio.Hardware.Simulation
 
         Public Function DEVGetDesc() As BxUsbDeviceUtilities.DevDesc Implements IBxUsbConnection.DEVGetDesc
             If Not Plugged Then Return New BxUsbDeviceUtilities.DevDesc
+            If UsbBootloader Then Return New BxUsbDeviceUtilities.DevDesc(&H3EB, &H2FFD)
             Return New BxUsbDeviceUtilities.DevDesc(BxUsbDeviceUtilities.BridalioVendorId, ProductId)
         End Function
 
@@ -143,6 +153,7 @@ Namespace Bridalio.Hardware.Simulation
         Public Sub ResetDevice() Implements IBxUsbConnection.ResetDevice
             mReplies.Clear()
             mBootloader = False
+            UsbBootloader = False
             Led = 0
         End Sub
 
@@ -215,7 +226,10 @@ Namespace Bridalio.Hardware.Simulation
                         mVcc = 0
                     End If
                     Done(hw, &H73)
-                Case &H72, &H74, &H76, &H78
+                Case &H76
+                    LatchData = frame.Skip(2).ToArray()
+                    Done(hw, &H76)
+                Case &H72, &H74, &H78
                     Done(hw, frame(0))
                 Case &H75
                     If frame.Length > 2 Then Port(frame(1)) = frame(2)
@@ -258,6 +272,17 @@ Namespace Bridalio.Hardware.Simulation
                         Array.Copy(frame, 6, Fpga, at, count)
                         Done(hw, &HE2)
                     End If
+                Case &HE3
+                    Dim at As Integer = Address(frame, 1)
+                    Dim count As Integer = If(frame.Length > 5, frame(5), 0)
+                    If at < 0 OrElse at + count > Fpga.Length Then
+                        Answer(hw, &HE3, &HE3)
+                    Else
+                        Dim reply(count) As Byte
+                        reply(0) = &HE3
+                        Array.Copy(Fpga, at, reply, 1, count)
+                        Answer(hw, reply)
+                    End If
                 Case &H55, &H56, &H57
                     ' Boot loader start and X2 bit take no answer.
             End Select
@@ -286,6 +311,20 @@ Namespace Bridalio.Hardware.Simulation
                 End Select
                 Return
             End If
+            Select Case command
+                Case &H55
+                    UsbBootloader = True
+                    Return
+                Case &H56, &H57
+                    X2Bit = (command = &H56)
+                    Return
+                Case &H90
+                    If Model = "bx48" Then LoadSnippet(frame) Else Answer(rd, command, &HEF)
+                    Return
+                Case &H91
+                    If Model = "bx48" Then RunSnippet(frame) Else Answer(rd, command, &HEF)
+                    Return
+            End Select
             If Model = "bxt48" Then
                 If command = &H20 AndAlso frame(frame.Length - 1) = &HAA Then
                     Dim channels As Integer = frame.Length - 3

@@ -47,13 +47,12 @@ Public Class DatabaseTests
 
     <Fact>
     Public Sub MissingDatabaseFileIsReportedByName()
-        ' The production database does not ship; the test databases have no file name at all.
+        ' The production database does not ship.
         Dim ex = Assert.Throws(Of FileNotFoundException)(Function() SqLiteDb.GetDatabaseFilename(DataBaseEnum.ProductionDB, True))
         Dim names As New DatabaseFilenames()
         Assert.Equal(names(DataBaseEnum.ProductionDB), ex.FileName)
         Assert.Equal(String.Empty, SqLiteDb.GetDatabaseFilename(DataBaseEnum.ProductionDB, False))
 
-        Assert.Throws(Of FileNotFoundException)(Function() DBAccess.GetInstance(DataBaseEnum.SoftwareTests).GetDataTable("SELECT * FROM CodeParameter"))
     End Sub
 
 End Class

@@ -141,13 +141,20 @@ Public Enum BxCsJumpType
     [For]
 End Enum
 
-''' <summary>The registers of the snippet machine.</summary>
+''' <summary>
+''' The registers of the snippet machine with a fixed meaning: ACC (the accumulator of the pin, chip
+''' and supply commands), AddressPins (the chip address ReadChip and DriveChip work at),
+''' AddressICJANE (the end address ICJANE compares with) and CompilerWorkingRegister (the return
+''' value of functions). Variables take the registers behind them.
+''' </summary>
 Public Enum BxCsRegister
     ACC = 0
     AddressPins
+    AddressICJANE
+    CompilerWorkingRegister
 End Enum
 
-''' <summary>The named constants of the snippet language; each name stands for its value.</summary>
+''' <summary>The named constants of the snippet language; each name is put in as its value.</summary>
 Public Enum BxCsConstants
     [FALSE] = 0
     [TRUE] = 1

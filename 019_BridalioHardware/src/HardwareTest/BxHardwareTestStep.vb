@@ -1,4 +1,4 @@
-' Minimal forms of the hardware test bench's data and panels (issue 16 completes the test bench).
+' The hardware test bench's data: test steps, pin voltages, voltage and pin state choices.
 
 ''' <summary>
 ''' One step of a programmer hardware test: the supply voltages, the state each socket pin is driven
@@ -88,17 +88,4 @@ Public Class BxHardwareTestPinStateItem
         Return PinState.ToString()
     End Function
 
-End Class
-
-''' <summary>The test panel of the BX48 (minimal form: the programmer it tests).</summary>
-Public Class BX48HardwareTest
-    Inherits UserControl
-
-    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
-    Public Property SelectedProgrammer As BXProgrammer
-End Class
-
-''' <summary>The test panel of the BXT1 tester (minimal form).</summary>
-Public Class BXT1HardwareTest
-    Inherits UserControl
 End Class

@@ -9,9 +9,10 @@
 ''' C1/C2/C3 serial, hardware and firmware version (answer &amp;H3D then the text);
 ''' 55 start the boot loader, 56/57 X2 bit on/off;
 ''' D0 power down, D1 power up, D2 start the main controller boot loader, D3 restart the FPGA,
-''' E1 erase and E2 program the FPGA configuration memory, 01/02/0F erase, program and leave the
+''' E1 erase, E2 program and E3 read the FPGA configuration memory, 01/02/0F erase, program and leave the
 ''' main controller boot loader (BX48 firmware updates);
-''' B0/B1 touch keys; 20 ... AA current measurement (BXT48); A0 calibration values.
+''' B0/B1 touch keys; 20 ... AA current measurement (BXT48); A0 calibration values; 90/91 load and
+''' run a code snippet (BxCodeSnippetRunner).
 ''' Chip jobs: 70 LED, 71 voltages, 72 VPP driver, 73 pin drivers off, 74 pin connection, 75 direct
 ''' port access, 76 direct latch access, 77 pin contact test; and the chip methods of the chip
 ''' database by their method byte (30 read signature, 20 read, 50 program, 40 erase, 45 protect,
