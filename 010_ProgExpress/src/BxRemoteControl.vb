@@ -201,7 +201,7 @@ Public Class BxRemoteControl
                 'savelog <filepath>
                 'savelog
                 If cmd.CountParameter = 0 Then
-                    theFileName = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\log.txt"
+                    theFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) & "\log.txt"
                 ElseIf cmd.CountParameter >= 1 Then
                     ' Double quotes and the characters Chr(132) and Chr(147) are removed from the
                     ' path.
@@ -216,7 +216,7 @@ Public Class BxRemoteControl
                 Dim theFileName As String
 
                 If cmd.CountParameter = 0 Then
-                    theFileName = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\deviceinfo.txt"
+                    theFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) & "\deviceinfo.txt"
                 ElseIf cmd.CountParameter >= 1 Then
                     theFileName = cmd.Parameter(0).Replace(ControlChars.Quote, "").Replace(Chr(132), "").Replace(Chr(147), "")
                 End If
@@ -232,7 +232,7 @@ Public Class BxRemoteControl
                 ' With exactly two parameters the list goes to chiplist.csv on the desktop. With
                 ' more, the third parameter is the path.
                 If cmd.CountParameter = 2 Then
-                    theFileName = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\chiplist.csv"
+                    theFileName = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) & "\chiplist.csv"
                 Else
                     theFileName = cmd.Parameter(2).Replace(ControlChars.Quote, "").Replace(Chr(132), "").Replace(Chr(147), "")
                 End If

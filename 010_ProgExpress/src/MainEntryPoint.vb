@@ -61,13 +61,13 @@ Module MainEntryPoint
             Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
         End If
         Try
-            BxLog.StartupLogFile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "BxTestLog.txt")
+            Utitilities.BxLog.StartupLogFile = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop), "BxTestLog.txt")
             ' Startup logging is enabled only when BxTestLog.txt already exists on the desktop.
-            BxLog.CreateStartupLogFile = File.Exists(BxLog.StartupLogFile)
+            Utitilities.BxLog.CreateStartupLogFile = File.Exists(Utitilities.BxLog.StartupLogFile)
 
-            If BxLog.CreateStartupLogFile Then
+            If Utitilities.BxLog.CreateStartupLogFile Then
                 MsgBox("Test log file detected. The software will write log details into the file " & Environment.NewLine &
-                       BxLog.StartupLogFile & "." & Environment.NewLine & Environment.NewLine & "To disable this feature again, rename or delete the file.", MsgBoxStyle.Exclamation, "Prog-Express")
+                       Utitilities.BxLog.StartupLogFile & "." & Environment.NewLine & Environment.NewLine & "To disable this feature again, rename or delete the file.", MsgBoxStyle.Exclamation, "Prog-Express")
             End If
 
             ' Disposing the controller when the first instance ends releases "instance.lock" for

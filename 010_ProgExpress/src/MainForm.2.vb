@@ -19,7 +19,6 @@ Partial Public Class MainForm
     'user controls
 
     'timer
-    Private WithEvents _myProgExpressExitTimer As Timer
 
     'dock content
 

@@ -437,7 +437,7 @@ Partial Public Class MainForm
         If (isFirstStart) OrElse (pepFileVersion < "2.41") Then
             ' Major version below 6 means Windows XP or older, where custom window decoration is
             ' forced on.
-            If Environment.OSVersion.Version.Major < 6 Then
+            If System.Environment.OSVersion.Version.Major < 6 Then
                 Settings.ProgExpress.CustomWindowDecoration = True
                 SettingsSoftware.CustomWindowDecoration = True
                 BxCustomForm.UseCustomRendering = True
@@ -523,9 +523,9 @@ Partial Public Class MainForm
         ' The result is Plus with a standalone licence or a connected Bx48, or with a bundled
         ' licence plus any supported Bx series device; otherwise it is ProgExpress.
         If (licenseCollection.ContainsValidStandaloneProgTunerLicense) OrElse (IsBx48Connected()) Then
-            BxSoftwareProduct = BxTypes.BxSoftwareProduct.ProgExpressPlus
+            BxSoftwareProduct = BxTypes.BxSoftwareProduct.ProgTuner
         ElseIf (licenseCollection.ContainsValidBundledProgTunerLicense) AndAlso (IsBxSeriesDeviceConnected()) Then
-            BxSoftwareProduct = BxTypes.BxSoftwareProduct.ProgExpressPlus
+            BxSoftwareProduct = BxTypes.BxSoftwareProduct.ProgTuner
         Else
             BxSoftwareProduct = BxTypes.BxSoftwareProduct.ProgExpress
         End If
@@ -567,7 +567,7 @@ Partial Public Class MainForm
         End Set
     End Property
 
-    Private ReadOnly _myProgExpressExitTimer As Timer = New Timer()
+    Private WithEvents _myProgExpressExitTimer As Timer = New Timer()
     Private _dockableWindowsCollapsedByResize As Boolean = False
 
     Private Sub MainForm_Resize(sender As Object, e As System.EventArgs) Handles MyBase.Resize
@@ -742,7 +742,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Closing again here goes back through ExitProgram, which succeeds once loading has completed.
     ''' </summary>
-    Private Sub ProgExpressExitTimer_Tick(sender As Object, e As EventArgs)
+    Private Sub ProgExpressExitTimer_Tick(sender As Object, e As EventArgs) Handles _myProgExpressExitTimer.Tick
         Me.Close()
     End Sub
 

@@ -64,7 +64,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Stop first so each Start produces exactly one rescan, however many device messages came
         ' in.
         Timer1.Stop()
@@ -78,7 +78,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub btnOperatorLock_Click(sender As System.Object, e As EventArgs)
+    Private Sub btnOperatorLock_Click(sender As System.Object, e As EventArgs) Handles btnOperatorLock.Click
         ' This toggles the lock. Only the unlock path can ask for a password.
         If SettingsProject.LockIsActivated Then
             SetOperatorMode(False, True)
@@ -87,7 +87,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub btnSaveProject_Click(sender As System.Object, e As EventArgs)
+    Private Sub btnSaveProject_Click(sender As System.Object, e As EventArgs) Handles btnSaveProject.Click
 
         If GlobalProgrammerSettings.WorkDirectoryUsed = True Then
             ' FileName is cleared because a leftover full path would otherwise steer the dialog
@@ -109,7 +109,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub BxToolStripButton1_Click(sender As System.Object, e As EventArgs)
+    Private Sub BxToolStripButton1_Click(sender As System.Object, e As EventArgs) Handles FirmwareUpdateButton.Click
         ' Firmware update is unavailable while operator mode is on.
         If OperatorLock Then
             If BxConstants.ShowWarnings Then BxMsgBox.ShowDialog(StringProvider.Strings.Security.OperatorMode.ErrorOperatorModeIsOn)
@@ -143,7 +143,7 @@ Partial Public Class MainForm
         MyProcess.Close()
     End Sub
 
-    Private Sub BxToolStripButton2_Click(sender As System.Object, e As EventArgs)
+    Private Sub BxToolStripButton2_Click(sender As System.Object, e As EventArgs) Handles BxToolStripButton2.Click
         ' Display the Programmer Test Control
         If OperatorLock Then
             If BxConstants.ShowWarnings Then BxMsgBox.ShowDialog(StringProvider.Strings.Security.OperatorMode.ErrorOperatorModeIsOn)
@@ -160,7 +160,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub AboutProgExpressButton_Click(sender As System.Object, e As EventArgs)
+    Private Sub AboutProgExpressButton_Click(sender As System.Object, e As EventArgs) Handles AboutProgExpressButton.Click
 
         Dim BxSpashScreenObj As Splash
         BxSpashScreenObj = Splash.GetInstance
@@ -179,44 +179,44 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub BxToolStripButton3_Click(sender As System.Object, e As EventArgs)
+    Private Sub BxToolStripButton3_Click(sender As System.Object, e As EventArgs) Handles BxToolStripButton3.Click
         OpenDocumentation()
     End Sub
 
 #Region "Navibar"
 
-    Private Sub StartButton_Click(sender As Object, e As EventArgs)
+    Private Sub StartButton_Click(sender As Object, e As EventArgs) Handles StartButton.Click
         Me.ChangeMode(ProgExpressModeEnum.StartScreen)
     End Sub
 
-    Private Sub ProgramModeButton_Click(sender As Object, e As EventArgs)
+    Private Sub ProgramModeButton_Click(sender As Object, e As EventArgs) Handles ProgramModeButton.Click
         Me.ChangeMode(ProgExpressModeEnum.ProgramChip)
     End Sub
 
-    Private Sub CopyChipModeButton_Click(sender As Object, e As EventArgs)
+    Private Sub CopyChipModeButton_Click(sender As Object, e As EventArgs) Handles CopyChipModeButton.Click
         Me.ChangeMode(ProgExpressModeEnum.CopyChip)
     End Sub
 
-    Private Sub ReadChipModeButton_Click(sender As Object, e As EventArgs)
+    Private Sub ReadChipModeButton_Click(sender As Object, e As EventArgs) Handles ReadChipModeButton.Click
         Me.ChangeMode(ProgExpressModeEnum.ReadChip)
     End Sub
 
-    Private Sub ProductionModeButton_Click(sender As Object, e As EventArgs)
+    Private Sub ProductionModeButton_Click(sender As Object, e As EventArgs) Handles ProductionModeButton.Click
         Me.ChangeMode(ProgExpressModeEnum.ProductionMode)
     End Sub
 
-    Private Sub EditModeButton_Click(sender As Object, e As EventArgs)
+    Private Sub EditModeButton_Click(sender As Object, e As EventArgs) Handles EditModeButton.Click
         Me.ChangeMode(ProgExpressModeEnum.HexEditor)
     End Sub
 
-    Private Sub SettingsModeButton_Click(sender As Object, e As EventArgs)
+    Private Sub SettingsModeButton_Click(sender As Object, e As EventArgs) Handles SettingsModeButton.Click
         Me.ChangeMode(ProgExpressModeEnum.SoftwareOptions)
     End Sub
 
 
 #End Region
 
-    Private Sub btnOpenProject_Click(sender As System.Object, e As EventArgs)
+    Private Sub btnOpenProject_Click(sender As System.Object, e As EventArgs) Handles btnOpenProject.ButtonClick
 
         If GlobalProgrammerSettings.WorkDirectoryUsed = True Then
             OpenFileDialog.FileName = ""
@@ -322,7 +322,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub BxWindowsFormsToolbar1_Paint(sender As Object, e As PaintEventArgs)
+    Private Sub BxWindowsFormsToolbar1_Paint(sender As Object, e As PaintEventArgs) Handles TopToolbar.Paint
 
         Dim logoImage As Image = My.Resources.ProgExpressLogo
         Dim x As Integer = 4
@@ -342,7 +342,7 @@ Partial Public Class MainForm
         p.Graphics.DrawImage(My.Resources.prog_express_icon_20x20_refreshed, New Rectangle(5, 4, 20, 20))
     End Sub
 
-    Private Sub BtnUpdateDatabase_Click(sender As Object, e As EventArgs)
+    Private Sub BtnUpdateDatabase_Click(sender As Object, e As EventArgs) Handles BtnUpdateDatabase.Click
         Using NewDb As New OpenFileDialog
             ' The filter only offers files named exactly ChipDB.db3.
             NewDb.Filter = "ChipDB (ChipDB.db3)|ChipDB.db3"
@@ -680,7 +680,7 @@ Partial Public Class MainForm
 
                         ' The engine map and edit panels are opened only for the map-editor
                         ' product. In every other mode, and in other products, they are closed.
-                        If BxSoftwareProduct = BxSoftwareProduct.BxProgExpressWithMapEditor Then
+                        If BxSoftwareProduct = BxSoftwareProduct.ProgTuner Then
                             _dockableWindowEngineMaps.Open()
                             _dockableWindowEditControl.Open()
                         Else

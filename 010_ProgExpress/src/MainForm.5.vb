@@ -836,8 +836,8 @@ Partial Public Class MainForm
                 ' On failure the controls keep their previous settings. The fresh objects created
                 ' above are not passed to them here.
                 Cursor.Current = cr
-                Dim msg = Localizer.StringProvider.Strings.Files.ErrorLoadingProject & Environment.NewLine
-                msg &= ex.Message & Environment.NewLine
+                Dim msg = Localizer.StringProvider.Strings.Files.ErrorLoadingProject & System.Environment.NewLine
+                msg &= ex.Message & System.Environment.NewLine
                 ' The text of the line being read is added only when one is known.
                 If txt <> "" Then msg &= Localizer.StringProvider.WithColon(Localizer.StringProvider.Strings.Common.Line) & txt
                 BxMsgBox.ShowDialog(msg)

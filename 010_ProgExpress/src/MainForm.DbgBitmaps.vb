@@ -21,15 +21,15 @@ Partial Public Class MainForm
 
         Dim Answer As MsgBoxResult
 
-        Dim Message As String = "Bitte folgende Vorbereitungen durchführen:" & Environment.NewLine
-        Message &= " - Netzlaufwerk Y mit dem Pfad '\\192.168.10.5\X\Produkte und Projekte\Software\Prog-Express\Dokumentation' einrichten" & Environment.NewLine
-        Message &= " - Die gewünschte Sprache einstellen." & Environment.NewLine
-        Message &= " - Einen BX32-II, BX32P-II, BX40-II und einen BX48-II anschließen." & Environment.NewLine
-        Message &= " - In den BX32 einen W29EE011 einlegen." & Environment.NewLine
-        Message &= " - Die Programmiergeräte sollten eine 'saubere' Seriennummer aus der Produktion und keine aus einem Recovery haben..." & Environment.NewLine
-        Message &= " - Um keine Details aus dem Hintergrund durch die halbtransparenten Vista Forms scheinen zu lassen einen leeren Editor hinter Prog-Express öffnen und maximieren..." & Environment.NewLine
-        Message &= " - Im Hex-Editor alle Fenster schließen." & Environment.NewLine
-        Message &= " - Release Modus verwenden (Debug zeigt z.B. Labs Menpunkt im Hex-Editor)." & Environment.NewLine
+        Dim Message As String = "Bitte folgende Vorbereitungen durchführen:" & System.Environment.NewLine
+        Message &= " - Netzlaufwerk Y mit dem Pfad '\\192.168.10.5\X\Produkte und Projekte\Software\Prog-Express\Dokumentation' einrichten" & System.Environment.NewLine
+        Message &= " - Die gewünschte Sprache einstellen." & System.Environment.NewLine
+        Message &= " - Einen BX32-II, BX32P-II, BX40-II und einen BX48-II anschließen." & System.Environment.NewLine
+        Message &= " - In den BX32 einen W29EE011 einlegen." & System.Environment.NewLine
+        Message &= " - Die Programmiergeräte sollten eine 'saubere' Seriennummer aus der Produktion und keine aus einem Recovery haben..." & System.Environment.NewLine
+        Message &= " - Um keine Details aus dem Hintergrund durch die halbtransparenten Vista Forms scheinen zu lassen einen leeren Editor hinter Prog-Express öffnen und maximieren..." & System.Environment.NewLine
+        Message &= " - Im Hex-Editor alle Fenster schließen." & System.Environment.NewLine
+        Message &= " - Release Modus verwenden (Debug zeigt z.B. Labs Menpunkt im Hex-Editor)." & System.Environment.NewLine
 
         ' Cancel leaves before any window, device or mode state has changed.
         Answer = MsgBox(Message, MsgBoxStyle.OkCancel)
@@ -69,11 +69,11 @@ Partial Public Class MainForm
         End If
 
         LoadProjectFile("Y:\Screenshots\ScreenshotSettings.pep", True)
-        _ucHexEditor.LoadFileIntoEditor(False, "Y:\Files\ProgramData1MBit.bin", HexFileFormat.NOF, 0, False)
+        _ucHexEditor.LoadFileIntoEditor(False, "Y:\Files\ProgramData1MBit.bin", HexFileFormat.Binary, 0, False)
 
         ' SavePath ends in a backslash. The extension carries the ISO 639 code of the current
         ' language, for example "_en.png" for English.
-        ScreenShotGenerator.SavePath = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "\Screenshots\"
+        ScreenShotGenerator.SavePath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.DesktopDirectory) & "\Screenshots\"
         ScreenShotGenerator.SaveExtension = "_" & LocalizeTools.LanguageToIso639(StringProvider.Language) & ".png"
 
         SetProductionSpecifiedSettings(False)
@@ -256,7 +256,7 @@ Partial Public Class MainForm
 
         Height = 850
 
-        _logControl1.Log.ExpandTreeView()
+        _logControl1.Log.ExpandAll()
         ScreenShotGenerator.GetAndSaveScreenshot(_dockableWindowLog.HostedControl, "Log")
 
         Width = 800
@@ -293,8 +293,8 @@ Partial Public Class MainForm
         _ucSoftwareOptions.TabControl1.SelectedTab = _ucSoftwareOptions.GeneralPage
         _ucSoftwareOptions.txtAutoLoadProjectPath.Focus()
 
-        Dim Results As String = "Alle Screenshots wurden erstellt. Sie befinden sich im Ordner " & ScreenShotGenerator.SavePath & "." & Environment.NewLine & Environment.NewLine
-        Results &= "Notwendige Nachbereitung:" & Environment.NewLine
+        Dim Results As String = "Alle Screenshots wurden erstellt. Sie befinden sich im Ordner " & ScreenShotGenerator.SavePath & "." & System.Environment.NewLine & System.Environment.NewLine
+        Results &= "Notwendige Nachbereitung:" & System.Environment.NewLine
         Results &= "Screenshot HexEditorKontextMenu selbst erstellen."
         MsgBox(Results)
 

@@ -61,6 +61,7 @@ Partial Public Class MainForm
                 ' nothing rather than reach Case Else.
                 Select Case (cp.DeviceModel)
 
+                    Case BxDeviceModel.BX32, BxDeviceModel.BX32P, BxDeviceModel.BX40, BxDeviceModel.BX48, BxDeviceModel.Bx24, BxDeviceModel.Bx24s, BxDeviceModel.Bx24PlusR3, BxDeviceModel.Bx38
                     Case BxDeviceModel.PromTestPro
                     Case BxDeviceModel.T48
                     Case BxDeviceModel.Jeg3

@@ -101,10 +101,10 @@ Partial Public Class MainForm
 
 #Region "Life-cycle management for process controls"
 
-    Private ReadOnly LogWindowCollapsed As Boolean()
+    Private ReadOnly LogWindowCollapsed As Boolean() = New Boolean(ProgExpressModeEnum.SoftwareOptions) {}
 
     ' program
-    Private ProgramModeSettings As ProcessControl.ProcessControlSettings
+    Private ProgramModeSettings As ProcessControl.ProcessControlSettings = New ProcessControl.ProcessControlSettings
     ''' <summary>
     ''' Creates the program control once and keeps it hidden until its mode is shown. Later calls do
     ''' nothing, so settings are applied only at first creation. _logControl1 must exist before the
@@ -124,6 +124,8 @@ Partial Public Class MainForm
             ' Finished jobs are reported to RemoteControl, so remote callers learn when a started
             ' job ends.
             AddHandler _ucProgramChip.ProcessFinished, AddressOf RemoteControl.ProcessFinished
+            AddHandler _ucProgramChip.SocketChanged, AddressOf SocketChanged
+            AddHandler _ucProgramChip.ShowBufferInHexEditor, AddressOf ShowBufferInHexEditor
 
             ' With SkipLoadSettings the control keeps its default settings. Changing
             ' ProgramModeSettings after creation has no effect through this method.
@@ -134,7 +136,7 @@ Partial Public Class MainForm
     End Sub
 
     ' copy
-    Private CopyModeSettings As ProcessControl.ProcessControlSettings
+    Private CopyModeSettings As ProcessControl.ProcessControlSettings = New ProcessControl.ProcessControlSettings
     ''' <summary>
     ''' Same lazy, one-time creation as program mode, applying CopyModeSettings only when first
     ''' created.
@@ -150,6 +152,8 @@ Partial Public Class MainForm
             _ucCopyChip.Visible = False
 
             AddHandler _ucCopyChip.ProcessFinished, AddressOf RemoteControl.ProcessFinished
+            AddHandler _ucCopyChip.SocketChanged, AddressOf SocketChanged
+            AddHandler _ucCopyChip.ShowBufferInHexEditor, AddressOf ShowBufferInHexEditor
             If Not SkipLoadSettings Then
                 _ucCopyChip.SetModeSettings(CopyModeSettings)
             End If
@@ -157,7 +161,7 @@ Partial Public Class MainForm
     End Sub
 
     ' read
-    Private ReadModeSettings As ProcessControl.ProcessControlSettings
+    Private ReadModeSettings As ProcessControl.ProcessControlSettings = New ProcessControl.ProcessControlSettings
     ''' <summary>
     ''' Same lazy, one-time creation, applying ReadModeSettings only when first created.
     ''' </summary>
@@ -171,6 +175,8 @@ Partial Public Class MainForm
             _ucReadChip.Visible = False
 
             AddHandler _ucReadChip.ProcessFinished, AddressOf RemoteControl.ProcessFinished
+            AddHandler _ucReadChip.SocketChanged, AddressOf SocketChanged
+            AddHandler _ucReadChip.ShowBufferInHexEditor, AddressOf ShowBufferInHexEditor
             If Not SkipLoadSettings Then
                 _ucReadChip.SetModeSettings(ReadModeSettings)
             End If
@@ -178,7 +184,7 @@ Partial Public Class MainForm
     End Sub
 
     ' production
-    Private ProductionModeSettings As ProcessControl.ProcessControlSettings
+    Private ProductionModeSettings As ProcessControl.ProcessControlSettings = New ProcessControl.ProcessControlSettings
     ''' <summary>
     ''' Same lazy, one-time creation, applying ProductionModeSettings only when first created.
     ''' </summary>
@@ -194,6 +200,8 @@ Partial Public Class MainForm
             _ucProductionMode.Visible = False
 
             AddHandler _ucProductionMode.ProcessFinished, AddressOf RemoteControl.ProcessFinished
+            AddHandler _ucProductionMode.SocketChanged, AddressOf SocketChanged
+            AddHandler _ucProductionMode.ShowBufferInHexEditor, AddressOf ShowBufferInHexEditor
             If Not SkipLoadSettings Then
                 _ucProductionMode.SetModeSettings(ProductionModeSettings)
             End If
@@ -202,7 +210,7 @@ Partial Public Class MainForm
     End Sub
 
     ' hex editor
-    Private HexEditorSettings As Bridalio.Hardware.BxHexDataControl.BxHexEditorSettings
+    Private HexEditorSettings As Bridalio.Hardware.BxHexDataControl.BxHexEditorSettings = New Bridalio.Hardware.BxHexDataControl.BxHexEditorSettings
     ''' <summary>
     ''' Same lazy, one-time creation. Unlike the process controls, the hex editor is built with the
     ''' current BxSoftwareProduct.
@@ -217,6 +225,7 @@ Partial Public Class MainForm
             _ucHexEditor.Visible = False
 
             AddHandler _ucHexEditor.ProcessFinished, AddressOf RemoteControl.ProcessFinished
+            AddHandler _ucHexEditor.SocketChanged, AddressOf SocketChanged
 
             If Not SkipLoadSettings Then
                 _ucHexEditor.SetModeSettings(HexEditorSettings)
@@ -367,10 +376,10 @@ Partial Public Class MainForm
 #Region "Public interface"
     ''' <summary>
     ''' The hex editor control must already be loaded. The file is always read as
-    ''' HexFileFormat.Hexfile at the given offset, and Preserve is passed through unchanged.
+    ''' HexFileFormat.Auto at the given offset, and Preserve is passed through unchanged.
     ''' </summary>
     Friend Sub HexEditorLoadFile(ByVal FileName As String, ByVal Useroffset As Integer, ByVal Preserve As Boolean)
-      _ucHexEditor.LoadFileIntoEditor(False, FileName, HexFileFormat.Hexfile, Useroffset, Preserve)
+      _ucHexEditor.LoadFileIntoEditor(False, FileName, HexFileFormat.Auto, Useroffset, Preserve)
     End Sub
 
     ''' <summary>

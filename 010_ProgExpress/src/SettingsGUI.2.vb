@@ -234,7 +234,7 @@ Partial Public Class SettingsGUI
             If Not sDir.Exists Then
                 ' If neither folder exists, the message names only the first path. Both lists then
                 ' stay empty.
-                BxMsgBox.ShowDialog(StringProvider.Strings.Files.Messages.CantFindFile & Environment.NewLine & soundfolder)
+                BxMsgBox.ShowDialog(StringProvider.Strings.Files.Messages.CantFindFile & System.Environment.NewLine & soundfolder)
                 Return
             End If
             soundfolder = altFolder
@@ -257,7 +257,7 @@ Partial Public Class SettingsGUI
         Sound.PlaySound(cboSoundProcessFailedPath.Text)
     End Sub
 
-    Private Sub txtLockPassword_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub txtLockPassword_KeyUp(sender As Object, e As KeyEventArgs) Handles ProjectPasswordTextbox.KeyUp
         ' Any non-empty text ticks the checkbox, and clearing the text unticks it.
         ProjectSecureOpModeByPasswordCheckbox.Checked = (ProjectPasswordTextbox.Text <> "")
     End Sub

@@ -78,9 +78,9 @@ Partial Public Class SettingsGUI
 
         ' As above, an unknown byte order checks no new button.
         Select Case GlobalProgrammerSettings.ByteOrderAt16BitChips
-            Case BxTypes.BxByteOrder.LSB_MSB
+            Case BxTypes.BxByteOrder.LittleEndian
                 rbnByteOrder16BitLSBMSB.Checked = True
-            Case BxTypes.BxByteOrder.MSB_LSB
+            Case BxTypes.BxByteOrder.BigEndian
                 rbnByteOrder16BitMSBLSB.Checked = True
         End Select
 
@@ -177,9 +177,9 @@ Partial Public Class SettingsGUI
         GlobalProgrammerSettings.FillUnusedBytesWith = hdbFillUnusedWith2.ByteValue
         GlobalProgrammerSettings.VerifyNum = verifyCheckNum.LongValue
         If rbnByteOrder16BitLSBMSB.Checked Then
-            GlobalProgrammerSettings.ByteOrderAt16BitChips = BxTypes.BxByteOrder.LSB_MSB
+            GlobalProgrammerSettings.ByteOrderAt16BitChips = BxTypes.BxByteOrder.LittleEndian
         ElseIf rbnByteOrder16BitMSBLSB.Checked Then
-            GlobalProgrammerSettings.ByteOrderAt16BitChips = BxTypes.BxByteOrder.MSB_LSB
+            GlobalProgrammerSettings.ByteOrderAt16BitChips = BxTypes.BxByteOrder.BigEndian
         End If
 
         GlobalProgrammerSettings.MirrorBufferDataOnHigherChipAddressLines = chkMirrorBufferDataOnHigherChipAddressLines.Checked
@@ -241,14 +241,14 @@ Partial Public Class SettingsGUI
         End Select
 
         ' Ctrl+P arms the product switch, and any key pressed without Ctrl disarms it. While
-        ' armed, Ctrl+T selects TurboProgrammer and Ctrl+E selects ProgExpress, e.g. hold Ctrl and
+        ' armed, Ctrl+T selects ProgTuner and Ctrl+E selects ProgExpress, e.g. hold Ctrl and
         ' press P, then T.
         If e.Control = True And e.KeyCode = Keys.P Then
             SoftwareProductChangeRequested = True
         ElseIf e.Control = False Then
             SoftwareProductChangeRequested = False
         End If
-        If e.Control = True And SoftwareProductChangeRequested = True And e.KeyCode = Keys.T Then MainEntryPoint.ProgExpress.BxSoftwareProduct = BxTypes.BxSoftwareProduct.TurboProgrammer
+        If e.Control = True And SoftwareProductChangeRequested = True And e.KeyCode = Keys.T Then MainEntryPoint.ProgExpress.BxSoftwareProduct = BxTypes.BxSoftwareProduct.ProgTuner
         If e.Control = True And SoftwareProductChangeRequested = True And e.KeyCode = Keys.E Then MainEntryPoint.ProgExpress.BxSoftwareProduct = BxTypes.BxSoftwareProduct.ProgExpress
     End Sub
 
@@ -380,7 +380,7 @@ Partial Public Class SettingsGUI
         Software.Settings.ProgExpress.AdditionalLicences = licences.GetState()
         UpdateLicenceList()
     End Sub
-    Private Sub RefreshLicenseListButton_Click(sender As Object, e As EventArgs)
+    Private Sub RefreshLicenseListButton_Click(sender As Object, e As EventArgs) Handles RefreshLicenseListButton.ButtonClicked
         UpdateLicenceList()
     End Sub
 

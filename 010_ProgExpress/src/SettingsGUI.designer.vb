@@ -191,7 +191,7 @@ Partial Class SettingsGUI
         Me.BxGdiButton6.Location = New System.Drawing.Point(429, 93)
         Me.BxGdiButton6.Name = "BxGdiButton6"
         Me.BxGdiButton6.RaiseClickedOnButtonClicked = False
-        Me.BxGdiButton6.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.BxGdiButton6.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.BxGdiButton6.Size = New System.Drawing.Size(107, 20)
         Me.BxGdiButton6.TabIndex = 54
         Me.BxGdiButton6.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -210,7 +210,7 @@ Partial Class SettingsGUI
         Me.BxGdiButton5.Location = New System.Drawing.Point(429, 46)
         Me.BxGdiButton5.Name = "BxGdiButton5"
         Me.BxGdiButton5.RaiseClickedOnButtonClicked = False
-        Me.BxGdiButton5.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.BxGdiButton5.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.BxGdiButton5.Size = New System.Drawing.Size(107, 20)
         Me.BxGdiButton5.TabIndex = 53
         Me.BxGdiButton5.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -229,7 +229,7 @@ Partial Class SettingsGUI
         Me.BxGdiButton4.Location = New System.Drawing.Point(316, 93)
         Me.BxGdiButton4.Name = "BxGdiButton4"
         Me.BxGdiButton4.RaiseClickedOnButtonClicked = False
-        Me.BxGdiButton4.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.BxGdiButton4.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.BxGdiButton4.Size = New System.Drawing.Size(107, 20)
         Me.BxGdiButton4.TabIndex = 52
         Me.BxGdiButton4.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -248,7 +248,7 @@ Partial Class SettingsGUI
         Me.BxGdiButton3.Location = New System.Drawing.Point(316, 46)
         Me.BxGdiButton3.Name = "BxGdiButton3"
         Me.BxGdiButton3.RaiseClickedOnButtonClicked = False
-        Me.BxGdiButton3.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.BxGdiButton3.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.BxGdiButton3.Size = New System.Drawing.Size(107, 20)
         Me.BxGdiButton3.TabIndex = 52
         Me.BxGdiButton3.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -414,7 +414,7 @@ Partial Class SettingsGUI
         Me.BxGdiButton2.Location = New System.Drawing.Point(426, 44)
         Me.BxGdiButton2.Name = "BxGdiButton2"
         Me.BxGdiButton2.RaiseClickedOnButtonClicked = False
-        Me.BxGdiButton2.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.BxGdiButton2.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.BxGdiButton2.Size = New System.Drawing.Size(107, 20)
         Me.BxGdiButton2.TabIndex = 51
         Me.BxGdiButton2.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -520,7 +520,7 @@ Partial Class SettingsGUI
         Me.BxGdiButton1.Location = New System.Drawing.Point(429, 91)
         Me.BxGdiButton1.Name = "BxGdiButton1"
         Me.BxGdiButton1.RaiseClickedOnButtonClicked = False
-        Me.BxGdiButton1.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.BxGdiButton1.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.BxGdiButton1.Size = New System.Drawing.Size(107, 20)
         Me.BxGdiButton1.TabIndex = 5
         Me.BxGdiButton1.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -866,7 +866,7 @@ Partial Class SettingsGUI
         '
         Me.hdbFillUnusedWith2.BackColor = System.Drawing.Color.Red
         Me.hdbFillUnusedWith2.ByteValue = CType(255, Byte)
-        Me.hdbFillUnusedWith2.DisplayMode = Bridalio.Shared.BxTypes.BxNumberBase.Hex
+        Me.hdbFillUnusedWith2.DisplayMode = Bridalio.Shared.BxTypes.BxNumberBase.Hexadecimal
         Me.hdbFillUnusedWith2.IntValue = 255
         Me.hdbFillUnusedWith2.Location = New System.Drawing.Point(27, 37)
         Me.hdbFillUnusedWith2.LongValue = 255L
@@ -1254,7 +1254,7 @@ Partial Class SettingsGUI
         Me.ActivateButton.Location = New System.Drawing.Point(348, 31)
         Me.ActivateButton.Name = "ActivateButton"
         Me.ActivateButton.RaiseClickedOnButtonClicked = False
-        Me.ActivateButton.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.ActivateButton.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.ActivateButton.Size = New System.Drawing.Size(107, 20)
         Me.ActivateButton.TabIndex = 54
         Me.ActivateButton.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -1272,7 +1272,7 @@ Partial Class SettingsGUI
         Me.RefreshLicenseListButton.Location = New System.Drawing.Point(235, 31)
         Me.RefreshLicenseListButton.Name = "RefreshLicenseListButton"
         Me.RefreshLicenseListButton.RaiseClickedOnButtonClicked = False
-        Me.RefreshLicenseListButton.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.RefreshLicenseListButton.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.RefreshLicenseListButton.Size = New System.Drawing.Size(107, 20)
         Me.RefreshLicenseListButton.TabIndex = 53
         Me.RefreshLicenseListButton.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -1290,7 +1290,7 @@ Partial Class SettingsGUI
         Me.RemoveLicenseButton.Location = New System.Drawing.Point(122, 31)
         Me.RemoveLicenseButton.Name = "RemoveLicenseButton"
         Me.RemoveLicenseButton.RaiseClickedOnButtonClicked = False
-        Me.RemoveLicenseButton.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.RemoveLicenseButton.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.RemoveLicenseButton.Size = New System.Drawing.Size(107, 20)
         Me.RemoveLicenseButton.TabIndex = 52
         Me.RemoveLicenseButton.TextAreaPadding = New System.Windows.Forms.Padding(0)
@@ -1308,7 +1308,7 @@ Partial Class SettingsGUI
         Me.AddModuleButton.Location = New System.Drawing.Point(9, 31)
         Me.AddModuleButton.Name = "AddModuleButton"
         Me.AddModuleButton.RaiseClickedOnButtonClicked = False
-        Me.AddModuleButton.Renderer = Bridalio.Windows.Forms.BxRenderer.RendererXP
+        Me.AddModuleButton.Renderer = Bridalio.Windows.Forms.BxRenderer.Vista
         Me.AddModuleButton.Size = New System.Drawing.Size(107, 20)
         Me.AddModuleButton.TabIndex = 51
         Me.AddModuleButton.TextAreaPadding = New System.Windows.Forms.Padding(0)

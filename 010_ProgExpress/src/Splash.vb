@@ -24,7 +24,7 @@ Public Class Splash
     Private Shared ReadOnly Mylock As New Object
 
     Private Sub New()
-        _isWindows = Environment.OSVersion.Platform = PlatformID.Win32NT
+        _isWindows = System.Environment.OSVersion.Platform = PlatformID.Win32NT
         _runInOwnProcess = Utitilities.BxOSInfo.IsRunningOnMono
     End Sub
 
