@@ -185,7 +185,7 @@ Friend Class ExternalToolMenuItem
                     Using p As New PromtForArgumentsDialog(studio, ExecutablePath, cmd)
                         p.Owner = studio
                         If p.ShowDialog = Windows.Forms.DialogResult.OK Then
-                            cmd = p.GetArgumentTextBox().Text
+                            cmd = p.ArgumentTextBox.Text
                         Else
                             Exit Sub
                         End If

@@ -288,7 +288,7 @@ Namespace WatchGridRows
 
             Me.Comment_Cell.Readonly = True
 
-            Me.ValueCell.Base = BxNumberBase.Hex
+            Me.ValueCell.Base = BxNumberBase.Hexadecimal
 
             Me.Address_Cell.Readonly = True
             Me.SetWordLength(WordLength.Byte)

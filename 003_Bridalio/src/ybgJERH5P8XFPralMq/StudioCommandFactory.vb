@@ -4,7 +4,7 @@ Imports PromptSaveCommands
 Imports NoOpCommands
 
 Namespace ybgJERH5P8XFPralMq
-Friend NotInheritable Class StudioCommandFactory
+Friend NotInheritable Class BeforeBuildActionFactory
     Private Sub New()
     End Sub
 

@@ -88,7 +88,7 @@ Public Class AtmelFlipGeneralOptions
     ''' <summary>
     ''' Übernimmt die Werte aus der Dialogseite in die Einstellungen
     ''' </summary>
-    Public Sub ApplyChangedOptions() Implements Progstudio.IOptionsPage.ApplyChangedOptions
+    Public Sub ApplyChangedOptions() Implements IOptionsPage.ApplyChangedOptions
         ' Needs a selected item. The fill methods select index 0, and DropDownList keeps a
         ' selection.
         Bridalio.Software.Settings.ProgStudio.AtmelFlip.Controller = CStr(ComboMicrocontroller.Items.Item(ComboMicrocontroller.SelectedIndex))
@@ -107,7 +107,7 @@ Public Class AtmelFlipGeneralOptions
     ''' <summary>
     ''' Liest die entsprechenden Werte aus den Einstellungen und befüllt die Dialogseite damit
     ''' </summary>
-    Public Sub InitializeOptions() Implements Progstudio.IOptionsPage.InitializeOptions
+    Public Sub InitializeOptions() Implements IOptionsPage.InitializeOptions
         ' A missing or unknown stored name gives -1, which falls back to the first entry.
         ComboMicrocontroller.SelectedIndex = Math.Max(0, FindControllerIndex())
         BxCheckOneClickISP.Checked = Bridalio.Software.Settings.ProgStudio.AtmelFlip.OneClickISP

@@ -195,7 +195,7 @@ Public Class BuildCommand
             If Not BxFileInfo.IsWriteable(nam, False) Then
 
                 Dim msg = String.Format(Bridalio.Localizer.StringProvider.Strings.Files.Messages.UnableToDeleteFile, nam)
-                ProgStudio.WindowErrors.List.AddItem(BxErrorType.ErrorX, msg, "", "", "", x.Name)
+                ProgStudio.WindowErrors.List.AddItem(BxErrorType.Error, msg, "", "", "", x.Name)
             Else
 
                 IO.File.Delete(nam)
@@ -228,7 +228,7 @@ Public Class BuildCommand
                 sName = Path.Combine(sOut, My.Resources.MakroNameOfOutputFile & Bridalio.Software.Settings.ProgStudio.Assembler.BinaryExtention)
 
                 If DeleteIfExisting(sName) Then
-                    OutputSegment.SaveToFile(sName, HexFileFormat.BinaryFile, 32)
+                    OutputSegment.SaveToFile(sName, HexFileFormat.Binary, 32)
                     'write the data content to the file
                     Dim Memhigh As Integer = System.Config.MemorySize
 
@@ -262,7 +262,7 @@ Public Class BuildCommand
             If Bridalio.Software.Settings.ProgStudio.Assembler.CreateIntelHexOutput Then
                 sName = Path.Combine(sOut, My.Resources.MakroNameOfOutputFile & Bridalio.Software.Settings.ProgStudio.Assembler.IntelHexExtention)
                 If DeleteIfExisting(sName) Then
-                    OutputSegment.SaveToFile(sName, HexFileFormat.IntelHexFile, Bridalio.Software.Settings.ProgStudio.Assembler.IntelHexRecordLength)
+                    OutputSegment.SaveToFile(sName, HexFileFormat.Intel, Bridalio.Software.Settings.ProgStudio.Assembler.IntelHexRecordLength)
                     ProgStudio.Projectmanager1.AddExistingFileWithText(System.Out, sName)
                 End If
             End If
@@ -270,7 +270,7 @@ Public Class BuildCommand
             If Bridalio.Software.Settings.ProgStudio.Assembler.CreateMotorolaSRecordOutput Then
                 sName = Path.Combine(sOut, My.Resources.MakroNameOfOutputFile & Bridalio.Software.Settings.ProgStudio.Assembler.MotorolaExtention)
                 If DeleteIfExisting(sName) Then
-                    OutputSegment.SaveToFile(sName, HexFileFormat.MotorolaSRecordFile, 32)
+                    OutputSegment.SaveToFile(sName, HexFileFormat.Motorola, 32)
                     ProgStudio.Projectmanager1.AddExistingFileWithText(System.Out, sName)
                 End If
             End If
@@ -338,7 +338,7 @@ Public Class BuildCommand
                 ae.Description = Bridalio.Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.CommunityMemoryWarning
                 HasCommunityWarning = True
             End If
-            Dim ErrorTyp As BxErrorType = BxErrorType.ErrorX
+            Dim ErrorTyp As BxErrorType = BxErrorType.Error
             ' Warnings are dropped entirely when the active system hides warnings.
             If ae.ErrorTyp = BxAssemblerErrorType.Warning Then
                 ErrorTyp = BxErrorType.Warning

@@ -45,19 +45,19 @@ Public Class BuildFileCommand
     Private Sub BuildCFile(ByVal aNode As FileNode)
         Dim Compiler As Bridalio.Compiler.BxCompiler = Bridalio.Compiler.BxCompiler.Singleton
 
-        If aNode.FileSystemPath.EndsWith(Resources.SourceFileExtC, StringComparison.InvariantCultureIgnoreCase) Then
+        If aNode.FileSystemPath.EndsWith(My.Resources.SourceFileExtC, StringComparison.InvariantCultureIgnoreCase) Then
             If Not System.IO.File.Exists(aNode.FileSystemPath) Then
                 Throw New FileNotFoundException(My.Resources.FileNotFound, aNode.FileSystemPath)
             End If
             Dim fi As New FileInfo(aNode.FileSystemPath)
-            Dim strObjFile As String = IO.Path.ChangeExtension(aNode.FileSystemPath, Resources.ObjectFileExt)
+            Dim strObjFile As String = IO.Path.ChangeExtension(aNode.FileSystemPath, My.Resources.ObjectFileExt)
             ProgStudio.OutputList.AddLine(My.Resources.CompileFile & aNode.FileSystemPath)
             ' Lets the output line repaint before the compiler blocks the UI thread.
             System.Windows.Forms.Application.DoEvents()
             Compiler.Run(aNode.FileSystemPath)
             strObjFile = Compiler.ObjectFilePath
             If Me.FileNode.Config.CreatePreprozessorOutput Then
-                Dim fileout As String = IO.Path.ChangeExtension(aNode.FileSystemPath, Resources.PreprozessorExt)
+                Dim fileout As String = IO.Path.ChangeExtension(aNode.FileSystemPath, My.Resources.PreprozessorExt)
                 Dim name As String = Path.GetFileName(fileout)
                 ' Removes existing nodes with the same name first, so re-adding the file does not
                 ' create duplicates.

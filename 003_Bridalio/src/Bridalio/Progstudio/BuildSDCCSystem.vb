@@ -38,6 +38,10 @@ Namespace Bridalio.Progstudio
         Private Shared instance As BuildSDCCSystem
 
         Private Shared compilerPath As String 'Enthält nach dem Suchen den SDCC Ordner
+        ''' <summary>The variable whose folders are searched for sdcc.</summary>
+        Private Const Path_SDCC As String = "PATH"
+        ''' <summary>The program file of sdcc: sdcc.exe on Windows, sdcc elsewhere.</summary>
+        Private Shared ReadOnly SdccProgram As String = If(Path.DirectorySeparatorChar = "\"c, "sdcc.exe", "sdcc")
 
         Private Shared outputBasePath As String
         Private Shared linkInputs As List(Of String)
@@ -104,6 +108,13 @@ Namespace Bridalio.Progstudio
                 End If
             End If
 
+            ' Elsewhere PATH holds the folders separated by Path.PathSeparator, and sdcc is the
+            ' program file in one of them (Debian installs /usr/bin/sdcc).
+            If Not found AndAlso Path.DirectorySeparatorChar <> "\"c AndAlso Not String.IsNullOrEmpty(pathVariable) Then
+                For Each entry As String In pathVariable.Split(Path.PathSeparator)
+                    If Not found AndAlso entry.Length > 0 AndAlso File.Exists(Path.Combine(entry, SdccProgram)) Then compilerPath = entry.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar : found = True
+                Next
+            End If
             Return found
         End Function
 #End Region
@@ -121,7 +132,7 @@ Namespace Bridalio.Progstudio
             Dim rstTarget As String 'ziel asm file
             Dim lstTarget As String
             Dim symTarget As String
-            Dim hexSource As String 'sdcc cdb
+            Dim hexSource As String 'sdcc ihx
             Dim rstSource As String 'sdcc rst
             Dim symSource As String 'sdcc sym
             Dim lstSource As String 'sdcc lst
@@ -130,7 +141,7 @@ Namespace Bridalio.Progstudio
 
             'Erstelle die savedandoldFiles
             'Kopiere WUIN File an Fileystem path
-            hexSource = Path.ChangeExtension(outputBasePath, ".cdb")
+            hexSource = Path.ChangeExtension(outputBasePath, ".ihx")
             ' All four sources share the main file's base name and folder, so only the extension
             ' differs.
             rstSource = Path.ChangeExtension(outputBasePath, ".rst")
@@ -175,7 +186,7 @@ Namespace Bridalio.Progstudio
 
                     Dim data() As Byte
                     ReDim data(1)
-                    Bridalio.Shared.CALTAVEX.BxFileIO.LoadFile(hexTarget, Bridalio.Shared.HexFileFormat.eHexIntel, data, 0, False, -1, -1, 0)
+                    Bridalio.Shared.CALTAVEX.BxFileIO.LoadFile(hexTarget, Bridalio.Shared.HexFileFormat.Intel, data, 0, False, -1, -1, 0)
 
                     ' A MemoryStream over an existing array cannot grow. The position check below
                     ' keeps writes from running past the image end.
@@ -234,7 +245,7 @@ Namespace Bridalio.Progstudio
 
                     'Save File
                     File.Delete(hexTarget)
-                    Bridalio.Shared.CALTAVEX.BxFileIO.SaveFile(hexTarget, Bridalio.Shared.HexFileFormat.eHexIntel, data, -1, 32)
+                    Bridalio.Shared.CALTAVEX.BxFileIO.SaveFile(hexTarget, Bridalio.Shared.HexFileFormat.Intel, data, -1, 32)
                 End If
             End If
 
@@ -305,7 +316,7 @@ Namespace Bridalio.Progstudio
             compilationRan = True
 
 
-            Dim startInfo As New System.Diagnostics.ProcessStartInfo(compilerPath & "sdcc.exe", "-mmcs51 --out-fmt-ihx --compile-only " & ControlChars.Quote & sourcePath & ControlChars.Quote)
+            Dim startInfo As New System.Diagnostics.ProcessStartInfo(compilerPath & SdccProgram, "-mmcs51 --out-fmt-ihx --compile-only " & ControlChars.Quote & sourcePath & ControlChars.Quote)
             startInfo.WorkingDirectory = Path.GetDirectoryName(sourcePath)
 
 
@@ -385,7 +396,7 @@ Namespace Bridalio.Progstudio
                     Dim relPath As String
                     relPath = Path.ChangeExtension(relativePath, ".rel")
 
-                    If relPath.EndsWith("s") Then
+                    If String.Equals(Path.GetFileName(relPath), "main.rel", StringComparison.OrdinalIgnoreCase) Then
                         outputBasePath = relPath
                     Else
                         ' Link inputs are relative to the Src folder, which matches the linker's
@@ -442,11 +453,11 @@ Namespace Bridalio.Progstudio
 
                     'Typ
                     If parts(1).StartsWith(" error") Then
-                        errorType = Compiler.BxErrorType.Failure
+                        errorType = Compiler.BxErrorType.Error
                     ElseIf parts(1).StartsWith(" warning") OrElse parts(1).StartsWith(" remark") Then
                         errorType = Compiler.BxErrorType.Warning
                     Else
-                        errorType = Compiler.BxErrorType.Unknown
+                        errorType = Compiler.BxErrorType.None
                     End If
 
                     'First Message column
@@ -495,13 +506,13 @@ Namespace Bridalio.Progstudio
                     linkArguments = linkArguments & " " & input
                 Next
 
-                ' The config values are inserted after "0x", so they must be hex digits without a
-                ' prefix. For example, offset "8000" and size "100" give "BUFFER=0x8000
-                ' REGISTER=0x8000+0x100".
-                Dim linkerOptions As String = String.Format("-Wl""-y -b BUFFER=0x{0}  -b REGISTER=0x{0}+0x{1} -b RAMLINE=0x{2}""", currentSystem.Config.XRamOffset, currentSystem.Config.XRamSize, currentSystem.Config.MemorySize)
+                ' The config values are written as hex digits after "0x", and sdcc hands each
+                ' comma-separated part to the linker as one option. For example, offset 8000h and
+                ' size 100h give "-b BUFFER=0x8000" and "-b REGISTER=0x8000+0x100".
+                Dim linkerOptions As String = String.Format("-Wl""-y,-b BUFFER=0x{0:X},-b REGISTER=0x{0:X}+0x{1:X},-b RAMLINE=0x{2:X}""", currentSystem.Config.XRamOffset, currentSystem.Config.XRamSize, currentSystem.Config.MemorySize)
 
 
-                Dim startInfo As New System.Diagnostics.ProcessStartInfo(compilerPath & "sdcc.exe", currentSystem.Config.SdccLinkerArguments & " " & linkerOptions & linkArguments)
+                Dim startInfo As New System.Diagnostics.ProcessStartInfo(compilerPath & SdccProgram, currentSystem.Config.SdccLinkerArguments & " " & linkerOptions & " " & linkArguments)
                 startInfo.WorkingDirectory = projectDirectory
 
                 startInfo.UseShellExecute = False

@@ -26,7 +26,7 @@ Public Class Build_KeilC51_System
   ''' <summary>
   ''' Ausgabeliste vom IDE speichern.
   ''' </summary>
-  Private outputList As OutputListWindow
+  Private outputList As OutputList
 
   ''' <summary>
   ''' Liste mit Objektdateien, die zum Erzeugen der OMF Datei
@@ -79,8 +79,8 @@ Public Class Build_KeilC51_System
     'Format der C-Compiler Meldungen: "func.c(9): error C3: constant too big"
     Dim m As Match = Regex.Match(Linie, "(error|warning)[ ]+C(\d+):[ ]+(.+)")
     If m.Success Then
-      Dim Level As BxErrorType = BxErrorType.Err
-      If m.Groups(1).Value = "error" Then
+      Dim Level As BxErrorType = BxErrorType.Error
+      If m.Groups(1).Value = "warning" Then
         Level = BxErrorType.Warning
       End If
       'Line, File, Message
@@ -109,7 +109,7 @@ Public Class Build_KeilC51_System
     If m.Success Then
       Dim IsError = m.Groups(1).Value.Equals("error")
       Dim Level As BxErrorType = BxErrorType.Warning
-      If IsError Then Level = BxErrorType.Err
+      If IsError Then Level = BxErrorType.Error
 
       'Line, File, Message
       Dim Line As Integer = Integer.Parse(m.Groups(2).Value)
@@ -241,7 +241,7 @@ Public Class Build_KeilC51_System
     Dim args As String = argsFile
     'build start info
     Dim file As String = System.IO.Path.GetDirectoryName(keilC51Path) & "\BL51.EXE"
-    Dim initialStartInfo As New ProcessStartInfo(file, args & " """ & TargetFile & argsExtraSwitches)
+    Dim initialStartInfo As New ProcessStartInfo(file, args & " """ & TargetFile & """" & argsExtraSwitches)
     initialStartInfo.UseShellExecute = False
     initialStartInfo.CreateNoWindow = True
 
@@ -303,7 +303,7 @@ Public Class Build_KeilC51_System
 
   End Sub
 
-  Private activeProject As ProjectSystem
+  Private activeProject As Systemnode
   ''' <summary>
   ''' Ausführen des Kommandos.
   ''' </summary>

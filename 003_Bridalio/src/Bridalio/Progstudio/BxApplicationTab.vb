@@ -12,7 +12,7 @@ Namespace Bridalio.Progstudio
 Public Class BxApplicationTab
 
 
-    Friend _selectedSystem As Bridalio.Hardware.Systemnode
+    Friend _selectedSystem As Systemnode
 
     Private _systemPropertyControl As BxSystemProperties
 
@@ -202,6 +202,30 @@ Public Class BxApplicationTab
 
         ' Dieser Aufruf ist für den Windows Form-Designer erforderlich.
         InitializeComponent()
+
+        ' The change handlers write into the selected system, so they are joined only after the
+        ' designer has set the controls' first values.
+        AddHandler LibraryRadio.CheckedChanged, AddressOf LibraryRadio_CheckedChanged
+        AddHandler KeilRadio.CheckedChanged, AddressOf CompilerRadio_CheckedChanged
+        AddHandler SDCCRadio.CheckedChanged, AddressOf CompilerRadio_CheckedChanged
+        AddHandler BxAndKeilRadioButton.CheckedChanged, AddressOf CompilerRadio_CheckedChanged
+        AddHandler BXCRadio.CheckedChanged, AddressOf CompilerRadio_CheckedChanged
+        AddHandler CreateCallGraphLogFileCheckbox.CheckedChanged, AddressOf CreateCallGraphLogFileCheckbox_CheckedChanged
+        AddHandler CreatePPFileCheckbox.CheckedChanged, AddressOf CreatePPFileCheckbox_CheckedChanged
+        AddHandler DisableWarningsCheckbox.CheckedChanged, AddressOf DisableWarningsCheckbox_CheckedChanged
+        AddHandler CreatePPDefineDumpCheckbox.CheckedChanged, AddressOf CreatePPDefineDumpCheckbox_CheckedChanged
+        AddHandler CreateGoldParetreeDumpCheckbox.CheckedChanged, AddressOf CreateGoldParetreeDumpCheckbox_CheckedChanged
+        AddHandler CompilerRunSettingCombobox.SelectedIndexChanged, AddressOf CompilerRunSettingCombobox_SelectedIndexChanged
+        AddHandler sdccLinkerArgumentsTextBox.TextChanged, AddressOf sdccLinkerArgumentsTextBox_TextChanged
+        AddHandler OverwritesRichTextBox.TextChanged, AddressOf OverwritesRichTextBox_TextChanged
+        AddHandler AllowOverwritesCheckBox.CheckedChanged, AddressOf AllowOverwritesCheckBox_CheckedChanged
+        AddHandler SearchKeilC51Button.Click, AddressOf SearchKeilC51Button_Click
+        AddHandler PathToKeilC51TextBox.TextChanged, AddressOf PathToKeilC51TextBox_TextChanged
+        AddHandler KeilOptimizeComboBox.SelectedIndexChanged, AddressOf KeilOptimizeComboBox_SelectedIndexChanged
+        AddHandler KeilC51DebugCheckBox.CheckedChanged, AddressOf KeilC51DebugCheckBox_CheckedChanged
+        AddHandler C51OutputComboBox.SelectedIndexChanged, AddressOf C51OutputComboBox_SelectedIndexChanged
+        AddHandler C51DebugFlagCheckBox.CheckedChanged, AddressOf C51DebugFlagCheckBox_CheckedChanged
+        AddHandler Bl51NLIBCheckBox.CheckedChanged, AddressOf Bl51NLIBCheckBox_CheckedChanged
 
     End Sub
 

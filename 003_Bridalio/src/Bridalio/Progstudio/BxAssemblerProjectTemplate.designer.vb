@@ -108,7 +108,7 @@ Partial Class BxAssemblerProjectTemplate
         Me.ProjectFolderChooser.Name = "ProjectFolderCtrl"
         Me.ProjectFolderChooser.SelectedPath = ""
         Me.ProjectFolderChooser.Size = New System.Drawing.Size(438, 21)
-        Me.ProjectFolderChooser.Style = Bridalio.Windows.Forms.BxFileChooserStyle.Folder
+        Me.ProjectFolderChooser.Style = Bridalio.Windows.Forms.BxFileChooserStyle.ChooseFolder
         Me.ProjectFolderChooser.TabIndex = 7
         '
         'BxLabel1

@@ -69,7 +69,7 @@ Public Class BxAssemblerProjectTemplate
         ' The fallback folder is not created here. If it is missing, CheckOKButtonState reports
         ' it.
         If String.IsNullOrEmpty(projectpath) OrElse Not IO.Directory.Exists(projectpath) Then
-            projectpath = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "BX-PROGSTD")
+            projectpath = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "BX-PROGSTD")
         End If
 
         ProjectFolderChooser.SelectedPath = projectpath

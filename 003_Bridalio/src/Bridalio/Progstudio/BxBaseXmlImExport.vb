@@ -10,6 +10,15 @@ Public MustInherit Class BxBaseXmlImExport
 		writer.WriteEndAttribute()
 	End Sub
 
+	''' <summary>
+	''' Writes a flag as XML writes it, "true" or "false", the form the readers compare with.
+	''' </summary>
+	Protected Shared Sub WriteAttribut(ByVal writer As XmlWriter, ByVal name As String, ByVal value As Boolean)
+		writer.WriteStartAttribute(name)
+		writer.WriteValue(value)
+		writer.WriteEndAttribute()
+	End Sub
+
 	Protected Shared Function ReadAttribut(ByVal reader As XmlReader, ByVal name As String) As String
 
 

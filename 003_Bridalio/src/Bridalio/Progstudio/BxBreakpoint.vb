@@ -161,6 +161,7 @@ Partial Public Class BxBreakpoint
     ''' breakpoint starts disabled (False), and its current hit count starts at 0.
     ''' </summary>
     Friend Sub New(ByVal ide As BxProgStudio, ByVal ownerCollection As BxBreakpoints, ByVal [function] As String, ByVal file As String, ByVal line As Integer, ByVal column As Integer, ByVal condition As String, ByVal conditionType As BxBreakpointConditionType, ByVal data As String, ByVal dataCount As Integer, ByVal address As String, ByVal hitcount As Integer, ByVal hitCountType As BxHitCountType)
+        mProgStudio = ide
         mOwnerCollection = ownerCollection
         mFunktionName = [function]
         mFile = file

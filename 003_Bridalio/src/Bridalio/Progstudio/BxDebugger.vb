@@ -179,6 +179,7 @@ Public Class BxDebugger
 	''' </summary>
 	ReadOnly Property Breakpoints As BxBreakpoints
 		Get
+			If _breakpoints Is Nothing AndAlso ProgStudio IsNot Nothing Then _breakpoints = New BreakpointLists.BreakpointList2(ProgStudio)
 			Return _breakpoints
 		End Get
 	End Property
@@ -306,7 +307,7 @@ Public Class BxDebugger
 		' for breakpoints first, and a hit pauses before the first instruction.
 		If Mode = BxDebuggerMode.Ready AndAlso Not myDebuggerBackgroundWorker.IsBusy Then
 			'Start the debugger
-			_LookupTable.SyncBreakpointIndicators(ProgStudio.BreakpointList.ActiveBreakpoints(ProgStudio))
+			_LookupTable.SyncBreakpointIndicators(ProgStudio.BreakpointList.GetBreakpointIndicators(ProgStudio))
 			_CurrentSourceEntries = _LookupTable.GetSourceLineMarksAt(0)
 			While Not _CurrentSourceEntries Is Nothing AndAlso _CurrentSourceEntries.Count - 1 > _CurrentSourceEntriesIndex AndAlso Not stp
 				_CurrentSourceEntriesIndex += 1
@@ -436,7 +437,7 @@ Public Class BxDebugger
 #Region "Background Worker"
 	Private Sub myDebuggerBackgroundWorker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles myDebuggerBackgroundWorker.ProgressChanged
 		Dim obj As DebuggerContext = e.UserState
-		_LookupTable.SyncBreakpointIndicators(ProgStudio.BreakpointList.ActiveBreakpoints(ProgStudio))
+		_LookupTable.SyncBreakpointIndicators(ProgStudio.BreakpointList.GetBreakpointIndicators(ProgStudio))
 		Select Case obj._emulatorState
 			Case ProgressKind.DebuggerAction.GotoPC
 
@@ -588,6 +589,7 @@ Public Class BxDebugger
 			dbgObj2._debuggerMode = BxDebuggerMode.Run
 			myDebuggerBackgroundWorker.ReportProgress(0, dbgObj2)
 			Dim dbgObj3 As New DebuggerContext(emu)
+			Dim stepped As Boolean
 			dbgObj3._emulatorState = ProgressKind.DebuggerAction.GotoPC
 			dbgObj3._isEnabled = True
 
@@ -599,6 +601,7 @@ Public Class BxDebugger
 					_SingleStepPending = False
 				ElseIf Not _breakInstructionPending Then
 					emu.DoSingleStep()
+					stepped = True
 				End If
 				' Checks every debug symbol after each instruction, so a breakpoint on the current
 				' address pauses the run.
@@ -608,6 +611,10 @@ Public Class BxDebugger
 						Exit For
 					End If
 				Next
+				' Breakpoints of the Breakpoints collection count their passes and weigh their
+				' condition and hit count.
+				If stepped AndAlso BreakpointReached(emu) Then _breakInstructionPending = True
+				stepped = False
 
 				' Reports Break, forces a full refresh of the views, then blocks until Go or Stop
 				' clears _breakInstructionPending.

@@ -54,7 +54,7 @@ Public Class BxGlobalLabelViewCtrl
 #End Region
 
 #Region "NumberBase"
-    Private _numberBase As BxNumberBase = BxNumberBase.HexBase
+    Private _numberBase As BxNumberBase = BxNumberBase.Hexadecimal
     Public Property NumberBase() As Bridalio.Shared.BxTypes.BxNumberBase
         Get
             Return Me._numberBase
@@ -75,11 +75,11 @@ Public Class BxGlobalLabelViewCtrl
         HexButton.Checked = HexButton Is sender
 
         If BinButton Is sender Then
-            Me.NumberBase = BxNumberBase.BinBase
+            Me.NumberBase = BxNumberBase.Binary
         ElseIf DecButton Is sender Then
-            Me.NumberBase = BxNumberBase.DecBase
+            Me.NumberBase = BxNumberBase.[Decimal]
         ElseIf HexButton Is sender Then
-            Me.NumberBase = BxNumberBase.HexBase
+            Me.NumberBase = BxNumberBase.Hexadecimal
         End If
     End Sub
 
@@ -105,7 +105,7 @@ Public Class BxGlobalLabelViewCtrl
         End If
 
         Dim linePosition As LineFileInfo = labelValue.OriginalPosition()
-        ps.Projectmanager1.OpenFile(linePosition.FilePath)
+        ps.Projectmanager1.OpenFile(linePosition.FilePath, TD.SandDock.WindowOpenMethod.OnScreenActivate)
 
         ' Toetzlichen Cursor richtig setzen:
         Dim ed As BxSourceEditor = ps.EditorInfo.ActiveSourceEditor
@@ -116,7 +116,7 @@ Public Class BxGlobalLabelViewCtrl
         ed.SelectText(ed.PositionToOffset(New ActiproSoftware.SyntaxEditor.Position(labelValue.OriginalPosition.FileLineNumber, 0)), 0)
     End Sub
 
-    Private Sub RequestFileContent(ByVal sender As Object, ByVal e As Bridalio.MCS51.Assembler.BxPreprocessorRequestOfFileEventArgs)
+    Private Sub RequestFileContent(ByVal sender As Object, ByVal e As Bridalio.MCS51.Assembler.BxPreprocessorRequestOfFileEventArgs) Handles asm51.RequestFile
         Dim doc As TD.SandDock.TabbedDocument = ProgStudio.GetTabbedDocumentByPath(e.FilePath)
         If Not doc Is Nothing Then
             Dim psdoc As BxPsEditorContainer = TryCast(doc, BxPsEditorContainer)
@@ -161,9 +161,9 @@ Public Class BxGlobalLabelViewCtrl
                 Dim symbolValue As ExpressionValue = TryCast(elem.Value, ExpressionValue)
 
                 If symbolValue IsNot Nothing Then
-                    ' Only symbols of type BxVariable become rows. All other symbol kinds are
-                    ' skipped.
-                    If symbolValue.Typ = ExpressionType.BxVariable Then
+                    ' Only code labels (the assembler's LABEL symbols) become rows. All other
+                    ' symbol kinds are skipped.
+                    If symbolValue.Typ = ExpressionType.LABEL Then
                         Dim newExpressionValue As New ExpressionValue(ExpressionType.BxVariable, symbolValue.Value, CStr(elem.Key), symbolValue.Token)
                         newExpressionValue.OrinalName = symbolValue.OrinalName
                         Dim tmp As String = CStr(elem.Key)

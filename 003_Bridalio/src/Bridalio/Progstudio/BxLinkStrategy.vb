@@ -22,7 +22,7 @@ Public Class BxC51LinkExecuteableStrategy
     Private Sub SetupLinker(ByVal objectFiles() As IO.FileInfo)
         Dim outputFilename As String
         outputFilename = IO.Path.Combine(Me.system.Out.FileSystemPath, ".a51")
-        Dim cfg As New BxLinkerConfig(outputFilename)
+        Dim cfg As New BxLinkerConfig(New IO.FileInfo(outputFilename))
         cfg.CreateCallGraphLog = system.Config.CreateCallGraphLogFile
         cfg.InputFiles.AddRange(objectFiles)
         linker.Config = cfg
@@ -59,7 +59,8 @@ Public Class BxC51LinkExecuteableStrategy
         If linker.Config.CreateCallGraphLog Then
             CallGraphHeadingFilename = linker.Config.CallGraphLogFileInfo.FullName
             Me.projectmanager.AddExistingFile(inSystem.Out, CallGraphHeadingFilename)
-            Me.owner.ReloadFile(CallGraphHeadingFilename)
+            Dim callGraphDocument As BxPsEditorContainer = Me.owner.GetTabbedDocumentByPath(CallGraphHeadingFilename)
+            If callGraphDocument IsNot Nothing Then callGraphDocument.Reload()
         End If
 
         'Übergabe der Errors an den Main

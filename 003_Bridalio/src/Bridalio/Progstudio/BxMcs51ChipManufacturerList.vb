@@ -39,6 +39,8 @@ Namespace Bridalio.Progstudio
         Public Shared Function GetInstance() As BxMcs51ChipManufacturerList
             If BxMcs51ChipManufacturerList.instance Is Nothing Then
                 BxMcs51ChipManufacturerList.instance = New BxMcs51ChipManufacturerList
+                ' The list is read from the microcontroller folder when it is first used.
+                BxMcs51ChipManufacturerList.instance.UpdateChiplist()
             End If
             Return BxMcs51ChipManufacturerList.instance
         End Function
@@ -198,6 +200,8 @@ Namespace Bridalio.Progstudio
             ' scanned.
             Me.Clear()
             Me.microcontrollerPath = BxProgStudio.GetMicrocontrollerPath()
+            ' Include paths of the chips are relative to this folder, so the assembler searches it.
+            If Not Bridalio.MCS51.Assembler.BxAssemblerSearchDirs.GetInstance().Contains(Me.microcontrollerPath) Then Bridalio.MCS51.Assembler.BxAssemblerSearchDirs.GetInstance().Add(Me.microcontrollerPath)
             For Each directoryName In System.IO.Directory.GetDirectories(Me.microcontrollerPath)
                 Me.TraverseFolder(directoryName)
             Next

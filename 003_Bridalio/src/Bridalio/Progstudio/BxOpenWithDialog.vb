@@ -29,7 +29,7 @@ Public Class BxOpenWithDialog
         End Get
     End Property
 
-    Private Sub CancelBxButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CancelBxButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelBxButton.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub

@@ -84,7 +84,7 @@ Namespace Bridalio.Progstudio
 
             End If
 
-            Dim ags() As String = Environment.GetCommandLineArgs()
+            Dim ags() As String = System.Environment.GetCommandLineArgs()
 
             If (ags.Length > 1 AndAlso ags(1).EndsWith(".ps6project", StringComparison.InvariantCultureIgnoreCase) AndAlso IO.File.Exists(ags(1))) Then
                 Projectmanager1.OpenProject(ags(1))

@@ -1,6 +1,5 @@
 Namespace Bridalio.Progstudio
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class BxProgStudio
     Inherits System.Windows.Forms.Form
     Implements Bridalio.Localizer.ILanguageObserver

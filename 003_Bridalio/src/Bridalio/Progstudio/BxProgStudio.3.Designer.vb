@@ -1,6 +1,5 @@
 Namespace Bridalio.Progstudio
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class BxProgStudio
     Inherits System.Windows.Forms.Form
 

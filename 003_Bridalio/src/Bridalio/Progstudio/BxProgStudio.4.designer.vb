@@ -1,7 +1,6 @@
 Imports Bridalio.Localizer
 
 Namespace Bridalio.Progstudio
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class BxProgStudio
     Inherits System.Windows.Forms.Form
     Implements ILanguageObserver

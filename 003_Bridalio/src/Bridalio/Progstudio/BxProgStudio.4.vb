@@ -18,10 +18,10 @@ Namespace Bridalio.Progstudio
 Partial Public Class BxProgStudio
     Implements ILanguageObserver
     ''' <summary>
-    ''' Renaming this event or changing its EventArgs type breaks the
-    ''' ILanguageObserver.LanguageChanged implementation.
+    ''' Raised after the window has applied a new interface language (see OnLanguageChanged, which
+    ''' implements ILanguageObserver.LanguageChanged).
     ''' </summary>
-    Public Event LanguageChanged As EventHandler(Of EventArgs) Implements ILanguageObserver.LanguageChanged
+    Public Event LanguageChanged As EventHandler(Of EventArgs)
 
 End Class
 End Namespace

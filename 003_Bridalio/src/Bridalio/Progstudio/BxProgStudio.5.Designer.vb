@@ -1,5 +1,4 @@
 Namespace Bridalio.Progstudio
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class BxProgStudio
     Inherits System.Windows.Forms.Form
 

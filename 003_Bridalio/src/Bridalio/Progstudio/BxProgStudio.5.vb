@@ -86,7 +86,7 @@ Partial Public Class BxProgStudio
 #End Region
 
     ' overload system properties
-    Public ReadOnly Property DocumentsModified() As Boolean Implements ILanguageObserver.DocumentsModified
+    Public ReadOnly Property DocumentsModified() As Boolean
         Get
             ' Only the first child control of each tabbed document is checked. Documents whose
             ' first control is not an IEditor count as unmodified, and the loop stops at the first
@@ -108,7 +108,7 @@ Partial Public Class BxProgStudio
 
     ' readonly is a propertie readonly property of the project including all documents
     Private mDocumentsReadonly As Boolean
-    Public Property DocumentsReadonly() As Boolean Implements ILanguageObserver.DocumentsReadonly
+    Public Property DocumentsReadonly() As Boolean
         Get
             Return mDocumentsReadonly
         End Get
@@ -123,7 +123,7 @@ Partial Public Class BxProgStudio
                     ' the tabstrips are created without a hasch table argument, after command forceupdate, it is destroyed by the mgr.
                     ' only new tabs are created with lock symbolisation until you change windows..
                     ' For this case, recreate bliocky hack, draw lock of all.
-                    Dim renderercopy As Rendering.RendererBase = SandDockManager1.Renderer
+                    Dim renderercopy As TD.SandDock.Rendering.RendererBase = SandDockManager1.Renderer
                     ' The saved renderer object is put back, so the DrawDocumentsTabStripsWithLock
                     ' value set above stays in force after the rebuild.
                     SandDockManager1.Renderer = New BxSanddockRenderer

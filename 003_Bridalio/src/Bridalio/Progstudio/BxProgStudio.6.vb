@@ -15,7 +15,6 @@ Imports TD.SandDock
 
 Namespace Bridalio.Progstudio
 
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class BxProgStudio
         Inherits Form
         Implements ILanguageObserver
@@ -142,25 +141,25 @@ Namespace Bridalio.Progstudio
 
             ' Each flag is tested with a bitwise And. The menu item, toolbar button and context
             ' item for a command always get the same value.
-            BtnUndo.Enabled = CBool(edit And EditState.canUndo)
+            BtnUndo.Enabled = CBool(edit And EditState.UndoEnabled)
             SpeedBtnUndo.Enabled = BtnUndo.Enabled
             ContextBtnEditorUndo.Enabled = BtnUndo.Enabled
-            BtnRedo.Enabled = CBool(edit And EditState.canRedo)
+            BtnRedo.Enabled = CBool(edit And EditState.RedoEnabled)
             SpeedBtnRedo.Enabled = BtnRedo.Enabled
             ContextBtnEditorRedo.Enabled = BtnRedo.Enabled
-            BtnCut.Enabled = CBool(edit And EditState.canCut)
+            BtnCut.Enabled = CBool(edit And EditState.CutEnabled)
             SpeedBtnCut.Enabled = BtnCut.Enabled
             ContextBtnEditorCut.Enabled = BtnCut.Enabled
-            BtnCopy.Enabled = CBool(edit And EditState.CanCopy)
+            BtnCopy.Enabled = CBool(edit And EditState.CopyEnabled)
             SpeedBtnCopy.Enabled = BtnCopy.Enabled
             ContextBtnEditorCopy.Enabled = BtnCopy.Enabled
-            BtnPaste.Enabled = CBool(edit And EditState.canPaste)
+            BtnPaste.Enabled = CBool(edit And EditState.PasteEnabled)
             SpeedbtnPaste.Enabled = BtnPaste.Enabled
             ContextBtnEditorPaste.Enabled = BtnPaste.Enabled
-            BtnDelete.Enabled = CBool(edit And EditState.canDelete)
+            BtnDelete.Enabled = CBool(edit And EditState.DeleteEnabled)
             SpeedBtnDelete.Enabled = BtnDelete.Enabled
             ContextBtnEditorDelete.Enabled = BtnDelete.Enabled
-            BtnSelectAll.Enabled = CBool(edit And EditState.canSelectAll)
+            BtnSelectAll.Enabled = CBool(edit And EditState.SelectAllEnabled)
             ContextBtnEditorSelectAll.Enabled = BtnSelectAll.Enabled
 
 

@@ -18,7 +18,6 @@ Imports Bridalio.Assembler.MCS51.Core
 Namespace Bridalio.Progstudio
 #Region "Mainform"
 
-    <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
     Partial Public Class BxProgStudio
         Inherits System.Windows.Forms.Form
         Implements ILanguageObserver
@@ -95,7 +94,7 @@ Namespace Bridalio.Progstudio
         End Sub
 
         Private Sub OnDebugEnableClick(ByVal e As Object, ByVal g As System.EventArgs)
-            Debugger.n9CJhcGC5W(True)
+            Debugger.RefreshViews(True)
         End Sub
 
         Private Sub OnAutoSaveTimerTick(ByVal e As Object, ByVal g As System.EventArgs)
@@ -223,13 +222,13 @@ Namespace Bridalio.Progstudio
 
 #Region "SprachEinstellungen"
 
-        Public Sub ApplyLanguageSettings() Implements ILanguageObserver.ApplyLanguageSettings
+        Public Sub ApplyLanguageSettings()
 
 
             MenuBar1.Text = StringProvider.Strings.Menus.MainMenu
 
 
-            coaiDDOEsD()
+            UpdateDebugToolbar()
 
             TD.SandBar.SandBarLanguage.AddRemoveButtonsText = StringProvider.Strings.Menus.AddOrRemoveButtons
 
@@ -317,7 +316,7 @@ Namespace Bridalio.Progstudio
             BtnSetActive.Text = StringProvider.Strings.ProjectManager.Commands.SetCurrentSystemActive
 
             MonitorMenuHolder.LanguageChanged(Me)
-            hQTly8RBd4.LanguageChanged(Me)
+            mBreakpoints.LanguageChanged(Me)
             RamWindow.LanguageChanged(Me)
 
             ExternalRAMWindow.LanguageChanged(Me)
@@ -340,13 +339,14 @@ Namespace Bridalio.Progstudio
             ' three dialog handlers again, so this must run only once or each click is handled
             ' twice.
             WhvlvK92iH = New Dictionary(Of SearchLocations, IBxProgstudioFindStrategy)()
-            WhvlvK92iH.Add(SearchLocations.CurrentDocument, New FindInCurrentDocument(Me))
-            WhvlvK92iH.Add(SearchLocations.CurrentSystem, New FindInCurrentSystem(Me))
-            WhvlvK92iH.Add(SearchLocations.CurrentProject, New FindInCurrentProject(Me))
+            WhvlvK92iH.Add(SearchLocations.File, New FindInCurrentDocument(Me))
+            WhvlvK92iH.Add(SearchLocations.System, New FindInCurrentSystem(Me))
+            WhvlvK92iH.Add(SearchLocations.Project, New FindInCurrentProject(Me))
 
-            AddHandler wXUl1cc4fb.ReplaceAllClicked, AddressOf OnReplaceAllClicked
-            AddHandler wXUl1cc4fb.ReplaceClicked, AddressOf OnReplaceClicked
-            AddHandler wXUl1cc4fb.SearchClicked, AddressOf OnSearchClicked
+            AddHandler mSearchDialog.ReplaceAllClicked, AddressOf OnReplaceAllClicked
+            AddHandler mSearchDialog.ReplaceClicked, AddressOf OnReplaceClicked
+            AddHandler mSearchDialog.SearchClicked, AddressOf OnSearchClicked
+            AddHandler mSearchDialog.VisibleChanged, AddressOf UpdateSearchLocations
 
         End Sub
 
@@ -368,15 +368,15 @@ Namespace Bridalio.Progstudio
             Dim Suchort As SearchLocations = 0
 
             If Not EditorInfo.ActiveEditor Is Nothing Then
-                Suchort = Suchort Or SearchLocations.CurrentDocument
+                Suchort = Suchort Or SearchLocations.File
             End If
 
             If Not Projectmanager1.Project Is Nothing Then
-                Suchort = Suchort Or SearchLocations.CurrentProject
+                Suchort = Suchort Or SearchLocations.Project
                 ' The current system is offered only when the open project has at least one
                 ' system.
                 If Projectmanager1.Project.SystemCount > 0 Then
-                    Suchort = Suchort Or SearchLocations.CurrentSystem
+                    Suchort = Suchort Or SearchLocations.System
                 End If
             End If
 
@@ -490,13 +490,13 @@ Namespace Bridalio.Progstudio
         Private Shared Function GetHexFileFormatIndex(ByVal index As Integer) As Bridalio.Shared.HexFileFormat
             Select Case index
                 Case 1
-                    Return HexFileFormat.IntelExtended
+                    Return HexFileFormat.Intel
                 Case 2
-                    Return HexFileFormat.MotorolaS28
+                    Return HexFileFormat.Motorola
                 Case 3
-                    Return HexFileFormat.HexadezimalPlain
+                    Return HexFileFormat.StraightHex
                 Case Else
-                    Return HexFileFormat.IntelNormal
+                    Return HexFileFormat.Intel
             End Select
         End Function
 
@@ -537,7 +537,7 @@ Namespace Bridalio.Progstudio
                 If dialog.ShowDialog() = DialogResult.OK Then
                     ' Only a BxHexeditor picks its format from the chosen filter. Every other
                     ' editor passes IntelExtended.
-                    Dim fileFormat As HexFileFormat = HexFileFormat.IntelExtended
+                    Dim fileFormat As HexFileFormat = HexFileFormat.Intel
 
                     If TypeOf editor Is BxHexeditor Then fileFormat = GetHexFileFormatIndex(dialog.FilterIndex)
 

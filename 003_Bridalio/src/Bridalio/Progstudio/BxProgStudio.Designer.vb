@@ -132,7 +132,7 @@ Partial Class BxProgStudio
     Friend WithEvents FlashBXFirmwareButton As TD.SandBar.MenuButtonItem
     Friend WithEvents SetWindowButton As TD.SandBar.MenuButtonItem
     Friend WithEvents GodMenuRemoveActivation As TD.SandBar.MenuButtonItem
-    Friend WithEvents EditorContextMenu As TD.SandBar.MenuBarItem
+    Friend WithEvents EditorContextMenu As TD.SandBar.ContextMenuBarItem
     Friend WithEvents ContextBtnEditorUndo As BxSandbarMenuButton
     Friend WithEvents ContextBtnEditorRedo As BxSandbarMenuButton
     Friend WithEvents ContextBtnEditorCut As BxSandbarMenuButton
@@ -357,7 +357,7 @@ Partial Class BxProgStudio
         Me.FlashBXFirmwareButton = New TD.SandBar.MenuButtonItem()
         Me.SetWindowButton = New TD.SandBar.MenuButtonItem()
         Me.GodMenuRemoveActivation = New TD.SandBar.MenuButtonItem()
-        Me.EditorContextMenu = New TD.SandBar.MenuBarItem()
+        Me.EditorContextMenu = New TD.SandBar.ContextMenuBarItem()
         Me.ContextBtnEditorUndo = New BxSandbarMenuButton()
         Me.ContextBtnEditorRedo = New BxSandbarMenuButton()
         Me.ContextBtnEditorCut = New BxSandbarMenuButton()

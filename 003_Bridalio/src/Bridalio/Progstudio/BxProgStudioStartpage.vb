@@ -11,7 +11,7 @@ Public Class BxProgStudioStartpage
     Inherits UserControl
     Implements ILanguageObserver
 
-    Private img As Drawing.Image
+    Private img As System.Drawing.Image
 
     Sub New()
         ' These styles are set before InitializeComponent. OnPaintBackground then paints the
@@ -26,9 +26,11 @@ Public Class BxProgStudioStartpage
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 
         img = My.Resources.Prog_Studio
+        ' The header strip tiles its background image (Panel1_Paint), which the designer does not set.
+        Panel1.BackgroundImage = My.Resources.Header_ProgStudio_80
 
         ' This is set after InitializeComponent, so it replaces the designer value.
-        Me.PanelHeaderOfStartpage.Product = BxProducts.Software
+        Me.PanelHeaderOfStartpage.Product = BxProducts.ProgStudio
 
     End Sub
 

@@ -14,7 +14,7 @@ Partial Public Class BxPsEditorContainer
 
     Private EditorBackColor As Color
 
-    Private WithEvents ChangeTextTimer As Timer
+    Private WithEvents ChangeTextTimer As System.Windows.Forms.Timer
 
     Public ReadOnly Property Editor() As iEditor
         Get
@@ -67,7 +67,7 @@ Partial Public Class BxPsEditorContainer
 
         EditorBackColor = BackColor
 
-        ChangeTextTimer = New Timer()
+        ChangeTextTimer = New System.Windows.Forms.Timer()
 
         ' Debounce delay: background work starts 500 ms after the last text change.
         ChangeTextTimer.Interval = 500

@@ -84,7 +84,7 @@ Public Class BxSystem
 
     End Sub
 
-    Public ReadOnly Property IsValid() As Boolean Implements ILanguageObserver.IsValid
+    Public ReadOnly Property IsValid() As Boolean
         Get
             Return True
         End Get

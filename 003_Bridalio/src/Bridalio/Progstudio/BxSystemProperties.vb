@@ -34,7 +34,7 @@ Partial Public Class BxSystemProperties
         InitializeComponent()
 
         Dim page As New BxApplicationTab
-        pSelectedSystem = New Systemnode(False, "System", "", Hardware.BxMcs51ChipManufacturerList.GetInstance().Default8052, False)
+        pSelectedSystem = New Systemnode(False, "System", "", BxMcs51ChipManufacturerList.GetInstance().Default8052, False)
         Dim sysOptions As New BxCompileSystemOptions(Me) With {.Dock = DockStyle.Fill}
         Dim pps As BxProgStudio = TryCast(TopLevelControl, BxProgStudio)
 

@@ -16,7 +16,7 @@ Namespace Bridalio.Progstudio
     ''' <summary>
     ''' Klasse zum im- und exportieren von Systeme
     ''' </summary>
-    Public Class BxSystemXmlImExport : Inherits BxBaseXmlImExport
+    Partial Public Class BxSystemXmlImExport : Inherits BxBaseXmlImExport
 
 #Region " System "
 
@@ -72,7 +72,7 @@ Namespace Bridalio.Progstudio
                 ' Stored relative to the project folder, so the project folder can be moved as a
                 ' whole.
                 relativSystemPath = BxPathUtility.AbsoluteToRelativePath(projectPath, systemPath)
-                WriteAttribut(xmlWriter, "path", relativSystemPath)
+                WriteAttribut(xmlWriter, "Path", relativSystemPath)
 
                 ' Each system is written to its own file; the project XML only holds the relative
                 ' path.
@@ -330,7 +330,7 @@ Namespace Bridalio.Progstudio
                                 ' The comparison is case-sensitive, so only "true" enables
                                 ' compilation; if reading either attribute fails, the system is
                                 ' not added.
-                                addSystemToCompilation = ReadAttribut(reader, ELEMENT_ADD_SYSTEM_TO_COMPILATION).Equals("true")
+                                addSystemToCompilation = ReadAttribut(reader, ELEMENT_C_SYSTEM).Equals("true")
                             Catch ex As Exception
                                 addSystemToCompilation = False
                             End Try
@@ -546,6 +546,8 @@ Namespace Bridalio.Progstudio
             ' The chip is derived again from the include files of the assembler entry file and
             ' overrides the value read from the system file.
             Dim preprocessor As New BxPreprocessor()
+            ' An include that is open in a modified editor is read from the editor.
+            AddHandler preprocessor.RequestOfFile, AddressOf manager.OnPreprocessorFileRequest
             Dim filePath = systemNode.GetAssemblerEntryFile()
 
             ' Without an entry file, the chip from the file attribute or the default stays in

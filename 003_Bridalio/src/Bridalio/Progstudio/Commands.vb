@@ -142,7 +142,7 @@ Public MustInherit Class SaveCommandBase
     End Sub
     Protected Sub OnFileSave(ByVal editor As IEditor, ByVal filename As String)
         ' Without an explicit format, Ansi is used.
-        OnFileSave(editor, filename, HexFileFormat.Ansi)
+        OnFileSave(editor, filename, HexFileFormat.Binary)
     End Sub
 
 #End Region

@@ -41,8 +41,8 @@ Namespace Bridalio.Progstudio
         ''' <summary>
         ''' Regulärer Ausdruck, um nummerische Identiefeier zu matchen
         ''' </summary>
-        ''' <remarks></remarks>
-        Const RE_NUMIDENTIFIER As String = "(?<!\w)(?<identifier>[0-9]+\w+)(?!\w)"
+        ''' <remarks>Numbers (10, 0FFH, 101b) are no identifiers and are not matched.</remarks>
+        Const RE_NUMIDENTIFIER As String = "(?<!\w)(?![0-9][0-9A-Fa-f]*[Hh](?!\w)|[01]+[Bb](?!\w))(?<identifier>[0-9]+[A-Za-z_]\w*)(?!\w)"
 
         ''' <summary>
         ''' Regulärer Ausdruck der den Regionsbeginn '#if' und das Ende '#end' markiert (BX51)
@@ -341,9 +341,8 @@ Namespace Bridalio.Progstudio
                 Case ""
                     result = ""
                 Case Else
-                    ' Any value outside the Case list raises NotSupportedException, which leaves
-                    ' Regex.Replace and ends the conversion of all remaining files.
-                    Throw New NotSupportedException()
+                    ' Any other letter stays as it is.
+                    result = value
             End Select
             Return result
         End Function

@@ -127,10 +127,10 @@ vaildConfig:
         File.Copy(xmlPath, Path.Combine(tempDirectory, "mc51.xml"))
         File.Copy(asmPath, Path.Combine(tempDirectory, "mc51.asm"))
 
-        Dim oldDirectory As String = Environment.CurrentDirectory
+        Dim oldDirectory As String = System.Environment.CurrentDirectory
         ' dis8051 is started by bare name with relative arguments, so the current directory must
         ' be the temp folder at start; it is restored right after.
-        Environment.CurrentDirectory = tempDirectory
+        System.Environment.CurrentDirectory = tempDirectory
 
         Dim st As New ProcessStartInfo("dis8051.exe", "-c mc51.xml")
         st.UseShellExecute = False
@@ -139,7 +139,7 @@ vaildConfig:
         ' Waits at most 10 seconds; the output file is checked either way.
         p.WaitForExit(10000)
 
-        Environment.CurrentDirectory = oldDirectory
+        System.Environment.CurrentDirectory = oldDirectory
 
         Dim disFile As String = IO.Path.ChangeExtension(tempFilePath, ".asm")
         Dim src As String = Nothing

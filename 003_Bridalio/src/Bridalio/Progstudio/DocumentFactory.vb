@@ -37,7 +37,7 @@ Partial Public Class DocumentFactory
     Function CreateDocument(aFilePath As String, Optional aFileTyp As ProgstudioEditor = ProgstudioEditor.Auto) As TD.SandDock.TabbedDocument
         BxPsLog.TryWriteLine("File {0} is loaded", aFilePath)
 
-        Dim timer As New Stopwatch
+        Dim timer As New System.Diagnostics.Stopwatch
 
         timer.Start()
 

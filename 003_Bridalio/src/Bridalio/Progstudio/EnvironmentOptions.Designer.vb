@@ -139,7 +139,7 @@ Partial Class EnvironmentOptions
         Me.LogFolderPath.Name = "LogFolderPath"
         Me.LogFolderPath.SelectedPath = ""
         Me.LogFolderPath.Size = New System.Drawing.Size(424, 21)
-        Me.LogFolderPath.Style = Bridalio.Windows.Forms.BxFileChooserStyle.Directory
+        Me.LogFolderPath.Style = Bridalio.Windows.Forms.BxFileChooserStyle.ChooseFolder
         Me.LogFolderPath.TabIndex = 21
         '
         'LogPathLabel

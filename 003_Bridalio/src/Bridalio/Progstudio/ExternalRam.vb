@@ -80,7 +80,7 @@ Public Class ExternalRam
             ' The Tag holds the absolute memory address that an edit is written back to. It must
             ' agree with the index order used in ForceMemoryUpdate.
             cell.Tag = col + i
-            cell.Base = BxNumberBase.Hex
+            cell.Base = BxNumberBase.Hexadecimal
             AddHandler cell.ValueChanged, AddressOf valuechanged
             row.Cells.Add(cell)
         Next
@@ -101,27 +101,27 @@ Public Class ExternalRam
     Public Property NumberBase As BxNumberBase
         Get
             ' Dec is the fallback when neither Bin nor Hex is checked.
-            Dim num As BxNumberBase = BxNumberBase.Dec
+            Dim num As BxNumberBase = BxNumberBase.Decimal
 
             If BtnBin.Checked Then
-                num = BxNumberBase.Bin
+                num = BxNumberBase.Binary
             ElseIf BtnHex.Checked Then
-                num = BxNumberBase.Hex
+                num = BxNumberBase.Hexadecimal
             End If
             Return num
         End Get
         Set(ByVal base As BxNumberBase)
 
             Select Case base
-                Case BxNumberBase.Bin
+                Case BxNumberBase.Binary
                     BtnBin_Activate(BtnBin, EventArgs.Empty)
 
-                Case BxNumberBase.Dec
+                Case BxNumberBase.Decimal
                     ' The setter goes through the shared click handler, which picks the base from
                     ' the button passed as sender.
                     BtnBin_Activate(BtnDec, EventArgs.Empty)
 
-                Case BxNumberBase.Hex
+                Case BxNumberBase.Hexadecimal
                     BtnBin_Activate(BtnHex, EventArgs.Empty)
             End Select
         End Set
@@ -135,13 +135,13 @@ Public Class ExternalRam
         BtnHex.Checked = False
 
         If sender Is BtnBin Then
-            changenumberbases(BxNumberBase.Bin)
+            changenumberbases(BxNumberBase.Binary)
             BtnBin.Checked = True
         ElseIf sender Is BtnDec Then
-            changenumberbases(BxNumberBase.Dec)
+            changenumberbases(BxNumberBase.Decimal)
             BtnDec.Checked = True
         ElseIf sender Is BtnHex Then
-            changenumberbases(BxNumberBase.Hex)
+            changenumberbases(BxNumberBase.Hexadecimal)
             BtnHex.Checked = True
         End If
 
@@ -213,7 +213,7 @@ Public Class ExternalRam
                 ' 8 * 8192 = 65536 bytes, the whole external segment.
                 Dim buf = New Byte(8 * 8192 - 1) {}
                 ProgStudio.Debugger.Simulator.Memory.ExternalSegment.CopyTo(0, buf, 0, buf.Length)
-                BxFileIO.SaveFile(d.FileName, HexFileFormat.Hex, buf, -1, 32)
+                BxFileIO.SaveFile(d.FileName, HexFileFormat.Intel, buf, -1, 32)
             End If
         End Using
     End Sub
@@ -225,7 +225,7 @@ Public Class ExternalRam
             ' The buffer starts as a copy of the current memory before the file is read into it.
             ProgStudio.Debugger.Simulator.Memory.ExternalSegment.CopyTo(0, buf, 0, buf.Length)
 
-            BxFileIO.LoadFile(filePath, HexFileFormat.Hex, buf, 0, True, -1, 65535, 0)
+            BxFileIO.LoadFile(filePath, HexFileFormat.Intel, buf, 0, True, -1, 65535, 0)
 
             ' Das Array wird auf eine größe von 8 * 8192 = 65536 Bytes erweitert
             ReDim Preserve buf(64 * 1024 - 1)

@@ -30,6 +30,8 @@ Public Class ExternalToolsCommand : Inherits BxAbstractProgStudioCommand
         If m_pExternalToolsDlg Is Nothing OrElse m_pExternalToolsDlg.IsDisposed Then
             m_pExternalToolsDlg = New BxExternalToolsDialog(ProgStudio)
             m_pExternalToolsDlg.Owner = ProgStudio
+            ' The list the dialog stored (OK or Apply) becomes the menu's tool entries.
+            AddHandler m_pExternalToolsDlg.FormClosed, AddressOf OnDialogClosed
         End If
 
 
@@ -54,7 +56,40 @@ Public Class ExternalToolsCommand : Inherits BxAbstractProgStudioCommand
         MyBase.New(owner)
 
         AddHandler ProgStudio.ExternalToolsButton1.Activate, AddressOf OnExecute
+        UpdateToolMenuItems()
     End Sub
+#End Region
+
+#Region "Tool entries"
+
+    ''' <summary>The configured tools' entries in the Extras menu.</summary>
+    Private ReadOnly m_toolItems As New List(Of ToolLauncher.ExternalToolMenuItem)
+
+    Private Sub OnDialogClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        UpdateToolMenuItems()
+    End Sub
+
+    ''' <summary>
+    ''' Puts one entry per configured tool into the Extras menu, after the external tools entry,
+    ''' in the order of the settings; the entries made before are replaced.
+    ''' </summary>
+    Friend Sub UpdateToolMenuItems()
+        Dim menu As TD.SandBar.ToolbarItemCollection = ProgStudio.ExtraMenu.Items
+        For Each item As ToolLauncher.ExternalToolMenuItem In m_toolItems
+            menu.Remove(item)
+        Next
+        m_toolItems.Clear()
+        Dim index As Integer = menu.IndexOf(ProgStudio.ExternalToolsButton1) + 1
+        For Each entry As String In Bridalio.Software.Settings.ProgStudio.ExternalTools
+            ' A stored list of one empty string means no tools, as in the dialog.
+            If entry.Length = 0 Then Continue For
+            Dim item As New ToolLauncher.ExternalToolMenuItem(ProgStudio, entry)
+            menu.Insert(index, item)
+            index += 1
+            m_toolItems.Add(item)
+        Next
+    End Sub
+
 #End Region
 
 End Class

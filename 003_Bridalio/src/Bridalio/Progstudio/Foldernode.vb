@@ -10,13 +10,13 @@ Namespace Bridalio.Progstudio
     Public Class Foldernode
         Inherits BaseFileSystemNode
         ''' <summary>
-        ''' Visits only project files whose Extention equals "pssub", ignoring case. With
+        ''' Visits every project file; the action picks the ones it handles. With
         ''' IncludeSubDirs it descends into every child folder, non-project folders included.
         ''' </summary>
         Public Shared Sub ForEachSubFile(ByVal folder As Foldernode, ByVal IncludeSubDirs As Boolean, ByVal fileAction As Action(Of FileNode))
             For Each child As TreeNode In folder.Nodes
                 Dim chilsubd As FileNode = TryCast(child, FileNode)
-                If chilsubd IsNot Nothing AndAlso Not chilsubd.IsNonProjectFile AndAlso String.Equals(chilsubd.Extention, "pssub", StringComparison.InvariantCultureIgnoreCase) Then
+                If chilsubd IsNot Nothing AndAlso Not chilsubd.IsNonProjectFile Then
                     fileAction(chilsubd)
                 ElseIf IncludeSubDirs Then
                     Dim chFolder As Foldernode = TryCast(child, Foldernode)

@@ -85,26 +85,26 @@ Namespace Bridalio.Progstudio
 					' The extended handling applies only in timer mode with the mode 1 radio
 					' selected and at least one extra byte nonzero. With both extra bytes zero,
 					' the timer falls back to the plain reload path.
-					mytimer0_16Bit = UpdateTimer.RadioTimer.Checked AndAlso UpdateTimer.TimerMode1_32BitRadioButton.Checked AndAlso (UpdateTimer.AVHUhxKDAP <> 0 OrElse UpdateTimer.OJNU8opoV8 <> 0)
+					mytimer0_16Bit = UpdateTimer.RadioTimer.Checked AndAlso UpdateTimer.TimerMode1_32BitRadioButton.Checked AndAlso (UpdateTimer._mediumByte <> 0 OrElse UpdateTimer._highestByte <> 0)
 					myTimer0IsTimer = UpdateTimer.RadioTimer.Checked
 
 					oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67274), StringTable.StringTable.TwDuQa6R2s(67294), StringTable.StringTable.TwDuQa6R2s(67304) & FormatDataValue(UpdateTimer.LoByte)))
 					oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67310), StringTable.StringTable.TwDuQa6R2s(67330), StringTable.StringTable.TwDuQa6R2s(67340) & FormatDataValue(UpdateTimer.HighByte)))
 					If mytimer0_16Bit Then
-						' When OJNU8opoV8 is nonzero, both extra bytes get rows. When only
-						' AVHUhxKDAP is nonzero, just one row is written.
-						If UpdateTimer.OJNU8opoV8 <> 0 Then
-							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67346), StringTable.StringTable.TwDuQa6R2s(67376), StringTable.StringTable.TwDuQa6R2s(67386) & FormatDataValue(UpdateTimer.OJNU8opoV8)))
-							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67392), StringTable.StringTable.TwDuQa6R2s(67422), StringTable.StringTable.TwDuQa6R2s(67432) & FormatDataValue(UpdateTimer.AVHUhxKDAP)))
-						ElseIf UpdateTimer.AVHUhxKDAP <> 0 Then
-							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67438), StringTable.StringTable.TwDuQa6R2s(67468), StringTable.StringTable.TwDuQa6R2s(67478) & FormatDataValue(UpdateTimer.AVHUhxKDAP)))
+						' When _highestByte is nonzero, both extra bytes get rows. When only
+						' _mediumByte is nonzero, just one row is written.
+						If UpdateTimer._highestByte <> 0 Then
+							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67346), StringTable.StringTable.TwDuQa6R2s(67376), StringTable.StringTable.TwDuQa6R2s(67386) & FormatDataValue(UpdateTimer._highestByte)))
+							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67392), StringTable.StringTable.TwDuQa6R2s(67422), StringTable.StringTable.TwDuQa6R2s(67432) & FormatDataValue(UpdateTimer._mediumByte)))
+						ElseIf UpdateTimer._mediumByte <> 0 Then
+							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67438), StringTable.StringTable.TwDuQa6R2s(67468), StringTable.StringTable.TwDuQa6R2s(67478) & FormatDataValue(UpdateTimer._mediumByte)))
 						End If
 					End If
 
 					' The vIntClear rows follow the same split: one row always, plus another only
-					' when OJNU8opoV8 is nonzero.
+					' when _highestByte is nonzero.
 					If mytimer0_16Bit Then
-						If UpdateTimer.OJNU8opoV8 <> 0 Then
+						If UpdateTimer._highestByte <> 0 Then
 							vIntClear.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67484), StringTable.StringTable.TwDuQa6R2s(67504), StringTable.StringTable.TwDuQa6R2s(67516)))
 						End If
 						vIntClear.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(67526), StringTable.StringTable.TwDuQa6R2s(67546), StringTable.StringTable.TwDuQa6R2s(67558)))
@@ -143,7 +143,7 @@ Namespace Bridalio.Progstudio
 							gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(67938), StringTable.StringTable.TwDuQa6R2s(67948)))
 							gInitCheck.AppendLine(IndentFourSpaces(StringTable.StringTable.TwDuQa6R2s(67958)))
 							gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(67986), StringTable.StringTable.TwDuQa6R2s(67998), StringTable.StringTable.TwDuQa6R2s(68018)))
-							If UpdateTimer.OJNU8opoV8 <> 0 Then
+							If UpdateTimer._highestByte <> 0 Then
 								gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(68058), StringTable.StringTable.TwDuQa6R2s(68070), StringTable.StringTable.TwDuQa6R2s(68090)))
 								gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(68130), StringTable.StringTable.TwDuQa6R2s(68140), StringTable.StringTable.TwDuQa6R2s(68160)))
 							End If
@@ -172,7 +172,7 @@ Namespace Bridalio.Progstudio
 					' parts above.
 					gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(68374)))
 					If mytimer0_16Bit Then
-						If UpdateTimer.OJNU8opoV8 <> 0 Then
+						If UpdateTimer._highestByte <> 0 Then
 							mInit.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(68386), StringTable.StringTable.TwDuQa6R2s(68396), StringTable.StringTable.TwDuQa6R2s(68416)))
 						End If
 						mInit.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(68448), StringTable.StringTable.TwDuQa6R2s(68458), StringTable.StringTable.TwDuQa6R2s(68478)))
@@ -207,7 +207,7 @@ Namespace Bridalio.Progstudio
 					myInitTCon = myInitTCon Or &H40
 					' This uses the same rule as timer 0: timer mode, the mode 1 radio selected,
 					' and at least one extra byte nonzero.
-					mytimer1_16Bit = PollTimer.RadioTimer.Checked AndAlso PollTimer.TimerMode1_32BitRadioButton.Checked AndAlso (PollTimer.AVHUhxKDAP <> 0 OrElse PollTimer.OJNU8opoV8 <> 0)
+					mytimer1_16Bit = PollTimer.RadioTimer.Checked AndAlso PollTimer.TimerMode1_32BitRadioButton.Checked AndAlso (PollTimer._mediumByte <> 0 OrElse PollTimer._highestByte <> 0)
 					myTimer1IsTimer = PollTimer.RadioTimer.Checked
 
 					oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68724), StringTable.StringTable.TwDuQa6R2s(68744), StringTable.StringTable.TwDuQa6R2s(68754) & FormatDataValue(PollTimer.LoByte)))
@@ -215,12 +215,12 @@ Namespace Bridalio.Progstudio
 					If mytimer1_16Bit Then
 						' Unlike timer 0, the extra vIntClear row is written here together with
 						' the two oTimer rows.
-						If PollTimer.OJNU8opoV8 <> 0 Then
-							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68796), StringTable.StringTable.TwDuQa6R2s(68826), StringTable.StringTable.TwDuQa6R2s(68836) & FormatDataValue(PollTimer.OJNU8opoV8)))
-							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68842), StringTable.StringTable.TwDuQa6R2s(68872), StringTable.StringTable.TwDuQa6R2s(68882) & FormatDataValue(PollTimer.AVHUhxKDAP)))
+						If PollTimer._highestByte <> 0 Then
+							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68796), StringTable.StringTable.TwDuQa6R2s(68826), StringTable.StringTable.TwDuQa6R2s(68836) & FormatDataValue(PollTimer._highestByte)))
+							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68842), StringTable.StringTable.TwDuQa6R2s(68872), StringTable.StringTable.TwDuQa6R2s(68882) & FormatDataValue(PollTimer._mediumByte)))
 							vIntClear.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68888), StringTable.StringTable.TwDuQa6R2s(68908), StringTable.StringTable.TwDuQa6R2s(68920)))
-						ElseIf PollTimer.AVHUhxKDAP <> 0 Then
-							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68930), StringTable.StringTable.TwDuQa6R2s(68960), StringTable.StringTable.TwDuQa6R2s(68970) & FormatDataValue(PollTimer.AVHUhxKDAP)))
+						ElseIf PollTimer._mediumByte <> 0 Then
+							oTimer.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68930), StringTable.StringTable.TwDuQa6R2s(68960), StringTable.StringTable.TwDuQa6R2s(68970) & FormatDataValue(PollTimer._mediumByte)))
 						End If
 						vIntClear.AppendLine(FormatTableRow(StringTable.StringTable.TwDuQa6R2s(68976), StringTable.StringTable.TwDuQa6R2s(68996), StringTable.StringTable.TwDuQa6R2s(69008)))
 					End If
@@ -255,7 +255,7 @@ Namespace Bridalio.Progstudio
 							gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69388), StringTable.StringTable.TwDuQa6R2s(69398)))
 							gInitCheck.AppendLine(IndentFourSpaces(StringTable.StringTable.TwDuQa6R2s(69408)))
 							gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69436), StringTable.StringTable.TwDuQa6R2s(69448), StringTable.StringTable.TwDuQa6R2s(69468)))
-							If PollTimer.OJNU8opoV8 <> 0 Then
+							If PollTimer._highestByte <> 0 Then
 								gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69508), StringTable.StringTable.TwDuQa6R2s(69520), StringTable.StringTable.TwDuQa6R2s(69540)))
 								gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69580), StringTable.StringTable.TwDuQa6R2s(69590), StringTable.StringTable.TwDuQa6R2s(69610)))
 							End If
@@ -282,7 +282,7 @@ Namespace Bridalio.Progstudio
 
 					gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69824)))
 					If mytimer1_16Bit Then
-						If PollTimer.OJNU8opoV8 <> 0 Then
+						If PollTimer._highestByte <> 0 Then
 							mInit.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69836), StringTable.StringTable.TwDuQa6R2s(69846), StringTable.StringTable.TwDuQa6R2s(69866)))
 						End If
 						mInit.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69898), StringTable.StringTable.TwDuQa6R2s(69908), StringTable.StringTable.TwDuQa6R2s(69928)))

@@ -247,10 +247,10 @@ Partial Public Class Generator
     Private Shared Function FormatDataValue(ByVal delay As Integer) As String
         Dim delaystring As String = ""
 
-        ' From 160 (A0 hex) the first digit is a letter and gets an extra leading "H": 200 gives
-        ' "HC8H", 45 gives "2DH".
+        ' From 160 (A0 hex) the first digit is a letter and gets a leading "0", so that the
+        ' assembler reads a number: 200 gives "0C8H", 45 gives "2DH".
         If delay >= 160 Then
-            delaystring = "H"
+            delaystring = "0"
         End If
 
         delaystring += delay.ToString("X2")
@@ -452,7 +452,7 @@ Partial Public Class Generator
     ''' DialogResult is set first so the caller sees OK once the form closes.
     ''' </summary>
     Private Sub OnOkClicked(ByVal sender As Object, ByVal e As EventArgs) Handles BtnFinish.Click
-        DialogResult = Windows.Forms.DialogResult.OK
+        DialogResult = System.Windows.Forms.DialogResult.OK
         GenerateWizardCode()
         Close()
     End Sub
@@ -461,7 +461,7 @@ Partial Public Class Generator
     ''' The cancel button reports Retry and clears GeneratedData so no earlier output is returned.
     ''' </summary>
     Private Sub OnRetryClicked(ByVal sender As Object, ByVal e As EventArgs) Handles BtnCancel.Click
-        DialogResult = Windows.Forms.DialogResult.Retry
+        DialogResult = System.Windows.Forms.DialogResult.Retry
         GeneratedData = Nothing
         Close()
     End Sub

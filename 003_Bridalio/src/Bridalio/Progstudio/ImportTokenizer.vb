@@ -130,12 +130,12 @@ Namespace Bridalio.Progstudio
               If Not _CharValue Then
                 _Builder.FlushOther()
                 ' A comment character at the end of the line adds no Comment token. Otherwise the
-                ' rest of the line follows two spaces: "MOV A ;x" gives "  x" at the column of
-                ' ";".
+                ' rest of the line follows the assembler's comment mark: "MOV A ;x" gives "; x"
+                ' at the column of ";".
                 If line.Length - 1 < _ColNumber + 1 Then
                   Exit For
                 End If
-                _Tokens.Add(New ImportToken(_LineNumber, _ColNumber, TokenType.Comment, "  " + line.Substring(_ColNumber + 1, line.Length - (_ColNumber + 1))))
+                _Tokens.Add(New ImportToken(_LineNumber, _ColNumber, TokenType.Comment, "; " + line.Substring(_ColNumber + 1, line.Length - (_ColNumber + 1))))
                 Exit For
               End If
             End If

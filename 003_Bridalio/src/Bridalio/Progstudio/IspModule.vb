@@ -103,7 +103,7 @@ Namespace Bridalio.Progstudio
             ' RS232 gets no -hardware token. Every other part begins with a space, so the pieces
             ' can be appended without separators.
             If (rInterface <> ISPHardware.RS232) Then
-                rResult = "-hardware=" & System.Enum.GetName(GetType(ISPHardware), rInterface)
+                rResult = " -hardware=" & System.Enum.GetName(GetType(ISPHardware), rInterface)
             End If
 
             If (rInterface = ISPHardware.RS232) Then

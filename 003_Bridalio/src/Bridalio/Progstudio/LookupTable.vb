@@ -121,8 +121,8 @@ Partial Public Class LookupTable
 		' column exactly. Otherwise both stay unchanged.
 		If _code(itm.ProgramOffset) IsNot Nothing Then
 			For i As Integer = 0 To _code(itm.ProgramOffset).Count - 1
-				If _code(itm.ProgramOffset)(i).FilePath.Equals(filepath, StringComparison.InvariantCultureIgnoreCase) _
-				  AndAlso _code(itm.ProgramOffset)(i).LineNumber = line AndAlso _code(itm.ProgramOffset)(i).ColumnNumber = column Then
+				If _code(itm.ProgramOffset).Item(i).FilePath.Equals(filepath, StringComparison.InvariantCultureIgnoreCase) _
+				  AndAlso _code(itm.ProgramOffset).Item(i).LineNumber = line AndAlso _code(itm.ProgramOffset).Item(i).ColumnNumber = column Then
 
 					_position = itm.ProgramOffset
 					_index = i

@@ -49,8 +49,8 @@ Namespace Bridalio.Progstudio
         <System.Diagnostics.DebuggerStepThrough()>
         Private Function GetRegisterBankOffset() As Integer
             Dim RS0, RS1 As Boolean
-            RS0 = BitSegment.Item(211)
-            RS1 = BitSegment.Item(212)
+            RS0 = BitSegment.Bit(211)
+            RS1 = BitSegment.Bit(212)
             Dim result As Integer
             result = 0
             If Not RS0 AndAlso Not RS1 Then
@@ -80,7 +80,7 @@ Namespace Bridalio.Progstudio
 
         Public SFRSegment As SFRSegment
         Public IDATASegment As ByteImage
-        Public BitSegment As BitSegment
+        Public BitSegment As IBitMemory
         Public ProgramSegment As ProgramSegment
         ''' <summary>
         ''' Gets the external memory segment (XDATA). Oftenly the registers of peripheral devices are found in this segment.

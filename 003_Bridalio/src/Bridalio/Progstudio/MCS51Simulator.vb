@@ -9,7 +9,7 @@ Namespace Bridalio.Progstudio
     Public Class MCS51Simulator
 
         Private m_UpdateInterval As System.Int32
-        Private m_Dispatcher As Global.Mcs51Simulator.Dispatch.InstructionDispatcher
+        Private m_Dispatcher As Global.Mcs51Dispatch.InstructionDispatcher
         Private m_Interrupts As Interrupts2.InterruptController
         Private m_Cycles As Integer
         Private m_MeasureStart As DateTime
@@ -119,7 +119,7 @@ Namespace Bridalio.Progstudio
         Public Sub New()
             MyBase.New()
             m_UpdateInterval = 100
-            m_Dispatcher = New Global.Mcs51Simulator.Dispatch.InstructionDispatcher(Me)
+            m_Dispatcher = New Global.Mcs51Dispatch.InstructionDispatcher(Me)
             m_StepsUntilMeasure = 100
             ' 100 slots, used as a ring buffer of timing samples.
             ReDim m_ExecutionTimes(99)

@@ -203,7 +203,7 @@ Namespace Bridalio.Progstudio
         End Sub
         Public Overrides Sub Execute()
             ' Create the root folder.
-            Dim folderLocals As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("Locals", [Shared].BxCreationMode.OnlyMemory)
+            Dim folderLocals As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("Locals", [Shared].BxCreationMode.CreateOrOpen)
             ' These folders sit inside Locals and are looked up by name, so running the action
             ' again reuses them.
             Dim folderR0r1 As Windows.Forms.Rows.FastRow = Me.GetFolderRow(folderLocals.SubRows, "R0-R1")
@@ -213,13 +213,13 @@ Namespace Bridalio.Progstudio
             Dim folderSFR_P1_05 As Windows.Forms.Rows.FastRow = Me.GetFolderRow(folderLocals.SubRows, "SFR_P1_05")
             Dim folderSFR_P2_05 As Windows.Forms.Rows.FastRow = Me.GetFolderRow(folderLocals.SubRows, "SFR_P2_05")
 
-            Dim folderBits2048to2055 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("1 Byte addressable", [Shared].BxCreationMode.OnlyMemory)
+            Dim folderBits2048to2055 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("1 Byte addressable", [Shared].BxCreationMode.CreateOrOpen)
             Dim folderSFR_P3_05 As Windows.Forms.Rows.FastRow = Me.GetFolderRow(folderBits2048to2055.SubRows, "SFR_P3_05")
             Dim folderSFR_P4_05 As Windows.Forms.Rows.FastRow = Me.GetFolderRow(folderBits2048to2055.SubRows, "SFR_P4_05")
 
-            Dim folderBits2064to2096 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("2 Byte addressable", [Shared].BxCreationMode.OnlyMemory)
-            Dim folderBits2128to2160 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("4 Byte addressable", [Shared].BxCreationMode.OnlyMemory)
-            Dim folderBits2048to2056 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("64 byte DATA space", [Shared].BxCreationMode.OnlyMemory)
+            Dim folderBits2064to2096 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("2 Byte addressable", [Shared].BxCreationMode.CreateOrOpen)
+            Dim folderBits2128to2160 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("4 Byte addressable", [Shared].BxCreationMode.CreateOrOpen)
+            Dim folderBits2048to2056 As Windows.Forms.Rows.FastRow = Me.m_watchlist.CreateFolder("64 byte DATA space", [Shared].BxCreationMode.CreateOrOpen)
 
             For Each symbol As DebugSymbol In Me.m_locals.Values
 

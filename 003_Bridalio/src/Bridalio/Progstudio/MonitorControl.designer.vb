@@ -51,7 +51,7 @@ Partial Class MonitorControl
         'FastMonitor1
         '
         Me.FastMonitor1.AllowDrop = True
-        Me.FastMonitor1.ChannelDrawMethod = Bridalio.Monitor.ChannelDrawMethod.Line
+        Me.FastMonitor1.ChannelDrawMethod = Bridalio.Monitor.ChannelDrawMethod.Continuous
         Me.FastMonitor1.Debugging = False
         Me.FastMonitor1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.FastMonitor1.Location = New System.Drawing.Point(0, 24)

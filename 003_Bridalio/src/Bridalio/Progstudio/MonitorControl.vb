@@ -124,18 +124,18 @@ Public Class MonitorControl
 
         If sender Is Nothing Then Exit Sub
         If sender Is BtnDrawPeeks Then
-            setChannelDrawingMethod(ChannelDrawMethod.Peek)
+            setChannelDrawingMethod(ChannelDrawMethod.Peeks)
         ElseIf sender Is BtnDrawLines Then
-            setChannelDrawingMethod(ChannelDrawMethod.Line)
+            setChannelDrawingMethod(ChannelDrawMethod.Continuous)
         ElseIf sender Is BtnDrawBars Then
-            setChannelDrawingMethod(ChannelDrawMethod.Bar)
+            setChannelDrawingMethod(ChannelDrawMethod.Bars)
         End If
     End Sub
     Private Sub setChannelDrawingMethod(ByVal m As ChannelDrawMethod)
         Me.FastMonitor1.ChannelDrawMethod = m
-        BtnDrawPeeks.Checked = (m = ChannelDrawMethod.Peek)
-        BtnDrawLines.Checked = (m = ChannelDrawMethod.Line)
-        BtnDrawBars.Checked = (m = ChannelDrawMethod.Bar)
+        BtnDrawPeeks.Checked = (m = ChannelDrawMethod.Peeks)
+        BtnDrawLines.Checked = (m = ChannelDrawMethod.Continuous)
+        BtnDrawBars.Checked = (m = ChannelDrawMethod.Bars)
     End Sub
 
     Private Sub ZoomIn(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnZoomIn.Activate
@@ -210,7 +210,7 @@ Public Class MonitorControl
                 ' A set bit is plotted as 1 and a clear bit as 0.
                 mc.AddValue(CInt(IIf(sim.Memory.BitSegment(cas.Address), 1, 0)))
             Case MCS51.Assembler.MemorySegment.Data
-                mc.AddValue(CInt(sim.Memory.Data(cas.Address)))
+                mc.AddValue(CInt(sim.Memory(cas.Address)))
             Case MCS51.Assembler.MemorySegment.IDATA
                 mc.AddValue(CInt(sim.Memory.IDATASegment(cas.Address)))
             Case MCS51.Assembler.MemorySegment.External
@@ -237,7 +237,7 @@ Public Class MonitorControl
 
         ' The designer marks Peeks as checked while FastMonitor starts in Line mode. This call
         ' brings the buttons and the monitor into agreement.
-        setChannelDrawingMethod(ChannelDrawMethod.Line) 'default
+        setChannelDrawingMethod(ChannelDrawMethod.Continuous) 'default
         BtnMonitorEnabled.Checked = Software.Settings.ProgStudio.Debugger.UpdateMonitor
     End Sub
 

@@ -1,4 +1,4 @@
-Imports Strings = Bridalio.Localizer.StringProvider.Strings
+Imports Bridalio.Localizer.StringProvider
 
 Namespace Bridalio.Progstudio
 Partial Public Class ProgStudioOptionsDialog

@@ -147,7 +147,7 @@ Namespace Bridalio.Progstudio
             Me.SortButton.ToolTipText = Text
             Me.SortButton.Image = Image
             ' No sorting reuses the descending image, so the checked state is what tells it apart.
-            Me.SortButton.Checked = (_clsOrder <> SortAlgorithm.Nosorting)
+            Me.SortButton.Checked = (_clsOrder <> SortAlgorithm.None)
         End Sub
 
         Private Sub SetFilter(ByVal e As EventArgs)
@@ -189,7 +189,7 @@ Namespace Bridalio.Progstudio
                     ' the whole match.
                     arlInfoList.Add(New BxSourceEditorLabelInfo(objLabelGroup.Value, objLabelGroup.Index, objLabelGroup.Value.Length))
                 Next
-                If _clsOrder <> SortAlgorithm.Nosorting Then
+                If _clsOrder <> SortAlgorithm.None Then
                     ' The comparer reads the shared _clsOrder at sort time. List.Sort is unstable,
                     ' so equal texts may swap places.
                     arlInfoList.Sort(New LabelInfoComparer)
@@ -218,7 +218,7 @@ Namespace Bridalio.Progstudio
             Public Overrides Function Compare(ByVal x As BxSourceEditorLabelInfo, ByVal y As BxSourceEditorLabelInfo) As Integer
                 Dim result As Integer
                 Select Case _clsOrder
-                    Case SortAlgorithm.Nosorting
+                    Case SortAlgorithm.None
                         result = 0
                     Case SortAlgorithm.Ascending
                         result = x.Text.CompareTo(y.Text) * -1

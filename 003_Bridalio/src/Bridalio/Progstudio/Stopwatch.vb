@@ -64,9 +64,9 @@ Public Class Stopwatch
 
           ' Stopping takes the current cycle count as the new start, so the next run counts from
           ' zero.
-          m_owner.Stopwatch._startCycles = m_owner.Debugger.MachineCycles
+          m_owner.StopwatchControl._startCycles = m_owner.Debugger.MachineCycles
 
-          m_owner.Stopwatch._accumulatedCycles = 0
+          m_owner.StopwatchControl._accumulatedCycles = 0
 
           m_owner.SpeedLabelStopwatch.Text = GetDeltaTimeString(0)
 

@@ -140,7 +140,7 @@ Public Partial Class Watchlist
             Exit Sub
         End If
         If senderbutton Is BtnDisplayHex Then
-            WatchGridControl.NumberBase = BxTypes.BxNumberBase.Hex
+            WatchGridControl.NumberBase = BxTypes.BxNumberBase.Hexadecimal
             Exit Sub
         End If
         If senderbutton Is BtnDelete Then
@@ -236,8 +236,8 @@ Public Partial Class Watchlist
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function CreateFolder(ByVal name As String, ByVal mode As BxCreationMode) As FolderRow
-        ' The first folder whose text matches is used. ReturnExisting hands it back.
-        ' RecreateAlways removes it and appends a new one at the top level, even if the old one
+        ' The first folder whose text matches is used. CreateOrOpen hands it back.
+        ' CreateNew removes it and appends a new one at the top level, even if the old one
         ' was nested. Any other mode keeps it and adds a second folder with the same name.
         Dim folders As FolderRow() = WatchGridControl.Rows.GetAllRows(Of FolderRow)(False)
         Dim tmp As FolderRow = Nothing
@@ -248,10 +248,10 @@ Public Partial Class Watchlist
             End If
         Next
         If tmp IsNot Nothing Then
-            If mode = BxCreationMode.ReturnExisting Then
+            If mode = BxCreationMode.CreateOrOpen Then
                 Return tmp
             End If
-            If mode = BxCreationMode.RecreateAlways Then
+            If mode = BxCreationMode.CreateNew Then
                 If tmp.ParentRow IsNot Nothing Then
                     tmp.ParentRow.SubRows.Remove(tmp)
                 Else
@@ -308,7 +308,7 @@ Public Partial Class Watchlist
 
         BtnDisplayBin.Checked = (WatchGridControl.NumberBase = BxTypes.BxNumberBase.Binary)
         BtnDisplayDec.Checked = (WatchGridControl.NumberBase = BxTypes.BxNumberBase.Decimal)
-        BtnDisplayHex.Checked = (WatchGridControl.NumberBase = BxTypes.BxNumberBase.Hex)
+        BtnDisplayHex.Checked = (WatchGridControl.NumberBase = BxTypes.BxNumberBase.Hexadecimal)
     End Sub
 
     Dim Ctlr As Bridalio.Progstudio.BxProgStudio

@@ -10,7 +10,7 @@ Namespace Progstudio.Debugging
 		''' </summary>
 		Public _simulator As MCS51ExtendedSimulator
 
-		Public _emulatorState As ProgressKind.EmulatorState
+		Public _emulatorState As ProgressKind.DebuggerAction
 
 		Public _debuggerMode As BxDebuggerMode
 		Public _isEnabled As Boolean

@@ -20,7 +20,7 @@ Inherits ArithmeticInstruction
         carry = CType(IIf(_simulator.Memory.BitSegment(&HD7S), 1, 0), Integer)
         accumulator = _simulator.Memory(&HE0S)
         operand = _simulator.Memory(_simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1))
-        _simulator.Memory.SFRSegment(&HE0S) = CByte(AddWithFlags(accumulator, operand + carry))
+        _simulator.Memory.SFRSegment(&HE0S) = CByte(AddWithFlags(accumulator, operand, carry))
         _simulator.Memory.ProgramSegment.Programcounter += 2
     End Sub
 End Class

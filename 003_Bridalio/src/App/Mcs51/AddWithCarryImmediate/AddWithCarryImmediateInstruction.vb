@@ -15,12 +15,11 @@ Inherits ArithmeticInstruction
         Dim carry As Integer
         Dim accumulator As Integer
         Dim operand As Integer
-        ' CY is read before AddWithFlags overwrites it. The carry-in is added to the operand, so
-        ' the flags come from operand plus carry.
+        ' CY is read before AddWithFlags overwrites it, and is passed as the carry-in.
         carry = CType(IIf(_simulator.Memory.BitSegment(&HD7S), 1, 0), Integer)
         accumulator = _simulator.Memory.SFRSegment(&HE0S)
         operand = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
-        _simulator.Memory.SFRSegment(&HE0S) = CByte(AddWithFlags(accumulator, operand + carry))
+        _simulator.Memory.SFRSegment(&HE0S) = CByte(AddWithFlags(accumulator, operand, carry))
         _simulator.Memory.ProgramSegment.Programcounter += 2
     End Sub
 End Class

@@ -22,7 +22,7 @@ Inherits ArithmeticInstruction
         bsaddr = _simulator.Memory.Rn(_simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - &H36S)
         accumulator = _simulator.Memory.SFRSegment(&HE0S)
         operand = _simulator.Memory.IDATASegment(bsaddr)
-        _simulator.Memory.SFRSegment(&HE0S) = CByte(AddWithFlags(accumulator, operand + carry))
+        _simulator.Memory.SFRSegment(&HE0S) = CByte(AddWithFlags(accumulator, operand, carry))
         _simulator.Memory.ProgramSegment.Programcounter += 1
     End Sub
 End Class

@@ -12,25 +12,25 @@ Inherits Mcs51Instruction
     End Sub
 
 ''' <summary>
-''' Adds the operand to the accumulator value and returns the sum cut to 8 bits. It also writes OV,
-''' AC and CY to PSW bits &amp;HD2, &amp;HD6 and &amp;HD7.
+''' Adds the operand and the carry-in (0 or 1, for ADDC) to the accumulator value and returns the
+''' sum cut to 8 bits. It also writes OV, AC and CY to PSW bits &amp;HD2, &amp;HD6 and &amp;HD7.
 ''' </summary>
-Protected Function AddWithFlags(ByRef accumulator As Integer, ByVal operand As Integer) As Integer
+Protected Function AddWithFlags(ByRef accumulator As Integer, ByVal operand As Integer, Optional ByVal carryIn As Integer = 0) As Integer
 
     Dim overflow As Boolean
     Dim auxCarry As Boolean
     Dim carry As Boolean
 
-    overflow = (operand And &H40S) > 0
+    ' Carry into bit 7; OV is set when it differs from the carry out of bit 7.
+    overflow = ((operand And &H7FS) + (accumulator And &H7FS) + carryIn) > &H7FS
     ' Low Tetrade overflow(3)
-    auxCarry = (((operand And &HFS) + (accumulator And &HFS)) > &HFS)
+    auxCarry = (((operand And &HFS) + (accumulator And &HFS) + carryIn) > &HFS)
     ' The carry test needs the full sum, so the mask to 8 bits only comes afterwards.
-    operand = operand + accumulator
+    operand = operand + accumulator + carryIn
     ' High Tetrade overflow(7)
     carry = (operand > 255)
     operand = operand And &HFFS
-    If ((operand And &H4S) > 0) Then auxCarry = False
-    overflow = (overflow Or carry) And (Not overflow Or Not carry) And ((operand And &H40S) <= 0)
+    overflow = (overflow Or carry) And (Not overflow Or Not carry)
     With _simulator.Memory
         .BitSegment(210) = overflow
         ' Low Tetrade overflow (3)

@@ -13,7 +13,7 @@ Friend Class ReturnFromInterrupt2
     ''' </summary>
     Public Overrides Sub Perform()
         PopReturnAddress()
-        Me._simulator.Interrupts.BeendeUpdate()
+        Me._simulator.Interrupts.PopPriority()
     End Sub
 
 End Class
