@@ -48,6 +48,8 @@ Public Class BxCompileSystemOptions
         ElseIf Me.BxComboBox1.SelectedIndex = 1 Then
             ' SDCC
             Dim sdcc As New BxSDCCOptions
+            sdcc.Dock = System.Windows.Forms.DockStyle.Fill
+            Me.Panel2.Controls.Add(sdcc)
         End If
 
     End Sub

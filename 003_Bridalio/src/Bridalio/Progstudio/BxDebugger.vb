@@ -75,7 +75,27 @@ Public Class BxDebugger
 	WithEvents myDebuggerBackgroundWorker As BackgroundWorker
 #End Region
 #Region "ProgStudio"
+	Private _ProgStudio As BxProgStudio
+
+	''' <summary>
+	''' The IDE the debugger works in. Assigning it joins the memory views to the IDE, which they
+	''' read the simulator through, and brings the debug menu and tool bars into the state of the
+	''' current mode, which the designer leaves disabled.
+	''' </summary>
 	Property ProgStudio As BxProgStudio
+		Get
+			Return _ProgStudio
+		End Get
+		Set
+			_ProgStudio = Value
+			If Value IsNot Nothing Then
+				If Value.RamList IsNot Nothing Then Value.RamList.ProgStudio = Value
+				If Value.ExternalRAMWindow IsNot Nothing Then Value.ExternalRAMWindow.ProgStudio = Value
+				If Value.RegisterWindow IsNot Nothing Then Value.RegisterWindow.ProgStudio = Value
+				ApplyUIMode()
+			End If
+		End Set
+	End Property
 #End Region
 #Region "Debugger Definitions"
 	Private _LookupTable As LookupTable

@@ -121,6 +121,23 @@ Partial Public Class ProgStudioOptionsDialog
         If Me.InitializeWorker.CancellationPending Then Exit Sub
         treeview.Invoke(New AddNodeCallback(AddressOf AddOptionNode), editTreenode)
 
+        ' The C compiler's page (include folders, compiling in the background, profiling) and
+        ' the linker's.
+        Dim ccTreenode As New TreeNode("C-Compiler")
+        Dim gccTreenode As New TreeNode(Strings.Common.General)
+        Dim clTreenode As New TreeNode("Linker")
+
+        ccTreenode.Nodes.Add(gccTreenode)
+        ccTreenode.Nodes.Add(clTreenode)
+
+        ccTreenode.Tag = New CCompilerOptions
+
+        gccTreenode.Tag = ccTreenode.Tag
+        clTreenode.Tag = New CLinkerOptions
+
+        If Me.InitializeWorker.CancellationPending Then Exit Sub
+        treeview.Invoke(New AddNodeCallback(AddressOf AddOptionNode), ccTreenode)
+
 
         Dim afTreeNode As New TreeNode(Strings.ISP.AtmelFlip)
         Dim gafTreeNode As New TreeNode(Strings.Common.General)

@@ -379,8 +379,9 @@ Public Class SandDockManager
     Public Property ActiveTabbedDocument As TabbedDocument
         Get
             ' When a DockPanel exists it decides alone; active content that is not a
-            ' TabbedDocument yields Nothing.
-            If _dockPanel IsNot Nothing Then Return TryCast(_dockPanel.ActiveContent, TabbedDocument)
+            ' TabbedDocument yields Nothing. Without focused content (Mono does not track it) the
+            ' active document pane's content counts.
+            If _dockPanel IsNot Nothing Then Return TryCast(If(_dockPanel.ActiveContent, If(_dockPanel.ActiveDocumentPane Is Nothing, Nothing, _dockPanel.ActiveDocumentPane.ActiveContent)), TabbedDocument)
             If _tabControl IsNot Nothing AndAlso _tabControl.SelectedTab IsNot Nothing Then
                 Return TryCast(_tabControl.SelectedTab.Tag, TabbedDocument)
             End If
