@@ -138,6 +138,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Private myModified As Boolean
         Private myLanguage As SyntaxLanguage
         Private myTokens As New TokenCollection(New List(Of Token)())
+        Private myTokenList As New List(Of Token)
         Private ReadOnly myLines As DocumentLineCollection
         Private ReadOnly myIndicators As IndicatorCollection
         Private ReadOnly myOutlining As DocumentOutlining
@@ -156,7 +157,8 @@ Namespace ActiproSoftware.SyntaxEditor
         Public Event ModifiedChanged As EventHandler
         ''' <summary>Raised for each single text operation: offset, removed length, inserted length.</summary>
         Friend Event TextOperationApplied(ByVal offset As Integer, ByVal removedLength As Integer, ByVal insertedLength As Integer)
-        Friend Event Changed(ByVal flags As DocumentModificationFlags)
+        ''' <summary>textChanged: False when only indicators or outlining changed.</summary>
+        Friend Event Changed(ByVal flags As DocumentModificationFlags, ByVal textChanged As Boolean)
 
         Public Sub New()
             myLines = New DocumentLineCollection(Me)
@@ -213,6 +215,7 @@ Namespace ActiproSoftware.SyntaxEditor
             End Get
             Set(ByVal value As SyntaxLanguage)
                 myLanguage = value
+                myTokenList = If(value Is Nothing, New List(Of Token)(), value.Tokenize(myText, 0, myText.Length))
                 StartChange()
                 FinishChange()
             End Set
@@ -368,7 +371,9 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Private Function ApplyOperation(ByVal offset As Integer, ByVal length As Integer, ByVal text As String) As TextOperation
             Dim op As New TextOperation() With {.Offset = offset, .Removed = myText.Substring(offset, length), .Inserted = text}
+            Dim oldText As String = myText
             myText = myText.Remove(offset, length).Insert(offset, text)
+            If myLanguage IsNot Nothing Then UpdateTokens(oldText, offset, length, text.Length)
             myLineStarts.Clear()
             myLineStarts.Add(0)
             Dim i As Integer = myText.IndexOf(ControlChars.Lf)
@@ -391,14 +396,43 @@ Namespace ActiproSoftware.SyntaxEditor
             Return op
         End Function
 
+        ''' <summary>
+        ''' Cuts the lines of a change anew into tokens; the tokens behind them move. Tokens end on
+        ''' their own line, so the lines before and behind the change keep theirs.
+        ''' </summary>
+        Private Sub UpdateTokens(ByVal oldText As String, ByVal offset As Integer, ByVal removedLength As Integer, ByVal insertedLength As Integer)
+            Dim lineStart As Integer = If(offset = 0, 0, oldText.LastIndexOf(ControlChars.Lf, offset - 1) + 1)
+            Dim oldEnd As Integer = oldText.IndexOf(ControlChars.Lf, offset + removedLength)
+            If oldEnd < 0 Then oldEnd = oldText.Length
+            Dim newEnd As Integer = myText.IndexOf(ControlChars.Lf, offset + insertedLength)
+            If newEnd < 0 Then newEnd = myText.Length
+            Dim delta As Integer = insertedLength - removedLength
+            Dim tokens As New List(Of Token)(myTokenList.Count + 8)
+            Dim index As Integer = 0
+            While index < myTokenList.Count AndAlso myTokenList(index).StartOffset < lineStart
+                tokens.Add(myTokenList(index))
+                index += 1
+            End While
+            tokens.AddRange(myLanguage.Tokenize(myText, lineStart, newEnd))
+            While index < myTokenList.Count AndAlso myTokenList(index).StartOffset < oldEnd
+                index += 1
+            End While
+            While index < myTokenList.Count
+                Dim t As Token = myTokenList(index)
+                tokens.Add(If(delta = 0, t, New Token(t.Key, t.StartOffset + delta, t.EndOffset - t.StartOffset)))
+                index += 1
+            End While
+            myTokenList = tokens
+        End Sub
+
         Private Sub FinishChange()
             If Not myPendingChange Then Return
             myPendingChange = False
             myGroup = Nothing
             Dim modification As New DocumentModification(myPendingFlags)
-            myTokens = New TokenCollection(If(myLanguage Is Nothing, New List(Of Token)(), myLanguage.Tokenize(myText)))
+            myTokens = New TokenCollection(myTokenList)
             myOutlining.Rebuild(If(myLanguage Is Nothing, Nothing, myLanguage.SemanticParser), myKeptCollapsed, modification)
-            RaiseEvent Changed(myPendingFlags)
+            RaiseEvent Changed(myPendingFlags, True)
             RaiseEvent TextChanged(Me, EventArgs.Empty)
         End Sub
 
@@ -409,11 +443,11 @@ Namespace ActiproSoftware.SyntaxEditor
 
         ''' <summary>Tells the editors showing the document to draw its indicators again.</summary>
         Friend Sub OnIndicatorsChanged()
-            RaiseEvent Changed(DocumentModificationFlags.None)
+            RaiseEvent Changed(DocumentModificationFlags.None, False)
         End Sub
 
         Friend Sub OnOutliningChanged()
-            RaiseEvent Changed(DocumentModificationFlags.None)
+            RaiseEvent Changed(DocumentModificationFlags.None, False)
         End Sub
 #End Region
 

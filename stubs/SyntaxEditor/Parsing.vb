@@ -320,13 +320,15 @@ Namespace ActiproSoftware.SyntaxEditor
     ''' <summary>
     ''' A language: lexical patterns, each a regular expression (case-insensitive, ^ and $ at line
     ''' ends) with a token key and the style of its text, and the semantic parser. At each place the
-    ''' first pattern added that matches there wins; text no pattern matches has no token.
+    ''' first pattern added that matches there wins; text no pattern matches has no token. A pattern
+    ''' must not match across a line end: after a change only the changed lines are cut anew.
     ''' </summary>
     Public Class SyntaxLanguage
         Private ReadOnly myKeys As New List(Of String)
         Private ReadOnly myPatterns As New List(Of String)
         Private ReadOnly myStyles As New Dictionary(Of String, HighlightingStyle)
         Private myRegex As Regex
+        Private myGroups() As Integer
 
         Public Property SemanticParser As SemanticDefaultParser
 
@@ -343,25 +345,33 @@ Namespace ActiproSoftware.SyntaxEditor
             Return style
         End Function
 
-        Friend Function Tokenize(ByVal text As String) As List(Of Token)
+        ''' <summary>The tokens that start from start up to end (a token ends on its own line).</summary>
+        Friend Function Tokenize(ByVal text As String, ByVal start As Integer, ByVal [end] As Integer) As List(Of Token)
             Dim tokens As New List(Of Token)
-            If myPatterns.Count = 0 Then Return tokens
+            If myPatterns.Count = 0 OrElse start >= text.Length Then Return tokens
             If myRegex Is Nothing Then
                 Dim parts As New List(Of String)
                 For i As Integer = 0 To myPatterns.Count - 1
                     parts.Add("(?<t" & i & ">" & myPatterns(i) & ")")
                 Next
                 myRegex = New Regex(String.Join("|", parts), RegexOptions.IgnoreCase Or RegexOptions.Multiline)
-            End If
-            For Each m As Match In myRegex.Matches(text)
-                If m.Length = 0 Then Continue For
+                ReDim myGroups(myPatterns.Count - 1)
                 For i As Integer = 0 To myPatterns.Count - 1
-                    If m.Groups("t" & i).Success Then
-                        tokens.Add(New Token(myKeys(i), m.Index, m.Length))
-                        Exit For
-                    End If
+                    myGroups(i) = myRegex.GroupNumberFromName("t" & i)
                 Next
-            Next
+            End If
+            Dim m As Match = myRegex.Match(text, start)
+            While m.Success AndAlso m.Index < [end]
+                If m.Length > 0 Then
+                    For i As Integer = 0 To myGroups.Length - 1
+                        If m.Groups(myGroups(i)).Success Then
+                            tokens.Add(New Token(myKeys(i), m.Index, m.Length))
+                            Exit For
+                        End If
+                    Next
+                End If
+                m = m.NextMatch()
+            End While
             Return tokens
         End Function
     End Class

@@ -557,16 +557,60 @@ Namespace ActiproSoftware.SyntaxEditor
         End Function
 
         ''' <summary>The document changed otherwise than by the box (or its indicators or outlining changed).</summary>
-        Private Sub Document_Changed(ByVal flags As DocumentModificationFlags)
+        Private Sub Document_Changed(ByVal flags As DocumentModificationFlags, ByVal textChanged As Boolean)
             If myApplyingViewEdit Then Return
             If (flags And DocumentModificationFlags.UndoRedo) <> 0 Then
                 mySelStart = myDocument.LastChangeEnd
                 mySelEnd = mySelStart
                 ExpandAround(mySelStart)
             End If
-            Render()
+            If Not textChanged OrElse Not ShowTextChange() Then Render()
             If (flags And DocumentModificationFlags.UndoRedo) <> 0 Then ScrollToCaret()
         End Sub
+
+        ''' <summary>
+        ''' Shows a change of the text (undo, redo, a command's change) by replacing the changed lines
+        ''' in the box and styling them anew. False when the change spans too many lines; then the
+        ''' whole view is drawn anew.
+        ''' </summary>
+        Private Function ShowTextChange() As Boolean
+            Dim segments As List(Of Segment) = Nothing
+            Dim text As String = Project(segments)
+            Dim oldText As String = myViewText
+            If text = oldText OrElse Not myBox.IsHandleCreated Then Return False
+            Dim prefix As Integer = 0
+            Dim most As Integer = Math.Min(oldText.Length, text.Length)
+            While prefix < most AndAlso oldText(prefix) = text(prefix)
+                prefix += 1
+            End While
+            Dim suffix As Integer = 0
+            While suffix < most - prefix AndAlso oldText(oldText.Length - 1 - suffix) = text(text.Length - 1 - suffix)
+                suffix += 1
+            End While
+            Dim middle As String = text.Substring(prefix, text.Length - suffix - prefix)
+            Dim removed As Integer = oldText.Length - suffix - prefix
+            If middle.Count(Function(c) c = ControlChars.Lf) > 20 OrElse oldText.Substring(prefix, removed).Count(Function(c) c = ControlChars.Lf) > 20 Then Return False
+            mySuppress += 1
+            Try
+                Try
+                    myBox.Select(prefix, removed)
+                    myBox.SelectedText = middle
+                Catch ex As IndexOutOfRangeException
+                    ' Mono's box can fail to place its caret after a replacement; it is drawn anew.
+                    Return False
+                End Try
+                If myBox.Text <> text Then Return False
+                myViewText = text
+                mySegments = segments
+                RebuildViewLines()
+                RecolorLines(prefix, prefix + middle.Length)
+                ShowSelection()
+            Finally
+                mySuppress -= 1
+            End Try
+            myMargin.Invalidate()
+            Return True
+        End Function
 
         ''' <summary>The text the box shows: the document with each collapsed node's hidden part replaced.</summary>
         Private Function Project(ByRef segments As List(Of Segment)) As String
@@ -802,6 +846,13 @@ Namespace ActiproSoftware.SyntaxEditor
                         Next
                     Next
                 End If
+                For Each s As Segment In mySegments
+                    Dim a As Integer = Math.Max(s.ViewStart, lineStart)
+                    Dim b As Integer = Math.Min(s.ViewStart + s.Placeholder.Length, lineEnd)
+                    If b <= a Then Continue For
+                    myBox.Select(a, b - a)
+                    myBox.SelectionColor = SystemColors.GrayText
+                Next
                 ApplyIndicatorStyles(lineStart, lineEnd)
                 myBox.Select(selStart, selLength)
             Finally

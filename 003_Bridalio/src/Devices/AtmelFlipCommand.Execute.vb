@@ -12,7 +12,7 @@ Namespace Bridalio.Progstudio
         Public Overrides Sub Execute()
             If Not CreateIntelHexFile() Then
                 MsgBox(StringProvider.Strings.ISP.Messages.UnableToProgramTheFirmwareBecause & ":" & vbCrLf &
-                       StringProvider.Strings.ISP.Messages.TheIntelHexOutputIsntEnabled & ".", MsgBoxStyle.Information, My.Application.Info.ProductName)
+                       If(ProgStudio.Projectmanager1.ActiveSystem Is Nothing, StringProvider.Strings.ISP.Messages.ThereIsNoActiveSystemPresent, StringProvider.Strings.ISP.Messages.TheIntelHexOutputIsntEnabled) & ".", MsgBoxStyle.Information, My.Application.Info.ProductName)
                 Return
             End If
 

@@ -37,6 +37,8 @@ Namespace Bridalio.Progstudio
             CancelButton = CloseButton
             AddHandler BrowseButton.Click, AddressOf OnBrowseClick
             AddHandler FlashButton.Click, AddressOf OnFlashClick
+            AddHandler DeviceList.SelectedDeviceChanged, AddressOf OnSelectedDeviceChanged
+            FlashButton.Enabled = False
             AddHandler Shown, Sub(s, e) DeviceList.RefreshList()
         End Sub
 
@@ -44,6 +46,11 @@ Namespace Bridalio.Progstudio
             Using dialog As New OpenFileDialog()
                 If dialog.ShowDialog(Me) = DialogResult.OK Then FileBox.Text = dialog.FileName
             End Using
+        End Sub
+
+        ''' <summary>The firmware can be written once a programmer is chosen.</summary>
+        Private Sub OnSelectedDeviceChanged(ByVal sender As Object, ByVal e As EventArgs)
+            FlashButton.Enabled = DeviceList.SelectedDevice IsNot Nothing
         End Sub
 
         ''' <summary>
