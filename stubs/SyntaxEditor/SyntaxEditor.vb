@@ -4,8 +4,10 @@
 ' shows it with collapsed outlining nodes replaced by their collapsed text, token styles and
 ' indicator styles. What is typed, pasted or deleted in the box goes to the document as a change;
 ' undo, redo and the clipboard commands work on the document. Caret and selection offsets are
-' document offsets. Printing and print preview draw the document's lines (PrintDocument). Written
-' from what the IDE calls; the real product is not served.
+' document offsets. While the box has the focus, the containers above take the SyntaxEditor as
+' their active control, so menu commands reach the editor (and through it its owner), not the box.
+' Printing and print preview draw the document's lines (PrintDocument). Written from what the IDE
+' calls; the real product is not served.
 Imports System.Drawing
 Imports System.Drawing.Printing
 Imports System.Text

@@ -151,6 +151,13 @@ Public Class MonitorControl
     End Sub
 
     Public Sub ForceUpdate()
+        ' The simulator steps on the debugger's worker thread, while the monitor's controls (its
+        ' scroll bar moves on every tick) belong to the thread that made them, so the update is
+        ' handed to that thread.
+        If InvokeRequired Then
+            Invoke(New MethodInvoker(AddressOf ForceUpdate))
+            Return
+        End If
 
         'Update Monitor
         For i As Int32 = FastMonitor1.Channel.Count - 1 To 0 Step -1
