@@ -153,6 +153,12 @@ Partial Public Class ProgStudioOptionsDialog
         gafTreeNode.Tag = afTreeNode.Tag
         aafTreeNode.Tag = New AtmelFlipActionOptions
         safTreeNode.Tag = New AtmelFlipSecurityOptions
+        ' The general page's "set up the ISP board" link presets the action and security pages.
+        AddHandler DirectCast(afTreeNode.Tag, AtmelFlipGeneralOptions).SetupBridalioISPBoardClicked,
+            Sub(sender2, e2)
+                DirectCast(aafTreeNode.Tag, AtmelFlipActionOptions).SetupBridalioISPBoard()
+                DirectCast(safTreeNode.Tag, AtmelFlipSecurityOptions).SetupBridalioISPBoard()
+            End Sub
 
         ' A cancel from here on adds no programmer node at all, because the parent is attached
         ' only after all three adapters.
