@@ -288,7 +288,8 @@ Public Class BxDebugger
 				End If
 				Dim file As String = tml.Document.Filename
 				Dim column, line As Integer
-				line = tml.Document.OffsetToPosition(tml.Offset).Line
+				' The assembler counts lines from 1, the editor from 0.
+				line = tml.Document.OffsetToPosition(tml.Offset).Line + 1
 				column = tml.Document.OffsetToPosition(tml.Offset).Character
 				Dim symb As DebugInfoEntry = ProgStudio.LastBuildOutput.DebugLineSymbol.DebugInfoOf(file, line, column)
 				If symb Is Nothing Then
@@ -373,7 +374,8 @@ Public Class BxDebugger
 	Sub SetNextStatement()
 		Dim edit As BxSourceEditor = ProgStudio.EditorInfo.ActiveSourceEditor
 		If Not edit Is Nothing Then
-			Dim symb As DebugInfoEntry = _LookupTable.GetSourceLineMarkAt(edit.FileName, edit.Line, edit.Column, True)
+			' The assembler counts lines from 1, the editor from 0.
+			Dim symb As DebugInfoEntry = _LookupTable.GetSourceLineMarkAt(edit.FileName, edit.Line + 1, edit.Column, True)
 			If Not symb Is Nothing Then
 				Simulator.Memory.ProgramSegment.Programcounter = symb.ProgramOffset
 				_ProgramCounter = symb.ProgramOffset
@@ -579,7 +581,8 @@ Public Class BxDebugger
 			With ProgStudio.EditorInfo
 				Dim source As BxSourceEditor = .ActiveSourceEditor
 				If source Is Nothing Then Return
-				Dim pos As New ActiproSoftware.SyntaxEditor.Position(symbol.LineNumber, symbol.ColumnNumber)
+				' The assembler counts lines from 1, the editor from 0.
+				Dim pos As New ActiproSoftware.SyntaxEditor.Position(symbol.LineNumber - 1, symbol.ColumnNumber)
 				Dim tmp As Integer = source.PositionToOffset(pos)
 				source.SetDebugMarking(tmp, symbol.SpanLength)
 			End With

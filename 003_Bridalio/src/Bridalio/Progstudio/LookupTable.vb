@@ -192,7 +192,8 @@ Partial Public Class LookupTable
 
 						' Both ends are inclusive here: column 4 with span 3 matches characters 4
 						' to 7.
-						If di.LineNumber = pos.Line AndAlso di.ColumnNumber <= pos.Character AndAlso pos.Character <= di.ColumnNumber + di.SpanLength Then
+						' The assembler counts lines from 1, the editor from 0.
+						If di.LineNumber = pos.Line + 1 AndAlso di.ColumnNumber <= pos.Character AndAlso pos.Character <= di.ColumnNumber + di.SpanLength Then
 
 							bpi.Tag = di
 							If bpi.Enabled Then

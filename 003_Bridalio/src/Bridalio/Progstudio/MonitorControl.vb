@@ -153,9 +153,10 @@ Public Class MonitorControl
     Public Sub ForceUpdate()
         ' The simulator steps on the debugger's worker thread, while the monitor's controls (its
         ' scroll bar moves on every tick) belong to the thread that made them, so the update is
-        ' handed to that thread.
+        ' handed to that thread; without channels there is nothing to record, and the worker is not
+        ' held up.
         If InvokeRequired Then
-            Invoke(New MethodInvoker(AddressOf ForceUpdate))
+            If FastMonitor1.Channel.Count > 0 Then Invoke(New MethodInvoker(AddressOf ForceUpdate))
             Return
         End If
 
