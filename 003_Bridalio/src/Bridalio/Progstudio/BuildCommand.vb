@@ -347,7 +347,8 @@ Public Class BuildCommand
                     Continue For
                 End If
             End If
-            ProgStudio.WindowErrors.List.AddItem(ErrorTyp, ae.Description, ae.FilePath, CStr(ae.LineNumber), CStr(ae.ColumnNumber), System)
+            ' The assembler counts lines from 1, the error list (like the editor) from 0.
+            ProgStudio.WindowErrors.List.AddItem(ErrorTyp, ae.Description, ae.FilePath, CStr(ae.LineNumber - 1), CStr(ae.ColumnNumber), System)
         Next
         ProgStudio.WindowErrors.List.EndUpdate()
         Return HasCommunityWarning

@@ -298,6 +298,8 @@ Namespace Bridalio.Progstudio
         ''' <summary>
         ''' Compiles one file with sdcc in compile-only mode and returns its exit code. The working
         ''' directory is the source's folder because BuildFile looks for the .rel beside the source.
+        ''' --vc makes sdcc write its messages as "file(line) : error n: text", the form
+        ''' ParseCompilerLine reads.
         ''' </summary>
         Private Function CompileFile(ByVal sourcePath As String, ByVal output As OutputList) As Int32
 
@@ -316,7 +318,7 @@ Namespace Bridalio.Progstudio
             compilationRan = True
 
 
-            Dim startInfo As New System.Diagnostics.ProcessStartInfo(compilerPath & SdccProgram, "-mmcs51 --out-fmt-ihx --compile-only " & ControlChars.Quote & sourcePath & ControlChars.Quote)
+            Dim startInfo As New System.Diagnostics.ProcessStartInfo(compilerPath & SdccProgram, "-mmcs51 --vc --out-fmt-ihx --compile-only " & ControlChars.Quote & sourcePath & ControlChars.Quote)
             startInfo.WorkingDirectory = Path.GetDirectoryName(sourcePath)
 
 
@@ -452,9 +454,9 @@ Namespace Bridalio.Progstudio
                     End If
 
                     'Typ
-                    If parts(1).StartsWith(" error") Then
+                    If parts(1).StartsWith("error") Then
                         errorType = Compiler.BxErrorType.Error
-                    ElseIf parts(1).StartsWith(" warning") OrElse parts(1).StartsWith(" remark") Then
+                    ElseIf parts(1).StartsWith("warning") OrElse parts(1).StartsWith("remark") Then
                         errorType = Compiler.BxErrorType.Warning
                     Else
                         errorType = Compiler.BxErrorType.None
@@ -469,7 +471,8 @@ Namespace Bridalio.Progstudio
                     ' Without a "(" the Substring throws and the entry is dropped.
                     sourceFile = sourceFile.Substring(0, sourceFile.IndexOf("("))
 
-                    ProgStudio.WindowErrors.List.AddItem(errorType, message, sourceFile, lineNumber, 0, systemName)
+                    ' sdcc counts lines from 1, the error list (like the editor) from 0.
+                    ProgStudio.WindowErrors.List.AddItem(errorType, message, sourceFile, lineNumber - 1, 0, systemName)
 
 
                 Catch ex As Exception

@@ -14,7 +14,8 @@ Namespace Bridalio.Progstudio
         ''' IncludeSubDirs it descends into every child folder, non-project folders included.
         ''' </summary>
         Public Shared Sub ForEachSubFile(ByVal folder As Foldernode, ByVal IncludeSubDirs As Boolean, ByVal fileAction As Action(Of FileNode))
-            For Each child As TreeNode In folder.Nodes
+            ' The children are taken first, so nodes the action adds to the folder are not visited.
+            For Each child As TreeNode In folder.Nodes.Cast(Of TreeNode).ToArray()
                 Dim chilsubd As FileNode = TryCast(child, FileNode)
                 If chilsubd IsNot Nothing AndAlso Not chilsubd.IsNonProjectFile Then
                     fileAction(chilsubd)

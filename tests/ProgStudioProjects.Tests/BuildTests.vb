@@ -1,0 +1,268 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports System.Threading
+Imports Bridalio.Progstudio
+Imports Bridalio.Software
+Imports Xunit
+
+' The build jobs through the IDE's own classes: the IDE window's build command (the Build button)
+' builds the active system of the project the project manager holds; its output files, output
+' window and error list are read back.
+<Collection("IDE")>
+Public Class BuildTests
+    Inherits FolderTest
+
+    Private ReadOnly _ide As IdeFixture
+
+    Public Sub New(ide As IdeFixture)
+        _ide = ide
+        Settings.ProgStudio.SourceEditor.LineNumberBase = 1
+        Settings.ProgStudio.Assembler.CreateIntelHexOutput = True
+        Settings.ProgStudio.Assembler.IntelHexExtention = ".hex"
+        Settings.ProgStudio.Assembler.IntelHexRecordLength = 16
+        Settings.ProgStudio.Assembler.CreateBinaryOutput = False
+        Settings.ProgStudio.Assembler.CreateMotorolaSRecordOutput = False
+        Settings.ProgStudio.Assembler.CreateGlobalLabelOutput = False
+    End Sub
+
+    ''' <summary>
+    ''' Runs the work on the window thread and answers the message boxes it shows with OK; returns
+    ''' their texts.
+    ''' </summary>
+    Private Function AnsweringDialogs(work As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim timer As System.Windows.Forms.Timer = _ide.Ui(
+            Function()
+                Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
+                AddHandler t.Tick,
+                    Sub()
+                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                            If f.Modal Then
+                                texts.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                f.DialogResult = DialogResult.OK
+                            End If
+                        Next
+                    End Sub
+                t.Start()
+                Return t
+            End Function)
+        Try
+            work()
+        Finally
+            _ide.Ui(Sub() timer.Dispose())
+        End Try
+        Return texts
+    End Function
+
+    ''' <summary>
+    ''' Builds as the Build button does and waits, answering message boxes with OK, until the
+    ''' build command is free again.
+    ''' </summary>
+    Private Sub Build()
+        Dim studio As BxProgStudio = _ide.Studio
+        Dim command As BuildCommand = _ide.Ui(Function() BuildCommand.GetCommand(studio))
+        AnsweringDialogs(
+            Sub()
+                _ide.Ui(Sub() command.Execute())
+                Dim until As Date = Date.Now.AddSeconds(60)
+                While _ide.Ui(Function() command.IsBusy) AndAlso Date.Now < until
+                    Thread.Sleep(20)
+                End While
+            End Sub)
+        Assert.False(command.IsBusy, "the build did not finish")
+    End Sub
+
+    ''' <summary>Opens a new project with one system in the IDE and writes its main file.</summary>
+    Private Function OpenProject(cSystem As Boolean, mainFile As String, ParamArray lines As String()) As Systemnode
+        Dim folder As String = NewFolder()
+        Dim studio As BxProgStudio = _ide.Studio
+        Dim system As Systemnode = _ide.Ui(
+            Function()
+                Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().Default8052
+                studio.Projectmanager1.NewProject(New Projectnode("Target", "Target", Path.Combine(folder, "Target.prjx"), cSystem, chip))
+                Return studio.Projectmanager1.ActiveSystem
+            End Function)
+        File.WriteAllText(Path.Combine(system.Src.FileSystemPath, mainFile), String.Join(vbCrLf, lines) & vbCrLf)
+        Return system
+    End Function
+
+    ''' <summary>The bytes of an Intel hex file by address.</summary>
+    Private Shared Function HexBytes(hexFile As String) As Dictionary(Of Integer, Byte)
+        Dim bytes As New Dictionary(Of Integer, Byte)
+        For Each record As String In File.ReadAllLines(hexFile)
+            If record.Length < 11 OrElse record.Substring(7, 2) <> "00" Then Continue For
+            Dim count As Integer = Convert.ToInt32(record.Substring(1, 2), 16)
+            Dim address As Integer = Convert.ToInt32(record.Substring(3, 4), 16)
+            For i As Integer = 0 To count - 1
+                bytes(address + i) = Convert.ToByte(record.Substring(9 + 2 * i, 2), 16)
+            Next
+        Next
+        Return bytes
+    End Function
+
+    Private Shared Function BytesAt(bytes As Dictionary(Of Integer, Byte), address As Integer, count As Integer) As String
+        Dim list As New List(Of String)
+        For i As Integer = 0 To count - 1
+            list.Add(If(bytes.ContainsKey(address + i), bytes(address + i).ToString("X2"), "--"))
+        Next
+        Return String.Join(" ", list)
+    End Function
+
+    ''' <summary>The error list's rows: description | file | line.</summary>
+    Private Function ErrorRows() As List(Of String)
+        Dim studio As BxProgStudio = _ide.Studio
+        Return _ide.Ui(
+            Function()
+                Dim view As ListView = DirectCast(studio.WindowErrors.List.Controls.Find("ListView1", True)(0), ListView)
+                Dim rows As New List(Of String)
+                For Each item As ListViewItem In view.Items
+                    rows.Add(item.SubItems(2).Text & " | " & item.SubItems(3).Text & " | " & item.SubItems(4).Text)
+                Next
+                Return rows
+            End Function)
+    End Function
+
+    ''' <summary>The lines of the IDE's output window.</summary>
+    Private Function OutputLines() As String
+        Dim studio As BxProgStudio = _ide.Studio
+        Return _ide.Ui(Function() String.Join(vbLf, studio.OutputList.Lines))
+    End Function
+
+    <Fact>
+    Public Sub AssemblerSystemBuildsToAHexFileWithTheInstructionBytes()
+        Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().Default8052
+        Dim system As Systemnode = OpenProject(False, "MAIN.ASM",
+            "#include """ & chip.IncludeFile & """",
+            "        ORG 0",
+            "        LJMP START",
+            "        ORG 30h",
+            "START:  MOV P1,#0AAh",
+            "        CPL A",
+            "        SJMP START")
+
+        Build()
+
+        Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "output.hex")
+        Assert.True(File.Exists(hexFile), String.Join(vbLf, ErrorRows()))
+        Dim bytes = HexBytes(hexFile)
+        Assert.Equal("02 00 30", BytesAt(bytes, 0, 3))
+        Assert.Equal("75 90 AA F4 80 FA", BytesAt(bytes, &H30, 6))
+        Assert.Contains("output.hex", _ide.Ui(Function() Labels(system.Out)))
+        Assert.Empty(ErrorRows())
+    End Sub
+
+    <Fact>
+    Public Sub AssemblerErrorIsListedWithItsFileAndLine()
+        Dim system As Systemnode = OpenProject(False, "MAIN.ASM",
+            "        ORG 0",
+            "        NOP",
+            "        FETCH A,#1",
+            "        SJMP $")
+
+        Build()
+
+        Dim rows As List(Of String) = ErrorRows()
+        Assert.Equal(1, rows.Count)
+        ' Lines are shown counted from 1 (the editor's line number base).
+        Assert.EndsWith(" | " & Path.Combine(system.Src.FileSystemPath, "MAIN.ASM") & " | 3", rows(0))
+        Assert.False(File.Exists(Path.Combine(system.Out.FileSystemPath, "output.hex")))
+    End Sub
+
+    <Fact>
+    Public Sub SdccSystemBuildsWithSdccToAHexFile()
+        ' The IDE links SDCC systems with the XRAM areas BUFFER and REGISTER and the code area
+        ' RAMLINE placed, so a program declares them.
+        Dim system As Systemnode = OpenProject(True, "Main.c",
+            "__sfr __at (0x90) P1;",
+            "void main(void) { P1 = 0x5A; while (1) ; }",
+            "void areas(void) __naked {",
+            "__asm",
+            "    .area BUFFER (XDATA)",
+            "    .area REGISTER (XDATA)",
+            "    .area RAMLINE (XDATA)",
+            "    .area CSEG (CODE)",
+            "__endasm;",
+            "}")
+        _ide.Ui(Sub() system.Config.UsedCompiler = BxCompilerType.SDCC)
+
+        Build()
+
+        Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "Main.hex")
+        Assert.True(File.Exists(hexFile), OutputLines())
+        Dim text As String = String.Join("", File.ReadAllLines(hexFile))
+        Assert.Contains("75905A", text)
+        Assert.True(_ide.Ui(Function() BuildSDCCSystem.GetCommand(_ide.Studio).BuildSuccess), OutputLines())
+        Assert.Contains("Main.hex", _ide.Ui(Function() Labels(system.Out)))
+    End Sub
+
+    ''' <summary>The folder of a stand-in program in stubs/, found above the test's folder.</summary>
+    Private Shared Function StubFolder(name As String) As String
+        Dim folder As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While folder IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(folder.FullName, "stubs", name))
+            folder = folder.Parent
+        End While
+        Assert.NotNull(folder)
+        Return Path.Combine(folder.FullName, "stubs", name, "bin", "Debug", "net48")
+    End Function
+
+    <Fact>
+    Public Sub KeilSystemBuildsToAHexFileThroughItsToolchain()
+        ' Keil's tools are the stand-ins of stubs/KeilC51, which compile with sdcc, so the sources
+        ' are written for sdcc. objtohex is started by its bare name, found in the current folder.
+        Dim tools As String = StubFolder("KeilC51")
+        Settings.ProgStudio.Keil.KeilC51Path = Path.Combine(tools, "C51.exe")
+        Settings.ProgStudio.Keil.C51Output = 0
+        Dim system As Systemnode = OpenProject(True, "Main.c",
+            "__sfr __at (0x90) P1;",
+            "extern unsigned char twice(unsigned char x);",
+            "void main(void) { P1 = twice(0x21); while (1) ; }")
+        File.WriteAllText(Path.Combine(system.Src.FileSystemPath, "util.c"), "unsigned char twice(unsigned char x) { return x + x; }" & vbCrLf)
+        _ide.Ui(Sub()
+                    _ide.Studio.Projectmanager1.AddNewFile(system.Src, Path.Combine(system.Src.FileSystemPath, "util.c"))
+                    system.Config.UsedCompiler = BxCompilerType.KeilC51
+                End Sub)
+
+        Dim folder As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = tools
+        Try
+            Build()
+        Finally
+            Environment.CurrentDirectory = folder
+        End Try
+
+        Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "merged.hex")
+        Assert.True(File.Exists(hexFile), OutputLines())
+        Dim text As String = String.Join("", File.ReadAllLines(hexFile))
+        Assert.Contains("758221", text)
+        Assert.Contains("merged.hex", _ide.Ui(Function() Labels(system.Out)))
+    End Sub
+
+    <Fact>
+    Public Sub DisassemblingAHexImageOpensItsListingInATab()
+        ' D52 is the stand-in of stubs/Disassembler, which hands the work to dis51.
+        Settings.ProgStudio.Disassembler.PathToD52 = Path.Combine(StubFolder("Disassembler"), "d52.exe")
+        Dim system As Systemnode = OpenProject(False, "MAIN.ASM", "        NOP")
+        Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "image.hex")
+        File.WriteAllLines(hexFile, New String() {":03000000020100FA", ":04010000740580FE04", ":00000001FF"})
+        Dim studio As BxProgStudio = _ide.Studio
+
+        Dim opened As Boolean
+        Dim messages As List(Of String) = AnsweringDialogs(
+            Sub()
+                opened = _ide.Ui(
+                    Function()
+                        studio.Projectmanager1.Tree.SelectedNode = studio.Projectmanager1.AddNewFile(system.Out, hexFile)
+                        studio.Commands(PsCommands.Disassemble).Execute()
+                        Return studio.GetTabbedDocumentByPath(Path.Combine(system.Out.FileSystemPath, "image.asm")) IsNot Nothing
+                    End Function)
+            End Sub)
+        Assert.Empty(messages)
+
+        Dim listing As String = File.ReadAllText(Path.Combine(system.Out.FileSystemPath, "image.asm"))
+        Assert.Contains("LJMP L0001", listing)
+        Assert.Contains("MOV A, #5h", listing)
+        Assert.True(opened)
+        Assert.Contains("image.asm", _ide.Ui(Function() Labels(system.Out)))
+    End Sub
+
+End Class
