@@ -47,7 +47,7 @@ Namespace Bridalio.Progstudio
             For Each source As FileNode In sources
                 If _forceBuild Then
                     ' Without its object file a source counts as changed and is compiled again.
-                    Dim objectFile As String = Path.ChangeExtension(source.FileSystemPath, "o51")
+                    Dim objectFile As String = Path.ChangeExtension(source.FileSystemPath, "omf")
                     If File.Exists(objectFile) Then
                         If source.ParentFolderNode IsNot Nothing Then source.ParentFolderNode.RemoveFile(objectFile)
                         File.Delete(objectFile)
@@ -68,6 +68,8 @@ Namespace Bridalio.Progstudio
             Dim linker As IBxLinkStrategy
             If config.CreateLibrary Then
                 linker = New BxC51LinkLibraryStrategy()
+                ' A library holds no code image to write or debug.
+                ProgStudio.LastBuildOutput = New BuildOutputWrapperForC()
             Else
                 linker = New BxC51LinkExecuteableStrategy(ProgStudio)
             End If

@@ -12,7 +12,7 @@ Public Class BxC51CompileStrategy
     Implements IBxCompileStrategy
 
     ''' <summary>
-    ''' Returns True only when an .o51 beside the source exists and was written strictly later than
+    ''' Returns True only when an .omf beside the source exists and was written strictly later than
     ''' the source. A missing object file gives False.
     ''' </summary>
     Private Function CompilationNeccessary(ByVal e As String) As Boolean
@@ -20,7 +20,7 @@ Public Class BxC51CompileStrategy
         Dim Ergebnis As Boolean
 
         Dim Quelle As New FileInfo(e)
-        OutputDatei = New FileInfo(Path.ChangeExtension(e, "o51"))
+        OutputDatei = New FileInfo(Path.ChangeExtension(e, "omf"))
         If OutputDatei.Exists Then
             ' UTC times are compared so daylight-saving shifts do not reorder them. Equal
             ' timestamps give False, so the file is compiled again.
@@ -61,7 +61,7 @@ Public Class BxC51CompileStrategy
         DefineDump = Path.ChangeExtension(fileToCompile.FileSystemPath, "def")
         ExpandedDefineDump = Path.ChangeExtension(fileToCompile.FileSystemPath, "exp")
         GoldParserDump = Path.ChangeExtension(fileToCompile.FileSystemPath, "gpd")
-        ObjectFile = Path.ChangeExtension(fileToCompile.FileSystemPath, "o51")
+        ObjectFile = Path.ChangeExtension(fileToCompile.FileSystemPath, "omf")
 
 
         ' Old dumps and the old object file are removed from the tree and the disk before
@@ -97,9 +97,9 @@ Public Class BxC51CompileStrategy
             Throw New FileNotFoundException("Datei nicht vorhanden", fileToCompile.FileSystemPath)
         End If
 
-        ObjectFilePath = Path.ChangeExtension(fileToCompile.FileSystemPath, "o51")
+        ObjectFilePath = Path.ChangeExtension(fileToCompile.FileSystemPath, "omf")
 
-        ' A True result means the object file is newer than the source. The existing .o51 path is
+        ' A True result means the object file is newer than the source. The existing .omf path is
         ' returned and the compiler does not run.
         If Not CompileNeccessary AndAlso CompilationNeccessary(fileToCompile.FileSystemPath) Then
             outputlist.AddLine(fileToCompile.FileSystemPath + " already up to date")

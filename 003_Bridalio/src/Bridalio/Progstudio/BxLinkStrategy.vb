@@ -120,7 +120,7 @@ Public Class BxC51LinkLibraryStrategy
 
         sys.ClearOutputDir()
         ' For example, Out "C:\p\out" and Name "app" give "C:\p\out\app.l51".
-        libName = sys.Out.FileSystemPath + "\" + sys.Name + ".l51"
+        libName = IO.Path.Combine(sys.Out.FileSystemPath, sys.Name & ".l51")
         Bridalio.Compiler.BxLib51.CreateNewLib(libName)
 
         Outputlist.AddLine("Fügen der Dateien in die Library:")
