@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports System.Threading
 Imports Bridalio.Progstudio
@@ -55,21 +56,31 @@ Public Class BuildTests
     End Function
 
     ''' <summary>
-    ''' Builds as the Build button does and waits, answering message boxes with OK, until the
-    ''' build command is free again.
+    ''' Runs the start (a build or a debugger start) on the window thread from the given current
+    ''' folder and waits, answering message boxes with OK, until the build command is free again.
     ''' </summary>
-    Private Sub Build()
-        Dim studio As BxProgStudio = _ide.Studio
-        Dim command As BuildCommand = _ide.Ui(Function() BuildCommand.GetCommand(studio))
-        AnsweringDialogs(
-            Sub()
-                _ide.Ui(Sub() command.Execute())
-                Dim until As Date = Date.Now.AddSeconds(60)
-                While _ide.Ui(Function() command.IsBusy) AndAlso Date.Now < until
-                    Thread.Sleep(20)
-                End While
-            End Sub)
+    Private Sub RunBuild(start As Action, Optional folder As String = Nothing)
+        Dim command As BuildCommand = _ide.Ui(Function() BuildCommand.GetCommand(_ide.Studio))
+        Dim current As String = Environment.CurrentDirectory
+        If folder IsNot Nothing Then Environment.CurrentDirectory = folder
+        Try
+            AnsweringDialogs(
+                Sub()
+                    _ide.Ui(start)
+                    Dim until As Date = Date.Now.AddSeconds(60)
+                    While _ide.Ui(Function() command.IsBusy) AndAlso Date.Now < until
+                        Thread.Sleep(20)
+                    End While
+                End Sub)
+        Finally
+            Environment.CurrentDirectory = current
+        End Try
         Assert.False(command.IsBusy, "the build did not finish")
+    End Sub
+
+    ''' <summary>Builds as the Build button does.</summary>
+    Private Sub Build(Optional folder As String = Nothing)
+        RunBuild(Sub() BuildCommand.GetCommand(_ide.Studio).Execute(), folder)
     End Sub
 
     ''' <summary>Opens a new project with one system in the IDE and writes its main file.</summary>
@@ -108,12 +119,15 @@ Public Class BuildTests
         Return String.Join(" ", list)
     End Function
 
+    Private Function ErrorView() As ListView
+        Return _ide.Ui(Function() DirectCast(_ide.Studio.WindowErrors.List.Controls.Find("ListView1", True)(0), ListView))
+    End Function
+
     ''' <summary>The error list's rows: description | file | line.</summary>
     Private Function ErrorRows() As List(Of String)
-        Dim studio As BxProgStudio = _ide.Studio
+        Dim view As ListView = ErrorView()
         Return _ide.Ui(
             Function()
-                Dim view As ListView = DirectCast(studio.WindowErrors.List.Controls.Find("ListView1", True)(0), ListView)
                 Dim rows As New List(Of String)
                 For Each item As ListViewItem In view.Items
                     rows.Add(item.SubItems(2).Text & " | " & item.SubItems(3).Text & " | " & item.SubItems(4).Text)
@@ -152,7 +166,7 @@ Public Class BuildTests
     End Sub
 
     <Fact>
-    Public Sub AssemblerErrorIsListedWithItsFileAndLine()
+    Public Sub AssemblerErrorIsListedWithItsFileAndLineAndDoubleClickOpensTheLine()
         Dim system As Systemnode = OpenProject(False, "MAIN.ASM",
             "        ORG 0",
             "        NOP",
@@ -166,6 +180,19 @@ Public Class BuildTests
         ' Lines are shown counted from 1 (the editor's line number base).
         Assert.EndsWith(" | " & Path.Combine(system.Src.FileSystemPath, "MAIN.ASM") & " | 3", rows(0))
         Assert.False(File.Exists(Path.Combine(system.Out.FileSystemPath, "output.hex")))
+
+        Dim view As ListView = ErrorView()
+        Dim editor As BxSourceEditor = _ide.Ui(
+            Function()
+                Dim bounds As Drawing.Rectangle = view.Items(0).Bounds
+                Dim e As New MouseEventArgs(MouseButtons.Left, 2, bounds.X + 2, bounds.Y + bounds.Height \ 2, 0)
+                GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(view, New Object() {e})
+                Return _ide.Studio.EditorInfo.ActiveSourceEditor
+            End Function)
+        Assert.NotNull(editor)
+        Assert.NotNull(_ide.Ui(Function() _ide.Studio.GetTabbedDocumentByPath(Path.Combine(system.Src.FileSystemPath, "MAIN.ASM"))))
+        ' The third line, counted from 0.
+        Assert.Equal(2L, _ide.Ui(Function() editor.Line))
     End Sub
 
     <Fact>
@@ -222,13 +249,7 @@ Public Class BuildTests
                     system.Config.UsedCompiler = BxCompilerType.KeilC51
                 End Sub)
 
-        Dim folder As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = tools
-        Try
-            Build()
-        Finally
-            Environment.CurrentDirectory = folder
-        End Try
+        Build(tools)
 
         Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "merged.hex")
         Assert.True(File.Exists(hexFile), OutputLines())
@@ -263,6 +284,100 @@ Public Class BuildTests
         Assert.Contains("MOV A, #5h", listing)
         Assert.True(opened)
         Assert.Contains("image.asm", _ide.Ui(Function() Labels(system.Out)))
+    End Sub
+
+
+    ''' <summary>The C compiler finds its grammar by its relative name, as the program started from its own folder does.</summary>
+    Private Shared ReadOnly ProgramFolder As String = AppDomain.CurrentDomain.BaseDirectory
+
+    ''' <summary>A C program within what the Bridalio compiler generates: calls and constants.</summary>
+    Private Function OpenCProject() As Systemnode
+        Dim system As Systemnode = OpenProject(True, "Main.c",
+            "void left(void);",
+            "void main(void)",
+            "{",
+            "    left();",
+            "}",
+            "void left(void)",
+            "{",
+            "    unsigned char a;",
+            "    a = 0x5A;",
+            "}")
+        _ide.Ui(Sub() system.Config.UsedCompiler = BxCompilerType.BridalioC51)
+        Return system
+    End Function
+
+    <Fact>
+    Public Sub BridalioCSystemBuildsToAHexFile()
+        Dim system As Systemnode = OpenCProject()
+
+        Build(ProgramFolder)
+
+        Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "output.hex")
+        Assert.True(File.Exists(hexFile), OutputLines() & vbLf & String.Join(vbLf, ErrorRows()))
+        Dim text As String = String.Join("", File.ReadAllLines(hexFile))
+        ' main calls left (LCALL) and left stores 5Ah in its data byte at 08h.
+        Assert.Contains("0012", text)
+        Assert.Contains("75085A", text)
+        Assert.Contains("output.hex", _ide.Ui(Function() Labels(system.Out)))
+    End Sub
+
+    <Fact>
+    Public Sub BridalioCLibrarySystemBuildsALibraryNamedAfterTheSystem()
+        Dim system As Systemnode = OpenCProject()
+        _ide.Ui(Sub() system.Config.CreateLibrary = True)
+
+        Build(ProgramFolder)
+
+        Dim library As String = Path.Combine(system.Out.FileSystemPath, system.Name & ".l51")
+        Assert.True(File.Exists(library), OutputLines() & vbLf & String.Join(vbLf, ErrorRows()))
+        Dim modules = Bridalio.Compiler.Omf51.Omf51Reader.LoadOmf51(library).GetAllModules()
+        Assert.Equal(1, modules.Count)
+        Assert.Contains(system.Name & ".l51", _ide.Ui(Function() Labels(system.Out)))
+    End Sub
+
+    <Fact>
+    Public Sub ForcedBuildCompilesAnUnchangedFileAgain()
+        Dim system As Systemnode = OpenCProject()
+        Build(ProgramFolder)
+        Dim objectFile As String = Path.Combine(system.Src.FileSystemPath, "Main.omf")
+        Assert.True(File.Exists(objectFile), OutputLines() & vbLf & String.Join(vbLf, ErrorRows()))
+        ' The object file is newer than the unchanged source.
+        File.SetLastWriteTimeUtc(objectFile, Date.UtcNow.AddMinutes(1))
+        Dim stamp As Date = File.GetLastWriteTimeUtc(objectFile)
+        Dim before As Integer = OutputLines().Length
+
+        ' The Project menu's forced build, enabled with an open project as the Build all toolbar button.
+        Assert.True(_ide.Ui(Function() _ide.Studio.BuildButtonForced.Enabled AndAlso _ide.Studio.BuildAllToolbarButton.Enabled))
+        RunBuild(Sub() _ide.Studio.BuildButtonForced.PerformActivate(), ProgramFolder)
+
+        Dim output As String = OutputLines().Substring(before)
+        Assert.Contains("compiling: Main.c", output)
+        Assert.DoesNotContain("already up to date", output)
+        Assert.True(File.Exists(objectFile), output)
+        Assert.NotEqual(stamp, File.GetLastWriteTimeUtc(objectFile))
+        Assert.True(File.Exists(Path.Combine(system.Out.FileSystemPath, "output.hex")), output)
+    End Sub
+
+    <Fact>
+    Public Sub BuildAndRunStartsTheDebuggerAfterAGoodBuild()
+        OpenProject(False, "MAIN.ASM",
+            "        ORG 0",
+            "        MOV A,#1",
+            "        SJMP $")
+        Dim studio As BxProgStudio = _ide.Studio
+        Try
+            RunBuild(Sub() studio.Commands(PsCommands.DebuggerStepInto).Execute())
+
+            Assert.NotEqual(BxDebuggerMode.Off, _ide.Ui(Function() studio.Debugger.Mode))
+        Finally
+            _ide.Ui(Sub() If studio.Debugger.Mode <> BxDebuggerMode.Off Then studio.Commands(PsCommands.DebuggerStop).Execute())
+            ' The debugger's worker ends on its own time: the next test starts in design mode.
+            Dim until As Date = Date.Now.AddSeconds(10)
+            While _ide.Ui(Function() studio.Mode <> ProgStudioMode.DesignMode) AndAlso Date.Now < until
+                Thread.Sleep(20)
+            End While
+        End Try
     End Sub
 
 End Class

@@ -9,10 +9,17 @@ Imports Xunit
 Public Class ProjectTests
     Inherits FolderTest
 
-    Private ReadOnly _manager As New BxProjectmanager()
+    Private ReadOnly _ide As IdeFixture
+    Private ReadOnly _manager As BxProjectmanager
+
+    ''' <summary>The manager lives on the window thread, as WinForms under Mono is not safe across threads.</summary>
+    Public Sub New(ide As IdeFixture)
+        _ide = ide
+        _manager = ide.Ui(Function() New BxProjectmanager())
+    End Sub
 
     Public Overrides Sub Dispose()
-        _manager.Dispose()
+        _ide.Ui(Sub() _manager.Dispose())
         MyBase.Dispose()
     End Sub
 
@@ -22,135 +29,153 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub NewAssemblerProjectFromItsTemplateIsSavedAndOpensAgain()
-        Dim folder As String = NewFolder()
-        Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().SelectMany(Function(m) m).Single(Function(c) c.Name = "AT89S52")
-        Using template As New BxAssemblerProjectTemplate()
-            Find(Of Bridalio.Windows.Forms.BxFileChooser)(template, "ProjectFolderCtrl").SelectedPath = folder
-            Find(Of Bridalio.Windows.Forms.BxClearableTextbox)(template, "ProjectNameCtrl").Text = "Demo"
-            Find(Of BxChooseMcs51Microcontroller)(template, "BxChooseMcs51Microcontroller1").SelectedChip = chip
-            _manager.NewProject(template.CreateProject())
-        End Using
-        Dim projectFile As String = _manager.Project.FileSystemPath
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().SelectMany(Function(m) m).Single(Function(c) c.Name = "AT89S52")
+                Using template As New BxAssemblerProjectTemplate()
+                    Find(Of Bridalio.Windows.Forms.BxFileChooser)(template, "ProjectFolderCtrl").SelectedPath = folder
+                    Find(Of Bridalio.Windows.Forms.BxClearableTextbox)(template, "ProjectNameCtrl").Text = "Demo"
+                    Find(Of BxChooseMcs51Microcontroller)(template, "BxChooseMcs51Microcontroller1").SelectedChip = chip
+                    _manager.NewProject(template.CreateProject())
+                End Using
+                Dim projectFile As String = _manager.Project.FileSystemPath
 
-        _manager.CloseProject()
-        Assert.Null(_manager.Project)
-        Assert.True(_manager.OpenProject(projectFile))
+                _manager.CloseProject()
+                Assert.Null(_manager.Project)
+                Assert.True(_manager.OpenProject(projectFile))
 
-        Dim project As Projectnode = _manager.Project
-        Assert.Equal("Demo", project.Name)
-        Assert.Equal(1, project.SystemCount)
-        Dim system As Systemnode = _manager.ActiveSystem
-        Assert.Equal("Demo", system.Name)
-        Assert.False(system.IsCSystem)
-        Assert.Same(chip, system.Chip)
-        Assert.Contains("MAIN.ASM", Labels(system.Src).Split(","c))
-        Assert.Equal(projectFile, Bridalio.Software.Settings.ProgStudio.Surface.RecentProjects(0))
+                Dim project As Projectnode = _manager.Project
+                Assert.Equal("Demo", project.Name)
+                Assert.Equal(1, project.SystemCount)
+                Dim system As Systemnode = _manager.ActiveSystem
+                Assert.Equal("Demo", system.Name)
+                Assert.False(system.IsCSystem)
+                Assert.Same(chip, system.Chip)
+                Assert.Contains("MAIN.ASM", Labels(system.Src).Split(","c))
+                Assert.Equal(projectFile, Bridalio.Software.Settings.ProgStudio.Surface.RecentProjects(0))
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub ProjectOpensFromTheRecentProjectsList()
-        Dim folder As String = NewFolder()
-        _manager.NewProject(NewProject(folder, "Recent"))
-        Dim projectFile As String = _manager.Project.FileSystemPath
-        _manager.CloseProject()
-        Bridalio.Software.Settings.ProgStudio.Surface.RecentFileCount = 10
-        Dim projectsMenu As New TD.SandBar.MenuButtonItem()
-        Dim recent As New RecentFiles(New TD.SandBar.MenuButtonItem(), projectsMenu, _manager, New ListView())
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                _manager.NewProject(NewProject(folder, "Recent"))
+                Dim projectFile As String = _manager.Project.FileSystemPath
+                _manager.CloseProject()
+                Bridalio.Software.Settings.ProgStudio.Surface.RecentFileCount = 10
+                Dim projectsMenu As New TD.SandBar.MenuButtonItem()
+                Dim recent As New RecentFiles(New TD.SandBar.MenuButtonItem(), projectsMenu, _manager, New ListView())
 
-        recent.UpdateRecentProjects()
-        Dim entry As TD.SandBar.ToolbarItemBase = projectsMenu.Items(0)
-        entry.PerformActivate()
+                recent.UpdateRecentProjects()
+                Dim entry As TD.SandBar.ToolbarItemBase = projectsMenu.Items(0)
+                entry.PerformActivate()
 
-        Assert.Equal(projectFile, CStr(entry.Tag))
-        Assert.Equal(projectFile, _manager.Project.FileSystemPath)
+                Assert.Equal(projectFile, CStr(entry.Tag))
+                Assert.Equal(projectFile, _manager.Project.FileSystemPath)
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub CSystemFolderAndFilesAreAddedAndKeptInTheProject()
-        Dim folder As String = NewFolder()
-        Dim outside As String = Path.Combine(NewFolder(), "table.inc")
-        File.WriteAllText(outside, "TABLE EQU 1")
-        _manager.NewProject(NewProject(folder, "Parts"))
-        Dim project As Projectnode = _manager.Project
-        Dim cSystem As New Systemnode(True, "Board", CStr(project.GetSystemPath("Board")), BxMcs51ChipManufacturerList.GetInstance().Default8051, True)
-        cSystem.Config.UsedCompiler = BxCompilerType.SDCC
-        project.AddSystem(cSystem)
-        Dim src As Foldernode = project(0).Src
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                Dim outside As String = Path.Combine(NewFolder(), "table.inc")
+                File.WriteAllText(outside, "TABLE EQU 1")
+                _manager.NewProject(NewProject(folder, "Parts"))
+                Dim project As Projectnode = _manager.Project
+                Dim cSystem As New Systemnode(True, "Board", CStr(project.GetSystemPath("Board")), BxMcs51ChipManufacturerList.GetInstance().Default8051, True)
+                cSystem.Config.UsedCompiler = BxCompilerType.SDCC
+                project.AddSystem(cSystem)
+                Dim src As Foldernode = project(0).Src
 
-        Dim lib1 As Foldernode = _manager.CreateNewFolder(src, "lib")
-        _manager.CreateNewFile(lib1, "util.asm")
-        _manager.AddExistingFile(src, outside)
-        _manager.SaveProject()
-        _manager.OpenProject(project.FileSystemPath)
+                Dim lib1 As Foldernode = _manager.CreateNewFolder(src, "lib")
+                _manager.CreateNewFile(lib1, "util.asm")
+                _manager.AddExistingFile(src, outside)
+                _manager.SaveProject()
+                _manager.OpenProject(project.FileSystemPath)
 
-        project = _manager.Project
-        Assert.Equal(2, project.SystemCount)
-        Assert.Equal("lib,MAIN.ASM,table.inc", Labels(project(0).Src))
-        Assert.Equal("util.asm", Labels(project(0).Src.GetSubfolders()(0)))
-        Assert.True(File.Exists(Path.Combine(folder, "Parts", "Source", "table.inc")))
-        Assert.True(project(1).IsCSystem)
-        Assert.Equal(BxCompilerType.SDCC, project(1).Config.UsedCompiler)
-        Assert.Equal("Main.c", Labels(project(1).Src))
-        Assert.Same(project(0), _manager.ActiveSystem)
+                project = _manager.Project
+                Assert.Equal(2, project.SystemCount)
+                Assert.Equal("lib,MAIN.ASM,table.inc", Labels(project(0).Src))
+                Assert.Equal("util.asm", Labels(project(0).Src.GetSubfolders()(0)))
+                Assert.True(File.Exists(Path.Combine(folder, "Parts", "Source", "table.inc")))
+                Assert.True(project(1).IsCSystem)
+                Assert.Equal(BxCompilerType.SDCC, project(1).Config.UsedCompiler)
+                Assert.Equal("Main.c", Labels(project(1).Src))
+                Assert.Same(project(0), _manager.ActiveSystem)
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub FileIsRenamedAndMovedAndTheActiveSystemIsSet()
-        Dim folder As String = NewFolder()
-        _manager.NewProject(NewProject(folder, "Moves"))
-        _manager.AddNewSystem()
-        Dim project As Projectnode = _manager.Project
-        Dim src As Foldernode = project(0).Src
-        Dim main As FileNode = src.GetFiles()(0)
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                _manager.NewProject(NewProject(folder, "Moves"))
+                _manager.AddNewSystem()
+                Dim project As Projectnode = _manager.Project
+                Dim src As Foldernode = project(0).Src
+                Dim main As FileNode = src.GetFiles()(0)
 
-        Assert.True(_manager.RenameNode(main, "start.asm"))
-        Dim renamed As FileNode = src.GetFiles()(0)
-        Dim target As Foldernode = _manager.CreateNewFolder(src, "parts")
-        Dim moved As FileNode = _manager.MoveFile(renamed, target)
-        _manager.ActivateSystem(project(1))
-        _manager.SaveProject()
-        _manager.OpenProject(project.FileSystemPath)
+                Assert.True(_manager.RenameNode(main, "start.asm"))
+                Dim renamed As FileNode = src.GetFiles()(0)
+                Dim target As Foldernode = _manager.CreateNewFolder(src, "parts")
+                Dim moved As FileNode = _manager.MoveFile(renamed, target)
+                _manager.ActivateSystem(project(1))
+                _manager.SaveProject()
+                _manager.OpenProject(project.FileSystemPath)
 
-        Assert.Equal(Path.Combine(src.FileSystemPath, "parts", "start.asm"), moved.FileSystemPath)
-        Assert.True(File.Exists(moved.FileSystemPath))
-        Assert.False(File.Exists(Path.Combine(src.FileSystemPath, "MAIN.ASM")))
-        Assert.Equal("parts", Labels(_manager.Project(0).Src))
-        Assert.Equal("start.asm", Labels(_manager.Project(0).Src.GetSubfolders()(0)))
-        Assert.Same(_manager.Project(1), _manager.ActiveSystem)
+                Assert.Equal(Path.Combine(src.FileSystemPath, "parts", "start.asm"), moved.FileSystemPath)
+                Assert.True(File.Exists(moved.FileSystemPath))
+                Assert.False(File.Exists(Path.Combine(src.FileSystemPath, "MAIN.ASM")))
+                Assert.Equal("parts", Labels(_manager.Project(0).Src))
+                Assert.Equal("start.asm", Labels(_manager.Project(0).Src.GetSubfolders()(0)))
+                Assert.Same(_manager.Project(1), _manager.ActiveSystem)
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub ShowAllFilesListsFilesOutsideTheProjectAndRefreshDropsDeletedOnes()
-        Dim folder As String = NewFolder()
-        _manager.NewProject(NewProject(folder, "Show"))
-        Dim src As Foldernode = _manager.Project(0).Src
-        Dim extra As String = Path.Combine(src.FileSystemPath, "notes.txt")
-        File.WriteAllText(extra, "x")
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                _manager.NewProject(NewProject(folder, "Show"))
+                Dim src As Foldernode = _manager.Project(0).Src
+                Dim extra As String = Path.Combine(src.FileSystemPath, "notes.txt")
+                File.WriteAllText(extra, "x")
 
-        _manager.ShowAllFiles = True
-        Assert.Equal("MAIN.ASM,notes.txt", Labels(src))
-        _manager.ShowAllFiles = False
-        Assert.Equal("MAIN.ASM", Labels(src))
+                _manager.ShowAllFiles = True
+                Assert.Equal("MAIN.ASM,notes.txt", Labels(src))
+                _manager.ShowAllFiles = False
+                Assert.Equal("MAIN.ASM", Labels(src))
 
-        File.Delete(Path.Combine(src.FileSystemPath, "MAIN.ASM"))
-        _manager.RefreshProject()
-        Assert.Equal("", Labels(src))
+                File.Delete(Path.Combine(src.FileSystemPath, "MAIN.ASM"))
+                _manager.RefreshProject()
+                Assert.Equal("", Labels(src))
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub Ps6FileIsImportedAsConvertedAssemblerSource()
-        Dim folder As String = NewFolder()
-        Dim ps6 As String = Path.Combine(NewFolder(), "blink.ps6")
-        File.WriteAllText(ps6, "START: MOV A,FFh" & vbCrLf & "       MOV R0,$1F ; count" & vbCrLf & "       SJMP START" & vbCrLf)
-        _manager.NewProject(NewProject(folder, "Import"))
-        Dim src As Foldernode = _manager.Project(0).Src
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                Dim ps6 As String = Path.Combine(NewFolder(), "blink.ps6")
+                File.WriteAllText(ps6, "START: MOV A,FFh" & vbCrLf & "       MOV R0,$1F ; count" & vbCrLf & "       SJMP START" & vbCrLf)
+                _manager.NewProject(NewProject(folder, "Import"))
+                Dim src As Foldernode = _manager.Project(0).Src
 
-        Dim node As FileNode = _manager.ImportPS6File(ps6, src)
+                Dim node As FileNode = _manager.ImportPS6File(ps6, src)
 
-        Assert.Equal(Path.Combine(src.FileSystemPath, "blink.asm"), node.FileSystemPath)
-        Assert.Equal("blink.asm,MAIN.ASM", Labels(src))
-        Dim text As String = File.ReadAllText(node.FileSystemPath)
-        Assert.Equal("START: MOV A,0FFH" & vbCrLf & "       MOV R0,01FH ;  count" & vbCrLf & "       SJMP START" & vbCrLf, text)
+                Assert.Equal(Path.Combine(src.FileSystemPath, "blink.asm"), node.FileSystemPath)
+                Assert.Equal("blink.asm,MAIN.ASM", Labels(src))
+                Dim text As String = File.ReadAllText(node.FileSystemPath)
+                Assert.Equal("START: MOV A,0FFH" & vbCrLf & "       MOV R0,01FH ;  count" & vbCrLf & "       SJMP START" & vbCrLf, text)
+            End Sub)
     End Sub
 
 End Class

@@ -69,6 +69,8 @@ Namespace Bridalio.Progstudio
             BtnNewProject.Enabled = DesignMode
             SpeedBtnNewProject.Enabled = DesignMode
             BtnAssembleActiveSystem.Enabled = DesignMode
+            BuildButtonForced.Enabled = DesignMode
+            BuildAllToolbarButton.Enabled = DesignMode
             BtnCloseProject.Enabled = DesignMode
             BtnAdd.Enabled = DesignMode
             BtnAddExistingFile.Enabled = DesignMode
