@@ -86,7 +86,8 @@ Public Class AssemblerTests
             "DONE:  SJMP DONE",
             "TABLE: DB 1,2,""AB""",
             "       DW 1234h,MAIN",
-            "       MOVC A,@A+DPTR")
+            "       MOVC A,@A+DPTR",
+            "       END            ; end of the program")
 
         Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
 

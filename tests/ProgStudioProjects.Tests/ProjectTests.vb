@@ -28,17 +28,38 @@ Public Class ProjectTests
     End Function
 
     <Fact>
-    Public Sub NewAssemblerProjectFromItsTemplateIsSavedAndOpensAgain()
+    Public Sub NewAssemblerProjectFromTheNewProjectDialogIsSavedAndOpensAgain()
         _ide.Ui(
             Sub()
                 Dim folder As String = NewFolder()
                 Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().SelectMany(Function(m) m).Single(Function(c) c.Name = "AT89S52")
-                Using template As New BxAssemblerProjectTemplate()
-                    Find(Of Bridalio.Windows.Forms.BxFileChooser)(template, "ProjectFolderCtrl").SelectedPath = folder
-                    Find(Of Bridalio.Windows.Forms.BxClearableTextbox)(template, "ProjectNameCtrl").Text = "Demo"
-                    Find(Of BxChooseMcs51Microcontroller)(template, "BxChooseMcs51Microcontroller1").SelectedChip = chip
-                    _manager.NewProject(template.CreateProject())
+                ' Fills in the dialog as a user does and presses OK once the page's check enables
+                ' it (the default folder does not exist in the test's home); cancels after 5 s.
+                Dim okAtStart As Boolean
+                Dim ticks As Integer
+                Using timer As New System.Windows.Forms.Timer With {.Interval = 50}
+                    AddHandler timer.Tick,
+                        Sub()
+                            Dim dialog As BxCreateProjectDialog = Application.OpenForms.OfType(Of BxCreateProjectDialog)().FirstOrDefault()
+                            If dialog Is Nothing Then Return
+                            Dim ok As Button = Find(Of Button)(dialog, "OKBtn")
+                            ticks += 1
+                            If ticks = 1 Then
+                                okAtStart = ok.Enabled
+                                Find(Of Bridalio.Windows.Forms.BxFileChooser)(dialog, "ProjectFolderCtrl").SelectedPath = folder
+                                Find(Of Bridalio.Windows.Forms.BxClearableTextbox)(dialog, "ProjectNameCtrl").Text = "Demo"
+                                Find(Of BxChooseMcs51Microcontroller)(dialog, "BxChooseMcs51Microcontroller1").SelectedChip = chip
+                            ElseIf ok.Enabled Then
+                                ok.PerformClick()
+                            ElseIf ticks > 100 Then
+                                dialog.DialogResult = DialogResult.Cancel
+                            End If
+                        End Sub
+                    timer.Start()
+                    _manager.CreateNewProject()
                 End Using
+                Assert.False(okAtStart)
+                Assert.NotNull(_manager.Project)
                 Dim projectFile As String = _manager.Project.FileSystemPath
 
                 _manager.CloseProject()

@@ -34,7 +34,7 @@ Public Class BxProjectTemplate
     If Not TopLevelControl Is Nothing Then
       Dim i() As Control
       ' Searches all nested controls by name; the first match must be a Button or the cast throws.
-      i = TopLevelControl.Controls.Find("OK", True)
+      i = TopLevelControl.Controls.Find("OKBtn", True)
       If i.Length > 0 Then
         Return CType(i(0), Button)
       End If
