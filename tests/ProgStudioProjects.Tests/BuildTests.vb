@@ -67,15 +67,20 @@ Public Class BuildTests
             AnsweringDialogs(
                 Sub()
                     _ide.Ui(start)
-                    Dim until As Date = Date.Now.AddSeconds(60)
-                    While _ide.Ui(Function() command.IsBusy) AndAlso Date.Now < until
-                        Thread.Sleep(20)
-                    End While
+                    WaitWhile(Function() command.IsBusy, 60)
                 End Sub)
         Finally
             Environment.CurrentDirectory = current
         End Try
         Assert.False(command.IsBusy, "the build did not finish")
+    End Sub
+
+    ''' <summary>Waits at most the given seconds while the condition, checked on the window thread, holds.</summary>
+    Private Sub WaitWhile(condition As Func(Of Boolean), seconds As Integer)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        While _ide.Ui(condition) AndAlso Date.Now < until
+            Thread.Sleep(20)
+        End While
     End Sub
 
     ''' <summary>Builds as the Build button does.</summary>
@@ -286,7 +291,6 @@ Public Class BuildTests
         Assert.Contains("image.asm", _ide.Ui(Function() Labels(system.Out)))
     End Sub
 
-
     ''' <summary>The C compiler finds its grammar by its relative name, as the program started from its own folder does.</summary>
     Private Shared ReadOnly ProgramFolder As String = AppDomain.CurrentDomain.BaseDirectory
 
@@ -373,10 +377,7 @@ Public Class BuildTests
         Finally
             _ide.Ui(Sub() If studio.Debugger.Mode <> BxDebuggerMode.Off Then studio.Commands(PsCommands.DebuggerStop).Execute())
             ' The debugger's worker ends on its own time: the next test starts in design mode.
-            Dim until As Date = Date.Now.AddSeconds(10)
-            While _ide.Ui(Function() studio.Mode <> ProgStudioMode.DesignMode) AndAlso Date.Now < until
-                Thread.Sleep(20)
-            End While
+            WaitWhile(Function() studio.Mode <> ProgStudioMode.DesignMode, 10)
         End Try
     End Sub
 
