@@ -27,9 +27,10 @@ Partial Public Class BxHardwareTestGui
             txtTestStepName.Text = TestStep.TestName
 
             'Vpp auswählen
+            ' With no item matching the step's voltage, neither combo shows a selection.
+            cboVpp.SelectedIndex = -1
+            cboVcc.SelectedIndex = -1
             For Each VppItem In cboVpp.Items
-                ' If no Vpp item matches the step's voltage, the combo keeps its previous
-                ' selection.
                 If VppItem.NominalValue = TestStep.VppVoltage Then
                     cboVpp.SelectedItem = VppItem
                     Exit For
@@ -64,6 +65,8 @@ Partial Public Class BxHardwareTestGui
         txtTestStepName.Enabled = TestStep IsNot Nothing
         numWaitTime.Enabled = TestStep IsNot Nothing
         cboBX40Mode.Enabled = TestStep IsNot Nothing
+        cboVpp.Enabled = TestStep IsNot Nothing
+        cboVcc.Enabled = TestStep IsNot Nothing
 
     End Sub
 
@@ -72,9 +75,9 @@ Partial Public Class BxHardwareTestGui
         If mActualTestStep IsNot Nothing Then
 
             mActualTestStep.TestName = txtTestStepName.Text
-            ' Both voltage combos must have a selection, or NominalValue is read from Nothing.
-            mActualTestStep.VppVoltage = CType(cboVpp.SelectedItem, BxVoltageItem).NominalValue
-            mActualTestStep.VccVoltage = CType(cboVcc.SelectedItem, BxVoltageItem).NominalValue
+            ' A voltage not chosen yet keeps the step's value.
+            If cboVpp.SelectedItem IsNot Nothing Then mActualTestStep.VppVoltage = CType(cboVpp.SelectedItem, BxVoltageItem).NominalValue
+            If cboVcc.SelectedItem IsNot Nothing Then mActualTestStep.VccVoltage = CType(cboVcc.SelectedItem, BxVoltageItem).NominalValue
 
             If cboBX40Mode.SelectedIndex = 0 Then
                 mActualTestStep.Bx40Mode16Bit = False

@@ -33,8 +33,16 @@ Public Class HardwareTestBenchTests
         Dim types = Inner(Of ComboBox)("cboTestProgrammerType")
         types.SelectedIndex = types.Items.Cast(Of Object).ToList().FindIndex(Function(t) t.ToString().StartsWith("BX48"))
         Inner(Of BxToolStripButton)("AddStepButton").PerformClick()
-        Inner(Of ComboBox)("cboVpp").SelectedIndex = 1
-        Inner(Of ComboBox)("cboVcc").SelectedIndex = 1
+    End Sub
+
+    ''' <summary>Chooses VPP 12 V and VCC 5 V in the lists the shown step offers.</summary>
+    Private Sub ChooseSupplies()
+        For Each name In {"cboVpp", "cboVcc"}
+            Dim combo = Inner(Of ComboBox)(name)
+            Assert.True(combo.Enabled)
+            Assert.Equal(-1, combo.SelectedIndex)
+            combo.SelectedIndex = 1
+        Next
     End Sub
 
     ''' <summary>Chooses the state of a pin (1-based) in the step's pin table.</summary>
@@ -46,12 +54,13 @@ Public Class HardwareTestBenchTests
     <Fact>
     Public Sub TestStepsSavedToAFileAreOpenedAgain()
         ShowBenchWithAStep()
+        Inner(Of TextBox)("txtTestStepName").Text = "GND an Pin 2"
+        SetPinState(2, BxHardwareTestPinState.GND)
+        Inner(Of BxToolStripButton)("AddStepButton").PerformClick()
+        ChooseSupplies()
         Inner(Of TextBox)("txtTestStepName").Text = "VCC an Pin 1"
         Inner(Of NumericUpDown)("numWaitTime").Value = 20
         SetPinState(1, BxHardwareTestPinState.VCC)
-        Inner(Of BxToolStripButton)("AddStepButton").PerformClick()
-        Inner(Of TextBox)("txtTestStepName").Text = "GND an Pin 2"
-        SetPinState(2, BxHardwareTestPinState.GND)
         Dim file As String = Path.Combine(Path.GetTempPath(), "bxhw-steps-" & Guid.NewGuid().ToString("N") & ".txt")
         GetType(BxHardwareTestGui).GetField("mTestFileName", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(mGui, file)
         Inner(Of BxToolStripButton)("SaveButton").PerformClick()
@@ -64,14 +73,18 @@ Public Class HardwareTestBenchTests
         Assert.Equal(2, steps.Items.Count)
         Dim first = CType(steps.Items(0), BxHardwareTestStep)
         Dim second = CType(steps.Items(1), BxHardwareTestStep)
-        Assert.Equal({"VCC an Pin 1", "GND an Pin 2"}, {first.TestName, second.TestName})
-        Assert.Equal({12.0, 5.0, 20.0}, {first.VppVoltage, first.VccVoltage, CDbl(first.WaitTimeBeforeMeasurement)})
-        Assert.Equal(48, first.PinState.Length)
-        Assert.Equal(BxHardwareTestPinState.VCC, first.PinState(0))
-        Assert.Equal({4.0, 6.0}, {first.PinVoltage(0).MinValue, first.PinVoltage(0).MaxValue})
-        Assert.Equal(BxHardwareTestPinState.GND, second.PinState(1))
-        Assert.Equal(0.2, second.PinVoltage(1).MaxValue)
-        Assert.Equal(BxHardwareTestPinState.NotTested, second.PinState(0))
+        Assert.Equal({"GND an Pin 2", "VCC an Pin 1"}, {first.TestName, second.TestName})
+        Assert.Equal({0.0, 0.0}, {first.VppVoltage, first.VccVoltage})
+        Assert.Equal({12.0, 5.0, 20.0}, {second.VppVoltage, second.VccVoltage, CDbl(second.WaitTimeBeforeMeasurement)})
+        Assert.Equal(48, second.PinState.Length)
+        Assert.Equal(BxHardwareTestPinState.VCC, second.PinState(0))
+        Assert.Equal({4.0, 6.0}, {second.PinVoltage(0).MinValue, second.PinVoltage(0).MaxValue})
+        Assert.Equal(BxHardwareTestPinState.GND, first.PinState(1))
+        Assert.Equal(0.2, first.PinVoltage(1).MaxValue)
+        Assert.Equal(BxHardwareTestPinState.NotTested, first.PinState(0))
+        ' A step added after the opened ones takes none of their supplies.
+        Inner(Of BxToolStripButton)("AddStepButton").PerformClick()
+        ChooseSupplies()
     End Sub
 
     <Fact>
@@ -83,6 +96,7 @@ Public Class HardwareTestBenchTests
         tester.ChannelRaw(0) = 625   ' pin 1: 5.0 V
         tester.ChannelRaw(1) = 100   ' pin 2: 0.8 V, too much for GND
         ShowBenchWithAStep()
+        ChooseSupplies()
         SetPinState(1, BxHardwareTestPinState.VCC)
         SetPinState(2, BxHardwareTestPinState.GND)
         SetPinState(3, BxHardwareTestPinState.DigitalHigh)
