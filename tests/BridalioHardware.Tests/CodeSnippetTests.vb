@@ -1,4 +1,5 @@
 Imports System.Linq
+Imports Bridalio.Hardware.Simulation
 Imports Xunit
 
 ' The code snippet compiler (BxCodeSnippetDataSet.Compile) and the run of its programs on the
@@ -88,6 +89,27 @@ Public Class CodeSnippetTests
         Assert.Equal(8192L, Simulator.Device0().SnippetRegisters(BxCsRegister.AddressICJANE))
         ' VCC_Read of the chip's DCSettings: 5 V, in mV.
         Assert.Equal(5000, Simulator.Device0().Voltages(2))
+    End Sub
+
+    <Fact>
+    Public Sub ChipJobsRunTheChipsSnippetOnABx48AndTheChipMethodsOnABx40()
+        Environment.SetEnvironmentVariable(BxUsbDeviceManager.SimulatorVariable, "SimulatedProgrammer.dll")
+        Environment.SetEnvironmentVariable(SimulatedProgrammerConnection.DevicesVariable, "bx48:AT89S52;bx40:AT89S52")
+        BxUsbDeviceManager.Singleton.UpdateProgrammerCollection()
+        Dim devices = SimulatedProgrammerConnection.Devices
+
+        For Each device In devices
+            device.Chip.Memory(&H1234) = &H42
+            Dim queue = BxUsbDeviceManager.Singleton.GetProgrammerFromCollection(device.SerialNumber).JobQueue
+            queue.SetDestinationChipVariant(Simulator.AT89S52, "Atmel AT89S52-24PU")
+            queue.AddToJobQueue(BxProcessJob.CheckChipIsEmpty, Nothing)
+            queue.StartJobQueue(Nothing, Nothing, Nothing, Nothing, True, False, False)
+
+            Assert.Equal(&H1234L, queue.LastError.ErrorAddress)
+        Next
+        ' The BX48 read the chip with its snippet (to the end of the chip), the BX40 ran none.
+        Assert.Equal({8192L, 8192L}, {devices(0).SnippetRegisters(BxCsRegister.AddressPins), devices(0).SnippetRegisters(BxCsRegister.AddressICJANE)})
+        Assert.Equal(0L, devices(1).SnippetRegisters(BxCsRegister.AddressICJANE))
     End Sub
 
     <Theory>

@@ -29,6 +29,9 @@ CREATE TABLE Chip (ChipID INTEGER PRIMARY KEY NOT NULL, ManufacturerID INTEGER, 
 CREATE TABLE ChipVariant (ChipVariantID INTEGER PRIMARY KEY NOT NULL, ChipID INTEGER, Name TEXT, PinConnectID INTEGER, DCSettingsID INTEGER, PackageID INTEGER, CurrentMax INTEGER);
 CREATE TABLE ChipVariantList (ChipVariantID INTEGER NOT NULL, Name TEXT NOT NULL, PRIMARY KEY (ChipVariantID, Name));
 CREATE TABLE Signature (ChipVariantID INTEGER NOT NULL, Address INTEGER NOT NULL, Data INTEGER, PRIMARY KEY (ChipVariantID, Address));
+-- CodeSnippet: the code snippet a BX48 runs for a job (MethodType as in ChipMethod) on a memory of a chip.
+CREATE TABLE CodeSnippet (CodeSnippetID INTEGER PRIMARY KEY NOT NULL, ChipID INTEGER NOT NULL, ChipMemoryID INTEGER NOT NULL DEFAULT 0,
+  MethodType SMALLINT NOT NULL, Name TEXT, Code TEXT);
 CREATE TABLE ProgSupport (ChipVariantID INTEGER NOT NULL, ProgrammerID INTEGER NOT NULL, SupportStateID INTEGER, AdapterID INTEGER, CommentsIntern TEXT, CommentsUser TEXT,
   PRIMARY KEY (ChipVariantID, ProgrammerID));
 
@@ -103,5 +106,15 @@ INSERT INTO ProgSupport VALUES (2, 1, 1, 1, NULL, NULL), (2, 2, 1, 1, NULL, NULL
 INSERT INTO ProgSupport VALUES (3, 3, 1, 1, NULL, NULL), (3, 4, 1, 1, NULL, NULL);
 INSERT INTO ProgSupport VALUES (4, 3, 1, 1, NULL, NULL), (4, 4, 1, 1, NULL, NULL);
 INSERT INTO ProgSupport VALUES (5, 4, 1, 2, NULL, NULL), (5, 3, 2, 2, NULL, NULL);
+
+-- The AT89S52's code memory read by a snippet (reads, blank checks and verifies on a BX48).
+INSERT INTO CodeSnippet VALUES (1, 4, 0, 1, 'Read code (snippet)', 'Voltage[VCC] = VCC_;
+AddressPins = StartAddress;
+AddressICJANE = EndAddressPlus1;
+do {
+    ReadChip;
+    Store ACC;
+} while(++AddressPins != AddressICJANE);
+Voltage[VCC] = 0;');
 
 COMMIT;

@@ -7,7 +7,7 @@ Imports Bridalio.Shared.CALTAVEX
 ''' A chip programmer: the chip it works on (ChipWorkData), its job queue and the chip jobs, each
 ''' carried out with the chip methods of the chip database sent to the device (method byte, word
 ''' address and word count, then the data), with the chip's pins connected and its voltages set for
-''' the job.
+''' the job. On a BX48 a job the chip has a code snippet for runs as that snippet instead.
 ''' </summary>
 Public MustInherit Class BXProgrammer
     Inherits BxUsbDevice
@@ -161,6 +161,8 @@ Public MustInherit Class BXProgrammer
         If chip Is Nothing Then Return New BxJobResult(job, False, "No chip is selected.")
         mChipWorkData.JobType = job
         Try
+            Dim snippet As BxCodeSnippetMethod = If(UsesCodeSnippets, mChipWorkData.GetActiveJobCodeSnippetMethod(), Nothing)
+            If snippet IsNot Nothing Then Return RunSnippetJob(job, snippet, image, progress)
             Select Case job
                 Case BxProgrammerJob.ReadSignatur
                     mCurrentProgrammerJob = JobID.ReadSignature
@@ -205,6 +207,53 @@ Public MustInherit Class BXProgrammer
         Finally
             mCurrentProgrammerJob = JobID.NOP
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Runs a job as the chip's code snippet: compiled with the parameters of the chip and job, and
+    ''' image (the data to program or verify) as its input values. The values it stores are the
+    ''' words of the active memory's used area: a read puts them into the buffer, a verify compares
+    ''' them with image.
+    ''' </summary>
+    Private Function RunSnippetJob(job As BxProgrammerJob, snippet As BxCodeSnippetMethod, image As Byte(), progress As Action(Of Integer)) As BxJobResult
+        If job = BxProgrammerJob.ReadChip AndAlso mChipWorkData.ReadDataBinaryDocument Is Nothing Then Return New BxJobResult(job, False, "There is no buffer to read into.")
+        If job = BxProgrammerJob.VerifyChip AndAlso image Is Nothing Then Return New BxJobResult(job, False, "There is no data to verify against.")
+        Dim csDs As New BxCodeSnippetDataSet With {.CodeSnippetID = snippet.CodeSnippetID, .ChipWorkData = mChipWorkData}
+        If Not csDs.Compile(snippet.Code, snippet.Name) Then
+            Return New BxJobResult(job, False, String.Format("The code snippet {0} does not compile: {1} in line {2}.", snippet.Name, csDs.CompilerError, csDs.ErrorLine))
+        End If
+        Dim words As List(Of Long)
+        Try
+            words = RunCodeSnippet(csDs, If(image Is Nothing, Nothing, Array.ConvertAll(image, Function(b) CLng(b))))
+        Finally
+            PowerDown()
+        End Try
+        ReportProgress(1, 1, progress)
+        Dim memory As BxChipMemory = mChipWorkData.GetActivChipMemory()
+        Dim data As New List(Of Byte)
+        For Each w In words
+            For k As Integer = 0 To memory.BytesPerWord - 1
+                data.Add(CByte((w >> (8 * k)) And &HFF))
+            Next
+        Next
+        Dim first As Long = memory.UserSettings.ChipMemoryFirstUsedWordAddress
+        Select Case job
+            Case BxProgrammerJob.ReadChip
+                WriteToBuffer(mChipWorkData.ReadDataBinaryDocument, memory, first, data.ToArray())
+                Return New BxJobResult(job, True, String.Format("{0} words read ({1}).", words.Count, snippet.Name))
+            Case BxProgrammerJob.VerifyChip
+                For i As Integer = 0 To image.Length - 1
+                    Dim value As Byte = If(i < data.Count, data(i), CByte(0))
+                    If i >= data.Count OrElse value <> image(i) Then
+                        Dim wordAddress As Long = first + i \ memory.BytesPerWord
+                        Return New BxJobResult(job, False, String.Format("Verify error at address {0:X}: {1:X2} read, {2:X2} expected.", wordAddress, value, image(i))) With {
+                            .ErrorAddress = wordAddress, .ExpectedValue = image(i), .ReadValue = value}
+                    End If
+                Next
+                Return New BxJobResult(job, True, "The chip matches the data.")
+            Case Else
+                Return New BxJobResult(job, True, snippet.Name & " done.")
+        End Select
     End Function
 
     ''' <summary>Connects the chip's pins and sets the voltages of the running job.</summary>

@@ -4,7 +4,7 @@ Imports Bridalio.Database.BxDatabaseTypes
 
 ''' <summary>
 ''' A chip variant as the chip database describes it: the chip (name, manufacturer, size, word
-''' width), its memories, its methods by job, its signature, its voltages (DCSettings) and its pin
+''' width), its memories with their methods and code snippets, its methods by job, its signature, its voltages (DCSettings) and its pin
 ''' connection. Loaded by chip variant ID.
 ''' </summary>
 Public Class BxChipData
@@ -64,6 +64,9 @@ Public Class BxChipData
         Dim memory As New BxChipMemory(0, "Code memory", chip.StartAddress, chip.Bytes \ Math.Max(1, bytesPerWord), chip.BitsPerAddress)
         For Each method In chip.mMethods.Values
             memory.ChipMemoryMethods.Add(method)
+        Next
+        For Each cs As DataRow In db.GetDataTable("SELECT * FROM CodeSnippet WHERE ChipID = @p0 AND ChipMemoryID = @p1 ORDER BY MethodType", chip.ChipID, memory.ChipMemoryID).Rows
+            memory.ChipCodeSnippetMethods.Add(New BxCodeSnippetMethod(ToInt(cs("CodeSnippetID"), 0), ToText(cs("Name")), ToInt(cs("MethodType"), 0)) With {.Code = ToText(cs("Code"))})
         Next
         chip.mMemories.Add(memory)
 

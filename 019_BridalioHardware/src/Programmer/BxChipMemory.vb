@@ -330,6 +330,8 @@ Public Class BxCodeSnippetMethod
     Public ReadOnly Property CodeSnippetID As Integer
     Public ReadOnly Property Name As String
     Public ReadOnly Property MethodType As Integer
+    ''' <summary>The snippet's source code (table CodeSnippet of the chip database).</summary>
+    Public Property Code As String = ""
 
     Private mParameters As New Collection(Of BxChipMethodParameterUserSpecific)
     Public ReadOnly Property UserOptionMethodParameters As Collection(Of BxChipMethodParameterUserSpecific)
