@@ -6,8 +6,8 @@ Imports Bridalio.Shared.Web
 ''' if they want an answer, an e-mail address; TheException is sent along. Send posts the report and
 ''' closes with OK (LastReportGuid holds the report's GUID); Cancel closes without sending; the exit
 ''' button, shown with ShowExitApplicationButton, closes with Abort so the caller can end the
-''' program. The environment variable BXREPORT_SERVER, when set, names the report server
-''' (BxReport.ReportUrl).
+''' program; shown modeless (Show), the dialog closes with its answer. The environment variable
+''' BXREPORT_SERVER, when set, names the report server (BxReport.ReportUrl).
 ''' </summary>
 Public Class BxBugReportDialog
 
@@ -96,9 +96,15 @@ Public Class BxBugReportDialog
         End If
         myLastReportGuid = guid
         DialogResult = DialogResult.OK
+        If Not Modal Then Close()
     End Sub
 
     Private Sub BtnExitApplication_Click(sender As Object, e As EventArgs) Handles BtnExitApplication.Click
         DialogResult = DialogResult.Abort
+        If Not Modal Then Close()
+    End Sub
+
+    Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles BtnCancel.Click
+        If Not Modal Then Close()
     End Sub
 End Class

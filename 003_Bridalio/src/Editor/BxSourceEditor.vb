@@ -428,7 +428,7 @@ Namespace Bridalio.Progstudio
             mySecondView.Dock = side
             mySplitter.Dock = side
             Dim total As Integer = If(side = DockStyle.Bottom, ClientSize.Height - ToolBar1.Height, ClientSize.Width)
-            Dim size As Integer = Math.Max(20, total - position - mySplitter.Width)
+            Dim size As Integer = Math.Max(20, total - position - If(side = DockStyle.Bottom, mySplitter.Height, mySplitter.Width))
             If side = DockStyle.Bottom Then mySecondView.Height = size Else mySecondView.Width = size
         End Sub
 #End Region

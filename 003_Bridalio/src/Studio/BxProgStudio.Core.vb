@@ -190,10 +190,12 @@ Namespace Bridalio.Progstudio
             AddHandler BtnToolbars.BeforePopup, AddressOf OnToolbarsMenuPopup
 
             ' Menus whose entries are enabled as the IDE's state allows
-            For Each menu As ToolbarItemBase In New ToolbarItemBase() {BtnEdit, BtnView, BtnProject, ExtraMenu, EditorContextMenu}
+            For Each menu As ToolbarItemBase In New ToolbarItemBase() {BtnFile, BtnEdit, BtnView, BtnProject, ExtraMenu, EditorContextMenu}
                 AddHandler menu.BeforePopup, AddressOf OnMenuOpeningSetEnables
             Next
             AddHandler BtnWindow.Activate, AddressOf OnMenuOpeningSetEnables
+            AddHandler SandDockManager1.ActiveTabbedDocumentChanged, AddressOf OnStateChangedSetEnables
+            AddHandler SandDockManager1.ShowControlContextMenu, AddressOf OnShowTabContextMenu
             AddHandler BtnView.BeforePopup, AddressOf UpdateOpenAstViewVisibility
             AddHandler BtnHelp.BeforePopup, AddressOf UpdateProjectWebsiteVisibility
 
@@ -317,6 +319,13 @@ Namespace Bridalio.Progstudio
             If doc IsNot Nothing Then doc.Close()
         End Sub
 
+        ''' <summary>A right click on a document's tab activates it and shows the tabbed documents' context menu.</summary>
+        Private Sub OnShowTabContextMenu(ByVal sender As Object, ByVal e As ShowControlContextMenuEventArgs)
+            If Not TypeOf e.DockControl Is TabbedDocument Then Return
+            e.DockControl.Activate()
+            ContextMenuTabbedDocuments.Show()
+        End Sub
+
         ''' <summary>Closes every document but the active one; the start page stays.</summary>
         Private Sub OnCloseAllOtherTabbedDocumentsClick(ByVal sender As Object, ByVal e As EventArgs)
             Dim active As TabbedDocument = SandDockManager1.ActiveTabbedDocument
@@ -331,10 +340,10 @@ Namespace Bridalio.Progstudio
             Projectmanager1.TryToLoadMainAsmIfNoFilesAreOpen = Settings.ProgStudio.Projectmanager.TryToLoadMain
         End Sub
 
-        ''' <summary>An opened project shows in the project manager, with the file and project commands enabled.</summary>
+        ''' <summary>An opened project shows in the project manager, with the commands enabled for it.</summary>
         Private Sub OnProjectOpened(ByVal sender As Object, ByVal e As EventArgs)
             WindowProjectManager.Open()
-            UpdateFileAndProjectCommands()
+            OnStateChangedSetEnables(sender, e)
         End Sub
 
         ''' <summary>While debugging, a click on the program counter shows its statement in the editor.</summary>

@@ -574,6 +574,11 @@ Partial Public Class BxProgStudio
         End If
     End Sub
 
+    ''' <summary>A new project, active document or modified state brings the enables up to date at once.</summary>
+    Friend Sub OnStateChangedSetEnables(ByVal sender As Object, ByVal e As EventArgs)
+        mLastMenuEnableCheckTick = 0
+        OnMenuOpeningSetEnables(sender, e)
+    End Sub
 
 End Class
 End Namespace

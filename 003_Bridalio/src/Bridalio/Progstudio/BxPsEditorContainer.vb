@@ -95,6 +95,7 @@ Partial Public Class BxPsEditorContainer
             newText = newText & "*"
         End If
         TabText = newText
+        myProgStudio.OnStateChangedSetEnables(Me, e)
     End Sub
 
     Private Sub editor_CaretMoved(sender As Object, e As EventArgs)

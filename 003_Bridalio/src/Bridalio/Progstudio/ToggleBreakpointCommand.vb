@@ -18,7 +18,7 @@ Namespace Bridalio.Progstudio
 #Region "Shared Helper functions"
         ''' <summary>
         ''' Text from "; " onward is removed before matching. With Singleline, "." also matches
-        ''' newlines. Length excludes trailing spaces.
+        ''' newlines. The breakpoint covers the statement without the blanks and line break around it.
         ''' </summary>
         Private Shared Function FindBreakpointInLine(ByVal line As DocumentLine) As Breakpoint
             Dim result As Breakpoint = Nothing
@@ -35,8 +35,9 @@ Namespace Bridalio.Progstudio
                 result = New Breakpoint()
                 ' Stripping keeps the line's prefix, so the match index also holds within the
                 ' line.
-                result.Offset = statementMatch.Index + (line.StartOffset)
-                result.Length = statementMatch.Value.TrimEnd(" "c).Length 'Richtige offset gebe ..)
+                Dim statement As String = statementMatch.Value.Trim()
+                result.Offset = statementMatch.Index + statementMatch.Value.IndexOf(statement) + (line.StartOffset)
+                result.Length = statement.Length
             End If
 
             Return result

@@ -75,6 +75,15 @@ Public Class DockControl
         End If
     End Sub
 
+    ''' <summary>
+    ''' The dock panel shows only the active tab of a pane, so a document that shows has become the
+    ''' active one; the manager reports it (under Mono the dock panel itself does not).
+    ''' </summary>
+    Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        If Visible AndAlso mManager IsNot Nothing AndAlso TypeOf Me Is TabbedDocument Then mManager.OnActiveTabbedDocumentChanged()
+    End Sub
+
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
         MyBase.OnFormClosed(e)
         If mManager IsNot Nothing AndAlso mHasBeenShown Then mManager.OnDockControlRemoved(Me)

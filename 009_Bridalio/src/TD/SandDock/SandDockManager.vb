@@ -105,6 +105,10 @@ Public Class SandDockManager
         RaiseEvent DockControlActivated(Me, New DockControlEventArgs(dc))
     End Sub
 
+    Friend Sub OnActiveTabbedDocumentChanged()
+        RaiseEvent ActiveTabbedDocumentChanged(Me, EventArgs.Empty)
+    End Sub
+
     Friend Sub OnShowControlContextMenu(e As ShowControlContextMenuEventArgs)
         RaiseEvent ShowControlContextMenu(Me, e)
     End Sub
