@@ -422,6 +422,8 @@ Partial Public Class BxProgStudio
                 Dim cmd As New ExpandAllOutlineingCommand(Me)
                 cmd.Execute()
         End Select
+        ' An undo or redo that leaves the modified mark as it was still changes what can be undone.
+        OnStateChangedSetEnables(sender, e)
     End Sub
 
     Public Event MonitorOpened As EventHandler
