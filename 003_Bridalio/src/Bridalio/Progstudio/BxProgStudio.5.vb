@@ -422,6 +422,8 @@ Partial Public Class BxProgStudio
                 Dim cmd As New ExpandAllOutlineingCommand(Me)
                 cmd.Execute()
         End Select
+        ' An undo or redo that leaves the modified mark as it was still changes what can be undone.
+        OnStateChangedSetEnables(sender, e)
     End Sub
 
     Public Event MonitorOpened As EventHandler
@@ -574,6 +576,11 @@ Partial Public Class BxProgStudio
         End If
     End Sub
 
+    ''' <summary>A new project, active document or modified state brings the enables up to date at once.</summary>
+    Friend Sub OnStateChangedSetEnables(ByVal sender As Object, ByVal e As EventArgs)
+        mLastMenuEnableCheckTick = 0
+        OnMenuOpeningSetEnables(sender, e)
+    End Sub
 
 End Class
 End Namespace
