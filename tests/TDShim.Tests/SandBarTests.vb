@@ -100,4 +100,23 @@ Public Class SandBarTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AMenuMadeVisibleWhileTheBarIsShownAppears()
+        Using form As New Form()
+            Dim bar As New MenuBar()
+            Dim godMenu As New MenuBarItem() With {.Text = "God", .Visible = False}
+            godMenu.Items.Add(New MenuButtonItem("Flash"))
+            bar.Items.AddRange(New ToolbarItemBase() {New MenuBarItem() With {.Text = "File"}, godMenu})
+            form.Controls.Add(bar)
+            form.Show()
+
+            godMenu.Visible = True
+            Application.DoEvents()
+
+            Dim entry = StripOf(bar).Items(1)
+            Assert.True(entry.Visible)
+            Assert.True(StripOf(bar).DisplayRectangle.Contains(entry.Bounds))
+        End Using
+    End Sub
+
 End Class

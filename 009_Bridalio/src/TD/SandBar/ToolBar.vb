@@ -254,7 +254,11 @@ Namespace TD.SandBar
             view.Image = _image
             view.ToolTipText = _toolTipText
             view.Enabled = _enabled
-            view.Available = _visible
+            If view.Available <> _visible Then
+                view.Available = _visible
+                ' Mono places an item on its strip only when the strip is laid out again.
+                If view.Owner IsNot Nothing Then view.Owner.PerformLayout()
+            End If
             If _font IsNot Nothing Then view.Font = _font
             If TypeOf view Is Windows.Forms.ToolStripButton Then DirectCast(view, Windows.Forms.ToolStripButton).Checked = _checked
             If TypeOf view Is Windows.Forms.ToolStripMenuItem Then DirectCast(view, Windows.Forms.ToolStripMenuItem).Checked = _checked

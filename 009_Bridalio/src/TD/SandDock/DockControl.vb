@@ -15,7 +15,8 @@ Public Class DockControl
         ' A close from the dock panel comes through OnFormClosing, where the Closing events run
         ' and CloseAction decides whether the window is only hidden, to be shown again by Open.
         mDockHandler.HideOnClose = False
-        ' The layout names a window by its Guid, or by its Name while the Guid is empty.
+        ' The layout names a window by its Guid (a new one for each window the designer gives
+        ' none), or by its Name while the Guid is empty.
         mDockHandler.GetPersistStringCallback = AddressOf GetPersistString
         ' A right click on the window's tab asks the manager for its context menu.
         mTabMenu = New ContextMenuStrip()
@@ -232,7 +233,7 @@ Public Class DockControl
 
     End Sub
 
-    Public Property Guid As Guid
+    Public Property Guid As Guid = System.Guid.NewGuid()
 
     Public Property ShowOptions As Boolean
 

@@ -325,10 +325,10 @@ Public Class SandDockManager
         Dim panelElement As Xml.Linq.XElement = root.Element("DockPanel")
         If _dockPanel IsNot Nothing AndAlso panelElement IsNot Nothing AndAlso panelElement.HasElements Then
             ' The dock panel loads a layout only while it holds no windows. Open documents the
-            ' layout does not record are shown again afterwards.
+            ' layout does not place are shown again afterwards.
             Dim keptDocuments As New List(Of DockControl)()
             For Each content As IDockContent In _dockPanel.Contents.ToArray()
-                If TypeOf content Is TabbedDocument AndAlso Not SerializeTabbedDocuments AndAlso Not content.DockHandler.IsHidden Then keptDocuments.Add(DirectCast(content, DockControl))
+                If TypeOf content Is TabbedDocument AndAlso Not content.DockHandler.IsHidden Then keptDocuments.Add(DirectCast(content, DockControl))
                 content.DockHandler.DockPanel = Nothing
             Next
             Using stream As New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(panelElement.Elements().First().ToString()))
@@ -337,6 +337,7 @@ Public Class SandDockManager
                         Dim dc As DockControl = find(key)
                         If dc Is Nothing Then Return Nothing
                         If TypeOf dc Is TabbedDocument AndAlso Not SerializeTabbedDocuments Then Return Nothing
+                        keptDocuments.Remove(dc)
                         ' A window taken into the dock panel leaves its container's tab.
                         If dc._container IsNot Nothing Then
                             dc._container.HideDockControlTab(dc)
