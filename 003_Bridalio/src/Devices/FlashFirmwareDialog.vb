@@ -28,7 +28,8 @@ Namespace Bridalio.Progstudio
             FileBox = New TextBox With {.Location = New Point(8, 178), .Width = 320}
             BrowseButton = New Button With {.Location = New Point(336, 176), .Width = 76, .Text = "..."}
             TargetCombo = New ComboBox With {.Location = New Point(8, 208), .Width = 200, .DropDownStyle = ComboBoxStyle.DropDownList}
-            TargetCombo.Items.AddRange([Enum].GetNames(GetType(BxFirmwareTarget)))
+            ' The targets the programmer's firmware loader writes (it has no code for USBController).
+            TargetCombo.Items.AddRange(New Object() {BxFirmwareTarget.SecondController.ToString(), BxFirmwareTarget.FPGA.ToString()})
             TargetCombo.SelectedIndex = 0
             ProgressBar = New BxPercentProgressBar With {.Location = New Point(8, 240), .Size = New Size(404, 24)}
             FlashButton = New Button With {.Location = New Point(256, 290), .Width = 76, .Text = StringProvider.Strings.Common.Start}

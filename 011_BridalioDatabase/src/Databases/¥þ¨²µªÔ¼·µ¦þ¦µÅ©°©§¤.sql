@@ -19,7 +19,7 @@ INSERT INTO Strings VALUES (100013, 'Assembler.ErrorsWarningsMessages.AsmError00
 INSERT INTO Strings VALUES (100014, 'Assembler.ErrorsWarningsMessages.AsmError010', 'Error 010: invalid expression type', 'Fehler 010: ungültiger Ausdruckstyp');
 INSERT INTO Strings VALUES (100015, 'Assembler.ErrorsWarningsMessages.AsmError012', 'Error 012: the value is larger than 255 (0FFH)', 'Fehler 012: der Wert ist größer als 255 (0FFH)');
 INSERT INTO Strings VALUES (100016, 'Assembler.ErrorsWarningsMessages.AsmError013', 'Error 013: invalid operand for this operation', 'Fehler 013: ungültiger Operand für diese Operation');
-INSERT INTO Strings VALUES (100017, 'Assembler.ErrorsWarningsMessages.AsmError015', 'Error 015: the target is outside the current 2 KB block', 'Fehler 015: das Ziel liegt außerhalb des aktuellen 2-KB-Blocks');
+INSERT INTO Strings VALUES (100017, 'Assembler.ErrorsWarningsMessages.AsmError015', 'Error 015: the jump target is out of reach (outside the current 2 KB block, or too far for a relative jump)', 'Fehler 015: das Sprungziel ist außer Reichweite (außerhalb des aktuellen 2-KB-Blocks oder zu weit für einen relativen Sprung)');
 INSERT INTO Strings VALUES (100018, 'Assembler.ErrorsWarningsMessages.AsmError017', 'Error 017: the source file cannot be opened', 'Fehler 017: die Quelldatei kann nicht geöffnet werden');
 INSERT INTO Strings VALUES (100019, 'Assembler.ErrorsWarningsMessages.AsmError018', 'Error 018: division by zero', 'Fehler 018: Division durch null');
 INSERT INTO Strings VALUES (100020, 'Assembler.ErrorsWarningsMessages.AsmError019', 'Error 019: the value is larger than 255', 'Fehler 019: der Wert ist größer als 255');

@@ -21,27 +21,6 @@ Public Class BxAssemblerProjectTemplate
 
     End Sub
 
-    Private Sub InitProjectFolder()
-        Dim i As Integer
-        Dim finished As Boolean
-        Dim filename As String = StringProvider.Strings.Common.Project
-
-        While finished = False
-            i += 1
-            ' Probes "<folder><sep>Project<i>" from i = 1, e.g. with Project1 and Project2 present
-            ' the name becomes Project3. Past 100 it stops at 101 even if that folder exists.
-            Dim path As String = String.Format("{0}{1}{2}{3}", ProjectFolderChooser.SelectedPath, System.IO.Path.DirectorySeparatorChar, filename, i)
-            If Not System.IO.Directory.Exists(path) Then
-                finished = True
-            Else
-                If i > 100 Then finished = True
-            End If
-        End While
-
-        ProjectNameCtrl.Text = filename & i.ToString
-
-    End Sub
-
     Protected Overrides Sub OnAddToExistingProjectChanged()
         MyBase.OnAddToExistingProjectChanged()
 
@@ -58,22 +37,7 @@ Public Class BxAssemblerProjectTemplate
     End Sub
 
     Private Sub Wizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        SetProjectFolder()
-    End Sub
-
-    Private Sub SetProjectFolder()
-        Dim projectpath As String
-
-        projectpath = Settings.ProgStudio.Projectmanager.DefaultProjectPath
-
-        ' The fallback folder is not created here. If it is missing, CheckOKButtonState reports
-        ' it.
-        If String.IsNullOrEmpty(projectpath) OrElse Not IO.Directory.Exists(projectpath) Then
-            projectpath = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "BX-PROGSTD")
-        End If
-
-        ProjectFolderChooser.SelectedPath = projectpath
-        InitProjectFolder()
+        SetProjectFolder(ProjectFolderChooser, ProjectNameCtrl)
     End Sub
 
     Private Sub AssistantButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AssistantButton.Click
@@ -86,36 +50,8 @@ Public Class BxAssemblerProjectTemplate
         _assistant.ShowDialog()
     End Sub
 
-    ''' <summary>
-    ''' Checks run in order and stop at the first failure. Each passed check clears its own error
-    ''' mark.
-    ''' </summary>
     Public Overrides Function CheckOKButtonState() As Object
-
-        If Not BxPathUtility.IsValidFilename(ProjectNameCtrl.Text) Then
-            ErrorProvider1.SetError(ProjectNameCtrl, StringProvider.Strings.Files.Messages.InvalidFilenamePleaseCorrectAndRetry)
-            Return False
-        Else
-            ErrorProvider1.SetError(ProjectNameCtrl, String.Empty)
-        End If
-
-
-        If Not System.IO.Directory.Exists(ProjectFolderChooser.SelectedPath) Then
-            ErrorProvider1.SetError(ProjectFolderChooser, StringProvider.Strings.Files.Messages.PleaseChooseAValidPathAndFile)
-            Return False
-        Else
-            ErrorProvider1.SetError(ProjectFolderChooser, String.Empty)
-        End If
-
-
-        If Not FileHelper.CanUserCreateDirectories(ProjectFolderChooser.SelectedPath) Then
-            ErrorProvider1.SetError(ProjectFolderChooser, StringProvider.Strings.Files.Messages.InsufficientFilePermissionsForFolder)
-            Return False
-        Else
-            ErrorProvider1.SetError(ProjectFolderChooser, String.Empty)
-        End If
-        Return True
-
+        Return CheckNameAndFolder(ProjectNameCtrl, ProjectFolderChooser, ErrorProvider1)
     End Function
 
     Private Sub SettingChangeEventHandler(ByVal sender As Object, ByVal e As EventArgs) Handles ProjectFolderChooser.SelectedPathChanged, ProjectNameCtrl.TextChanged

@@ -65,6 +65,76 @@ Public Class BxProjectTemplate
   End Function
 
   ''' <summary>
+  ''' Sets the folder box to the default project folder and the name box to the first free
+  ''' "Project<i>" in it.
+  ''' </summary>
+  Protected Shared Sub SetProjectFolder(ByVal folderBox As Bridalio.Windows.Forms.BxFileChooser, ByVal nameBox As Control)
+    Dim projectpath As String
+
+    projectpath = Settings.ProgStudio.Projectmanager.DefaultProjectPath
+
+    ' The fallback folder is not created here. If it is missing, CheckNameAndFolder reports it.
+    If String.IsNullOrEmpty(projectpath) OrElse Not IO.Directory.Exists(projectpath) Then
+      projectpath = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "BX-PROGSTD")
+    End If
+
+    folderBox.SelectedPath = projectpath
+
+    Dim i As Integer
+    Dim finished As Boolean
+    Dim filename As String = Localizer.StringProvider.Strings.Common.Project
+
+    While finished = False
+      i += 1
+      ' Probes "<folder><sep>Project<i>" from i = 1, e.g. with Project1 and Project2 present
+      ' the name becomes Project3. Past 100 it stops at 101 even if that folder exists.
+      Dim path As String = String.Format("{0}{1}{2}{3}", folderBox.SelectedPath, System.IO.Path.DirectorySeparatorChar, filename, i)
+      If Not System.IO.Directory.Exists(path) Then
+        finished = True
+      Else
+        If i > 100 Then finished = True
+      End If
+    End While
+
+    nameBox.Text = filename & i.ToString
+  End Sub
+
+  ''' <summary>
+  ''' Checks run in order and stop at the first failure. Each passed check clears its own error
+  ''' mark. A system added to an open project goes into that project's folder, so the folder box
+  ''' (hidden then) is not checked.
+  ''' </summary>
+  Protected Function CheckNameAndFolder(ByVal nameBox As Control, ByVal folderBox As Bridalio.Windows.Forms.BxFileChooser, ByVal errors As ErrorProvider) As Boolean
+    If Not Bridalio.Shared.CALTAVEX.BxPathUtility.IsValidFilename(nameBox.Text) Then
+      errors.SetError(nameBox, Localizer.StringProvider.Strings.Files.Messages.InvalidFilenamePleaseCorrectAndRetry)
+      Return False
+    Else
+      errors.SetError(nameBox, String.Empty)
+    End If
+
+    If AddToExistingProject Then
+      errors.SetError(folderBox, String.Empty)
+      Return True
+    End If
+
+    If Not System.IO.Directory.Exists(folderBox.SelectedPath) Then
+      errors.SetError(folderBox, Localizer.StringProvider.Strings.Files.Messages.PleaseChooseAValidPathAndFile)
+      Return False
+    Else
+      errors.SetError(folderBox, String.Empty)
+    End If
+
+
+    If Not Bridalio.Shared.FileHelper.CanUserCreateDirectories(folderBox.SelectedPath) Then
+      errors.SetError(folderBox, Localizer.StringProvider.Strings.Files.Messages.InsufficientFilePermissionsForFolder)
+      Return False
+    Else
+      errors.SetError(folderBox, String.Empty)
+    End If
+    Return True
+  End Function
+
+  ''' <summary>
   ''' Overridable. Creates the project
   ''' </summary>
   Public Overridable Function CreateProject() As Projectnode

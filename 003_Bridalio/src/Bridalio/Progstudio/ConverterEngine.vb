@@ -76,9 +76,11 @@ Namespace Bridalio.Progstudio
                 If Content.Tokens(index).Line = lastLine Then Continue For
 
                 'Zeilen, die ausschließlich 'EJECT ' enthalten, werden gelöscht
+                ' (the token is dropped; the line stays, empty, so later lines keep their numbers)
                 If Content.Tokens(index).Type = TokenType.Other AndAlso _
                     Content.Tokens(index).Text.ToUpper.Equals("EJECT") Then
                     lastLine = Content.Tokens(index).Line
+                    Content.Tokens(index).Text = String.Empty
                     Continue For
                 Else
                     Select Case Content.Tokens(index).Type

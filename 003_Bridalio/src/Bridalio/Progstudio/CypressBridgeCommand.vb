@@ -132,9 +132,15 @@ Public Class CypressBridgeCommand : Inherits BxAbstractProgStudioCommand
         End If
 
         ' The build runs before the output folder is scanned, so the hex list reflects what the
-        ' build left there.
+        ' build left there. An assembler build ends in the background: its files are written when
+        ' the build command is free again.
         If Software.Settings.ProgStudio.Cypress.BuildBeforeLoad Then
-            ProgStudio.Commands(PsCommands.Build).Execute()
+            Dim build As BuildCommand = ProgStudio.Commands(PsCommands.Build)
+            build.Execute()
+            While build.IsBusy
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
         End If
 
         Dim psystem As Systemnode = ProgStudio.Projectmanager1.ActiveSystem

@@ -1,4 +1,4 @@
-Imports System.Collections.ObjectModel
+﻿Imports System.Collections.ObjectModel
 Imports System.Globalization
 Imports System.IO
 Imports System.Text
@@ -638,8 +638,9 @@ Namespace Bridalio.MCS51.Assembler
 
                     ' From here on, token locations report this file and line, which every error
                     ' report and label position uses. The column is taken from the current input
-                    ' location.
-                    _parser.SetOriginalLocation(neueSouceDatei, line, loc.ColumnNr)
+                    ' location. The line after the marker is the given line; the input may already
+                    ' stand further on (a lookahead NewLine of an empty line).
+                    _parser.SetOriginalLocation(neueSouceDatei, line + loc.LineNr - DirectCast(nonterminal.Tokens(0), TerminalToken).Location.LineNr - 1, loc.ColumnNr)
 
                     Return Nothing
 
