@@ -33,9 +33,9 @@ Module MainEntryPoint
         If BxRuntimeAccess.SkipUserSettings = False Then StringProvider.Language = LocalizeTools.GetLanguageEnumForString(Settings.ProgExpress.Other.Language)
 
         ProgExpress = New MainForm
-        ' ShowDialog blocks until the main window closes, so the single-instance controller in
-        ' Main stays alive for the whole session.
-        ProgExpress.ShowDialog()
+        ' Run blocks until the main window closes, so the single-instance controller in Main
+        ' stays alive for the whole session. (Under Mono, ShowDialog disables the dock windows.)
+        Application.Run(ProgExpress)
     End Sub
 
     Private Sub HandleUnexpectedExceptionAndQuit(ex As Exception)

@@ -105,6 +105,8 @@ Partial Public Class MainForm
          ByVal chipVariantName As String, _
          ByVal insertIntoLastUsed As Boolean)
 
+        ' A chip given by its ID alone (remote /selectchipvariant) takes its name from the chip database.
+        If chipVariantID >= 0 AndAlso String.IsNullOrEmpty(chipVariantName) Then chipVariantName = BxChipData.Load(chipVariantID)?.FullName
         ' The chip is applied to the mode that is active now, not to every mode.
         Select Case ProgExpressMode
 

@@ -1,5 +1,8 @@
 Imports System.IO
 Imports System.Reflection
+Imports Bridalio.Localizer
+Imports Bridalio.Shared
+Imports Bridalio.Software
 Imports Xunit
 
 ' The tests make windows; WinForms under Mono wants them made one after another.
@@ -38,6 +41,26 @@ Friend Module Driver
         Loop
         Return True
     End Function
+
+    ''' <summary>
+    ''' What a test start takes: one simulated BX40 holding an AT89S52, and settings (saved) in
+    ''' English, without the update question and with the given additional licences.
+    ''' </summary>
+    Friend Sub PrepareStart(licences As String())
+        System.Environment.SetEnvironmentVariable("BXPROG_SIMULATOR", Path.Combine(RepoRoot, "stubs", "SimulatedProgrammer", "bin", "Debug", "net48", "SimulatedProgrammer.dll"))
+        System.Environment.SetEnvironmentVariable("BXPROG_SIMULATOR_DEVICES", "bx40:AT89S52")
+        System.Environment.SetEnvironmentVariable("PROGEXPRESS_LICENCE_SERVER", Nothing)
+        Settings.Load()
+        Settings.ProgExpress.Other.AutomaticSoftwareUpdates = False
+        Settings.ProgExpress.Other.UserAlreadyAskedForAutomaticSoftwareUpdates = True
+        Settings.ProgExpress.Other.Language = "English_US"
+        Settings.ProgExpress.OperatorMode.ActivateOpModeOnStartup = False
+        Settings.ProgExpress.AutoLoadAndSave.AutoLoadOption = AutoLoadOption.LastSettings
+        Settings.ProgExpress.AdditionalLicences = licences
+        Settings.Save()
+        StringProvider.Language = LanguageEnum.English_US
+        BxConstants.ShowWarnings = False
+    End Sub
 
     ''' <summary>The repository folder (the tests run from tests/ProgExpress.Tests/bin/Debug/net48).</summary>
     Friend ReadOnly Property RepoRoot As String

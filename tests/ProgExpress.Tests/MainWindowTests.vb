@@ -20,19 +20,7 @@ Public Class MainWindowFixture
     Friend ReadOnly Answers As New DialogAnswerer
 
     Public Sub New()
-        System.Environment.SetEnvironmentVariable("BXPROG_SIMULATOR", Path.Combine(RepoRoot, "stubs", "SimulatedProgrammer", "bin", "Debug", "net48", "SimulatedProgrammer.dll"))
-        System.Environment.SetEnvironmentVariable("BXPROG_SIMULATOR_DEVICES", "bx40:AT89S52")
-        System.Environment.SetEnvironmentVariable("PROGEXPRESS_LICENCE_SERVER", Nothing)
-        Settings.Load()
-        Settings.ProgExpress.Other.AutomaticSoftwareUpdates = False
-        Settings.ProgExpress.Other.UserAlreadyAskedForAutomaticSoftwareUpdates = True
-        Settings.ProgExpress.Other.Language = "English_US"
-        Settings.ProgExpress.OperatorMode.ActivateOpModeOnStartup = False
-        Settings.ProgExpress.AutoLoadAndSave.AutoLoadOption = AutoLoadOption.LastSettings
-        Settings.ProgExpress.AdditionalLicences = {LicenceState}
-        Settings.Save()
-        StringProvider.Language = LanguageEnum.English_US
-        BxConstants.ShowWarnings = False
+        PrepareStart({LicenceState})
         Form = New MainForm()
         Form.Show()
         PumpUntil(Function() False, 1)

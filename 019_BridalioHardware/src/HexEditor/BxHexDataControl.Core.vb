@@ -224,7 +224,9 @@ Partial Public Class BxHexDataControl
     Private Property ActiveHexDataDocument As BxHexDataDocument
         Get
             If _dockPanel IsNot Nothing Then
-                Dim content As DockContent = TryCast(_dockPanel.ActiveDocument, DockContent)
+                ' The pane's active content follows Show/Activate at once; under Mono the panel's
+                ' ActiveDocument still names the document before.
+                Dim content As DockContent = TryCast(_dockPanel.ActiveDocumentPane?.ActiveContent, DockContent)
                 If content IsNot Nothing Then
                     For Each c As Control In content.Controls
                         If TypeOf c Is BxHexDataDocument Then Return DirectCast(c, BxHexDataDocument)

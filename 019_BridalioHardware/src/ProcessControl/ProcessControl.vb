@@ -77,6 +77,8 @@ Public Class ProcessControl
         AddHandler ChooseProgrammerControl.ProgrammerSelectionChanged, Sub(s, p) SelectionChanged()
         AddHandler ChooseSourceChipControl.ChipVariantChanged, Sub() SelectionChanged()
         AddHandler ChooseDestinationChipControl.ChipVariantChanged, Sub() SelectionChanged()
+        ' The programmer list was filled (and its first programmer selected) before the handler above.
+        SelectionChanged()
         AppeareanceMode = ProcessControlMode.ProgramChip
     End Sub
 
