@@ -21,16 +21,16 @@ Partial Public Class BuildTests
                         studio.Commands(PsCommands.CloseAllDocuments).Execute()
                         studio.Projectmanager1.OpenFile(Path.Combine(system.Src.FileSystemPath, "MAIN.ASM"), TD.SandDock.WindowOpenMethod.OnScreenActivate)
                         Dim editor As BxSourceEditor = studio.EditorInfo.ActiveSourceEditor
-                        editor.SelectText(editor.Text.IndexOf("CJNE"), 0)
+                        editor.SelectText(editor.Text.IndexOf("MOV A,R0"), 0)
                         studio.ContextBtnToogleBreakpoint.PerformActivate()
                     End Sub)
 
             RunBuild(Sub() studio.BtnDebugStart.PerformActivate())
             WaitWhile(Function() studio.Debugger.Mode <> BxDebuggerMode.Break, 10)
 
-            ' Stopped before the CJNE at 0004h, in the loop's first pass.
+            ' Stopped before the MOV A,R0 at 0003h, in the loop's first pass.
             Assert.Equal(BxDebuggerMode.Break, _ide.Ui(Function() studio.Debugger.Mode))
-            Assert.Equal(4, _ide.Ui(Function() studio.Debugger.ProgramCounter))
+            Assert.Equal(3, _ide.Ui(Function() studio.Debugger.ProgramCounter))
             Assert.Equal(1, _ide.Ui(Function() CInt(studio.Debugger.Simulator.Memory.IDATASegment(0))))
         Finally
             _ide.Ui(Sub() If studio.Debugger.Mode <> BxDebuggerMode.Off Then studio.Commands(PsCommands.DebuggerStop).Execute())

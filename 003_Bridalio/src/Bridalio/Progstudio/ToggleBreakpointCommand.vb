@@ -17,8 +17,9 @@ Namespace Bridalio.Progstudio
 
 #Region "Shared Helper functions"
         ''' <summary>
-        ''' Text from "; " onward is removed before matching. With Singleline, "." also matches
-        ''' newlines. The breakpoint covers the statement without the blanks and line break around it.
+        ''' A label line or an indented statement takes a breakpoint. Text from "; " onward is
+        ''' removed before matching. With Singleline, "." also matches newlines. The breakpoint
+        ''' covers the statement without the blanks and line break around it.
         ''' </summary>
         Private Shared Function FindBreakpointInLine(ByVal line As DocumentLine) As Breakpoint
             Dim result As Breakpoint = Nothing
@@ -27,7 +28,7 @@ Namespace Bridalio.Progstudio
             Dim options As System.Text.RegularExpressions.RegexOptions = (System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.Compiled Or System.Text.RegularExpressions.RegexOptions.Singleline)
 
 
-            Dim statementRegex As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("\s*\w+:|  \s*jb .*?\n|  \s*cjne .*?\n|  \s*djnz .*?\n|  \s*ret.*?\n|  \s*mov\s+r0+h0+f.*?\n|  \s*mov\s+R0+f.*?\n|  \s*mov\s+R0+f.*?\n|  \s*reti.*?\n|  \s*r0+h0+f.*?\n|  \s*mov\s+r0+h0+e.*?\n|  \s*R0+f.*?\n|  \s*R0+f.*?\n|  \s*mov\s+R0+e.*?\n", options)
+            Dim statementRegex As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex("\s*\w+:|  \s*jb .*?\n|  \s*cjne .*?\n|  \s*djnz .*?\n|  \s*ret.*?\n|  \s*mov\s+r0+h0+f.*?\n|  \s*mov\s+R0+f.*?\n|  \s*mov\s+R0+f.*?\n|  \s*reti.*?\n|  \s*r0+h0+f.*?\n|  \s*mov\s+r0+h0+e.*?\n|  \s*R0+f.*?\n|  \s*R0+f.*?\n|  \s*mov\s+R0+e.*?\n|\s+\w+.*?\n", options)
             Dim statementMatch As System.Text.RegularExpressions.Match = statementRegex.Match(codeText)
 
             If statementMatch.Success Then
