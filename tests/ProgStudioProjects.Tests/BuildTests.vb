@@ -11,19 +11,11 @@ Imports Xunit
 ' window and error list are read back.
 <Collection("IDE")>
 Public Class BuildTests
-    Inherits FolderTest
-
-    Private ReadOnly _ide As IdeFixture
+    Inherits IdeProjectTest
 
     Public Sub New(ide As IdeFixture)
-        _ide = ide
-        Settings.ProgStudio.SourceEditor.LineNumberBase = 1
-        Settings.ProgStudio.Assembler.CreateIntelHexOutput = True
-        Settings.ProgStudio.Assembler.IntelHexExtention = ".hex"
+        MyBase.New(ide)
         Settings.ProgStudio.Assembler.IntelHexRecordLength = 16
-        Settings.ProgStudio.Assembler.CreateBinaryOutput = False
-        Settings.ProgStudio.Assembler.CreateMotorolaSRecordOutput = False
-        Settings.ProgStudio.Assembler.CreateGlobalLabelOutput = False
     End Sub
 
     ''' <summary>
@@ -75,32 +67,10 @@ Public Class BuildTests
         Assert.False(command.IsBusy, "the build did not finish")
     End Sub
 
-    ''' <summary>Waits at most the given seconds while the condition, checked on the window thread, holds.</summary>
-    Private Sub WaitWhile(condition As Func(Of Boolean), seconds As Integer)
-        Dim until As Date = Date.Now.AddSeconds(seconds)
-        While _ide.Ui(condition) AndAlso Date.Now < until
-            Thread.Sleep(20)
-        End While
-    End Sub
-
     ''' <summary>Builds as the Build button does.</summary>
     Private Sub Build(Optional folder As String = Nothing)
         RunBuild(Sub() BuildCommand.GetCommand(_ide.Studio).Execute(), folder)
     End Sub
-
-    ''' <summary>Opens a new project with one system in the IDE and writes its main file.</summary>
-    Private Function OpenProject(cSystem As Boolean, mainFile As String, ParamArray lines As String()) As Systemnode
-        Dim folder As String = NewFolder()
-        Dim studio As BxProgStudio = _ide.Studio
-        Dim system As Systemnode = _ide.Ui(
-            Function()
-                Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().Default8052
-                studio.Projectmanager1.NewProject(New Projectnode("Target", "Target", Path.Combine(folder, "Target.prjx"), cSystem, chip))
-                Return studio.Projectmanager1.ActiveSystem
-            End Function)
-        File.WriteAllText(Path.Combine(system.Src.FileSystemPath, mainFile), String.Join(vbCrLf, lines) & vbCrLf)
-        Return system
-    End Function
 
     ''' <summary>The bytes of an Intel hex file by address.</summary>
     Private Shared Function HexBytes(hexFile As String) As Dictionary(Of Integer, Byte)

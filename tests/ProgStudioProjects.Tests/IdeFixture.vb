@@ -139,3 +139,46 @@ Public MustInherit Class FolderTest
     End Function
 
 End Class
+
+''' <summary>
+''' A test on the shared IDE window, with the assembler's output settings as the build tests read
+''' them back.
+''' </summary>
+Public MustInherit Class IdeProjectTest
+    Inherits FolderTest
+
+    Protected ReadOnly _ide As IdeFixture
+
+    Protected Sub New(ide As IdeFixture)
+        _ide = ide
+        Bridalio.Software.Settings.ProgStudio.SourceEditor.LineNumberBase = 1
+        Bridalio.Software.Settings.ProgStudio.Assembler.CreateIntelHexOutput = True
+        Bridalio.Software.Settings.ProgStudio.Assembler.IntelHexExtention = ".hex"
+        Bridalio.Software.Settings.ProgStudio.Assembler.CreateBinaryOutput = False
+        Bridalio.Software.Settings.ProgStudio.Assembler.CreateMotorolaSRecordOutput = False
+        Bridalio.Software.Settings.ProgStudio.Assembler.CreateGlobalLabelOutput = False
+    End Sub
+
+    ''' <summary>Waits at most the given seconds while the condition, checked on the window thread, holds.</summary>
+    Protected Sub WaitWhile(condition As Func(Of Boolean), seconds As Integer)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        While _ide.Ui(condition) AndAlso Date.Now < until
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>Opens a new project with one system in the IDE and writes its main file.</summary>
+    Protected Function OpenProject(cSystem As Boolean, mainFile As String, ParamArray lines As String()) As Systemnode
+        Dim folder As String = NewFolder()
+        Dim studio As BxProgStudio = _ide.Studio
+        Dim system As Systemnode = _ide.Ui(
+            Function()
+                Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().Default8052
+                studio.Projectmanager1.NewProject(New Projectnode("Target", "Target", Path.Combine(folder, "Target.prjx"), cSystem, chip))
+                Return studio.Projectmanager1.ActiveSystem
+            End Function)
+        File.WriteAllText(Path.Combine(system.Src.FileSystemPath, mainFile), String.Join(vbCrLf, lines) & vbCrLf)
+        Return system
+    End Function
+
+End Class

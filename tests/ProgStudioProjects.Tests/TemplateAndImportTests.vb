@@ -11,18 +11,10 @@ Imports Xunit
 ' project manager) as a user reaches it.
 <Collection("IDE")>
 Public Class TemplateAndImportTests
-    Inherits FolderTest
-
-    Private ReadOnly _ide As IdeFixture
+    Inherits IdeProjectTest
 
     Public Sub New(ide As IdeFixture)
-        _ide = ide
-        Settings.ProgStudio.SourceEditor.LineNumberBase = 1
-        Settings.ProgStudio.Assembler.CreateIntelHexOutput = True
-        Settings.ProgStudio.Assembler.IntelHexExtention = ".hex"
-        Settings.ProgStudio.Assembler.CreateBinaryOutput = False
-        Settings.ProgStudio.Assembler.CreateMotorolaSRecordOutput = False
-        Settings.ProgStudio.Assembler.CreateGlobalLabelOutput = False
+        MyBase.New(ide)
     End Sub
 
     ''' <summary>
@@ -64,28 +56,6 @@ Public Class TemplateAndImportTests
     Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
         Return DirectCast(parent.Controls.Find(name, True)(0), T)
     End Function
-
-    ''' <summary>Opens a new assembler project in the IDE and writes its main file.</summary>
-    Private Function OpenProject(ParamArray lines As String()) As Systemnode
-        Dim folder As String = NewFolder()
-        Dim studio As BxProgStudio = _ide.Studio
-        Dim system As Systemnode = _ide.Ui(
-            Function()
-                Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().Default8052
-                studio.Projectmanager1.NewProject(New Projectnode("Target", "Target", Path.Combine(folder, "Target.prjx"), False, chip))
-                Return studio.Projectmanager1.ActiveSystem
-            End Function)
-        File.WriteAllText(Path.Combine(system.Src.FileSystemPath, "MAIN.ASM"), String.Join(vbCrLf, lines) & vbCrLf)
-        Return system
-    End Function
-
-    ''' <summary>Waits at most the given seconds while the condition, checked on the window thread, holds.</summary>
-    Private Sub WaitWhile(condition As Func(Of Boolean), seconds As Integer)
-        Dim until As Date = Date.Now.AddSeconds(seconds)
-        While _ide.Ui(condition) AndAlso Date.Now < until
-            Thread.Sleep(20)
-        End While
-    End Sub
 
     <Fact>
     Public Sub NewSystemIsAddedToTheOpenProjectWithoutTheDefaultProjectFolder()
@@ -191,7 +161,7 @@ Public Class TemplateAndImportTests
 
     <Fact>
     Public Sub ErrorAfterACommentOnTheFirstLineIsListedAtItsLine()
-        Dim system As Systemnode = OpenProject("; comment", "        NOP", "        FOO BAR")
+        Dim system As Systemnode = OpenProject(False, "MAIN.ASM", "; comment", "        NOP", "        FOO BAR")
         Dim command As BuildCommand = _ide.Ui(Function() BuildCommand.GetCommand(_ide.Studio))
 
         _ide.Ui(Sub() command.Execute())
@@ -204,7 +174,7 @@ Public Class TemplateAndImportTests
     Public Sub CypressBridgeBuildsBeforeLoadingAndLoadsWhatThisBuildWrote()
         Dim fx2 As String = NewFolder()
         Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().Default8052
-        Dim system As Systemnode = OpenProject("#include """ & chip.IncludeFile & """", "        ORG 0", "        LJMP START", "        ORG 30h", "START:  MOV P1,#0AAh", "        SJMP START")
+        Dim system As Systemnode = OpenProject(False, "MAIN.ASM", "#include """ & chip.IncludeFile & """", "        ORG 0", "        LJMP START", "        ORG 30h", "START:  MOV P1,#0AAh", "        SJMP START")
         Dim studio As BxProgStudio = _ide.Studio
         Settings.ProgStudio.Cypress.BuildBeforeLoad = True
         Settings.ProgStudio.Cypress.ProgrammEEProm = False
