@@ -172,19 +172,7 @@ Public Class BuildTests
 
     <Fact>
     Public Sub SdccSystemBuildsWithSdccToAHexFile()
-        ' The IDE links SDCC systems with the XRAM areas BUFFER and REGISTER and the code area
-        ' RAMLINE placed, so a program declares them.
-        Dim system As Systemnode = OpenProject(True, "Main.c",
-            "__sfr __at (0x90) P1;",
-            "void main(void) { P1 = 0x5A; while (1) ; }",
-            "void areas(void) __naked {",
-            "__asm",
-            "    .area BUFFER (XDATA)",
-            "    .area REGISTER (XDATA)",
-            "    .area RAMLINE (XDATA)",
-            "    .area CSEG (CODE)",
-            "__endasm;",
-            "}")
+        Dim system As Systemnode = OpenProject(True, "Main.c", SdccProgram)
         _ide.Ui(Sub() system.Config.UsedCompiler = BxCompilerType.SDCC)
 
         Build()

@@ -159,6 +159,22 @@ Public MustInherit Class IdeProjectTest
         Bridalio.Software.Settings.ProgStudio.Assembler.CreateGlobalLabelOutput = False
     End Sub
 
+    ''' <summary>
+    ''' A C program for SDCC: the IDE links SDCC systems with the XRAM areas BUFFER and REGISTER and
+    ''' the code area RAMLINE placed, so the program declares them.
+    ''' </summary>
+    Protected Shared ReadOnly SdccProgram As String() = {
+        "__sfr __at (0x90) P1;",
+        "void main(void) { P1 = 0x5A; while (1) ; }",
+        "void areas(void) __naked {",
+        "__asm",
+        "    .area BUFFER (XDATA)",
+        "    .area REGISTER (XDATA)",
+        "    .area RAMLINE (XDATA)",
+        "    .area CSEG (CODE)",
+        "__endasm;",
+        "}"}
+
     ''' <summary>Waits at most the given seconds while the condition, checked on the window thread, holds.</summary>
     Protected Sub WaitWhile(condition As Func(Of Boolean), seconds As Integer)
         Dim until As Date = Date.Now.AddSeconds(seconds)

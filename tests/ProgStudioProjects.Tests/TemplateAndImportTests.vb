@@ -112,18 +112,7 @@ Public Class TemplateAndImportTests
         Assert.Equal(BxCompilerType.SDCC, system.Config.UsedCompiler)
         Assert.Equal("Main.c", _ide.Ui(Function() Labels(system.Src)))
 
-        ' sdcc links with the areas the IDE places, so the program declares them.
-        File.WriteAllLines(Path.Combine(system.Src.FileSystemPath, "Main.c"), {
-            "__sfr __at (0x90) P1;",
-            "void main(void) { P1 = 0x5A; while (1) ; }",
-            "void areas(void) __naked {",
-            "__asm",
-            "    .area BUFFER (XDATA)",
-            "    .area REGISTER (XDATA)",
-            "    .area RAMLINE (XDATA)",
-            "    .area CSEG (CODE)",
-            "__endasm;",
-            "}"})
+        File.WriteAllLines(Path.Combine(system.Src.FileSystemPath, "Main.c"), SdccProgram)
         _ide.Ui(Sub() BuildCommand.GetCommand(_ide.Studio).Execute())
 
         Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "Main.hex")
