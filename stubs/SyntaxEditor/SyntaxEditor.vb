@@ -119,9 +119,10 @@ Namespace ActiproSoftware.SyntaxEditor
             SelectedText = Clipboard.GetText()
         End Sub
 
-        ''' <summary>Deletes the selected text; the clipboard stays as it is.</summary>
+        ''' <summary>Deletes the selected text, or the character after the caret; the clipboard stays as it is.</summary>
         Public Sub Delete()
-            If myEditor.ReadOnly OrElse mySelection.Length = 0 Then Return
+            If myEditor.ReadOnly Then Return
+            If mySelection.Length = 0 Then mySelection.EndOffset = mySelection.StartOffset + 1
             SelectedText = String.Empty
         End Sub
 
@@ -171,11 +172,19 @@ Namespace ActiproSoftware.SyntaxEditor
                         myOwner.SelectedView.Paste()
                     Case Keys.Control Or Keys.A
                         myOwner.SelectedView.SelectAll()
+                    Case Keys.Delete
+                        myOwner.SelectedView.Delete()
                     Case Else
                         Return MyBase.ProcessCmdKey(msg, keyData)
                 End Select
                 Return True
             End Function
+
+            ''' <summary>Mono puts the caret of a click past the end of a line of several styles at the next line's start: it goes back to the line's end.</summary>
+            Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+                MyBase.OnMouseDown(e)
+                If SelectionLength = 0 AndAlso SelectionStart > 0 AndAlso GetPositionFromCharIndex(SelectionStart).Y > e.Y Then [Select](SelectionStart - 1, 0)
+            End Sub
         End Class
 
         ''' <summary>The indicator margin: line numbers, indicator glyphs, outlining boxes.</summary>
