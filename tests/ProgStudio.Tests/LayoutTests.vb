@@ -17,9 +17,9 @@ Public Class LayoutTests
         IO.Directory.Delete(folder, True)
     End Sub
 
-    ''' <summary>Opens two hex files as File > Open file does; returns the open documents.</summary>
-    Private Function OpenTwoDocuments(ByVal ide As BxProgStudio) As BxPsEditorContainer()
-        For Each name As String In New String() {"a.hex", "b.hex"}
+    ''' <summary>Opens two files (hex files unless told) as File > Open file does; returns the open documents.</summary>
+    Private Function OpenTwoDocuments(ByVal ide As BxProgStudio, Optional ByVal extension As String = ".hex") As BxPsEditorContainer()
+        For Each name As String In New String() {"a" & extension, "b" & extension}
             Dim path As String = IO.Path.Combine(folder, name)
             IO.File.WriteAllText(path, ":0100000000FF" & vbCrLf & ":00000001FF" & vbCrLf)
             ide.Projectmanager1.OpenFile(path, WindowOpenMethod.OnScreenActivate)
@@ -45,6 +45,24 @@ Public Class LayoutTests
             Assert.Contains(ide.WindowOutput, ide.SandDockManager1.GetDockControls(DockSituation.Docked))
             ' The monitor control is one for the process: it must not go with this window.
             ide.WindowMonitor.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitAfterAResetWithSourceFilesOpenDisposesTheirLabelLists()
+        Using main As New MainWindow()
+            Dim ide As BxProgStudio = main.Window
+            Dim editor As BxSourceEditor = DirectCast(OpenTwoDocuments(ide, ".asm")(0).Editor, BxSourceEditor)
+            Dim topMenu As SourceEditorTopMenu = editor.ToolBar1.Items.OfType(Of TopMenuLastItem)().Single().ControlButtons
+            Dim labels As ComboBox = topMenu.Controls.OfType(Of TD.SandBar.ToolBar)().Single().Items.OfType(Of Bridalio.Windows.Forms.BxSandbarCombobox)().Single().Combobox
+            ide.WindowMonitor.Close()
+
+            ide.BtnResetToDefaultWindowLayout.PerformActivate()
+            ide.BtnExit.PerformActivate()
+            Application.DoEvents()
+
+            ' A list left to the finalizer is laid out as the process ends, and the exit fails.
+            Assert.True(labels.IsDisposed)
         End Using
     End Sub
 

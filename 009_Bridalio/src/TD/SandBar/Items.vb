@@ -196,6 +196,8 @@ Namespace TD.SandBar
             If host Is Nothing Then
                 host = New Windows.Forms.ToolStripControlHost(ContainedControl)
                 Track(host)
+                ' The control goes with its host, also when its handle is already gone (Mono's host keeps it then).
+                AddHandler host.Disposed, AddressOf host.Control.Dispose
             End If
             host.AutoSize = False
             host.Size = New Drawing.Size(Math.Max(MinimumControlWidth, ContainedControl.Width), ContainedControl.Height)
