@@ -91,4 +91,26 @@ Public Class DockAndRemoteTests
             Run(_form, "HexEditorCloseAllDocuments")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ChecksumFollowsTheActiveDocumentTab()
+        Dim first As String = WriteHexFile()
+        Dim second As String = WriteHexFile(41)
+        Run(_form, "ChangeMode", ProgExpressModeEnum.HexEditor, True)
+        Dim editor = CType(Part(_form, "_ucHexEditor"), BxHexDataControl)
+        Dim menu = CType(Part(editor, "ChecksumMenu"), ToolStripMenuItem)
+        Try
+            Run(_form, "HexEditorLoadFile", first, 0, False)
+            Run(_form, "HexEditorLoadFile", second, 0, False)
+            Assert.True(PumpUntil(Function() menu.Text.EndsWith(" 12E7"), 10))
+            ' the first file's tab is clicked again: its 42 bytes sum to 1309h
+            Dim dockPanel = CType(Part(editor, "_dockPanel"), WeifenLuo.WinFormsUI.Docking.DockPanel)
+            dockPanel.Documents.Cast(Of WeifenLuo.WinFormsUI.Docking.DockContent).First(Function(d) d.TabText = IO.Path.GetFileName(first)).Activate()
+            PumpUntil(Function() menu.Text.EndsWith(" 1309"), 10)
+            Assert.EndsWith(" 1309", menu.Text)
+            Assert.Equal("1309", editor.DataEditControl.DataView.Checksum)
+        Finally
+            Run(_form, "HexEditorCloseAllDocuments")
+        End Try
+    End Sub
 End Class

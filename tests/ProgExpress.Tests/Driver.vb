@@ -69,9 +69,9 @@ Friend Module Driver
         End Get
     End Property
 
-    ''' <summary>An Intel hex file with 42 bytes from address 0.</summary>
-    Friend Function WriteHexFile() As String
-        Dim data(41) As Byte
+    ''' <summary>An Intel hex file with size bytes (42 unless told) from address 0.</summary>
+    Friend Function WriteHexFile(Optional size As Integer = 42) As String
+        Dim data(size - 1) As Byte
         For i As Integer = 0 To data.Length - 1
             data(i) = CByte((i * 7 + 3) And &HFF)
         Next

@@ -264,6 +264,10 @@ Partial Public Class BxHexDataControl
     Public Sub OpenAndActivateHexeditorDocument(name As String, setAsLiveReadTarget As Boolean)
         Dim content As New DockContent With {.Text = name, .TabText = name}
         NewHexEditor(content, setAsLiveReadTarget)
+        ' A tab brought to the front shows its content or hides the one before (under Mono the panel
+        ' raises ActiveDocumentChanged only for tabs opened or closed): the checksum and data view follow.
+        AddHandler content.VisibleChanged, Sub() UpdateEditorInfoToolBar()
+        AddHandler content.VisibleChanged, AddressOf DocumentUpdateChecksums
         If _dockPanel IsNot Nothing Then
             Try
                 content.Show(_dockPanel, DockState.Document)
