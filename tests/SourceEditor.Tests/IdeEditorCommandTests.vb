@@ -63,7 +63,7 @@ Public Class IdeEditorCommandTests
     End Function
 
     Private Shared Function Shown(ByVal editor As BxSourceEditor) As String
-        Return editor.SyntaxEditor1.Controls.OfType(Of RichTextBox)().Single().Text
+        Return SourceEditorTests.Shown(editor).Text
     End Function
 
     <Fact>
@@ -90,7 +90,7 @@ Public Class IdeEditorCommandTests
     Public Sub TheEditMenuReachesTheSourceEditorWhoseTextHasTheFocus()
         WithIde(Sub(ide, folder)
                     Dim editor As BxSourceEditor = DirectCast(Open(ide, Path.Combine(folder, "main.a51"), Source), BxSourceEditor)
-                    editor.SyntaxEditor1.Controls.OfType(Of RichTextBox)().Single().Focus()
+                    SourceEditorTests.Shown(editor).Focus()
                     Application.DoEvents()
                     ' The control the Edit menu acts on: the innermost active control of the window.
                     Dim active As Control = ide.ActiveControl

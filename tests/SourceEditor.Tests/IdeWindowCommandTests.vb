@@ -86,7 +86,7 @@ Partial Public Class IdeEditorCommandTests
     Public Sub DeleteKeyRemovesTheSelectionOrTheCharacterAfterTheCaret()
         WithIde(Sub(ide, folder)
                     Dim editor As BxSourceEditor = DirectCast(Open(ide, Path.Combine(folder, "a.a51"), "CSEG" & vbLf & "main: mov a,#1" & vbLf), BxSourceEditor)
-                    Dim box As RichTextBox = editor.SyntaxEditor1.Controls.OfType(Of RichTextBox)().Single()
+                    Dim box As RichTextBox = SourceEditorTests.Shown(editor)
                     Dim key As Message = Message.Create(box.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)
                     editor.SelectText(0, 0)
                     box.PreProcessMessage(key)
@@ -101,7 +101,7 @@ Partial Public Class IdeEditorCommandTests
     Public Sub ClickPastTheEndOfALinePutsTheCaretAtThatLinesEnd()
         WithIde(Sub(ide, folder)
                     Dim editor As BxSourceEditor = DirectCast(Open(ide, Path.Combine(folder, "a.a51"), "CSEG" & vbLf & "main: mov a,#1" & vbLf & "  nop" & vbLf), BxSourceEditor)
-                    Dim box As RichTextBox = editor.SyntaxEditor1.Controls.OfType(Of RichTextBox)().Single()
+                    Dim box As RichTextBox = SourceEditorTests.Shown(editor)
                     Dim click As New MouseEventArgs(MouseButtons.Left, 1, box.ClientSize.Width - 10, box.GetPositionFromCharIndex(5).Y + 2, 0)
                     For Each handler As String In {"OnMouseDown", "OnMouseUp"}
                         GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, New Object() {click})

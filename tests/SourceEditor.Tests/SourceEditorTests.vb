@@ -48,7 +48,7 @@ Public Class SourceEditorTests
     End Sub
 
     ''' <summary>What the user sees: the text of the editor's box.</summary>
-    Private Shared Function Shown(ByVal editor As BxSourceEditor) As RichTextBox
+    Friend Shared Function Shown(ByVal editor As BxSourceEditor) As RichTextBox
         Return editor.SyntaxEditor1.Controls.OfType(Of RichTextBox)().Single()
     End Function
 
