@@ -55,9 +55,10 @@ Public Class LayoutTests
             Dim editor As BxSourceEditor = DirectCast(OpenTwoDocuments(ide, ".asm")(0).Editor, BxSourceEditor)
             Dim topMenu As SourceEditorTopMenu = editor.ToolBar1.Items.OfType(Of TopMenuLastItem)().Single().ControlButtons
             Dim labels As ComboBox = topMenu.Controls.OfType(Of TD.SandBar.ToolBar)().Single().Items.OfType(Of Bridalio.Windows.Forms.BxSandbarCombobox)().Single().Combobox
-            ide.WindowMonitor.Close()
 
             ide.BtnResetToDefaultWindowLayout.PerformActivate()
+            ' The reset opens the monitor window again; its control is one for the process.
+            ide.WindowMonitor.Close()
             ide.BtnExit.PerformActivate()
             Application.DoEvents()
 
