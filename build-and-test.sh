@@ -9,9 +9,10 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.conso
 passed=0; failed=0; status=0
 for proj in $(dotnet sln Bridalio.sln list | grep -E "^tests[/\\]" | tr "\\" /); do
     dll="$(dirname "$proj")/bin/Debug/net48/$(basename "${proj%.*}").dll"
-    # each test assembly gets a home of its own, so user settings of earlier runs stay out
+    # each test assembly gets a home of its own, so user settings of earlier runs stay out;
+    # -noreset: no server reset (refusing connections for a moment) when the last client goes
     home=$(mktemp -d)
-    out=$(HOME="$home" xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow -parallel none 2>&1) || status=1
+    out=$(HOME="$home" xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono "$runner" "$dll" -noshadow -parallel none 2>&1) || status=1
     rm -rf "$home"
     echo "$out"
     line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
