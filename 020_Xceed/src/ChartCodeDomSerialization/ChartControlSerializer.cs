@@ -52,7 +52,7 @@ namespace ChartCodeDomSerialization
 				return codeObject;
 
 			// Prepare SetDataBindings method
-			CodePropertyReferenceExpression setDataBindings = new CodePropertyReferenceExpression(expression, "SetDataBindings");
+			CodeMethodReferenceExpression setDataBindings = new CodeMethodReferenceExpression(expression, "SetDataBindings");
 			if(setDataBindings != null)
 			{
 				CodeExpression[] parameters = GetSerializableDataBindings(value as System.Windows.Forms.Control);
@@ -60,7 +60,7 @@ namespace ChartCodeDomSerialization
 				if(parameters.Length > 0)
 				{
 					CodeMethodInvokeExpression setDataBindingsCMIE = new CodeMethodInvokeExpression(
-						setDataBindings, "SetDataMember", new CodeArrayCreateExpression(typeof(object), parameters));
+						setDataBindings, new CodeArrayCreateExpression(typeof(object), parameters));
 					statements.Add(setDataBindingsCMIE);
 				}
 			}
