@@ -268,13 +268,16 @@ namespace ChartLegendPanels
                 this.comboBox_SeriesMode.Items.Add( "Enable all series" );
             else
                 this.comboBox_SeriesMode.Items.Add( "Enable all data items" );
-            // Refilling the list clears the previous choice, so the series mode always reverts to
-            // the parent-defined entry.
-            this.comboBox_SeriesMode.SelectedIndex = 0 ;
+            // Refilling the list clears the previous choice, so the entry is chosen from the mode
+            // of the first series.
+            this.comboBox_SeriesMode.SelectedIndex =
+                ( chart.Series.Count > 0 &&
+                  ( ((SeriesBase)chart.Series[0]).Legend.Mode == SeriesLegendMode.EnabledForSeries ||
+                    ((SeriesBase)chart.Series[0]).Legend.Mode == SeriesLegendMode.EnabledForAllItems ) ) ? 1 : 0 ;
 
-            // The legend is always reported as visible and the style as index 4, whatever the
-            // chart currently holds.
-            this.checkBox_AssignedSeries.Checked = true ;
+            // The legend visibility follows the chart; the style is always reported as index 4,
+            // whatever the chart currently holds.
+            this.checkBox_AssignedSeries.Checked = legend.Mode != LegendMode.Disabled ;
             this.checkBox_LegendDropShadow.Checked = legend.Backplane.Shadow.Type != ShadowType.None ;
 
             this.comboBox_LegendStyle.SelectedIndex = 4;
