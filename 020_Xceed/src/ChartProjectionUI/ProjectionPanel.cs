@@ -259,13 +259,14 @@ namespace ChartProjectionUI
 			// The projection list can be changed only when the chart renders with Direct3D. For
 			// other devices the current projection is shown but locked.
 			this.m_ProjectionListBox.Enabled = (this.m_ChartControl.Settings.RenderDevice == Xceed.Chart.GraphicsCore.RenderDevice.Direct3D);
-			// The margin controls are reset to fixed defaults here (mode 0, edges 10 and 90)
-			// rather than read from the chart.
-			this.m_MarginModeComboBox.SelectedIndex = 0;
-			this.m_LeftMarginScrollBar.Value = 10;
-			this.m_RightMarginScrollBar.Value = 90;
-			this.m_TopMarginScrollBar.Value = 10;
-			this.m_BottomMarginScrollBar.Value = 90;
+			// The margin controls are read from the chart, turning origin and size back into edges.
+			Xceed.Chart.Core.Chart chart = this.m_ChartControl.Charts[0];
+			System.Drawing.RectangleF margins = chart.Margins;
+			this.m_MarginModeComboBox.SelectedIndex = (int)chart.MarginMode;
+			this.m_LeftMarginScrollBar.Value = (int)margins.Left;
+			this.m_RightMarginScrollBar.Value = (int)margins.Right;
+			this.m_TopMarginScrollBar.Value = (int)margins.Top;
+			this.m_BottomMarginScrollBar.Value = (int)margins.Bottom;
 			// This must be cleared last, or every later user edit would be ignored.
 			this.m_Updating = false;
 		}
