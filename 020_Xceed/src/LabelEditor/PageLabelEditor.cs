@@ -285,7 +285,7 @@ namespace LabelEditor
          // Horizontal Justification
          switch(pc.Spacing)
          {
-         case 1:
+         case 0:
             label.HorizontalMargin = 4;
             label.TextProps.HorzAlign = HorzAlign.Left;
             break;
