@@ -110,9 +110,9 @@ namespace Xceed.Chart
 		public Xceed.Chart.Core.DataSeriesGrid  DataSeriesGrid
 		{
 			get { return Grid; }
-			// Only handlers on the new grid are hooked, and the controls are re-added in reverse
-			// docking order. m_pnlUserControl is left out of that set.
-			set { Grid = value; Grid.Dock = DockStyle.Fill; Grid.DataSourceChanged += new System.EventHandler(this.OnDataSourceChangedEvent); Controls.Clear(); Controls.AddRange(new System.Windows.Forms.Control[] { Splitter3, Grid, panel1 }); }
+			// The handler moves from the old grid to the new one, and the controls are re-added in
+			// the same order as at initialization, m_pnlUserControl included.
+			set { Grid.DataSourceChanged -= new System.EventHandler(this.OnDataSourceChangedEvent); Grid = value; Grid.Dock = DockStyle.Fill; Grid.DataSourceChanged += new System.EventHandler(this.OnDataSourceChangedEvent); Controls.Clear(); Controls.AddRange(new System.Windows.Forms.Control[] { Grid, m_pnlUserControl, Splitter3, panel1 }); }
 		}
 
 	
@@ -457,13 +457,12 @@ namespace Xceed.Chart
 			if (! ToolbarVisible)
 				return;
 
-			// Starts from InternalDataSeries, but when Appearance is hidden that value is replaced
-			// by plain assignment rather than OR-ed in, so InternalDataSeries is kept only while
-			// the appearance button is pushed.
+			// Starts from InternalDataSeries and OR-s in each hidden category, so
+			// InternalDataSeries is always excluded.
 			Xceed.Chart.Core.DataSeriesMask exclCat = Xceed.Chart.Core.DataSeriesMask.InternalDataSeries;
 
 			if (! ShowAppearanceButton.Pushed)
-				exclCat = Xceed.Chart.Core.DataSeriesMask.Appearance;
+				exclCat |= Xceed.Chart.Core.DataSeriesMask.Appearance;
 
 			if (! ShowInteractivityButton.Pushed)
 				exclCat |= Xceed.Chart.Core.DataSeriesMask.Interactivity;
