@@ -461,7 +461,7 @@ namespace Xceed.Chart
 			// resolution and the screen-to-printer scale ratios.
 			Graphics graphics = Graphics.FromHwnd(OwnerChart.Handle);
 			SizeF resolution = GetPrinterResolution(printDocument, new SizeF(graphics.DpiX, graphics.DpiY));
-			PaperSize paperSize = printDocument.PrinterSettings.DefaultPageSettings.PaperSize;
+			PaperSize paperSize = printDocument.DefaultPageSettings.PaperSize;
 			float pageWidth;
 			float pageHeight;
 			float scaleX;
