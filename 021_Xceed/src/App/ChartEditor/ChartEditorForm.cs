@@ -330,7 +330,7 @@ namespace App.ChartEditor
 			this.m_watermarksCollectionForm.Show();
 
 			this.m_settingsForm = new ObjectForm( false );
-			m_SettingsPage.Controls.Add( this.m_settingsForm );
+			m_WatermarksPage.Controls.Add( this.m_settingsForm );
 			this.m_settingsForm.m_ObjectIn = this.m_ChartControl.Settings;
 			this.m_settingsForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_settingsForm.Dock = DockStyle.Fill;
@@ -340,7 +340,7 @@ namespace App.ChartEditor
 			this.m_settingsForm.Show();
 
 			this.m_backgroundEditorForm = new ObjectForm( false );
-			m_WatermarksPage.Controls.Add( this.m_backgroundEditorForm );
+			m_SettingsPage.Controls.Add( this.m_backgroundEditorForm );
 			this.m_backgroundEditorForm.m_ObjectIn = this.m_ChartControl.Background;
 			this.m_backgroundEditorForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_backgroundEditorForm.Dock = DockStyle.Fill;
