@@ -966,7 +966,9 @@ namespace AxisEditors
                 // When PositionAxis throws, the error is shown, Reversed is set back to false and
                 // the grid is redrawn.
                 System.Windows.Forms.MessageBox.Show( ex.Message );
+                        e.Row.Table.RowChanged -= new DataRowChangeEventHandler( this.OnDataRowChanged );
                         e.Row[3] = false;
+                        e.Row.Table.RowChanged += new DataRowChangeEventHandler( this.OnDataRowChanged );
                         dataGridAxisPositions.Refresh();
 					}
 		}
