@@ -540,7 +540,7 @@ namespace ChartAxes
 			}
 
             // Default.
-            begin.y = OwnerChart.BeginCoordinate;
+            begin.y = OwnerChart.IndexBeginCoordinate;
             end.y = OwnerChart.IndexEndCoordinate; 
 		}
 
