@@ -140,7 +140,14 @@ namespace Charts.BarGrouping
 		private void AddStacked(int seriesIndex)
 		{
 			// Stacked bars join the last group, the one opened by an earlier Series or Clustered
-			// bar. The last stacked or percent bar added decides the group's mode.
+			// bar, or open one when there is none. The last stacked or percent bar added decides
+			// the group's mode.
+			if (groups.Count == 0)
+			{
+				AddGroup(seriesIndex);
+				((SeriesAggregation.SeriesGroupCalculator)groups[0]).AggregateMode = zvdin0New6MdWS3g63.StackMode.Stacked;
+				return;
+			}
 			SeriesAggregation.SeriesGroupCalculator group = (SeriesAggregation.SeriesGroupCalculator)groups[groups.Count - 1];
 		    group.SeriesIndexes.Add(seriesIndex);
 		    group.AggregateMode = zvdin0New6MdWS3g63.StackMode.Stacked;
@@ -148,6 +155,12 @@ namespace Charts.BarGrouping
 
 		private void AddStackedPercent(int seriesIndex)
 		{
+			if (groups.Count == 0)
+			{
+				AddGroup(seriesIndex);
+				((SeriesAggregation.SeriesGroupCalculator)groups[0]).AggregateMode = zvdin0New6MdWS3g63.StackMode.StackedPercent;
+				return;
+			}
 			SeriesAggregation.SeriesGroupCalculator group = (SeriesAggregation.SeriesGroupCalculator)groups[groups.Count - 1];
 		    group.SeriesIndexes.Add(seriesIndex);
 		    group.AggregateMode = zvdin0New6MdWS3g63.StackMode.StackedPercent;
