@@ -372,7 +372,7 @@ namespace DataImport
     {
       // FileName stays empty until a file is chosen or restored in OnLoad, and PrepareExcelFile
       // needs both a file and a selected sheet.
-      if(openFileDialog.FileName == "")
+      if(openFileDialog.FileName == "" || sheetComboBox.SelectedItem == null)
       {
         MessageBox.Show(StringTable.DCN7uY4ffL(2414),
           StringTable.DCN7uY4ffL(2486), MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -424,12 +424,13 @@ namespace DataImport
       excelAdapter.SelectCommand = excelCommand;
       excelCommand.Connection = excelConnection;
 
-      // Throws if no sheet is selected, which happens when the file yielded no sheets.
+      // OnOK only gets here when a sheet is selected.
       string selectedSheet = sheetComboBox.SelectedItem.ToString();
       if(!wholeSheetCheckBox.Checked)
         selectedSheet += Range1TextBox.Text+StringTable.DCN7uY4ffL(1990)+Range2TextBox.Text;
 
-      // Each call adds another parameter to an existing command's collection.
+      // Parameters left on an existing command are replaced by the current one.
+      excelCommand.Parameters.Clear();
       excelCommand.Parameters.AddWithValue( StringTable.DCN7uY4ffL(1996),
         StringTable.DCN7uY4ffL(2014)+selectedSheet+StringTable.DCN7uY4ffL(2020) );
       excelCommand.CommandText = StringTable.DCN7uY4ffL(2026);
