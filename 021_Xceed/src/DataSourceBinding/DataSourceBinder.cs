@@ -318,7 +318,15 @@ namespace DataSourceBinding
 					foreach( string sColName in DataContainer.SeriesName )
 					{
 						// Get the column ordinal in the current OLEDB select
-						int nOrdinal = reader.GetOrdinal( sColName );
+						int nOrdinal = -1;
+
+						try
+						{
+							nOrdinal = reader.GetOrdinal( sColName );
+						}
+						catch( IndexOutOfRangeException )
+						{
+						}
 
 						// not found continue
 						if( nOrdinal == -1 )
