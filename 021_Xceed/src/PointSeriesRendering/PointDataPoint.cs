@@ -113,8 +113,9 @@ namespace PointSeriesRendering
 			else
 			{
 				// With Z values in use, a point whose Z entry is DBNull cannot produce a value,
-				// even if X and Y are valid.
-				result = (zValues.GetValueForIndex(dataPointIndex) != DBNull.Value);
+				// even if X and Y are valid. A point past the end of the Z values sits at Z 0.
+				result = (dataPointIndex >= zValues.Count
+					|| zValues.GetValueForIndex(dataPointIndex) != DBNull.Value);
 			}
 			return result;
 		}
@@ -125,7 +126,7 @@ namespace PointSeriesRendering
 			int index = dataPointIndex;
 			isEmpty = yValues[index] == DBNull.Value
 				|| (scatterSeries.useXValuesFlag && xValues[index] == DBNull.Value)
-				|| (ownerSeries.useZValues && zValues[index] == DBNull.Value);
+				|| (ownerSeries.useZValues && index < zValues.Count && zValues[index] == DBNull.Value);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
