@@ -242,12 +242,12 @@ namespace Xceed.Chart.Core
     }
 
     /// <summary>
-    /// Ids up to 4 are rejected. The search starts at slot 5. An id that is not found is ignored
+    /// Standard ids are rejected. The search starts at slot 5. An id that is not found is ignored
     /// silently.
     /// </summary>
     public void RemoveCustomAxis( int nAxisId )
     {
-      if( nAxisId <= 4 )
+      if( IsStandardAxis( nAxisId ) )
         throw( new System.ArgumentException( CoreSR.InvalidAxisId() ) );
 
       for( int Index = 5; Index < Count; Index ++ )
