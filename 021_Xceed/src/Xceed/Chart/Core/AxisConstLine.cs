@@ -303,12 +303,12 @@ namespace PropertyConverters
     public override PropertyDescriptorCollection
       GetProperties( ITypeDescriptorContext context, object value, System.Attribute[] attributes )
     {
-      // Without a context there is no instance to inspect, so null is returned and the grid shows
+      // Without a value there is no instance to inspect, so null is returned and the grid shows
       // nothing.
-      if( context == null )
+      if( value == null )
         return null;
 
-      object instance = context.Instance;
+      object instance = value;
 
       PropertyDescriptorCollection oProps = TypeDescriptor.GetProperties( instance, new Attribute[]{ new BrowsableAttribute( true ) } );
       PropertyDescriptorCollection amendedProps = new PropertyDescriptorCollection( null );
