@@ -114,10 +114,13 @@ namespace Xceed.Chart.Core
 		{
 			ReflectorReplicator replicator = new ReflectorReplicator();
 			// The replica shares no parent link until UpdateBackpointers runs, so it is rebound to
-			// this scale's parent before it is returned.
+			// this scale's parent, when there is one, before it is returned.
 			AxisScale returnValue = (AxisScale)replicator.Replicate( this );
 
-			returnValue.UpdateBackpointers( this.parent );
+			if( this.parent != null )
+			{
+				returnValue.UpdateBackpointers( this.parent );
+			}
 			return returnValue;
 		}
 
