@@ -120,13 +120,15 @@ namespace Xceed.Chart.Core
 		}
     
     /// <summary>
-    /// Auto copies the axis' own major tick list and widens the range to cover it; every other mode
-    /// runs the tick binder, which may move minValue and maxValue, so GetMinMax must come after
-    /// Calculate.
+    /// A mode other than Auto, CustomStep or IrregularSteps copies the axis' own major tick list and
+    /// widens the range to cover it; those three run the tick binder, which may move minValue and
+    /// maxValue, so GetMinMax must come after Calculate.
     /// </summary>
     internal override void CalculateMajorTicks()
     {
-      if( majorTickModeValue == MajorTickModeNumeric.Auto )
+      if( majorTickModeValue != MajorTickModeNumeric.Auto &&
+          majorTickModeValue != MajorTickModeNumeric.CustomStep &&
+          majorTickModeValue != MajorTickModeNumeric.IrregularSteps )
       {
         majorTicks.Clear();
         majorTicks.AddRange(axis.MajorTickList);
@@ -142,8 +144,7 @@ namespace Xceed.Chart.Core
   
         switch(majorTickModeValue)
         {
-        // This case cannot be reached, because Auto is taken by the first branch; the steps below
-        // would be used only if that test changed.
+        // In Auto mode the step is computed from the range and the maximum tick count.
         case MajorTickModeNumeric.Auto:
           // The range uses Math.Abs, so a reversed min and max still give a positive range, e.g.
           // min 10, max 0 gives range 10.
