@@ -156,25 +156,25 @@ namespace Xceed.Chart.Core
       set
       {
         // Clustered and stacked modes borrow their slot from an earlier bar series in Series mode,
-        // so one must follow this series in the collection; otherwise this throws and the mode is
+        // so one must precede this series in the collection; otherwise this throws and the mode is
         // left unchanged.
         if(value == MultiBarMode.Clustered || value == MultiBarMode.Stacked || value == MultiBarMode.StackedPercent)
         {
           SeriesCollection myDataManager = OwnerSeriesCollection;
           int iSerieIndex = myDataManager.GetSeriesIndex(this);
-          int index = myDataManager.GetNextSeriesIndex(SeriesType.Bar, iSerieIndex);
-          // Walks forward through bar series only, stopping at the first one still in Series mode;
-          // -1 means none was found.
-          while(index != -1)
+          int index = iSerieIndex - 1;
+          // Walks back through earlier series, stopping at the first bar series still in Series mode;
+          // a negative index means none was found.
+          while(index >= 0)
           {
-            BarSeries series = (BarSeries)myDataManager[index];
-            if(series.MultiBarMode == MultiBarMode.Series)
+            SeriesBase series = myDataManager[index];
+            if(series.GetSeriesType() == SeriesType.Bar && ((BarSeries)series).MultiBarMode == MultiBarMode.Series)
             {
               break;
             }
-            index = myDataManager.GetNextSeriesIndex(SeriesType.Bar, index);
+            index--;
           }
-          if(index == -1)
+          if(index < 0)
           {
             throw new Exception("There is no multibar series with Series mode");
           }
