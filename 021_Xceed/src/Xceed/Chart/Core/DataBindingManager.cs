@@ -151,7 +151,7 @@ namespace Xceed.Chart.Core
 
 			foreach( Chart chart in ChartControl.Charts )
 			{
-				if( nIndex == chart.DataSourceIndex )
+				if( ( nIndex >= 0 ) && ( nIndex == chart.DataSourceIndex ) )
 					scWrapper.LoadChart( chart );
 			}
 
