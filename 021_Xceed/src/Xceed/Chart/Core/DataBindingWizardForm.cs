@@ -483,7 +483,8 @@ namespace Xceed.Chart.Core
 		}
 		private void OnDataSourceSelectedIndexChanged( object sender, System.EventArgs e)
 		{
-			m_ComponentDataAdapter = m_virtualIDesignerHost.Container.Components[
+			m_ComponentDataAdapter = listBoxDataSources.SelectedItem == null ? null :
+				m_virtualIDesignerHost.Container.Components[
 				listBoxDataSources.SelectedItem.ToString()];
 			BindControlsToSelectedItem();
 			BindDatagridToDatasource();
@@ -762,7 +763,7 @@ namespace Xceed.Chart.Core
 			}
 			m_chart = this.m_chartControlBase.Charts[ chartIndex];
 
-			if( ( comboBoxDataSchemes.SelectedIndex+1 != m_chart.DataSchemeID) ||
+			if( ( comboBoxDataSchemes.SelectedIndex-1 != m_chart.DataSchemeID) ||
 				m_dataset == null)
 			{
 				// update all
