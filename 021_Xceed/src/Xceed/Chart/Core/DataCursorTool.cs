@@ -104,6 +104,7 @@ public class DataCursorTool : ChartMouseTool
 		}
 	}
 
+	[NonSerialized]
 	private System.EventHandler m_DataCursorChangeHandler;
 
 	/// <summary>
