@@ -73,7 +73,7 @@ namespace Xceed.Chart.Core
       Parent = parent;
       // The owner is found by walking up the parent chain, so it is null when no ancestor is a
       // LegendCollection.
-      OwnerCollection = (LegendCollection)Parent.ConvertTo(typeof(LegendCollection));
+      OwnerCollection = (Parent != null) ? (LegendCollection)Parent.ConvertTo(typeof(LegendCollection)) : null;
       ReflectorReplicator reflector = new ReflectorReplicator();
       reflector.UpdateBackpointers(this, this);
     }
