@@ -566,9 +566,9 @@ namespace Xceed.Chart.Core
 		protected void RenderRadialLines2D( SceneGDI scene )
 		{
 			scene.ActivateLineProperties( BorderLineStyle, 0 );
-			// The 2D spokes start at the model origin (0,0) unscaled. The tips are converted with
-			// ModelScaleX/Y, so this assumes the scale maps the origin to (0,0).
-			scene.Line.v1 = new PointF(0, 0);
+			// The 2D spokes start at the model origin (0,0), converted to device units like the
+			// tips, which are converted with ModelScaleX/Y.
+			scene.Line.v1 = scene.ModelScale(0, 0);
 
 			Vector v;
 
@@ -646,9 +646,9 @@ namespace Xceed.Chart.Core
 				if( nValueCount > categoryCount )
 					categoryCount = nValueCount;
 
-				// IndexOf with a start index is expected to return the next radar series after
-				// nSeriesIndex; if it returned the same index, this loop would never end.
-				nSeriesIndex = OwnerChart.Series.IndexOf( SeriesType.Radar, nSeriesIndex );
+				// The search resumes after nSeriesIndex, so each radar series is visited once
+				// and the loop ends.
+				nSeriesIndex = OwnerChart.Series.IndexOf( SeriesType.Radar, nSeriesIndex + 1 );
 			}
 		}
 
