@@ -97,9 +97,9 @@ namespace Xceed.Chart.Core
 		{
 			ParentRebindable = parent;
 			// ConvertTo walks up the parent chain. Any owner that is not found there is left null.
-			OwnerChart = (Chart) ParentRebindable.ConvertTo( typeof( Chart ) );
-			OwnerChartControl = (ChartControlBase) ParentRebindable.ConvertTo( typeof( ChartControlBase ) );
-			OwnerSeriesCollection = (SeriesCollection) ParentRebindable.ConvertTo( typeof( SeriesCollection ) );
+			OwnerChart = ParentRebindable != null ? (Chart) ParentRebindable.ConvertTo( typeof( Chart ) ) : null;
+			OwnerChartControl = ParentRebindable != null ? (ChartControlBase) ParentRebindable.ConvertTo( typeof( ChartControlBase ) ) : null;
+			OwnerSeriesCollection = ParentRebindable != null ? (SeriesCollection) ParentRebindable.ConvertTo( typeof( SeriesCollection ) ) : null;
 
 			// The back pointers of nested members are refreshed to point at this series after its
 			// own owners are set.
