@@ -59,8 +59,8 @@ namespace GradientFill
 				output.Append( Convert.ToString( point.Angle ) + @"\;" );
 				output.Append( Convert.ToString( ( int )point.Shape ) + @"\;" );
 				output.Append( Convert.ToString( point.Intensity ) + @"\;" );
-				// X and Y are read back with Convert.ToInt32, so a fractional coordinate written
-				// here makes Deserialize throw and return false.
+				// X and Y are read back with Convert.ToDouble, so fractional coordinates survive a
+				// save and load.
 				output.Append( Convert.ToString( point.X ) + @"\;" );
 				output.Append( Convert.ToString( point.Y ) + @"\;" );
 			}
@@ -71,8 +71,8 @@ namespace GradientFill
 		}
 
 		/// <summary>
-		/// Returns the text before the first "\;" and cuts the source after the backslash, so the
-		/// next token starts with ';'. With no separator left, the whole rest is returned and the
+		/// Returns the text before the first "\;" and cuts the source after the separator, so the
+		/// next token starts right after it. With no separator left, the whole rest is returned and the
 		/// source becomes empty.
 		/// </summary>
 		internal string ReadToken( ref string strSource )
@@ -87,8 +87,8 @@ namespace GradientFill
 			}
 
 			strResult = strSource.Substring( 0, nPos );
-			// Skips only the backslash, so the ';' stays in front of the next token.
-			strSource = strSource.Substring( nPos + 1 );
+			// Skips the whole "\;" separator.
+			strSource = strSource.Substring( nPos + 2 );
 
 			return strResult;
 		}
@@ -136,17 +136,17 @@ namespace GradientFill
 					point.Intensity = ( float )Convert.ToDouble( str );
 
 					str = ReadToken( ref strInput );
-					point.X = ( float )Convert.ToInt32( str );
+					point.X = ( float )Convert.ToDouble( str );
 
 					str = ReadToken( ref strInput );
-					point.Y = ( float )Convert.ToInt32( str );
+					point.Y = ( float )Convert.ToDouble( str );
 
 					gradientFill.Points.Add( point );
 				}
 
-				// Substring(1) drops the leading character left by ReadToken so the base part
-				// starts after the "\@" marker.
-				return base.Deserialize( strInput.Substring( 1 ) );
+				// Substring(2) drops the "\@" marker left by ReadToken so the base part
+				// starts after it.
+				return base.Deserialize( strInput.Substring( 2 ) );
 			}
 			catch( Exception )
 			{
