@@ -557,6 +557,8 @@ namespace Xceed.Chart.Standard
                 return;
             object oObj = m_Collection[m_nSelObj];
             m_oUserControl.UpdateObject(ref oObj);
+            if (!object.ReferenceEquals(oObj, m_Collection[m_nSelObj]))
+                m_Collection[m_nSelObj] = oObj;
         }
 
         private void CollectionForm_Load(object sender, EventArgs e)
