@@ -686,7 +686,8 @@ namespace Xceed.Chart.Standard
 
         history.RecordNestedFieldChange( target, arrayNames, "Ambient" );
         history.RecordNestedFieldChange( target, arrayNames, "Diffuse" );
-        history.RecordNestedFieldChange( target, arrayNames, "beginColor" );
+        history.RecordNestedFieldChange( target, arrayNames, "BeginColor" );
+        history.RecordNestedFieldChange( target, arrayNames, "EndColor" );
 
         if( m_AdvancedGradient != null )
           history.RecordNestedFieldChange( target, arrayNames, "AdvancedGradient" );
