@@ -54,10 +54,12 @@ namespace Xceed.Chart.Standard
 
     public override void UpdateObject(ref object obj)
     {
-      // Any type other than Image, including None, returns a clone of the standard frame, which is
-      // null after a null input.
+      // Any type other than Image, including None, returns a clone of the standard frame, or null
+      // when there is no standard frame, as after a null input.
       if (this.m_Preview.m_Background.m_FrameType == FrameType.Image)
         obj = this.m_Preview.m_Background.m_ImageFrame.Clone();
+      else if (this.m_Preview.m_Background.m_StandardFrame == null)
+        obj = null;
       else
         obj = this.m_Preview.m_Background.m_StandardFrame.Clone();
     }
