@@ -78,7 +78,7 @@ namespace BandDesigners
 			{
 				ISelectionService selectionService = ( ISelectionService ) this.GetService( typeof( ISelectionService ) );
 			
-				if ( selectionService.GetComponentSelected( this ) )
+				if ( selectionService.GetComponentSelected( band ) )
 				{
 					// The frame covers the band minus the caption strip, and the inner rectangle
 					// sits 4 pixels inside, so the frame is 4 pixels thick.
