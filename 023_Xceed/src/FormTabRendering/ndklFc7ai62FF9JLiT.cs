@@ -240,6 +240,15 @@ namespace TabRendering
 					g=(e.Width - IconSize.Width)/2;
 					f=new Rectangle(e.Left + g, e.Top, IconSize.Width, e.Height);
 					break;
+				case Xceed.Chart.UIControls.TabAlign.Bottom:
+					g=(e.Width - IconSize.Width)/2;
+					f=new Rectangle(e.Left + g, e.Top, IconSize.Width, e.Height);
+					break;
+				case Xceed.Chart.UIControls.TabAlign.Left:
+				case Xceed.Chart.UIControls.TabAlign.Right:
+					g=(e.Height - IconSize.Width)/2;
+					f=new Rectangle(e.Left, e.Top + g, e.Width, IconSize.Width);
+					break;
 			}
 			return f;
 		}
