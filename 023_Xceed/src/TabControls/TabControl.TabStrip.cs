@@ -109,6 +109,8 @@ namespace TabControls
 						i1--;
 
 					this.SetSelected( this.Tabs.Bro3nETWQy( i1 ) );
+					this.SelectionPending = false ;
+					this.RaiseSelectionChanged();
                     return true ;
 				}
 				case Keys.Right:
@@ -120,6 +122,8 @@ namespace TabControls
 					else
 						i1 ++ ;
 					this.SetSelected( this.Tabs.Bro3nETWQy( i1 ) );
+					this.SelectionPending = false ;
+					this.RaiseSelectionChanged();
 					return true ;
 				}
 				default:
@@ -328,6 +332,19 @@ namespace TabControls
 
 			int w = cont.Width - cont.ButtonsPanel.Width;
 			int h = this.Height;
+
+			// Left and right tabs run down the strip, so the same rule applies on the vertical axis.
+			TabControl con = this.Parent.Parent as TabControl;
+			if( con != null && ( con.t9H3M7PAvB == TabAlign.Left || con.t9H3M7PAvB == TabAlign.Right ) )
+			{
+				x = 0;
+				y = 2;
+				if( this.Top < 0 )
+					y += Math.Abs( this.Top );
+
+				w = this.Width;
+				h = cont.Height - cont.ButtonsPanel.Height;
+			}
 
 			return new Rectangle( x, y, w, h );
 		}
@@ -543,7 +560,7 @@ namespace TabControls
 			item.IsSelected = true;
 			this.SelectedTab = item;
 			item.Page.Visible = true ;
-			// The event is deferred until mouse-up; keyboard selection only sets this flag.
+			// The event is deferred until mouse-up; keyboard selection raises it at once.
 			this.SelectionPending = true ;
 
 			this.Invalidate( r2 );
