@@ -252,9 +252,9 @@ namespace ToolBarDesign
 			}
 						
 
-			// Fires for any ToolBar being removed, not only this designer's own, and then empties
+			// Fires only when this designer's own ToolBar is being removed, and then empties
 			// this toolbar's buttons.
-			if (e.Component is ToolBar)
+			if (e.Component == this.toolBar)
 			{
 				if (toolBar.Buttons != null && toolBar.Buttons.Count > 0)
 				{
