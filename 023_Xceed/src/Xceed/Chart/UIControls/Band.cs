@@ -271,8 +271,7 @@ namespace Xceed.Chart.UIControls
 
       System.Threading.Thread.Sleep( 0 );
       ThreadStart ts = new ThreadStart( RunExpandAnimation );
-      Thread t = new Thread( ts );
-      t.Start();
+      this.BeginInvoke( ts );
     }
 
     [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -288,8 +287,8 @@ namespace Xceed.Chart.UIControls
       int thisIndex = this.Parent.Controls.IndexOf( this );
 
       // The step grows with the distance between the bands, so a longer slide still finishes in
-      // roughly the same number of iterations; for adjacent bands below, the factor is zero.
-      int step  = 5 * Math.Abs( currentIndex - thisIndex - 1 );
+      // roughly the same number of iterations; adjacent bands use the smallest step.
+      int step  = 5 * Math.Abs( currentIndex - thisIndex );
       while( current.Height > current.CaptionSize + 1 )
       {
         // The final step is clipped so the collapsing band ends at exactly its caption height plus
