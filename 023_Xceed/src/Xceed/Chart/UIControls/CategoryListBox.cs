@@ -218,7 +218,7 @@ namespace Xceed.Chart.UIControls
 				{
 					ExpandCategory(cItem);
 					// Select the subitem.
-					this.SelectedIndex = categoryIndex + subIndex + 1;
+					this.SelectedIndex = GetExpandedIndex() + subIndex + 1;
 					return true;
 				}
 				else // No subindex.
