@@ -67,9 +67,9 @@ namespace Xceed.Chart.UIControls
     /// <param name="colorOrg">the color to initialize.</param>
     public void InitColor(Color colorOrg)
     {
-      // Forces full opacity so that the swatch and list comparisons match on RGB. A
-      // half-transparent red then still checks the Red swatch.
-      Color color = Color.FromArgb( 255, colorOrg );
+      // Forces full opacity. An opaque color is kept as given, so a named or system color keeps
+      // its name for the swatch and list comparisons and for choosing the picker tab.
+      Color color = colorOrg.A == 255 ? colorOrg : Color.FromArgb( 255, colorOrg );
 
       switch (colorMode)
       {
@@ -321,6 +321,7 @@ namespace Xceed.Chart.UIControls
 
       // Only the swatch items that ShowColorPicker cleared are rebuilt here, so the button text
       // also gets reset.
+      MenuItems.Clear();
       PopulateColorItems();
     }
 
