@@ -111,11 +111,11 @@ namespace Xceed.Chart.UIControls
 		[MethodImpl( MethodImplOptions.NoInlining )]
 		public static void DrawBorder( Graphics g, Rectangle bounds, Border border, Pen light, Pen dark )
 		{
-			// The corner points fix X at 0 rather than bounds.Left, so the Etched and ModalFrame
-			// cases always start at the left edge of the surface whatever bounds.X is.
-			Point tl = new Point( 0, bounds.Top );
+			// The corner points take X from bounds.Left, so the Etched and ModalFrame cases start
+			// at the rectangle's left edge.
+			Point tl = new Point( bounds.Left, bounds.Top );
 			Point tr = new Point( bounds.Right, bounds.Top );
-			Point bl = new Point( 0, bounds.Bottom );
+			Point bl = new Point( bounds.Left, bounds.Bottom );
 			Point br = new Point( bounds.Right, bounds.Bottom );
 
 			switch ( border )
