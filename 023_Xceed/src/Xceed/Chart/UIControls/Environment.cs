@@ -23,11 +23,11 @@ namespace Xceed.Chart.UIControls
 			{
 				Version V = os.Version;
 
-				// Any Win32NT version 5.1 or later passes. Version 6.0 fails because its minor
-				// part is 0.
+				// Any Win32NT version 5.1 or later passes, including versions whose minor
+				// part is 0 such as 6.0.
 				if ( V.Major >= 5 )
 				{
-					if ( V.Minor >= 1 )
+					if ( V.Major > 5 || V.Minor >= 1 )
 						return true;
 				}
 			}
@@ -101,13 +101,16 @@ namespace Xceed.Chart.UIControls
       switch( unit )
       {
         case MeasurementUnit.Centimeter:
-          // Every unit is brought to millimetres first. Meter falls into default, so it is treated
-          // as millimetres.
+          // Every unit is brought to millimetres first.
           value = value * 10;
           break;
 
         case MeasurementUnit.Inch:
           value = value * 25.4f;
+          break;
+
+        case MeasurementUnit.Meter:
+          value = value * 1000;
           break;
 
         default:
@@ -135,6 +138,10 @@ namespace Xceed.Chart.UIControls
 
         case MeasurementUnit.Inch:
           value = value / 25.4f;
+          break;
+
+        case MeasurementUnit.Meter:
+          value = value / 1000;
           break;
 
         default:
