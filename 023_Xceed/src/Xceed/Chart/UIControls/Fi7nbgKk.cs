@@ -33,6 +33,7 @@ namespace Xceed.Chart.UIControls
 		/// <summary>Use this constructor to create separators as well.</summary>
 		/// <param name="tbb">Original toolBarButton.</param>
 		public ToolBarButton( ToolBarButton tbb )
+			: this()
 		{
 			this.EnabledState = true;
 			this.ButtonStyle = tbb.ButtonStyle;
