@@ -126,6 +126,8 @@ public class HorizontalRuler : Xceed.Chart.UIControls.Ruler
     // no upper limit.
     if( fpos < leftIndent + minDocumentWidth )
       fpos = leftIndent + minDocumentWidth ;
+    if( fpos < rightMargin )
+      fpos = rightMargin ;
 
     if( rightIndent == fpos )
       return false ;
