@@ -110,8 +110,9 @@ namespace Xceed.Chart.UIControls
         {
           char c = data[i];
           // A non-digit at the second-to-last position ends the scan, so "70mm" parses as 70. A
-          // decimal point in that spot also ends it, so "1.5" parses as 1.
-          if( !Char.IsNumber( c ) && i == data.Length - 2 )
+          // decimal point in that spot is kept, so "1.5" parses as 1.5.
+          if( !Char.IsNumber( c ) && i == data.Length - 2 &&
+              c.ToString() != System.Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator )
             break;
 
           builder.Append( c );
