@@ -42,8 +42,12 @@ namespace Xceed.Chart.UIControls
 
     public void Insert( int index, PopupItem item )
     {
-				// Insert sets neither the parent nor the first-item flag, unlike Add.
+				// Insert sets the parent and the first-item flag, like Add.
 				this.List.Insert(index, item);
+				item.Parent = OwnerWindow;
+				item.SetFirstItem(index == 0);
+				if (index == 0 && this.List.Count > 1 && this.List[1] is PopupItem)
+					((PopupItem)this.List[1]).SetFirstItem(false);
     }
 
     public bool Contains( PopupItem item )
