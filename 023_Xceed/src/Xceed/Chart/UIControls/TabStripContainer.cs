@@ -362,7 +362,19 @@ namespace Xceed.Chart.UIControls
 			Rectangle visibleBounds = Strip.GetVisibleBounds();
 			if (!visibleBounds.Contains(tabBounds))
 			{
-				if (tabBounds.Left < visibleBounds.Left)
+				TabControl tabControl = base.Parent as TabControl;
+				if (tabControl != null && (tabControl.TabAlign == TabAlign.Left || tabControl.TabAlign == TabAlign.Right))
+				{
+					if (tabBounds.Top < visibleBounds.Top)
+					{
+						ShiftStripDown(visibleBounds.Top - tabBounds.Top);
+					}
+					else if (tabBounds.Bottom > visibleBounds.Bottom)
+					{
+						ShiftStripUp(tabBounds.Bottom - visibleBounds.Bottom + 6);
+					}
+				}
+				else if (tabBounds.Left < visibleBounds.Left)
 				{
 					ShiftStripRight(visibleBounds.Left - tabBounds.Left);
 				}
