@@ -177,7 +177,7 @@ namespace Xceed.Chart.UIControls
 				return;
 			}
 			// No tooltip is shown while this button's own drop-down menu is visible.
-			if ((button.Style == ToolBarButtonStyle.DropDownArrow) && button.ContextMenu.Visible)
+			if ((button.Style == ToolBarButtonStyle.DropDownArrow) && (button.ContextMenu != null) && button.ContextMenu.Visible)
 			{
 				this.toolTipHelper.RemoveAll();
 			}
