@@ -456,6 +456,8 @@ namespace Xceed.Chart.UIControls
 			// There is no upper bound, so AutoResize can keep growing the bottom indent.
 			if (val < TopIndentPos + MinimumHeight)
 				val = TopIndentPos + MinimumHeight;
+			if (val < BottomMarginPos)
+				val = BottomMarginPos;
 
 			if (val == BottomIndentPos)
 				return false;
