@@ -1,4 +1,5 @@
 using System;
+using System.Reflection;
 using System.Windows.Forms;
 using cD1BdYRJlOjfRqps0Bn;
 using Xceed.Chart.Utilities;
@@ -80,8 +81,8 @@ namespace Chart.ObjectHistory
       // points.
       NestedPath = (System.String[])strPathToNestedObject.Clone();
       object oNested = ReflectorReplicator.GetNestedObject( target, NestedPath );
-      // For an object that is not ICloneable this keeps a reference to the live object, not a
-      // snapshot.
+      // For an object that is not ICloneable this keeps a shallow copy of the live object's
+      // fields.
       SavedState = CloneState( oNested );
     }
 #endregion
@@ -157,7 +158,13 @@ namespace Chart.ObjectHistory
         return ( (ICloneable)src ).Clone();
       }
 
-      return src;
+      if( src == null )
+      {
+        return src;
+      }
+
+      MethodInfo lMemberwiseClone = typeof( object ).GetMethod( "MemberwiseClone", BindingFlags.NonPublic | BindingFlags.Instance );
+      return lMemberwiseClone.Invoke( src, null );
     }
   }
 }
