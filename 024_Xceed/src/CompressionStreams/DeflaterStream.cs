@@ -342,16 +342,17 @@ namespace CompressionStreams
           decompressedCount = inflater.o00dRedYNp( compressedBuffer, compressedOffset, compressedByteAmount, 
             ref endOfStream, out decompressedBuffer, out remainingBytes );
 
-          if( remainingBytes > 0 )
+          if( ( remainingBytes > 0 ) || endOfStream )
           {
-            // The unused bytes are the tail of this slice. For offset 2048, amount 1024 and
-            // remaining 100, the copy starts at 2972. They are kept for DetachTrailingStream.
-            trailingBytes = new byte[ remainingBytes ];
+            // The unused bytes are the tail of this slice, followed by the rest of the refill. For
+            // offset 2048, amount 1024 and remaining 100, the copy starts at 2972. They are kept
+            // for DetachTrailingStream, also when the data ends exactly at the end of the slice.
+            trailingBytes = new byte[ remainingBytes + compressedCount - compressedByteAmount ];
             Buffer.BlockCopy( compressedBuffer
                             , compressedOffset + compressedByteAmount - remainingBytes
                             , trailingBytes
                             , 0
-                            , remainingBytes );
+                            , trailingBytes.Length );
           }
           compressedOffset += compressedByteAmount; 
           compressedCount -= compressedByteAmount;
