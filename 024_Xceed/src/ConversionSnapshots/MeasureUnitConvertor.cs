@@ -53,7 +53,7 @@ namespace Xceed.Chart.Utilities
 
 			m_ConvertionStack = new ArrayList();
 
-			// Nothing shown sets this flag to true, including the Init methods.
+			// The Init methods set this flag to true once the tables are built.
 			m_bInitialized = false;
 		}
 
@@ -116,6 +116,8 @@ namespace Xceed.Chart.Utilities
 
 			BuildXTable();
 			BuildYTable();
+
+			m_bInitialized = true;
 		}
 
 		/// <summary>
@@ -131,6 +133,8 @@ namespace Xceed.Chart.Utilities
 
 			BuildXTable();
 			BuildYTable();
+
+			m_bInitialized = true;
 		}
 
 		/// <summary>
