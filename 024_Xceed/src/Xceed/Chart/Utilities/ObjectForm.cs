@@ -245,7 +245,7 @@ namespace Xceed.Chart.Utilities
 
       // NOTE: We don't need to do anything for the generic property grid
       // because it automatically updates "this.m_Object"
-      if( m_Object is IUserControlSupport )
+      if( m_UserControl != null )
       {
         // The panel may replace the object through ref, so the output is cloned from the result.
         m_UserControl.UpdateObject( ref m_Object );
