@@ -109,7 +109,7 @@ if (this.frameStyleListBox.SelectedIndex == 0)
 {
 this.chartControl.Background.FrameType = Xceed.Chart.GraphicsCore.FrameType.None;
 }
-else if (this.frameStyleListBox.SelectedIndex < 6)
+else if (this.frameStyleListBox.SelectedIndex < FirstImageFrameIndex)
 {
 Xceed.Chart.Standard.PredefinedStandardFrame e = (Xceed.Chart.Standard.PredefinedStandardFrame)this.frameStyleListBox.SelectedIndex;
 this.chartControl.Background.StandardFrame.SetPredefinedFrameStyle(e);
@@ -119,7 +119,7 @@ else
 {
 // Image entries start at list index 6, so index 6 gives image frame 0 and index 16 gives image
 // frame 10.
-System.Int32 o = this.frameStyleListBox.SelectedIndex - 6;
+System.Int32 o = this.frameStyleListBox.SelectedIndex - FirstImageFrameIndex;
 Xceed.Chart.Standard.PredefinedImageFrame x = (Xceed.Chart.Standard.PredefinedImageFrame)o;
 this.chartControl.Background.ImageFrame.SetPredefinedFrameStyle(x);
 // The chosen colour is applied only to image frames; standard frames ignore frameColor.
@@ -150,7 +150,7 @@ return;
 private void FrameStyleListBox_SelectedIndexChanged(System.Object e, System.EventArgs o) {
 // The colour button is enabled only for image frames, the same split at 6 that UpdateChartFromPage
 // uses.
-if (this.frameStyleListBox.SelectedIndex < 6)
+if (this.frameStyleListBox.SelectedIndex < FirstImageFrameIndex)
 {
 this.colorButton.Enabled = false;
 } else
