@@ -26,14 +26,14 @@ return;
 
 
      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-protected override void Dispose(bool e) {
-if (e)
+protected override void Dispose(bool disposing) {
+if (disposing)
 if (this.components != null)
 {
 this.components.Dispose();
 }
 
-base.Dispose(e);
+base.Dispose(disposing);
 return;
 }
 
@@ -45,26 +45,26 @@ this.colorButton = new System.Windows.Forms.Button();
 this.colorDialog = new System.Windows.Forms.ColorDialog();
 this.frameStyleLabel = new System.Windows.Forms.Label();
 this.SuspendLayout();
-System.Windows.Forms.ListBox.ObjectCollection o = this.frameStyleListBox.Items;
-System.Object[] e = new System.Object[17];
-e[0] = Resources2.StringTable.GetString(13160);
-e[1] = Resources2.StringTable.GetString(13172);
-e[2] = Resources2.StringTable.GetString(13200);
-e[3] = Resources2.StringTable.GetString(13216);
-e[4] = Resources2.StringTable.GetString(13232);
-e[5] = Resources2.StringTable.GetString(13262);
-e[6] = Resources2.StringTable.GetString(13292);
-e[7] = Resources2.StringTable.GetString(13336);
-e[8] = Resources2.StringTable.GetString(13378);
-e[9] = Resources2.StringTable.GetString(13422);
-e[10] = Resources2.StringTable.GetString(13468);
-e[11] = Resources2.StringTable.GetString(13526);
-e[12] = Resources2.StringTable.GetString(13580);
-e[13] = Resources2.StringTable.GetString(13620);
-e[14] = Resources2.StringTable.GetString(13662);
-e[15] = Resources2.StringTable.GetString(13718);
-e[16] = Resources2.StringTable.GetString(13766);
-o.AddRange(e);
+System.Windows.Forms.ListBox.ObjectCollection items = this.frameStyleListBox.Items;
+System.Object[] entries = new System.Object[17];
+entries[0] = Resources2.StringTable.GetString(13160);
+entries[1] = Resources2.StringTable.GetString(13172);
+entries[2] = Resources2.StringTable.GetString(13200);
+entries[3] = Resources2.StringTable.GetString(13216);
+entries[4] = Resources2.StringTable.GetString(13232);
+entries[5] = Resources2.StringTable.GetString(13262);
+entries[6] = Resources2.StringTable.GetString(13292);
+entries[7] = Resources2.StringTable.GetString(13336);
+entries[8] = Resources2.StringTable.GetString(13378);
+entries[9] = Resources2.StringTable.GetString(13422);
+entries[10] = Resources2.StringTable.GetString(13468);
+entries[11] = Resources2.StringTable.GetString(13526);
+entries[12] = Resources2.StringTable.GetString(13580);
+entries[13] = Resources2.StringTable.GetString(13620);
+entries[14] = Resources2.StringTable.GetString(13662);
+entries[15] = Resources2.StringTable.GetString(13718);
+entries[16] = Resources2.StringTable.GetString(13766);
+items.AddRange(entries);
 this.frameStyleListBox.Location = new System.Drawing.Point(7, 23);
 this.frameStyleListBox.Name = Resources2.StringTable.GetString(13816);
 this.frameStyleListBox.Size = new System.Drawing.Size(180, 238);
@@ -92,11 +92,11 @@ return;
 
 
      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-public void SetChartControl(Xceed.Chart.Core.ChartControlBase e, bool o) {
+public void SetChartControl(Xceed.Chart.Core.ChartControlBase chartControl, bool autoRefresh) {
 // UpdateChartFromPage dereferences chartControl, so this must be called before any selection or
 // colour change reaches it.
-this.chartControl = e;
-this.autoRefresh = o;
+this.chartControl = chartControl;
+this.autoRefresh = autoRefresh;
 return;
 }
 
@@ -111,17 +111,17 @@ this.chartControl.Background.FrameType = Xceed.Chart.GraphicsCore.FrameType.None
 }
 else if (this.frameStyleListBox.SelectedIndex < FirstImageFrameIndex)
 {
-Xceed.Chart.Standard.PredefinedStandardFrame e = (Xceed.Chart.Standard.PredefinedStandardFrame)this.frameStyleListBox.SelectedIndex;
-this.chartControl.Background.StandardFrame.SetPredefinedFrameStyle(e);
+Xceed.Chart.Standard.PredefinedStandardFrame standardFrame = (Xceed.Chart.Standard.PredefinedStandardFrame)this.frameStyleListBox.SelectedIndex;
+this.chartControl.Background.StandardFrame.SetPredefinedFrameStyle(standardFrame);
 this.chartControl.Background.FrameType = Xceed.Chart.GraphicsCore.FrameType.Standard;
 }
 else
 {
 // Image entries start at list index 6, so index 6 gives image frame 0 and index 16 gives image
 // frame 10.
-System.Int32 o = this.frameStyleListBox.SelectedIndex - FirstImageFrameIndex;
-Xceed.Chart.Standard.PredefinedImageFrame x = (Xceed.Chart.Standard.PredefinedImageFrame)o;
-this.chartControl.Background.ImageFrame.SetPredefinedFrameStyle(x);
+System.Int32 imageFrameIndex = this.frameStyleListBox.SelectedIndex - FirstImageFrameIndex;
+Xceed.Chart.Standard.PredefinedImageFrame imageFrame = (Xceed.Chart.Standard.PredefinedImageFrame)imageFrameIndex;
+this.chartControl.Background.ImageFrame.SetPredefinedFrameStyle(imageFrame);
 // The chosen colour is applied only to image frames; standard frames ignore frameColor.
 this.chartControl.Background.ImageFrame.FillEffect.SetSolidColor(this.frameColor);
 this.chartControl.Background.FrameType = Xceed.Chart.GraphicsCore.FrameType.Image;
@@ -147,7 +147,7 @@ return;
 
 
      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-private void FrameStyleListBox_SelectedIndexChanged(System.Object e, System.EventArgs o) {
+private void FrameStyleListBox_SelectedIndexChanged(System.Object sender, System.EventArgs e) {
 // The colour button is enabled only for image frames, the same split at 6 that UpdateChartFromPage
 // uses.
 if (this.frameStyleListBox.SelectedIndex < FirstImageFrameIndex)
@@ -171,7 +171,7 @@ return;
 
 
      [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-private void ColorButton_Click(System.Object e, System.EventArgs o) {
+private void ColorButton_Click(System.Object sender, System.EventArgs e) {
 this.colorDialog.Color = this.frameColor;
 this.colorDialog.ShowDialog();
 this.frameColor = this.colorDialog.Color;
