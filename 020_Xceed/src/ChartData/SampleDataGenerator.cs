@@ -19,8 +19,7 @@ namespace ChartData
 		internal static void AppendSampleSeries(Xceed.Chart.Core.DataSeries series, int count, int index)
 		{
 			System.Array values = SampleValues[index];
-			// count & 0 is always 0, so this is the length of the single dimension.
-			int length = values.GetLength(count & 0);
+			int length = values.GetLength(0);
 			for (int i = 0; i < count; i++)
 			{
 				((ArrayList) series).Add((double)((int)values.GetValue(i % length)));
@@ -31,7 +30,7 @@ namespace ChartData
 		internal static void AppendNegatedSeries(DataSeries series, int count, int index)
 		{
 			System.Array values = SampleValues[index];
-			int length = values.GetLength(count & 0);
+			int length = values.GetLength(0);
 			for (int i = 0; i < count; i++)
 			{
 				((ArrayList) series).Add((double)-((int)values.GetValue(i % length)));
@@ -43,7 +42,7 @@ namespace ChartData
 		{
 			// multiply constant with array
 			System.Array values = SampleValues[index];
-			int length = values.GetLength(count & 0);
+			int length = values.GetLength(0);
 			for (int i = 0; i < count; i++)
 			{
 				int position = i % length;
@@ -58,7 +57,7 @@ namespace ChartData
 		{
 			// add array
 			System.Array values = Readings[index];
-			int length = values.GetLength(count & 0);
+			int length = values.GetLength(0);
 			for (int i = 0; i < count; i++)
 			{
 				double value = (double) values.GetValue(i % length);
