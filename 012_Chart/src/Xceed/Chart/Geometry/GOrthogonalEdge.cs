@@ -38,9 +38,7 @@ namespace Xceed.Chart.Geometry
     //-----------------------------------------------------------------------
     internal void Reverse()
     {
-      Point ptTemp = new Point();
-
-      ptTemp = m_ptStart;
+      Point ptTemp = m_ptStart;
       m_ptStart = m_ptEnd;
       m_ptEnd = ptTemp;
     }
