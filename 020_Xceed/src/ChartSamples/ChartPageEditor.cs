@@ -968,7 +968,7 @@ namespace ChartSamples
 
       // Positions 1 to 3 need a second series; the second switch dereferences series2 only for
       // those.
-      switch((int) pos)
+      switch(pos)
       {
         case 1:
         case 2:
@@ -981,7 +981,7 @@ namespace ChartSamples
           break;
       }
 
-      switch((int) pos)
+      switch(pos)
       {
         case 0:
           chart.Axis(StandardAxis.Depth).Visible = false;
@@ -1024,7 +1024,7 @@ namespace ChartSamples
       series1.AddPie(28.0, 0.0, "West");
       series1.AddPie(9.0, 0.0, "Center");
 
-      switch((int) pos)
+      switch(pos)
       {
         case 0: // Exploded
           series1.PieBorder.Width = 0;
@@ -1066,7 +1066,7 @@ namespace ChartSamples
       series1.PointFillEffect.SetSolidColor(System.Drawing.Color.Orange);
       SampleDataGenerator.AppendSampleSeries(series1.Values, 5, 2);
 
-      switch((int) pos)
+      switch(pos)
       {
         case 0:
           chart.Axis(StandardAxis.Depth).Visible = false;
@@ -1175,7 +1175,7 @@ namespace ChartSamples
       chart.Axis(StandardAxis.PrimaryY).MajorGridLine.Pattern = LinePattern.Dot;
       chart.Axis(StandardAxis.PrimaryX).SetMajorShowAtWall(ChartWallType.Floor, false);
 
-      switch((int) pos)
+      switch(pos)
       {
         case 3: // Irregular Spacing
         case 4: // Regularly more Spaced
@@ -1216,7 +1216,7 @@ namespace ChartSamples
       }    
       // The second switch sets the candle style; positions 3 and 4 reuse the styles of 0 and 2 on
       // the irregular axis.
-      switch((int) pos)
+      switch(pos)
       {
         case 0:
         {
@@ -1259,7 +1259,7 @@ namespace ChartSamples
       series1.Name = "Series1";
       chart.Axis(StandardAxis.Depth).Visible = false;
 
-      switch((int) pos)
+      switch(pos)
       {
         case 0:
           // End and begin values use different seeds, so the bars have non-zero length.
@@ -1318,7 +1318,7 @@ namespace ChartSamples
 
       // The first switch picks line or area; the second adds markers. Together they cover the four
       // variants (1 and 3 have markers, 2 and 3 are areas).
-      switch((int) pos)
+      switch(pos)
       {
         case 2:
         case 3:
@@ -1327,7 +1327,7 @@ namespace ChartSamples
           break;
       }
 
-      switch((int) pos)
+      switch(pos)
       {
         case 1:
         case 3:
@@ -1368,7 +1368,7 @@ namespace ChartSamples
       series1.Values.Add(11.5);
       series1.Values.Add(9.8);
 
-      switch((int) pos)
+      switch(pos)
       {
         case 1: // marker
         {
@@ -1436,7 +1436,7 @@ namespace ChartSamples
       series1.Data.SetGridSize(20,20);
       SampleDataGenerator.FillSaddleSurface(series1);
 
-      switch((int) pos)
+      switch(pos)
       {
         case 0:
         {
@@ -1492,7 +1492,7 @@ namespace ChartSamples
 
       MeshSurfaceSeries series1 = (MeshSurfaceSeries)chart.Series.Add(SeriesType.MeshSurface);
 
-      switch((int) pos)
+      switch(pos)
       {
         case 0:
         {
@@ -1548,7 +1548,7 @@ namespace ChartSamples
       series1.Legend.Format = "the same universal shape for all points";
       series1.DataLabels.Format = "shape ({X XValue1},{Y YValue1},{Z ZValue1})";
       series1.ShapeFillEffect.SetSolidColor(System.Drawing.Color.CornflowerBlue);
-      switch((int) pos)
+      switch(pos)
       {
         case 0:
         {
@@ -1646,7 +1646,7 @@ namespace ChartSamples
       SampleDataGenerator.AppendSampleSeries(series1.LowValues, 5, 1);
       chart.Axis(StandardAxis.Depth).Visible = false;
 
-      switch((int) pos)
+      switch(pos)
       {
         case 1: // with xvalues
         {
