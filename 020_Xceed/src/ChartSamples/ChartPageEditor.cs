@@ -484,12 +484,12 @@ namespace ChartSamples
         if ( mode.IsVisibleOn(this.m_defaultRD) )
         {
           // The image index is the unfiltered category index, matching the image list order.
-          ListViewItem item = new ListViewItem(mode.ModeName, i );
+          ListViewItem item = new ListViewItem(mode.Name, i );
           // The Tag keeps the unfiltered index, so hiding categories never shifts which definition
           // array is used.
           item.Tag = i;
 
-          if ( mode.IsRestricted() )
+          if ( mode.IsDeviceSpecific() )
             item.ForeColor = mode.GetColor();
 
           this.m_lvChartTypes.Items.Add(item);
@@ -693,7 +693,7 @@ namespace ChartSamples
       {
         textbrush = System.Drawing.SystemBrushes.HighlightText;
       }
-      else if (current.IsRestricted())
+      else if (current.IsDeviceSpecific())
       {
         textbrush = current.GetBrush();
       }
