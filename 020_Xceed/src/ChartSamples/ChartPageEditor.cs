@@ -26,12 +26,12 @@ namespace ChartSamples
     private RenderDevice m_defaultRD = RenderDevice.GDI;
     // True while the host animates the chart
     bool m_animate;
-    private System.Collections.ArrayList m_chartTypeCombo;
+    private System.Collections.ArrayList m_chartCategories;
     // Configurations available in this page
     private System.Collections.ArrayList m_chartTypesDefinition;
     private System.Windows.Forms.ImageList m_ilChartType;
     // Category selected before a click that missed every item (-1 when an item was hit)
-    private int m_columnWidthModifier;
+    private int m_categoryBeforeMissedClick;
     private System.Windows.Forms.ListBox m_lbChartType;
     private System.Windows.Forms.ListView m_lvChartTypes;
     private System.Windows.Forms.Label m_label1;
@@ -59,7 +59,7 @@ namespace ChartSamples
       // InitializeList must run before any category is shown, because RefreshConfigurationCombo
       // reads m_chartTypesDefinition by category index.
       InitializeList();
-      // This call also fills m_chartTypeCombo. Its order must match m_chartTypesDefinition, the
+      // This call also fills m_chartCategories. Its order must match m_chartTypesDefinition, the
       // image list and the ChartKind values, since one index selects all four.
       InitializeChartTypesView();
     }
@@ -185,15 +185,15 @@ namespace ChartSamples
       LegendEntry chartTypeMode = (LegendEntry)m_lbChartType.SelectedItem;
       // A category must be selected here. The Tag is the unfiltered category index, so it indexes
       // m_chartTypesDefinition directly.
-      int configName = (int)this.GetSelectedItem().Tag;
+      int category = (int)this.GetSelectedItem().Tag;
       // pos is the entry's position in the full definition array, not its index in the filtered
       // list box. If one earlier entry is hidden for the renderer, list row 2 maps to array
       // position 3. An entry that cannot be found falls back to position 0.
-      int pos = this.GetIndex((System.Array)m_chartTypesDefinition[configName], chartTypeMode);
+      int pos = this.GetIndex((System.Array)m_chartTypesDefinition[category], chartTypeMode);
 
       // Each case relies on m_chartTypesDefinition order equalling the ChartKind numbering. An
       // unknown kind returns without refreshing.
-      switch ((ChartKind) configName)
+      switch ((ChartKind) category)
       {
         case ChartKind.T2DBAR:
           Create2DBarChart((BarVariant)pos, chart);
@@ -287,23 +287,23 @@ namespace ChartSamples
       this.m_lvChartTypes.SmallImageList = this.m_ilChartType;
 
       // Initialize the chart types categories
-      this.m_chartTypeCombo = new System.Collections.ArrayList();
+      this.m_chartCategories = new System.Collections.ArrayList();
       // The LegendEntry flags decide per renderer which categories are listed. For example,
       // "Surface" is built with different flags from the 2D kinds.
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Bar", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Line", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Area", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Pie", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Scatter", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Bubble", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Stock", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Floating Bars", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Polar", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D Radar", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "Surface", true, false ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "TriangulationSurface", true, false ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "3D Shape", true, true ) );
-      this.m_chartTypeCombo.Add( new LegendEntry( "2D High-Low", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Bar", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Line", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Area", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Pie", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Scatter", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Bubble", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Stock", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Floating Bars", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Polar", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D Radar", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "Surface", true, false ) );
+      this.m_chartCategories.Add( new LegendEntry( "TriangulationSurface", true, false ) );
+      this.m_chartCategories.Add( new LegendEntry( "3D Shape", true, true ) );
+      this.m_chartCategories.Add( new LegendEntry( "2D High-Low", true, true ) );
 
     }
 
@@ -475,9 +475,9 @@ namespace ChartSamples
       this.m_lvChartTypes.Items.Clear();
 
       // Add the items back from the array
-      for(int i=0; i<this.m_chartTypeCombo.Count; i++)
+      for(int i=0; i<this.m_chartCategories.Count; i++)
       {
-        LegendEntry mode = (LegendEntry)this.m_chartTypeCombo[i];
+        LegendEntry mode = (LegendEntry)this.m_chartCategories[i];
 
         // Categories not shown for the current renderer are skipped, so list positions can differ
         // from category indexes.
@@ -513,19 +513,19 @@ namespace ChartSamples
       // The list is refilled from scratch for each category or renderer change.
       this.m_lbChartType.Items.Clear();
       int index = 0;
-      int token = 0;
+      int row = 0;
 
       foreach (LegendEntry mode in arrCb)
       {
         // Only entries visible on the current renderer are listed.
         if ( mode.IsVisibleOn(m_defaultRD))
         {
-          token = this.m_lbChartType.Items.Add(mode);
+          row = this.m_lbChartType.Items.Add(mode);
 
           // The list box Tag holds the last entry the user picked. Matching by reference keeps
           // that pick across a renderer switch, and any other category falls back to row 0.
           if (ReferenceEquals(mode, m_lbChartType.Tag))
-            index = token;
+            index = row;
         }
       }
 
@@ -622,8 +622,8 @@ namespace ChartSamples
       if (index == -1)
       {
         // -1 means the click hit an item, so there is nothing to restore.
-        if (this.m_columnWidthModifier != -1)
-          this.m_lvChartTypes.Items[ this.m_columnWidthModifier ].Selected = true;
+        if (this.m_categoryBeforeMissedClick != -1)
+          this.m_lvChartTypes.Items[ this.m_categoryBeforeMissedClick ].Selected = true;
       }
       else
       {
@@ -641,12 +641,12 @@ namespace ChartSamples
       // be read here.
       if (this.m_lvChartTypes.GetItemAt(e.X, e.Y) == null)
       {
-        this.m_columnWidthModifier = this.GetItemIndex();
+        this.m_categoryBeforeMissedClick = this.GetItemIndex();
         return;
       }
 
       // The click hit an item, so the normal selection change is allowed to stand.
-      this.m_columnWidthModifier = -1;
+      this.m_categoryBeforeMissedClick = -1;
     }
 
 #region [Changes in chart type selectors]
