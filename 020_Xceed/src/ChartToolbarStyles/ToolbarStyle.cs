@@ -10,8 +10,8 @@ namespace ChartToolbarStyles
 	internal class ToolbarStyle
 	{
 		internal string Caption;
-		internal int Margin;
-		internal int Spacing;
+		internal int BackplaneIndex;
+		internal int HorzJustifyIndex;
 		internal System.Drawing.Font TextFont;
 		internal System.Drawing.Color ForeColor;
 		internal System.Drawing.Color BackColor;

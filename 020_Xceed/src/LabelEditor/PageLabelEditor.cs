@@ -264,9 +264,9 @@ namespace LabelEditor
          label.TextProps.FillEffect.SetSolidColor(pc.ForeColor);
          label.TextProps.Backplane.FillEffect.Color  = pc.BackColor;
 
-         // Margin holds the JustifyComboBox index: 0 None, 1 Rectangle, 2 Round, 3 Ellipse, 4
+         // BackplaneIndex holds the JustifyComboBox index: 0 None, 1 Rectangle, 2 Round, 3 Ellipse, 4
          // DropShadow. Index 1 leaves the backplane style at the chart's default.
-         switch(pc.Margin)
+         switch(pc.BackplaneIndex)
          {
          case 0:// none
             label.TextProps.Backplane.Visible = false;
@@ -283,7 +283,7 @@ namespace LabelEditor
          }
                   
          // Horizontal Justification
-         switch(pc.Spacing)
+         switch(pc.HorzJustifyIndex)
          {
          case 0:
             label.HorizontalMargin = 4;
@@ -306,9 +306,9 @@ namespace LabelEditor
             // Captions are reset to empty, so both labels are dropped from the chart on the next
             // rebuild until text is entered.
             pc.Caption = "";
-            // Margin 1 selects "Rectangle" and Spacing 0 selects "Left" in the combo boxes.
-            pc.Margin = 1;
-            pc.Spacing = 0;
+            // BackplaneIndex 1 selects "Rectangle" and HorzJustifyIndex 0 selects "Left" in the combo boxes.
+            pc.BackplaneIndex = 1;
+            pc.HorzJustifyIndex = 0;
             pc.TextFont = new Font("Arial", 12);
             pc.ForeColor = Color.Black;
             pc.BackColor = Color.White;
@@ -345,8 +345,8 @@ namespace LabelEditor
          m_CallBacks = true;
          // Each assignment raises a change event; m_CallBacks makes those handlers return early.
          LabelTextBox.Text = pc.Caption;
-         JustifyComboBox.SelectedIndex = pc.Margin;
-         HorzJustifyComboBox.SelectedIndex = pc.Spacing;
+         JustifyComboBox.SelectedIndex = pc.BackplaneIndex;
+         HorzJustifyComboBox.SelectedIndex = pc.HorzJustifyIndex;
 
          LabelFontDialog.Font = pc.TextFont;
          LabelFontDialog.Color = pc.ForeColor;
@@ -376,7 +376,7 @@ namespace LabelEditor
          int indexlabel = LabelsComboBox.SelectedIndex;
          ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
 
-         pc.Margin = JustifyComboBox.SelectedIndex;
+         pc.BackplaneIndex = JustifyComboBox.SelectedIndex;
          UpdateChartFromPage();
       }
 
@@ -388,7 +388,7 @@ namespace LabelEditor
          int indexlabel = LabelsComboBox.SelectedIndex;
          ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
 
-         pc.Spacing = HorzJustifyComboBox.SelectedIndex;
+         pc.HorzJustifyIndex = HorzJustifyComboBox.SelectedIndex;
          UpdateChartFromPage();
       }
 
