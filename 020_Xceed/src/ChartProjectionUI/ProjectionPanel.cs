@@ -224,12 +224,12 @@ namespace ChartProjectionUI
 			chart.View.SetPredefinedProjection(projection);
 			// Margins are read as edges but stored as origin and size. Left 10 and right 90 give x
 			// 10 and width 80; top 10 and bottom 90 give y 10 and height 80.
-			float left = (float)this.m_LeftMarginScrollBar.Value;
-			float top = (float)this.m_TopMarginScrollBar.Value;
+			float left = this.m_LeftMarginScrollBar.Value;
+			float top = this.m_TopMarginScrollBar.Value;
 			// The margin handlers keep right at or above left and bottom at or above top, so width
 			// and height never go negative when changes come from the scroll bars.
-			float width = (float)this.m_RightMarginScrollBar.Value - (float)this.m_LeftMarginScrollBar.Value;
-			float height = (float)this.m_BottomMarginScrollBar.Value - (float)this.m_TopMarginScrollBar.Value;
+			float width = this.m_RightMarginScrollBar.Value - this.m_LeftMarginScrollBar.Value;
+			float height = this.m_BottomMarginScrollBar.Value - this.m_TopMarginScrollBar.Value;
 			chart.Margins = new System.Drawing.RectangleF(left, top, width, height);
 			// The combo box items are cast straight to the enum by index, so their order must
 			// match the MarginMode values. An index of -1 with nothing selected is cast as it
