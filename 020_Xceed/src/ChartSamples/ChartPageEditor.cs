@@ -23,7 +23,7 @@ namespace ChartSamples
     public ChartHost Host;
     private ChartControlBase m_chartControl;
 
-    private RenderDevice m_defaultRD = RenderDevice.GDI;
+    private RenderDevice m_renderDevice = RenderDevice.GDI;
     // True while the host animates the chart
     bool m_animate;
     private System.Collections.ArrayList m_chartCategories;
@@ -173,7 +173,7 @@ namespace ChartSamples
       m_chartControl.Clear();
 
       // To keep consistancy during animation
-      m_chartControl.Settings.RenderDevice = m_defaultRD;
+      m_chartControl.Settings.RenderDevice = m_renderDevice;
 
       // Scale2DObjects is only changed when animating. Without animation the value already on the
       // control is kept.
@@ -481,7 +481,7 @@ namespace ChartSamples
 
         // Categories not shown for the current renderer are skipped, so list positions can differ
         // from category indexes.
-        if ( mode.IsVisibleOn(this.m_defaultRD) )
+        if ( mode.IsVisibleOn(this.m_renderDevice) )
         {
           // The image index is the unfiltered category index, matching the image list order.
           ListViewItem item = new ListViewItem(mode.Name, i );
@@ -518,7 +518,7 @@ namespace ChartSamples
       foreach (LegendEntry mode in arrCb)
       {
         // Only entries visible on the current renderer are listed.
-        if ( mode.IsVisibleOn(m_defaultRD))
+        if ( mode.IsVisibleOn(m_renderDevice))
         {
           row = this.m_lbChartType.Items.Add(mode);
 
@@ -666,9 +666,9 @@ namespace ChartSamples
     OnRenderDeviceChanged(object sender, System.EventArgs e)
     {
       if (this.m_cbRenderDevice.SelectedIndex == 0)
-        m_defaultRD = RenderDevice.GDI;
+        m_renderDevice = RenderDevice.GDI;
       else
-        m_defaultRD = RenderDevice.OpenGL;
+        m_renderDevice = RenderDevice.OpenGL;
 
       // The renderer decides which categories and variants are visible, so both lists are rebuilt.
       this.UpdateCategories();
@@ -1312,7 +1312,7 @@ namespace ChartSamples
       series1.Name = "Series1";
       // Marker style depends on the renderer: GDI draws flat ellipses, other renderers draw
       // cylinders.
-      series1.Markers.Style = this.m_defaultRD == RenderDevice.GDI? PointStyle.Ellipse : PointStyle.Cylinder;
+      series1.Markers.Style = this.m_renderDevice == RenderDevice.GDI? PointStyle.Ellipse : PointStyle.Cylinder;
       // Forty points are generated around the circle, filling both values and angles.
       SampleDataGenerator.AppendCircularSeries(series1.Values, series1.Angles, 40);
 
@@ -1360,7 +1360,7 @@ namespace ChartSamples
 
       series1.Markers.Width = 2.3f;
       series1.Markers.Height= 2.3f;
-      series1.Markers.Style = this.m_defaultRD == RenderDevice.GDI? PointStyle.Ellipse : PointStyle.Cylinder;
+      series1.Markers.Style = this.m_renderDevice == RenderDevice.GDI? PointStyle.Ellipse : PointStyle.Cylinder;
       // Five fixed values give the radar five spokes.
       series1.Values.Add(10.4);
       series1.Values.Add(12.0);
