@@ -59,13 +59,13 @@ namespace App.ChartEditor
 		{
 			System.Resources.ResourceManager resources = new System.Resources.ResourceManager(typeof(ChartEditorForm));
 			this.m_TabControl = new Xceed.Chart.UIControls.TabControl();
-			this.m_DataPage = new Xceed.Chart.UIControls.TabPage();
-			this.m_TitlesPage = new Xceed.Chart.UIControls.TabPage();
-			this.m_ChartPage = new Xceed.Chart.UIControls.TabPage();
+			this.m_ChartsPage = new Xceed.Chart.UIControls.TabPage();
+			this.m_LegendsPage = new Xceed.Chart.UIControls.TabPage();
 			this.m_LabelsPage = new Xceed.Chart.UIControls.TabPage();
 			this.m_WatermarksPage = new Xceed.Chart.UIControls.TabPage();
 			this.m_SettingsPage = new Xceed.Chart.UIControls.TabPage();
 			this.m_BackgroundPage = new Xceed.Chart.UIControls.TabPage();
+			this.m_InteractivityOperationsPage = new Xceed.Chart.UIControls.TabPage();
 			this.m_AdvancedChartsTabControl = new Xceed.Chart.UIControls.TabControl();
 			this.m_AdvancedChartPage = new Xceed.Chart.UIControls.TabPage();
 			this.m_ElementsPage = new Xceed.Chart.UIControls.TabPage();
@@ -90,64 +90,64 @@ namespace App.ChartEditor
 			// 
 			this.m_TabControl.AllowTabReorder = false;
 			this.m_TabControl.Controls.AddRange(new System.Windows.Forms.Control[] {
-																					   this.m_DataPage,
-																					   this.m_TitlesPage,
-																					   this.m_ChartPage,
+																					   this.m_ChartsPage,
+																					   this.m_LegendsPage,
 																					   this.m_LabelsPage,
 																					   this.m_WatermarksPage,
 																					   this.m_SettingsPage,
-																					   this.m_BackgroundPage});
+																					   this.m_BackgroundPage,
+																					   this.m_InteractivityOperationsPage});
 			this.m_TabControl.Cursor = System.Windows.Forms.Cursors.Arrow;
 			this.m_TabControl.Dock = System.Windows.Forms.DockStyle.Fill;
 			this.m_TabControl.Location = new System.Drawing.Point(0, 0);
 			this.m_TabControl.Name = "m_chartTabControl";
 			this.m_TabControl.SelectedIndex = 0;
-			this.m_TabControl.SelectedTab = this.m_DataPage;
+			this.m_TabControl.SelectedTab = this.m_ChartsPage;
 			this.m_TabControl.Size = new System.Drawing.Size(730, 412);
 			this.m_TabControl.TabIndex = 0;
 			this.m_TabControl.SelectedTabChanged += new System.EventHandler(this.OnSelectedTabChanged_chartTabControl);
 			// 
-			// m_DataPage
+			// m_ChartsPage
 			// 
-			this.m_DataPage.Caption = "Chart";
-			this.m_DataPage.Name = "m_dataPage";
-			this.m_DataPage.TabIndex = 6;
+			this.m_ChartsPage.Caption = "Chart";
+			this.m_ChartsPage.Name = "m_dataPage";
+			this.m_ChartsPage.TabIndex = 6;
 			// 
-			// m_TitlesPage
+			// m_LegendsPage
 			// 
-			this.m_TitlesPage.Caption = "Header,footnote,...";
-			this.m_TitlesPage.Name = "m_titlesPage";
-			this.m_TitlesPage.TabIndex = 1;
-			// 
-			// m_ChartPage
-			// 
-			this.m_ChartPage.Caption = "Labels";
-			this.m_ChartPage.Name = "m_chartPage";
-			this.m_ChartPage.TabIndex = 4;
+			this.m_LegendsPage.Caption = "Header,footnote,...";
+			this.m_LegendsPage.Name = "m_titlesPage";
+			this.m_LegendsPage.TabIndex = 1;
 			// 
 			// m_LabelsPage
 			// 
-			this.m_LabelsPage.Caption = "Watermarks";
-			this.m_LabelsPage.Name = "m_labelsPage";
-			this.m_LabelsPage.TabIndex = 5;
+			this.m_LabelsPage.Caption = "Labels";
+			this.m_LabelsPage.Name = "m_chartPage";
+			this.m_LabelsPage.TabIndex = 4;
 			// 
 			// m_WatermarksPage
 			// 
-			this.m_WatermarksPage.Caption = "Settings";
-			this.m_WatermarksPage.Name = "m_watermarksPage";
-			this.m_WatermarksPage.TabIndex = 3;
+			this.m_WatermarksPage.Caption = "Watermarks";
+			this.m_WatermarksPage.Name = "m_labelsPage";
+			this.m_WatermarksPage.TabIndex = 5;
 			// 
 			// m_SettingsPage
 			// 
-			this.m_SettingsPage.Caption = "Background";
-			this.m_SettingsPage.Name = "m_settingsPage";
-			this.m_SettingsPage.TabIndex = 0;
+			this.m_SettingsPage.Caption = "Settings";
+			this.m_SettingsPage.Name = "m_watermarksPage";
+			this.m_SettingsPage.TabIndex = 3;
 			// 
 			// m_BackgroundPage
 			// 
-			this.m_BackgroundPage.Caption = "Interactivity Operations";
-			this.m_BackgroundPage.Name = "m_interactivityOperationsPage";
-			this.m_BackgroundPage.TabIndex = 2;
+			this.m_BackgroundPage.Caption = "Background";
+			this.m_BackgroundPage.Name = "m_settingsPage";
+			this.m_BackgroundPage.TabIndex = 0;
+			// 
+			// m_InteractivityOperationsPage
+			// 
+			this.m_InteractivityOperationsPage.Caption = "Interactivity Operations";
+			this.m_InteractivityOperationsPage.Name = "m_interactivityOperationsPage";
+			this.m_InteractivityOperationsPage.TabIndex = 2;
 			// 
 			// m_AdvancedChartsTabControl
 			// 
@@ -302,35 +302,35 @@ namespace App.ChartEditor
 			// Each editor is a borderless form docked to fill its tab page. It is added to the
 			// page before Show so that it appears inside the page and not as a separate window.
 			this.m_chartCollectionForm = new ChartCollectionForm( false );
-			m_DataPage.Controls.Add( this.m_chartCollectionForm );
+			m_ChartsPage.Controls.Add( this.m_chartCollectionForm );
 			this.m_chartCollectionForm.m_CollectionIn = this.m_ChartControl.Charts;
 			this.m_chartCollectionForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_chartCollectionForm.Dock = DockStyle.Fill;
 			this.m_chartCollectionForm.Show();
 
 			this.m_legendsCollectionForm = new LegendCollectionForms.LegendCollectionForm( false );
-			m_TitlesPage.Controls.Add( this.m_legendsCollectionForm );
+			m_LegendsPage.Controls.Add( this.m_legendsCollectionForm );
 			this.m_legendsCollectionForm.m_CollectionIn = this.m_ChartControl.Legends;
 			this.m_legendsCollectionForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_legendsCollectionForm.Dock = DockStyle.Fill;
 			this.m_legendsCollectionForm.Show();
 
 			this.m_labelsCollectionForm = new ChartLabelCollectionForm( false );
-			m_ChartPage.Controls.Add( this.m_labelsCollectionForm );
+			m_LabelsPage.Controls.Add( this.m_labelsCollectionForm );
 			this.m_labelsCollectionForm.m_CollectionIn = this.m_ChartControl.Labels;
 			this.m_labelsCollectionForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_labelsCollectionForm.Dock = DockStyle.Fill;
 			this.m_labelsCollectionForm.Show();
 
 			this.m_watermarksCollectionForm = new WatermarkCollectionForm( false );
-			m_LabelsPage.Controls.Add( this.m_watermarksCollectionForm );
+			m_WatermarksPage.Controls.Add( this.m_watermarksCollectionForm );
 			this.m_watermarksCollectionForm.m_CollectionIn = this.m_ChartControl.Watermarks;
 			this.m_watermarksCollectionForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_watermarksCollectionForm.Dock = DockStyle.Fill;
 			this.m_watermarksCollectionForm.Show();
 
 			this.m_settingsForm = new ObjectForm( false );
-			m_WatermarksPage.Controls.Add( this.m_settingsForm );
+			m_SettingsPage.Controls.Add( this.m_settingsForm );
 			this.m_settingsForm.m_ObjectIn = this.m_ChartControl.Settings;
 			this.m_settingsForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_settingsForm.Dock = DockStyle.Fill;
@@ -340,7 +340,7 @@ namespace App.ChartEditor
 			this.m_settingsForm.Show();
 
 			this.m_backgroundEditorForm = new ObjectForm( false );
-			m_SettingsPage.Controls.Add( this.m_backgroundEditorForm );
+			m_BackgroundPage.Controls.Add( this.m_backgroundEditorForm );
 			this.m_backgroundEditorForm.m_ObjectIn = this.m_ChartControl.Background;
 			this.m_backgroundEditorForm.FormBorderStyle = FormBorderStyle.None;
 			this.m_backgroundEditorForm.Dock = DockStyle.Fill;
@@ -353,7 +353,7 @@ namespace App.ChartEditor
 			if( this.m_ChartControl.InteractivityOperations == null )
 			{
 				m_EditorComponentsPresent = false;
-				m_TabControl.TabPages.Remove( m_BackgroundPage );
+				m_TabControl.TabPages.Remove( m_InteractivityOperationsPage );
 				// The selection is reset to the first page after one of the pages is removed.
 				m_TabControl.SelectedIndex = 0;
 			}
@@ -361,7 +361,7 @@ namespace App.ChartEditor
 			{
 				m_EditorComponentsPresent = true;
 				m_interactivityOperationsCollectionForm = new InteractivityOperationsCollectionForm( false );
-				m_BackgroundPage.Controls.Add( this.m_interactivityOperationsCollectionForm );
+				m_InteractivityOperationsPage.Controls.Add( this.m_interactivityOperationsCollectionForm );
 				this.m_interactivityOperationsCollectionForm.m_CollectionIn = this.m_ChartControl.InteractivityOperations;
 				this.m_interactivityOperationsCollectionForm.FormBorderStyle = FormBorderStyle.None;
 				this.m_interactivityOperationsCollectionForm.Dock = DockStyle.Fill;
@@ -652,13 +652,13 @@ namespace App.ChartEditor
 		Xceed.Chart.Utilities.ObjectForm		m_backgroundEditorForm;
 
 		#region - Control Declarations -
-		private Xceed.Chart.UIControls.TabPage m_DataPage;
-		private Xceed.Chart.UIControls.TabPage m_TitlesPage;
-		private Xceed.Chart.UIControls.TabPage m_ChartPage;
+		private Xceed.Chart.UIControls.TabPage m_ChartsPage;
+		private Xceed.Chart.UIControls.TabPage m_LegendsPage;
 		private Xceed.Chart.UIControls.TabPage m_LabelsPage;
 		private Xceed.Chart.UIControls.TabPage m_WatermarksPage;
 		private Xceed.Chart.UIControls.TabPage m_SettingsPage;
 		private Xceed.Chart.UIControls.TabPage m_BackgroundPage;
+		private Xceed.Chart.UIControls.TabPage m_InteractivityOperationsPage;
 		private System.Windows.Forms.Panel m_bottomPanel;
 		private System.Windows.Forms.Splitter m_sourcePropertiesSplitter;
 		private Xceed.Chart.UIControls.TabControl m_AdvancedChartsTabControl;
