@@ -348,18 +348,18 @@ namespace App.ChartEditor
 			this.m_backgroundEditorForm.Show();
 
 			// Interactivity is optional on the control. Without it the page is removed, and
-			// m_EditorComponentsPresent keeps the OK handler from touching a form that was never
+			// m_InteractivityPresent keeps the OK handler from touching a form that was never
 			// created.
 			if( this.m_ChartControl.InteractivityOperations == null )
 			{
-				m_EditorComponentsPresent = false;
+				m_InteractivityPresent = false;
 				m_TabControl.TabPages.Remove( m_InteractivityOperationsPage );
 				// The selection is reset to the first page after one of the pages is removed.
 				m_TabControl.SelectedIndex = 0;
 			}
 			else
 			{
-				m_EditorComponentsPresent = true;
+				m_InteractivityPresent = true;
 				m_interactivityOperationsCollectionForm = new InteractivityOperationsCollectionForm( false );
 				m_InteractivityOperationsPage.Controls.Add( this.m_interactivityOperationsCollectionForm );
 				this.m_interactivityOperationsCollectionForm.m_CollectionIn = this.m_ChartControl.InteractivityOperations;
@@ -428,18 +428,18 @@ namespace App.ChartEditor
 			// nothing.
 			if( m_AdvancedChartsTabControl.SelectedTab != m_ElementsPage )
 				return;
-			Chart lOldChart = GetCurrentChart( (ChartCollection)this.m_chartCollectionForm.m_Collection );
+			Chart lActiveChart = GetCurrentChart( (ChartCollection)this.m_chartCollectionForm.m_Collection );
 
 			// With no active chart, the element pages are disabled and every editor on them is
 			// unbound below.
-			this.m_ElementsPage.Enabled = ( lOldChart != null );
+			this.m_ElementsPage.Enabled = ( lActiveChart != null );
 
 			// Edits on the element pages belong to the chart shown before this switch, so they are
 			// written back before m_currentChart moves to the newly active chart. Swapping these
 			// two lines would copy the old chart's series, axes, walls, light and view onto the
 			// new one.
 			UpdateChartFromForms( m_currentChart );
-			m_currentChart = lOldChart;
+			m_currentChart = lActiveChart;
 			// Each editor is cleared and refreshed so that it shows nothing instead of the
 			// previous chart's data.
 			if( m_currentChart == null )
@@ -540,7 +540,7 @@ namespace App.ChartEditor
 			m_settingsForm.UpdateOutObject();
 			m_backgroundEditorForm.UpdateOutObject();
 
-			if( m_EditorComponentsPresent )
+			if( m_InteractivityPresent )
 				m_interactivityOperationsCollectionForm.UpdateOutCollection();
 
 			// A null output leaves the control's existing collection or object in place.
@@ -555,7 +555,7 @@ namespace App.ChartEditor
 
 			// The presence flag is checked first, so the interactivity form is never dereferenced
 			// when it was not created.
-			if( m_EditorComponentsPresent && m_interactivityOperationsCollectionForm.m_CollectionOut != null )
+			if( m_InteractivityPresent && m_interactivityOperationsCollectionForm.m_CollectionOut != null )
 				this.m_ChartControl.InteractivityOperations = (InteractivityOperationsCollection)this.m_interactivityOperationsCollectionForm.m_CollectionOut;
 
 			if( m_settingsForm.m_ObjectOut != null )
@@ -627,7 +627,7 @@ namespace App.ChartEditor
 		/// <summary>
 		/// True only when the control has interactivity operations and their page was kept.
 		/// </summary>
-		bool						m_EditorComponentsPresent;
+		bool						m_InteractivityPresent;
 		/// <summary>
 		/// True while the element pages are bound to m_currentChart.
 		/// </summary>
