@@ -891,26 +891,26 @@ namespace AxisEditors
 					// listed. The target axis itself is never a row.
 					if ( axis.AxisId != TargetAxis.AxisId && axis.OrientationValue != TargetAxis.OrientationValue )
 					{
-						Xceed.Chart.Steps.TickStep o = TargetAxis.SyncRequests.FindByAxisId( axis.AxisId );
-						double ax1Position;
-						bool ax1Reversed;
+						Xceed.Chart.Steps.TickStep syncRequest = TargetAxis.SyncRequests.FindByAxisId( axis.AxisId );
+						double axisPosition;
+						bool axisReversed;
 						// With no sync request for that axis, the row shows position 0 and not
 						// reversed.
-						if ( o == null )
+						if ( syncRequest == null )
 						{
-							ax1Position = 0;
-							ax1Reversed = false;
+							axisPosition = 0;
+							axisReversed = false;
 						}
 						else
 						{
 							// The request's interval is shown as Position and its enabled flag as
 							// Reversed.
-							ax1Position = o.interval;
-							ax1Reversed = o.enabled;
+							axisPosition = syncRequest.interval;
+							axisReversed = syncRequest.enabled;
 						}
 
 						object[] row = new object[]
-							{ axis.AxisId, axis.GetName(), ax1Position, ax1Reversed };
+							{ axis.AxisId, axis.GetName(), axisPosition, axisReversed };
 						tbl.Rows.Add( row );
 					}
 				}
