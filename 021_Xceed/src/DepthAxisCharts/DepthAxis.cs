@@ -581,11 +581,11 @@ namespace DepthAxisCharts
 		}
 		
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private void FindTightestSeriesRange(ref double a1, ref double a2)
+		private void FindTightestSeriesRange(ref double min, ref double max)
 		{
-			double r1 = a1, r2 = a2;
+			double bestMin = min, bestMax = max;
 
-			double val1, val2, valDif;
+			double seriesMin, seriesMax, seriesRange;
 			// Only ranges strictly greater than 0 and below 10 are candidates. If no selected
 			// series qualifies, the inputs come back unchanged.
 			double minRange = 10;
@@ -595,26 +595,26 @@ namespace DepthAxisCharts
 
 			while (index != -1)
 			{
-				val1 = a1;
-				val2 = a2;
+				seriesMin = min;
+				seriesMax = max;
 				// Each series starts from the caller's original bounds, not from the best range
 				// found so far.
-				collection[index].GetEqualMinMaxInflate(ref val1, ref val2);
+				collection[index].GetEqualMinMaxInflate(ref seriesMin, ref seriesMax);
 				
-				valDif = val2 - val1;
-				if (valDif > 0.0 && valDif < minRange)
+				seriesRange = seriesMax - seriesMin;
+				if (seriesRange > 0.0 && seriesRange < minRange)
 				{
-					r1 = val1;
-					r2 = val2;
-					minRange = valDif;
+					bestMin = seriesMin;
+					bestMax = seriesMax;
+					minRange = seriesRange;
 				}
 				
 				// The loop ends when FindNextSelectedIndex returns -1.
 				index = collection.FindNextSelectedIndex(index);
 			}
 
-			a1 = r1;
-			a2 = r2;
+			min = bestMin;
+			max = bestMax;
 		}
 	}
 }
