@@ -55,9 +55,9 @@ namespace CandleStickRendering
 
 			// Re-centres the slot from the base calculation to candleWidth. For example, a slot of
 			// 10..30 with width 8 becomes 16..24.
-			float temp = ( this.WxyRI2gfri + this.hP9RW4YkvN ) / 2;
-			this.WxyRI2gfri = temp - ( float )this.ParentSeries.candleWidth / 2;
-			this.hP9RW4YkvN = temp + ( float )this.ParentSeries.candleWidth / 2;
+			float center = ( this.WxyRI2gfri + this.hP9RW4YkvN ) / 2;
+			this.WxyRI2gfri = center - ( float )this.ParentSeries.candleWidth / 2;
+			this.hP9RW4YkvN = center + ( float )this.ParentSeries.candleWidth / 2;
 		}
 
 		public override void CalculateYDimCoordinates()
