@@ -14,10 +14,10 @@ class ImageExportDialog : Form
    private ImageExport m_ImageExport;
    private ChartControlBase m_ChartControl;
    private global::System.Windows.Forms.Button m_CloseButton;
-   private global::System.Windows.Forms.Label m_Label1;
+   private global::System.Windows.Forms.Label m_PixelFormatLabel;
    private global::System.Windows.Forms.Label m_PixelWidthLabel;
    private global::System.Windows.Forms.Label m_PixelHeightLabel;
-   private global::System.Windows.Forms.Label label3;
+   private global::System.Windows.Forms.Label m_FileTypeLabel;
    private global::System.Windows.Forms.Label m_JPegQualityLabel;
    private global::System.Windows.Forms.ComboBox m_PixelFormatComboBox;
    private global::System.Windows.Forms.ComboBox m_FileTypeComboBox;
@@ -54,7 +54,7 @@ class ImageExportDialog : Form
    {
       global::System.Resources.ResourceManager resources = new global::System.Resources.ResourceManager(typeof(ImageExportDialog));
       this.m_CloseButton = new global::System.Windows.Forms.Button();
-      this.m_Label1 = new global::System.Windows.Forms.Label();
+      this.m_PixelFormatLabel = new global::System.Windows.Forms.Label();
       this.m_PixelFormatComboBox = new global::System.Windows.Forms.ComboBox();
       this.m_UseChartSizeCheckBox = new global::System.Windows.Forms.CheckBox();
       this.m_PixelWidthLabel = new global::System.Windows.Forms.Label();
@@ -67,7 +67,7 @@ class ImageExportDialog : Form
       this.m_JPegQualityLabel = new global::System.Windows.Forms.Label();
       this.m_ImageOnlyOptionCheckBox = new global::System.Windows.Forms.CheckBox();
       this.m_FileTypeComboBox = new global::System.Windows.Forms.ComboBox();
-      this.label3 = new global::System.Windows.Forms.Label();
+      this.m_FileTypeLabel = new global::System.Windows.Forms.Label();
       this.m_CopyToClipboardButton = new global::System.Windows.Forms.Button();
       this.m_SaveToFileButton = new global::System.Windows.Forms.Button();
       ((global::System.ComponentModel.ISupportInitialize)(this.m_PixelWidthNumericUpDown)).BeginInit();
@@ -81,11 +81,11 @@ class ImageExportDialog : Form
       this.m_CloseButton.TabIndex = 0;
       this.m_CloseButton.Text = "Close";
       this.m_CloseButton.Click += new global::System.EventHandler(this.CloseButton_Click);
-      this.m_Label1.Location = new global::System.Drawing.Point(7, 21);
-      this.m_Label1.Name = "m_Label1";
-      this.m_Label1.Size = new global::System.Drawing.Size(77, 17);
-      this.m_Label1.TabIndex = 1;
-      this.m_Label1.Text = "Pixel Format:";
+      this.m_PixelFormatLabel.Location = new global::System.Drawing.Point(7, 21);
+      this.m_PixelFormatLabel.Name = "m_Label1";
+      this.m_PixelFormatLabel.Size = new global::System.Drawing.Size(77, 17);
+      this.m_PixelFormatLabel.TabIndex = 1;
+      this.m_PixelFormatLabel.Text = "Pixel Format:";
       this.m_PixelFormatComboBox.DropDownStyle = global::System.Windows.Forms.ComboBoxStyle.DropDownList;
          ComboBox.ObjectCollection items =
             this.m_PixelFormatComboBox.Items;
@@ -145,9 +145,9 @@ class ImageExportDialog : Form
       this.m_ImageSettingsGroupBox.Controls.Add(this.m_JPegQualityLabel);
       this.m_ImageSettingsGroupBox.Controls.Add(this.m_ImageOnlyOptionCheckBox);
       this.m_ImageSettingsGroupBox.Controls.Add(this.m_FileTypeComboBox);
-      this.m_ImageSettingsGroupBox.Controls.Add(this.label3);
+      this.m_ImageSettingsGroupBox.Controls.Add(this.m_FileTypeLabel);
       this.m_ImageSettingsGroupBox.Controls.Add(this.m_PixelFormatComboBox);
-      this.m_ImageSettingsGroupBox.Controls.Add(this.m_Label1);
+      this.m_ImageSettingsGroupBox.Controls.Add(this.m_PixelFormatLabel);
       this.m_ImageSettingsGroupBox.Location = new global::System.Drawing.Point(4, 75);
       this.m_ImageSettingsGroupBox.Name = "m_ImageSettingsGroupBox";
       this.m_ImageSettingsGroupBox.Size = new global::System.Drawing.Size(292, 121);
@@ -186,11 +186,11 @@ class ImageExportDialog : Form
       this.m_FileTypeComboBox.Size = new global::System.Drawing.Size(197, 21);
       this.m_FileTypeComboBox.TabIndex = 4;
       this.m_FileTypeComboBox.SelectedIndexChanged += new global::System.EventHandler(this.FileTypeComboBox_SelectedIndexChanged);
-      this.label3.Location = new global::System.Drawing.Point(7, 46);
-      this.label3.Name = "label3";
-      this.label3.Size = new global::System.Drawing.Size(77, 17);
-      this.label3.TabIndex = 3;
-      this.label3.Text = "File Type:";
+      this.m_FileTypeLabel.Location = new global::System.Drawing.Point(7, 46);
+      this.m_FileTypeLabel.Name = "label3";
+      this.m_FileTypeLabel.Size = new global::System.Drawing.Size(77, 17);
+      this.m_FileTypeLabel.TabIndex = 3;
+      this.m_FileTypeLabel.Text = "File Type:";
       this.m_CopyToClipboardButton.Location = new global::System.Drawing.Point(4, 204);
       this.m_CopyToClipboardButton.Name = "m_CopyToClipboardButton";
       this.m_CopyToClipboardButton.Size = new global::System.Drawing.Size(292, 23);
