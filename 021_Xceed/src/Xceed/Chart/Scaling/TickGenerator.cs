@@ -20,8 +20,8 @@ namespace Xceed.Chart.Scaling
 		private bool m_fCompleteExtent;
 		private bool m_fIsIntegralScaleType;
 		private int m_nNextExponentIndex;
-		private double m_pt;
-		private double m_tmp;
+		private double m_dblTickPosition;
+		private double m_dblPreviousTickPosition;
 		private double m_dblTickSpacing;
 		private bool m_fHasOutOfRangeTicks;
 		private double m_dblRangeMin;
@@ -38,8 +38,8 @@ namespace Xceed.Chart.Scaling
 			m_dblReferenceValue = 0;
 			m_arlExponents = new TypedArrayList( typeof( double ));
 			m_nNextExponentIndex = 0;
-			m_pt = 0;
-			m_tmp = 0;
+			m_dblTickPosition = 0;
+			m_dblPreviousTickPosition = 0;
 			m_dblTickSpacing = 0;
 			m_dblRangeMin = 0;
 			m_dblRangeMax = 0;
@@ -195,21 +195,21 @@ namespace Xceed.Chart.Scaling
 					( m_dblRangeMin - m_dblReferenceValue ) / m_dblTickSpacing );
 
 				InitTickPosition( m_dblReferenceValue + ( dblStart * m_dblTickSpacing ) );
-				while ( m_pt < m_dblRangeMin )
+				while ( m_dblTickPosition < m_dblRangeMin )
 				{
 					NextTick( +1 );
 				}
 
-				if ( m_pt == m_dblRangeMin )
+				if ( m_dblTickPosition == m_dblRangeMin )
 				{
-					m_arlMainScaleTicks.Add( m_pt );
+					m_arlMainScaleTicks.Add( m_dblTickPosition );
 					NextTick( +1 );
 				}
 				else if ( this.m_fCompleteExtent )
 				{
 					//extend the range, adding a tick before the minimum
-					m_arlMainScaleTicks.Add( m_tmp );
-					m_dblRealRangeMin = m_tmp;
+					m_arlMainScaleTicks.Add( m_dblPreviousTickPosition );
+					m_dblRealRangeMin = m_dblPreviousTickPosition;
 				}
 			}
 			else
@@ -220,21 +220,21 @@ namespace Xceed.Chart.Scaling
 				m_fHasOutOfRangeTicks = true;
 			}
 
-			while ( m_pt < m_dblRangeMax ) 
+			while ( m_dblTickPosition < m_dblRangeMax ) 
 			{
-				m_arlMainScaleTicks.Add( m_pt );
+				m_arlMainScaleTicks.Add( m_dblTickPosition );
 				NextTick( +1 );
 			}
 
-			if( m_pt == m_dblRangeMax )
+			if( m_dblTickPosition == m_dblRangeMax )
 			{
-				m_arlMainScaleTicks.Add( m_pt );
+				m_arlMainScaleTicks.Add( m_dblTickPosition );
 			}
 			else if ( this.m_fIsIntegralScaleType )
 			{
 				//extend the range, adding a tick after the maximum
-				m_arlMainScaleTicks.Add( m_pt );
-				m_dblRealRangeMax = m_pt;
+				m_arlMainScaleTicks.Add( m_dblTickPosition );
+				m_dblRealRangeMax = m_dblTickPosition;
 			}
 		}
 
@@ -259,21 +259,21 @@ namespace Xceed.Chart.Scaling
 					( m_dblReferenceValue - m_dblRangeMax ) / m_dblTickSpacing );
 
 				InitTickPosition( m_dblReferenceValue - ( dblStart * m_dblTickSpacing ) );
-				while ( m_pt > m_dblRangeMax )
+				while ( m_dblTickPosition > m_dblRangeMax )
 				{
 					NextTick( -1 );
 				}
 
-				if ( m_pt == m_dblRangeMax )
+				if ( m_dblTickPosition == m_dblRangeMax )
 				{
-					m_arlSecondaryScaleTicks.Add( m_pt );
+					m_arlSecondaryScaleTicks.Add( m_dblTickPosition );
 					NextTick( -1 );
 				}
 				else if ( this.m_fIsIntegralScaleType )
 				{
 					//extend the range, adding a tick after the maximum
-					m_arlSecondaryScaleTicks.Add( m_tmp );
-					m_dblRealRangeMax = m_tmp;
+					m_arlSecondaryScaleTicks.Add( m_dblPreviousTickPosition );
+					m_dblRealRangeMax = m_dblPreviousTickPosition;
 				}
 			}
 			else
@@ -286,48 +286,48 @@ namespace Xceed.Chart.Scaling
 				}
 			}
 
-			while ( m_pt > m_dblRangeMin ) 
+			while ( m_dblTickPosition > m_dblRangeMin ) 
 			{
-				m_arlSecondaryScaleTicks.Add( m_pt );
+				m_arlSecondaryScaleTicks.Add( m_dblTickPosition );
 				NextTick( -1 );
 			}
 
-			if( m_pt == m_dblRangeMin )
+			if( m_dblTickPosition == m_dblRangeMin )
 			{
-				m_arlSecondaryScaleTicks.Add( m_pt );
+				m_arlSecondaryScaleTicks.Add( m_dblTickPosition );
 			}
 			else if ( this.m_fCompleteExtent )
 			{
 				//extend the range, adding a tick before the minimum
-				m_arlSecondaryScaleTicks.Add( m_pt );
-				m_dblRealRangeMin = m_pt;
+				m_arlSecondaryScaleTicks.Add( m_dblTickPosition );
+				m_dblRealRangeMin = m_dblTickPosition;
 			}
 		}
 
 		private void InitTickPosition( double starting_point )
 		{
-			m_tmp = starting_point;
-			m_pt = starting_point;
+			m_dblPreviousTickPosition = starting_point;
+			m_dblTickPosition = starting_point;
 			m_nNextExponentIndex = 0;
 		}
 
 		private void NextTick( int dir )
 		{
-			m_tmp = m_pt;
+			m_dblPreviousTickPosition = m_dblTickPosition;
 
 			double i = 1;
-			// If a step is too small to change m_pt at this magnitude, the step is multiplied by
+			// If a step is too small to change m_dblTickPosition at this magnitude, the step is multiplied by
 			// 2, 3 and so on up to 100 so the loop still progresses.
-			while ( m_tmp == m_pt && i <= 100 )
+			while ( m_dblPreviousTickPosition == m_dblTickPosition && i <= 100 )
 			{
-				m_pt += dir * CommonFunctions.ToDouble( m_arlExponents[ m_nNextExponentIndex ] ) * i;
+				m_dblTickPosition += dir * CommonFunctions.ToDouble( m_arlExponents[ m_nNextExponentIndex ] ) * i;
 				i++;
 			}
-			if ( m_tmp == m_pt )
+			if ( m_dblPreviousTickPosition == m_dblTickPosition )
 			{
-				// If even 100 times the step cannot move m_pt, it jumps to the range end so the
+				// If even 100 times the step cannot move m_dblTickPosition, it jumps to the range end so the
 				// calling loops stop.
-				m_pt = dir > 0 ? m_dblRangeMax : m_dblRangeMin;
+				m_dblTickPosition = dir > 0 ? m_dblRangeMax : m_dblRangeMin;
 			}
 
 			m_nNextExponentIndex ++;
