@@ -332,7 +332,7 @@ namespace Xceed.Chart.Scaling
 
 			m_nNextExponentIndex ++;
 			// Steps are used in turn and wrap round, so a list like 1, 2 gives gaps 1, 2, 1, 2.
-			if ( m_nNextExponentIndex >= CommonFunctions.ToDouble( m_arlExponents.Count ) )
+			if ( m_nNextExponentIndex >= m_arlExponents.Count )
 			{
 				m_nNextExponentIndex = 0;
 			}
