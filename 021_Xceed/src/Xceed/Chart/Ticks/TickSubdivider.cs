@@ -60,11 +60,11 @@ namespace Xceed.Chart.Ticks
 				// gives 2, 4, 6, 8.
 				spaceIntervals =  space / (m_IntervalPointsCount + 1);
 
-				double tmp = dblPa + spaceIntervals;
+				double dblPoint = dblPa + spaceIntervals;
 				for (int j=0; j < m_IntervalPointsCount; j++)
 				{
-					m_IntervalPointsArl.Add(tmp);
-					tmp+=spaceIntervals;
+					m_IntervalPointsArl.Add(dblPoint);
+					dblPoint+=spaceIntervals;
 				}
 			}
 		}
