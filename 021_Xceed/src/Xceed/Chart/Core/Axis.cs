@@ -139,8 +139,8 @@ namespace Xceed.Chart.Core
 			if (m_DisplayedWalls == null)
 				m_DisplayedWalls = new TypedArrayList( typeof( ChartWallType ) );
 
-			if (m_MajorTicksCopy == null)
-				m_MajorTicksCopy = new TypedArrayList( typeof( double ) );
+			if (MajorTickCache == null)
+				MajorTickCache = new TypedArrayList( typeof( double ) );
 
 			if (MinorTickCache == null)
 				MinorTickCache = new TypedArrayList( typeof( double ) );
@@ -2162,7 +2162,7 @@ namespace Xceed.Chart.Core
 		[ NonSerialized ]
 		internal Vector AuxiliaryVector;
 		[ NonSerialized ]
-		internal TypedArrayList m_MajorTicksCopy;
+		internal TypedArrayList MajorTickCache;
 		[ NonSerialized ]
 		internal TypedArrayList MinorTickCache;
 		    	
