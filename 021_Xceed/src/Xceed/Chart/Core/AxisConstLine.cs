@@ -257,9 +257,7 @@ namespace AxisConstLineEditorForms
     /// </summary>
     protected override object OnAddButtonClicked()
     {
-      AxisConstLine constLine = new AxisConstLine();
-
-      return constLine;
+      return new AxisConstLine();
     }
 
     protected override object CreateCollection()

@@ -270,8 +270,7 @@ namespace Xceed.Chart.Forms
 	{
 		protected override object OnAddButtonClicked()
 		{
-			AxisLabel oItem = new AxisLabel();			
-			return oItem;
+			return new AxisLabel();
 		}
 
 		protected override object CreateCollection()
