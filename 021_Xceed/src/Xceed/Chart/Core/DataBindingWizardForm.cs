@@ -29,7 +29,7 @@ namespace Xceed.Chart.Core
 		private Chart m_chart = null;
 		private SeriesBase m_series = null;
 		private ChartControlBase m_chartControlBase = null;
-		private System.ComponentModel.IComponent m_ComponentDataAdapter = null;
+		private System.ComponentModel.IComponent m_SelectedDataComponent = null;
 		private System.ComponentModel.Design.IDesignerHost m_virtualIDesignerHost = null;
 		private System.Windows.Forms.Label label2;
 		private System.Windows.Forms.Label label3;
@@ -74,7 +74,7 @@ namespace Xceed.Chart.Core
 			InitializeComponent();
 
 			// init all variables
-			this.m_ComponentDataAdapter = null;
+			this.m_SelectedDataComponent = null;
 			this.m_chart = null;
 			this.m_series = null;
 			this.m_dataset = null;
@@ -375,9 +375,9 @@ namespace Xceed.Chart.Core
 		{
 			OleDbDataAdapter oleDbAd = null;
 
-			if( m_ComponentDataAdapter is OleDbDataAdapter )
+			if( m_SelectedDataComponent is OleDbDataAdapter )
 			{
-				oleDbAd = (OleDbDataAdapter)m_ComponentDataAdapter;
+				oleDbAd = (OleDbDataAdapter)m_SelectedDataComponent;
 
 				if( oleDbAd.SelectCommand != null && 
 					oleDbAd.SelectCommand.Connection != null)
@@ -396,7 +396,7 @@ namespace Xceed.Chart.Core
 					}
 				}
 			}
-			IDesigner iDesigner = m_virtualIDesignerHost.GetDesigner( m_ComponentDataAdapter);
+			IDesigner iDesigner = m_virtualIDesignerHost.GetDesigner( m_SelectedDataComponent);
 			// The first designer verb is invoked as the adapter's configuration wizard.
 			iDesigner.Verbs[0].Invoke();	// fire the data adapter wizard
 
@@ -422,7 +422,7 @@ namespace Xceed.Chart.Core
 		private void OnRemoveClick( object sender, System.EventArgs e)
 		{
 			// Remove a DataAdapter from the container
-			IDbDataAdapter dataAd = m_ComponentDataAdapter as IDbDataAdapter;
+			IDbDataAdapter dataAd = m_SelectedDataComponent as IDbDataAdapter;
 
 			// Destroy the connection if it's not used by other DataAdapters
 			if( dataAd.SelectCommand != null && 
@@ -437,7 +437,7 @@ namespace Xceed.Chart.Core
 					// List entries are site names, which are the keys into the designer
 					// container's components.
 					childComponent = this.m_virtualIDesignerHost.Container.Components[ obj.ToString()];
-					if( childComponent != m_ComponentDataAdapter)
+					if( childComponent != m_SelectedDataComponent)
 					{
 						// safety don't check other types
 						if( childComponent is DbDataAdapter)
@@ -468,10 +468,10 @@ namespace Xceed.Chart.Core
 			{
 				m_virtualIDesignerHost.DestroyComponent( dataAd.SelectCommand as IComponent);
 			}
-			m_virtualIDesignerHost.DestroyComponent( m_ComponentDataAdapter);
+			m_virtualIDesignerHost.DestroyComponent( m_SelectedDataComponent);
 			// Clearing the selection before the refresh leaves Setup and Remove disabled until
 			// something new is picked.
-			m_ComponentDataAdapter = null;
+			m_SelectedDataComponent = null;
 
 			InitDataAdapters();
 			BindControlsToSelectedItem();
@@ -483,7 +483,7 @@ namespace Xceed.Chart.Core
 		}
 		private void OnDataSourceSelectedIndexChanged( object sender, System.EventArgs e)
 		{
-			m_ComponentDataAdapter = listBoxDataSources.SelectedItem == null ? null :
+			m_SelectedDataComponent = listBoxDataSources.SelectedItem == null ? null :
 				m_virtualIDesignerHost.Container.Components[
 				listBoxDataSources.SelectedItem.ToString()];
 			BindControlsToSelectedItem();
@@ -545,15 +545,15 @@ namespace Xceed.Chart.Core
 			DataSet dataset = new DataSet();
 
 			// process
-			if( m_ComponentDataAdapter != null)
+			if( m_SelectedDataComponent != null)
 			{
-				if( m_ComponentDataAdapter is DataSet)
+				if( m_SelectedDataComponent is DataSet)
 				{
-					dataset = (DataSet)this.m_ComponentDataAdapter;
+					dataset = (DataSet)this.m_SelectedDataComponent;
 				}
-				if( m_ComponentDataAdapter is DbDataAdapter)
+				if( m_SelectedDataComponent is DbDataAdapter)
 				{
-					IDbDataAdapter da = m_ComponentDataAdapter as IDbDataAdapter;
+					IDbDataAdapter da = m_SelectedDataComponent as IDbDataAdapter;
 
 					// With no select command or an empty command text, no fill is tried and an
 					// empty data set is returned.
@@ -562,7 +562,7 @@ namespace Xceed.Chart.Core
 						// please don't fail if something is wrong
 						try
 						{
-							((DbDataAdapter)m_ComponentDataAdapter).Fill( dataset);
+							((DbDataAdapter)m_SelectedDataComponent).Fill( dataset);
 						}
 						catch( Exception e)
 						{
@@ -724,9 +724,9 @@ namespace Xceed.Chart.Core
 			this.buttonSetup.Enabled = false;
 			this.buttonRemove.Enabled = false;
 
-			if( m_ComponentDataAdapter != null)
+			if( m_SelectedDataComponent != null)
 			{
-				if( m_ComponentDataAdapter is DbDataAdapter)
+				if( m_SelectedDataComponent is DbDataAdapter)
 				{
 					this.buttonSetup.Enabled = true;
 					this.buttonRemove.Enabled = true;
