@@ -187,14 +187,14 @@ namespace Xceed.Chart.Core
 					break;
 
 				case MajorTickModeDateTime.IrregularSteps:
-					TypedArrayList arrayAbosciceValue = new TypedArrayList( "System.Double", typeof( Double ) );
+					TypedArrayList stepsInDays = new TypedArrayList( "System.Double", typeof( Double ) );
 
 					for( int i = 0; i < this.CustomStepList.Count; i++ )
 					{
-						arrayAbosciceValue.Add( this.CalculateStepInDays( (TimeSpan)this.CustomStepList[i] ) );
+						stepsInDays.Add( this.CalculateStepInDays( (TimeSpan)this.CustomStepList[i] ) );
 					}
 
-					this.majorTickBinder.SetSteps( arrayAbosciceValue );
+					this.majorTickBinder.SetSteps( stepsInDays );
 
 					break;
 			}
