@@ -384,8 +384,7 @@ namespace Xceed.Chart.Core
                               dFSVal, CumulativeFormatting, ref sResult);
       }
 
-      sResult = base.GetFormattedString(index, sResult);
-      return sResult;
+      return base.GetFormattedString(index, sResult);
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]

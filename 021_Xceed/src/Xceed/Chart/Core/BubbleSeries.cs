@@ -305,9 +305,7 @@ namespace Xceed.Chart.Core
 			string s = sFormatString;
 			ReplaceDataSeriesToken( "YSize", this.sizes, index, ref s );
 			
-			s = base.GetFormattedString( index, s );
-			
-			return s;
+			return base.GetFormattedString( index, s );
 		}		
 		
 		
