@@ -667,7 +667,7 @@ namespace Xceed.Chart.Core
 			return SurfaceData.GridSizeX - 1;
 		}
 
-		internal override void RenderTextured(SceneGL scene)
+		internal override void SetTexturePlanes(SceneGL scene)
 		{
 			// (1) Find the axis spans
 

@@ -100,7 +100,7 @@ namespace Xceed.Chart.Core
 			{
 				case DimensionType.XDimension:
 					// The cached X, Z minimum and maximum are NonSerialized and are refreshed
-					// here, in GetCategoriesCount and in GetSeriesSpan. RenderTextured reads the
+					// here, in GetCategoriesCount and in GetSeriesSpan. SetTexturePlanes reads the
 					// cached values, so one of these must run before it.
 					minXValue = SurfaceData.GetMinValueX();
 					return minXValue;
@@ -791,7 +791,7 @@ namespace Xceed.Chart.Core
 			return SurfaceData.GridSizeX - 1;
 		}//end GetSampleCount()
 
-		internal override void RenderTextured(SceneGL scene)
+		internal override void SetTexturePlanes(SceneGL scene)
 		{
 			// These use the cached extents. After deserialization they stay zero until a range
 			// query refreshes them.
@@ -807,6 +807,6 @@ namespace Xceed.Chart.Core
 			Vector v3 = new Vector(fEndX, 0, fStartZ);
 						
 			scene.CurrentTexture.SetTextureGenerationPlanes(ref v1, ref v2, ref v3);
-		}//end RenderTextured()
+		}//end SetTexturePlanes()
 	}
 }

@@ -58,7 +58,7 @@ namespace Xceed.Chart.Core
 		internal abstract void RenderDotFrame(SceneGL scene);
         
 		internal abstract void RenderOutline(SceneGL scene);
-		internal abstract void RenderTextured(SceneGL scene);
+		internal abstract void SetTexturePlanes(SceneGL scene);
 
 		internal abstract bool ShouldSkipRender();
 		internal abstract int GetSampleCount();
@@ -576,7 +576,7 @@ namespace Xceed.Chart.Core
 			// it.
 			if ( scene.CurrentTexture != null )
 			{
-				RenderTextured( scene );
+				SetTexturePlanes( scene );
 			}
 
 			if ( m_FillStyle == SurfaceFillStyle.Zone )
