@@ -572,8 +572,8 @@ namespace Xceed.Chart.Core
 
 			scene.ActivateFillEffect( m_FillEffect );
 
-			// A textured fill is drawn first, and the zone or uniform fill is still drawn after
-			// it.
+			// With a texture, its generation planes are set first; the zone or uniform fill below
+			// then draws the textured surface.
 			if ( scene.CurrentTexture != null )
 			{
 				SetTexturePlanes( scene );
