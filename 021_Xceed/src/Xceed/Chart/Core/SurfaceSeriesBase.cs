@@ -588,13 +588,13 @@ namespace Xceed.Chart.Core
 			bool twoSidedRenderingState = scene
 				.EnableTwoSidedRenderingNF();
 
-			// Despite its name, displayFrame is true when no frame will be drawn. In that case
+			// noFrame is true when no frame will be drawn. In that case
 			// polygon offset is turned off; otherwise the fill is pushed back by half the frame
 			// width so the frame lines are not hidden in the depth buffer.
-			bool displayFrame = ( m_FrameStyle == SurfaceFrameStyle.None ) ||
+			bool noFrame = ( m_FrameStyle == SurfaceFrameStyle.None ) ||
 					! m_FrameLine.CanRender();
 
-			if ( displayFrame )
+			if ( noFrame )
 			{
 				scene.DisablePolygonOffsetNF();
 			}
@@ -615,7 +615,7 @@ namespace Xceed.Chart.Core
 			}
 
 			// Polygon offset is turned back on only if this method turned it off above.
-			if ( displayFrame )
+			if ( noFrame )
 			{
 				scene.EnablePolygonOffsetNF();
 			}
