@@ -97,7 +97,7 @@ namespace Xceed.Chart.Core
 					max = GetCategoriesCount();
 					// Categories are indexed from 0, so N columns span 0..N-1. With no columns the
 					// range collapses to 0 instead of -1.
-					return (max == 0) ? (double) 0 : (max - 1);
+					return (max == 0) ? 0 : (max - 1);
 
 				case DimensionType.YDimension:
 					paletteMaximum = SurfaceData.GetMaxValue();
@@ -115,7 +115,7 @@ namespace Xceed.Chart.Core
 					// at 5. An invisible series spans 0, which gives index - 1 unless the total is
 					// 0.
 					max = GetSeriesIndex() + GetSeriesSpan();
-					return (max == 0) ? (double) 0 : (max - 1);
+					return (max == 0) ? 0 : (max - 1);
 			}
 			return 0;
 		}

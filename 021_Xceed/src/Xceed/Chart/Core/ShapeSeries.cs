@@ -952,9 +952,9 @@ namespace Xceed.Chart.Core
 			}
 
 			//check minimum
-			double dif = (double)0;
-			double val = (double)0;
-			double size = (double)0;
+			double dif = 0;
+			double val = 0;
+			double size = 0;
 			bool bFirst = true;
 			object obj1;
 			object obj2;
@@ -1031,9 +1031,9 @@ namespace Xceed.Chart.Core
 			}
 
 			//check maximum
-			double dif = (double)0;
-			double val = (double)0;
-			double size = (double)0;
+			double dif = 0;
+			double val = 0;
+			double size = 0;
 			bool bFirst = true;
 
 			object obj1;
