@@ -398,14 +398,14 @@ namespace Xceed.Chart.Core
 		internal override void RenderDataPoint2D(SceneGDI scene, RenderPass rp)
 		{
 			ShapeBase shape;
-			bool hasShape = scene.TryGetPointShape(pointStyle, out shape);
+			bool isRectilinear = scene.TryGetPointShape(pointStyle, out shape);
 			float x;
 			float y;
 			SizeF markerSize;
-			// Anti-aliased drawing with no shape from TryGetPointShape uses unrounded scaling. The
+			// Anti-aliased drawing of a shape that is not rectilinear uses unrounded scaling. The
 			// corner is computed in model units: x is the centre minus Size/2, and y is the centre
 			// plus Size/2. For example, xBegin 10, xEnd 14 and Size 4 give x = 10.
-			if (!hasShape && ((GraphicsDeviceGDI)scene).SmoothingMode == SmoothingMode.AntiAlias)
+			if (!isRectilinear && ((GraphicsDeviceGDI)scene).SmoothingMode == SmoothingMode.AntiAlias)
 			{
 				markerSize = scene.ModelScaleSizeNR(size, size);
 				x = (CurrentDataPoint.xBegin + CurrentDataPoint.xEnd - size) / 2f;
