@@ -87,8 +87,9 @@ namespace FillEffects
 #region Class FillEffectState
 	
 	/// <summary>
-	/// Holds a fill effect's material and mapping, each with a flag saying whether it takes part in
-	/// capture and restore.
+	/// Holds a fill effect's material and mapping. A part whose Include flag is set follows the
+	/// fill effect: CopyFrom captures it and ApplyTo leaves it alone. A part whose flag is clear
+	/// keeps its own values, which ApplyTo writes into the fill effect.
 	/// </summary>
 	internal class FillEffectState
 	{
