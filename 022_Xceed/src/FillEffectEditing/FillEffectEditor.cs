@@ -90,7 +90,7 @@ namespace FillEffectEditing
 		private Xceed.Chart.Standard.ColorButton m_EndAdvGradientColor;
 		private Xceed.Chart.UIControls.Button m_ColorButton;
 		private Button m_OkButton;
-		private FillEffectState retTxt;
+		private FillEffectState m_FillOptions;
 		private string[] m_PatternNames;
 
 		protected Xceed.Chart.Standard.FillEffect FillEffect;
@@ -142,7 +142,7 @@ namespace FillEffectEditing
 		#region Methods
 
 		/// <summary>
-		/// Writes the panel state into FillEffect. Load must have run first, because retTxt is only
+		/// Writes the panel state into FillEffect. Load must have run first, because m_FillOptions is only
 		/// created there.
 		/// </summary>
 		public void ApplyFillEffect()
@@ -194,9 +194,9 @@ namespace FillEffectEditing
 			}
 
 			// Transparency is set after the type-specific setter, then the fill options from
-			// retTxt are applied last, so they win over anything set above.
+			// m_FillOptions are applied last, so they win over anything set above.
 			FillEffect.SetTransparencyPercent( m_AlphaBar.Value ) ;
-			retTxt.ApplyTo( FillEffect);
+			m_FillOptions.ApplyTo( FillEffect);
 		}
 
 		public Xceed.Chart.Standard.FillEffect GetFillEffect()
@@ -1049,11 +1049,11 @@ namespace FillEffectEditing
 
 			this.OnAdvGradientSelected(null, null);
 
-			// retTxt holds the fill options edited by the Define dialog; it starts as a copy of
+			// m_FillOptions holds the fill options edited by the Define dialog; it starts as a copy of
 			// the effect.
-			this.retTxt = new FillEffectState();
+			this.m_FillOptions = new FillEffectState();
 
-			this.retTxt.CopyFrom(this.FillEffect);
+			this.m_FillOptions.CopyFrom(this.FillEffect);
 
 			// Skipped in the designer so the designer does not switch tabs or touch
 			// FillEffect.Type.
@@ -1291,16 +1291,16 @@ namespace FillEffectEditing
 			ChartSettingsForm configForm = new ChartSettingsForm ();
 			// The current edits are applied first so the dialog starts from what the panel shows.
 			this.ApplyFillEffect();
-			this.retTxt.CopyFrom(this.FillEffect);
-			// The dialog gets a clone, so cancelling leaves retTxt unchanged.
-			configForm.Options = this.retTxt.Clone();
+			this.m_FillOptions.CopyFrom(this.FillEffect);
+			// The dialog gets a clone, so cancelling leaves m_FillOptions unchanged.
+			configForm.Options = this.m_FillOptions.Clone();
 			
 			configForm.StartPosition = FormStartPosition.CenterParent;
 			if (configForm.ShowDialog() == DialogResult.OK)
 			{
-				// The options are cloned again so retTxt does not share state with the dialog.
-				this.retTxt = configForm.Options.Clone() ;
-				this.retTxt.ApplyTo(this.FillEffect);
+				// The options are cloned again so m_FillOptions does not share state with the dialog.
+				this.m_FillOptions = configForm.Options.Clone() ;
+				this.m_FillOptions.ApplyTo(this.FillEffect);
 			}
 		}
 
