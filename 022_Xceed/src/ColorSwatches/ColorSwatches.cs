@@ -15,8 +15,8 @@ namespace ColorSwatches
 	{
 		protected Color SwatchColor;
 
-		public ColorSwatch(t8Jg3ci7lna8egFweX.EffectPreviewBox m_GalleryHandler, Color color, int m_hit)
-			: base(m_GalleryHandler, m_hit)
+		public ColorSwatch(t8Jg3ci7lna8egFweX.EffectPreviewBox zoneOwner, Color color, int itemSize)
+			: base(zoneOwner, itemSize)
 			{
 				SwatchColor = color;
 			}
@@ -78,11 +78,11 @@ namespace ColorSwatches
     } // Clone
 
     // ------------------------------
-    public override void SetAlpha(int _alphaIndex)
+    public override void SetAlpha(int alpha)
     {
       // Keeps RGB and replaces only the alpha; expects 0 to 255, as Color.FromArgb throws outside
       // that range.
-      SwatchColor = Color.FromArgb(_alphaIndex, SwatchColor);
+      SwatchColor = Color.FromArgb(alpha, SwatchColor);
     } // SetAlpha
 	} // ColorSwatch
 } // namespace ColorSwatches
