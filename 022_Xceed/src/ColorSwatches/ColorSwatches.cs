@@ -283,10 +283,10 @@ namespace ColorPickerDialogs
 		private void OnPopupWindowMouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
 		{
 			Point p = new Point(e.X, e.Y);
-			bool m_ClickedInside = this.ClientRectangle.Contains(p);
+			bool clickedInside = this.ClientRectangle.Contains(p);
 			
 			// A click outside the client area cancels, like Escape.
-			if(!m_ClickedInside)
+			if(!clickedInside)
 			{
 				this.OnCancelButtonClick(null, null);
 				return;
