@@ -41,7 +41,7 @@ namespace App.FillItems
       }
       else
       {
-        GradientFill f = new GradientFill(this.style, this.variant, Color.FromArgb((int) byte.MaxValue, this.StartColor), Color.FromArgb((int) byte.MaxValue, this.EndColor));
+        GradientFill f = new GradientFill(this.style, this.variant, Color.FromArgb(byte.MaxValue, this.StartColor), Color.FromArgb(byte.MaxValue, this.EndColor));
         this.JC62BIOcUA = f.GetBitmap(size, PixelFormat.Format32bppArgb);
       }
     }
@@ -53,8 +53,8 @@ namespace App.FillItems
       // original's bitmap.
       GradientFillItem drawingItem = (GradientFillItem) this.MemberwiseClone();
       if (drawingItem.JC62BIOcUA != null)
-        drawingItem.JC62BIOcUA = (Bitmap) null;
-      return (object) drawingItem;
+        drawingItem.JC62BIOcUA = null;
+      return drawingItem;
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
