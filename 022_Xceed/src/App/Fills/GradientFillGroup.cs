@@ -85,8 +85,8 @@ namespace App.Fills
       {
         // The loop index is cast to GradientVariant, so variants 0 to num1-1 must exist for each
         // style.
-        GradientFillItem fillViewImage = new GradientFillItem((t8Jg3ci7lna8egFweX.EffectPreviewBox) this, 4, this.style, (GradientVariant) index, this.StartColor, this.EndColor);
-        this.hyOxMDxIR2.Add((object) fillViewImage);
+        GradientFillItem fillViewImage = new GradientFillItem(this, 4, this.style, (GradientVariant) index, this.StartColor, this.EndColor);
+        this.hyOxMDxIR2.Add(fillViewImage);
       }
       if (selectedItem != -1)
       {
