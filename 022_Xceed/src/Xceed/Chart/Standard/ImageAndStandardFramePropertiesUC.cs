@@ -81,14 +81,14 @@ namespace Xceed.Chart.Standard
         StandardFrame standardFrame = (StandardFrame)((StandardFrame)obj).Clone();
         this.m_Preview.m_Background.m_StandardFrame = standardFrame;
         this.m_Preview.m_Background.m_FrameType = FrameType.Standard;
-        this.propertyGrid.SelectedObject = (object)standardFrame;
+        this.propertyGrid.SelectedObject = standardFrame;
       }
       else if (obj is ImageFrame)
       {
         ImageFrame imageFrame = (ImageFrame)((ImageFrame)obj).Clone();
         this.m_Preview.m_Background.m_ImageFrame = imageFrame;
         this.m_Preview.m_Background.m_FrameType = FrameType.Image;
-        this.propertyGrid.SelectedObject = (object)imageFrame;
+        this.propertyGrid.SelectedObject = imageFrame;
       }
       // The preview is refreshed on every path, including null and unrecognised types.
       this.m_Preview.RefreshPreview();
