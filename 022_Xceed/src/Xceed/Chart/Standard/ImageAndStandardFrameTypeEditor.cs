@@ -24,12 +24,12 @@ namespace Xceed.Chart.Standard
     {
       // The form wraps the properties page and carries the input and output objects.
       ObjectForm objectForm = new ObjectForm( true );
-      objectForm.SetUserControl(( UserControlBase )new ImageAndStandardFramePropertiesUC());
+      objectForm.SetUserControl(new ImageAndStandardFramePropertiesUC());
       objectForm.m_ObjectIn = inObj;
       // The form is disposed right after the modal dialog closes; only m_ObjectOut is read
       // afterwards.
-      DialogResult dialogResult = ((Form)objectForm).ShowDialog();
-      ((global::System.ComponentModel.Component)objectForm).Dispose();
+      DialogResult dialogResult = objectForm.ShowDialog();
+      objectForm.Dispose();
       // Cancel returns the original value, so the edited copy is thrown away.
       if (dialogResult == DialogResult.Cancel)
         return inObj;
