@@ -1028,15 +1028,15 @@ namespace FillEffectEditing
 
 			this.m_HatchStyleText.Text = getHatchTypeText(FillEffect.HatchStyle);
 
-			string[] patternsTexts = new string[GradientTypeNameIds.Length];
-			for(int i = 0;i < patternsTexts.Length;i++)
+			string[] gradientTypeTexts = new string[GradientTypeNameIds.Length];
+			for(int i = 0;i < gradientTypeTexts.Length;i++)
 			{
-				patternsTexts[i] = NativeLoader.DecryptString(GradientTypeNameIds[i]);
+				gradientTypeTexts[i] = NativeLoader.DecryptString(GradientTypeNameIds[i]);
 			}
 
-			for(int i = 0;i < patternsTexts.Length;i++)
+			for(int i = 0;i < gradientTypeTexts.Length;i++)
 			{
-				this.m_GradientTypeComboBox.Items.Add(patternsTexts[i]);
+				this.m_GradientTypeComboBox.Items.Add(gradientTypeTexts[i]);
 			}
 
 			this.m_GradientTypeComboBox.SelectedIndex = 0;
