@@ -69,7 +69,7 @@ namespace App.Fills
     protected void RebuildItems()
     {
       // Four variants are built by default; FromCenter has only two.
-      int num1 = 4;
+      int variantCount = 4;
       // Old items own bitmaps, so they are disposed before the list is cleared.
       for (int index = 0; index < this.hyOxMDxIR2.Count; ++index)
       {
@@ -80,10 +80,10 @@ namespace App.Fills
       int selectedItem = base.qIox01u7uL();
       this.hyOxMDxIR2.Clear();
       if (this.style == GradientStyle.FromCenter)
-        num1 = 2;
-      for (int index = 0; index < num1; ++index)
+        variantCount = 2;
+      for (int index = 0; index < variantCount; ++index)
       {
-        // The loop index is cast to GradientVariant, so variants 0 to num1-1 must exist for each
+        // The loop index is cast to GradientVariant, so variants 0 to variantCount-1 must exist for each
         // style.
         GradientFillItem fillViewImage = new GradientFillItem(this, 4, this.style, (GradientVariant) index, this.StartColor, this.EndColor);
         this.hyOxMDxIR2.Add(fillViewImage);
@@ -92,8 +92,8 @@ namespace App.Fills
       {
         // The selection is clamped to the new count, so switching from variant 3 to FromCenter
         // selects index 1.
-        if (selectedItem >= num1)
-          selectedItem = num1 - 1;
+        if (selectedItem >= variantCount)
+          selectedItem = variantCount - 1;
         if (selectedItem >= 0 && selectedItem < this.hyOxMDxIR2.Count)
           this.A8TxfZtJio(selectedItem);
       }
