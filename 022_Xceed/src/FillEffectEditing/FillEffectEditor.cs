@@ -900,7 +900,7 @@ namespace FillEffectEditing
 			this.Controls.Add(this.m_TabbedArea);
 			this.Name = "FillEffectForm";
 			this.Size = new System.Drawing.Size(435, 347);
-			this.Load += new System.EventHandler(this.spriteFillForm_Load);
+			this.Load += new System.EventHandler(this.FillEffectEditor_Load);
 			this.m_ColorTab.ResumeLayout(false);
 			this.m_PatternTab1.ResumeLayout(false);
 			this.m_PatternBox.ResumeLayout(false);
@@ -968,7 +968,7 @@ namespace FillEffectEditing
 		/// Setup has to happen here, not in the constructor, because the selectors are created in
 		/// __SetupBrushes and the grid sizes depend on laid-out client rectangles.
 		/// </summary>
-		private void spriteFillForm_Load(object sender, System.EventArgs e)
+		private void FillEffectEditor_Load(object sender, System.EventArgs e)
 		{
 			this.__SetupBrushes ();
 
