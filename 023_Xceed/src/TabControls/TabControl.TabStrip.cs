@@ -108,7 +108,7 @@ namespace TabControls
 					else
 						i1--;
 
-					this.SetSelected( this.Tabs.Bro3nETWQy( i1 ) );
+					this.SetSelected( this.Tabs.GetItem( i1 ) );
 					this.SelectionPending = false ;
 					this.RaiseSelectionChanged();
                     return true ;
@@ -121,7 +121,7 @@ namespace TabControls
 						i1 = 0 ;
 					else
 						i1 ++ ;
-					this.SetSelected( this.Tabs.Bro3nETWQy( i1 ) );
+					this.SetSelected( this.Tabs.GetItem( i1 ) );
 					this.SelectionPending = false ;
 					this.RaiseSelectionChanged();
 					return true ;
@@ -299,8 +299,8 @@ namespace TabControls
 			int i2 = this.Tabs.IndexOf( this.SelectedTab );
  
 			// Swaps the hovered tab and the selected tab, using indices taken before either move.
-			this.Tabs.DZS3wnbnIT( item, i2 );
-			this.Tabs.DZS3wnbnIT( this.SelectedTab, i1 );
+			this.Tabs.MoveTab( item, i2 );
+			this.Tabs.MoveTab( this.SelectedTab, i1 );
 
 			this.ArrangeTabs();
 			// Moves the pointer to the centre of the selected tab's new bounds so that it stays
@@ -390,11 +390,11 @@ namespace TabControls
 
 			for( int counter=0; counter<this.Tabs.Count; counter++ )
 			{
-				t = this.Tabs.Bro3nETWQy( counter );
+				t = this.Tabs.GetItem( counter );
 				hasImage = t.GetTabImage() != null;
 
 				if( counter > 0 )
-					t2 = this.Tabs.Bro3nETWQy( counter - 1 );
+					t2 = this.Tabs.GetItem( counter - 1 );
 
 				// The measured text size is stored in the tab's IconSize.
 				size = DrawHelper.MeasureText( g, t.Page.NXN3liKquw, this.Font, this.LabelFormat ) ;
@@ -480,7 +480,7 @@ namespace TabControls
 
 			// Selects the first tab by default once tabs exist.
 			if( this.SelectedTab == null )
-				this.SetSelected( this.Tabs.Bro3nETWQy(0) );
+				this.SetSelected( this.Tabs.GetItem(0) );
 
 			if( this.Parent != null )
 			{
@@ -564,7 +564,7 @@ namespace TabControls
 			this.SelectionPending = true ;
 
 			this.Invalidate( r2 );
-			( ( TabStripContainer ) this.Parent ).LoDBtusDYE( item );
+			( ( TabStripContainer ) this.Parent ).EnsureTabVisible( item );
 
 			this.Parent.Parent.ResumeLayout() ;
 		}

@@ -112,11 +112,11 @@ namespace TabControls.Placeholders
 			{
 				// Every tab must be a FormTabItemRenderer; any other type yields null and fails on
 				// the next line.
-				t = this.Tabs.Bro3nETWQy( counter ) as FormTabItemRenderer;
+				t = this.Tabs.GetItem( counter ) as FormTabItemRenderer;
 				hasImage = t.GetTabImage() != null;
 
 				if( counter > 0 )
-					t2 = this.Tabs.Bro3nETWQy( counter-1 ) as FormTabItemRenderer;
+					t2 = this.Tabs.GetItem( counter-1 ) as FormTabItemRenderer;
 
 				size = DrawHelper.MeasureText( g, t.OwnerForm.Text, this.Font, this.LabelFormat ) ;
 				t.IconSize = size;
@@ -146,9 +146,9 @@ namespace TabControls.Placeholders
 			// An existing selection is still passed to the container after a reflow so that the
 			// container can account for the tab's new bounds.
 			if( this.SelectedTab == null )
-				this.SetSelected( this.Tabs.Bro3nETWQy( 0 ) );
+				this.SetSelected( this.Tabs.GetItem( 0 ) );
 			else
-				cont.LoDBtusDYE( this.SelectedTab );
+				cont.EnsureTabVisible( this.SelectedTab );
 
 			if( this.Parent != null )
 			{
@@ -193,7 +193,7 @@ namespace TabControls.Placeholders
 
 			this.Invalidate( r2 );
 
-			( ( TabStripContainer ) this.Parent ).LoDBtusDYE( item );
+			( ( TabStripContainer ) this.Parent ).EnsureTabVisible( item );
 		}
 
 		#endregion
