@@ -285,7 +285,7 @@ namespace TabControls
 
 			// Swaps happen only inside the visible area, which excludes the container's button
 			// panel.
-			Rectangle pr1 = this.GetDragBounds();
+			Rectangle pr1 = this.GetVisibleBounds();
 
 			if( pr1.Contains( p ) == false )
 			{
@@ -321,7 +321,7 @@ namespace TabControls
 		/// Visible region of the strip in its own coordinates. When the strip is scrolled left
 		/// (negative Left), x shifts right by that amount: Left -40 gives x = 42.
 		/// </summary>
-		internal Rectangle GetDragBounds()
+		internal Rectangle GetVisibleBounds()
 		{
 			TabStripContainer cont = this.Parent as TabStripContainer;
 
