@@ -200,7 +200,7 @@ namespace TabControls
 
 		protected override void OnPaint(System.Windows.Forms.PaintEventArgs c)
 		{
-			TabAlign YXxmno6Aax = ((TabControl)this.Parent.Parent).t9H3M7PAvB ;
+			TabAlign align = ((TabControl)this.Parent.Parent).t9H3M7PAvB ;
 			Pen k1 = ((TabControl)this.Parent.Parent).yQ03kGAxri ;
 			Pen k2 = ((TabControl)this.Parent.Parent).NsQ3WrUCkr ;
 
@@ -229,7 +229,7 @@ namespace TabControls
 			// Draws the baseline along the page side, leaving a gap under the selected tab so that
 			// it looks joined to its page. With no selection, r1 is empty and the line runs
 			// unbroken.
-			switch (YXxmno6Aax)
+			switch (align)
 			{
 				case TabAlign.Top:
 				{
@@ -495,8 +495,8 @@ namespace TabControls
 				return ;
 			
 			Size s = this.GetTabsSize ();
-			TabAlign YXxmno6Aax = ( ( TabControl ) this.Parent.Parent ).t9H3M7PAvB ;
-			switch ( YXxmno6Aax )
+			TabAlign align = ( ( TabControl ) this.Parent.Parent ).t9H3M7PAvB ;
+			switch ( align )
 			{
 				case TabAlign.Top:
 				case TabAlign.Bottom:
