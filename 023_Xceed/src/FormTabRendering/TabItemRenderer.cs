@@ -20,8 +20,8 @@ namespace FormTabRendering
 		internal override void Paint(System.Drawing.Graphics c, System.Drawing.SolidBrush e)
 		{
 			Rectangle f=Bounds;
-			int g=(f.Width - IconSize.Width)/2;
-			// The label box starts g pixels in from the left and runs to the right edge. IconSize
+			int g=(f.Width - TextSize.Width)/2;
+			// The label box starts g pixels in from the left and runs to the right edge. TextSize
 			// stays Empty unless a caller sets it, so for an 80-pixel tab g is 40 and the label
 			// fills the right-hand 40 pixels.
 			Rectangle m=new System.Drawing.Rectangle(f.Left + g, f.Top, f.Width - g, f.Height);
@@ -58,7 +58,7 @@ namespace TabRendering
 		internal TabControls.TabStripBase Item;
 		internal int ImageIndex;
 		internal bool IsSelected;
-		internal System.Drawing.Size IconSize;
+		internal System.Drawing.Size TextSize;
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal TabItemRenderer(Xceed.Chart.UIControls.TabPage c, TabControls.TabStripBase e)
 		{
@@ -66,14 +66,14 @@ namespace TabRendering
 			Item=e;
 			// -1 marks a tab with no image, so GetTabImage returns null.
 			ImageIndex=-1;
-			IconSize=System.Drawing.Size.Empty;
+			TextSize=System.Drawing.Size.Empty;
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal TabItemRenderer(TabControls.TabStripBase c)
 		{
 			Item=c;
 			ImageIndex=-1;
-			IconSize=System.Drawing.Size.Empty;
+			TextSize=System.Drawing.Size.Empty;
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal virtual void Paint(System.Drawing.Graphics c, System.Drawing.SolidBrush e)
@@ -237,17 +237,17 @@ namespace TabRendering
 			switch (c)
 			{
 				case Xceed.Chart.UIControls.TabAlign.Top:
-					g=(e.Width - IconSize.Width)/2;
-					f=new Rectangle(e.Left + g, e.Top, IconSize.Width, e.Height);
+					g=(e.Width - TextSize.Width)/2;
+					f=new Rectangle(e.Left + g, e.Top, TextSize.Width, e.Height);
 					break;
 				case Xceed.Chart.UIControls.TabAlign.Bottom:
-					g=(e.Width - IconSize.Width)/2;
-					f=new Rectangle(e.Left + g, e.Top, IconSize.Width, e.Height);
+					g=(e.Width - TextSize.Width)/2;
+					f=new Rectangle(e.Left + g, e.Top, TextSize.Width, e.Height);
 					break;
 				case Xceed.Chart.UIControls.TabAlign.Left:
 				case Xceed.Chart.UIControls.TabAlign.Right:
-					g=(e.Height - IconSize.Width)/2;
-					f=new Rectangle(e.Left, e.Top + g, e.Width, IconSize.Width);
+					g=(e.Height - TextSize.Width)/2;
+					f=new Rectangle(e.Left, e.Top + g, e.Width, TextSize.Width);
 					break;
 			}
 			return f;

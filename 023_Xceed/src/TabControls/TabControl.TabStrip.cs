@@ -396,9 +396,8 @@ namespace TabControls
 				if( counter > 0 )
 					t2 = this.Tabs.GetItem( counter - 1 );
 
-				// The measured text size is stored in the tab's IconSize.
 				size = DrawHelper.MeasureText( g, t.Page.NXN3liKquw, this.Font, this.LabelFormat ) ;
-				t.IconSize = size;
+				t.TextSize = size;
 
 				switch ( align )
 				{

@@ -119,7 +119,7 @@ namespace TabControls.Placeholders
 					t2 = this.Tabs.GetItem( counter-1 ) as FormTabItemRenderer;
 
 				size = DrawHelper.MeasureText( g, t.OwnerForm.Text, this.Font, this.LabelFormat ) ;
-				t.IconSize = size;
+				t.TextSize = size;
 
 				if( t2 == null )
 					x = 2 ;
