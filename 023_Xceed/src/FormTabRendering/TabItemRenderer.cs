@@ -41,7 +41,7 @@ namespace FormTabRendering
 				e.Color=System.Drawing.SystemColors.GrayText;
 				c.DrawLine(System.Drawing.SystemPens.GrayText, f.Right, f.Top + 2, f.Right, f.Bottom - 4);
 			}
-			c.DrawString(OwnerForm.Text, Item.Font, e, m, Item.LabelFormat);
+			c.DrawString(OwnerForm.Text, Strip.Font, e, m, Strip.LabelFormat);
 		}
 	}
 }
@@ -55,7 +55,7 @@ namespace TabRendering
 	{
 		internal System.Drawing.Rectangle Bounds;
 		internal Xceed.Chart.UIControls.TabPage Page;
-		internal TabControls.TabStripBase Item;
+		internal TabControls.TabStripBase Strip;
 		internal int ImageIndex;
 		internal bool IsSelected;
 		internal System.Drawing.Size TextSize;
@@ -63,7 +63,7 @@ namespace TabRendering
 		internal TabItemRenderer(Xceed.Chart.UIControls.TabPage c, TabControls.TabStripBase e)
 		{
 			Page=c;
-			Item=e;
+			Strip=e;
 			// -1 marks a tab with no image, so GetTabImage returns null.
 			ImageIndex=-1;
 			TextSize=System.Drawing.Size.Empty;
@@ -71,7 +71,7 @@ namespace TabRendering
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal TabItemRenderer(TabControls.TabStripBase c)
 		{
-			Item=c;
+			Strip=c;
 			ImageIndex=-1;
 			TextSize=System.Drawing.Size.Empty;
 		}
@@ -82,12 +82,12 @@ namespace TabRendering
 			Rectangle g=GetTextRectangle();
 			// The strip must sit two levels below a TabControl. Any other grandparent makes this
 			// cast throw.
-			Xceed.Chart.UIControls.TabAlign m=((Xceed.Chart.UIControls.TabControl)Item.Parent.Parent).TabAlignment;
-			Pen o=((Xceed.Chart.UIControls.TabControl)Item.Parent.Parent).DarkBorderPen;
-			Pen r=((Xceed.Chart.UIControls.TabControl)Item.Parent.Parent).LightBorderPen;
+			Xceed.Chart.UIControls.TabAlign m=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
+			Pen o=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).DarkBorderPen;
+			Pen r=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).LightBorderPen;
 			if (IsSelected)
 			{
-				e.Color=Item.TabBackColor;
+				e.Color=Strip.TabBackColor;
 				c.FillRectangle(e, f);
 				switch (m)
 				{
@@ -112,13 +112,13 @@ namespace TabRendering
 						c.DrawLine(o, f.Left, f.Bottom, f.Right, f.Bottom);
 						break;
 				}
-				if (Item.Focused)
+				if (Strip.Focused)
 				{
 					Rectangle s=Bounds;
 					s.Inflate(-2, -2);
 					// Alpha 155 lets the focus frame blend with the tab background. It is drawn 2
 					// pixels inside the bounds so it clears the border lines.
-					System.Drawing.Color v=System.Drawing.Color.FromArgb(155, System.Windows.Forms.ControlPaint.Dark(Item.TabBackColor));
+					System.Drawing.Color v=System.Drawing.Color.FromArgb(155, System.Windows.Forms.ControlPaint.Dark(Strip.TabBackColor));
 					System.Drawing.Pen w=new System.Drawing.Pen(v);
 					c.DrawRectangle(w, s);
 					// This pen is created on every paint, so it is disposed here. The SystemPens
@@ -155,11 +155,11 @@ namespace TabRendering
 				// LabelFormat belongs to the strip and every tab shares it, so the vertical flag
 				// is set or cleared on each paint. Otherwise one tab's direction would carry over
 				// to the next.
-				Item.LabelFormat.FormatFlags |= System.Drawing.StringFormatFlags.DirectionVertical;
+				Strip.LabelFormat.FormatFlags |= System.Drawing.StringFormatFlags.DirectionVertical;
 			}
 			else
 			{
-				Item.LabelFormat.FormatFlags &= (~System.Drawing.StringFormatFlags.DirectionVertical);
+				Strip.LabelFormat.FormatFlags &= (~System.Drawing.StringFormatFlags.DirectionVertical);
 			}
 			System.Drawing.Image x=GetTabImage();
 			if (x != null)
@@ -183,34 +183,34 @@ namespace TabRendering
 				}
 				// Alignment is shared the same way. Near keeps the label just after the icon, and
 				// Center is used only when there is no icon.
-				Item.LabelFormat.Alignment = System.Drawing.StringAlignment.Near;
+				Strip.LabelFormat.Alignment = System.Drawing.StringAlignment.Near;
 			}
 			else
 			{
-				Item.LabelFormat.Alignment = System.Drawing.StringAlignment.Center;
+				Strip.LabelFormat.Alignment = System.Drawing.StringAlignment.Center;
 			}
-			c.DrawString(Page.Title, Item.Font, e, g, Item.LabelFormat);
+			c.DrawString(Page.Title, Strip.Font, e, g, Strip.LabelFormat);
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal System.Drawing.Image GetTabImage()
 		{
-			if (Item.TabImages == null)
+			if (Strip.TabImages == null)
 			{
 				return null;
 			}
 			// The default index of -1, or any index past the end of the list, means the tab has no
 			// image.
-			if (ImageIndex < 0 || ImageIndex > Item.TabImages.Images.Count - 1)
+			if (ImageIndex < 0 || ImageIndex > Strip.TabImages.Images.Count - 1)
 			{
 				return null;
 			}
-			return Item.TabImages.Images[ImageIndex];
+			return Strip.TabImages.Images[ImageIndex];
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal System.Drawing.Rectangle GetImageRectangle()
 		{
-			Xceed.Chart.UIControls.TabAlign c=((Xceed.Chart.UIControls.TabControl)Item.Parent.Parent).TabAlignment;
-			System.Drawing.Size e=Item.IconSize;
+			Xceed.Chart.UIControls.TabAlign c=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
+			System.Drawing.Size e=Strip.IconSize;
 			Rectangle f=Bounds;
 			switch (c)
 			{
@@ -230,7 +230,7 @@ namespace TabRendering
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal System.Drawing.Rectangle GetTextRectangle()
 		{
-			Xceed.Chart.UIControls.TabAlign c=((Xceed.Chart.UIControls.TabControl)Item.Parent.Parent).TabAlignment;
+			Xceed.Chart.UIControls.TabAlign c=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
 			Rectangle e=Bounds;
 			Rectangle f=System.Drawing.Rectangle.Empty;
 			int g;
