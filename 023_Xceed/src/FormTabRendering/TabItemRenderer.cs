@@ -11,37 +11,37 @@ namespace FormTabRendering
 	{
 		internal System.Windows.Forms.Form OwnerForm;
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-		internal FormTabItemRenderer(TabControls.TabStripBase c, System.Windows.Forms.Form e):
-			base(c)
+		internal FormTabItemRenderer(TabControls.TabStripBase strip, System.Windows.Forms.Form form):
+			base(strip)
 		{
-			OwnerForm=e;
+			OwnerForm=form;
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-		internal override void Paint(System.Drawing.Graphics c, System.Drawing.SolidBrush e)
+		internal override void Paint(System.Drawing.Graphics graphics, System.Drawing.SolidBrush brush)
 		{
-			Rectangle f=Bounds;
-			int g=(f.Width - TextSize.Width)/2;
-			// The label box starts g pixels in from the left and runs to the right edge. TextSize
-			// stays Empty unless a caller sets it, so for an 80-pixel tab g is 40 and the label
+			Rectangle bounds=Bounds;
+			int offset=(bounds.Width - TextSize.Width)/2;
+			// The label box starts offset pixels in from the left and runs to the right edge. TextSize
+			// stays Empty unless a caller sets it, so for an 80-pixel tab offset is 40 and the label
 			// fills the right-hand 40 pixels.
-			Rectangle m=new System.Drawing.Rectangle(f.Left + g, f.Top, f.Width - g, f.Height);
+			Rectangle labelRect=new System.Drawing.Rectangle(bounds.Left + offset, bounds.Top, bounds.Width - offset, bounds.Height);
 			if (IsSelected)
 			{
 				// One brush serves both jobs. It fills the background here and is then recoloured
 				// for the text.
-				e.Color=System.Drawing.SystemColors.Control;
-				c.FillRectangle(e, f);
-				c.DrawLine(System.Drawing.SystemPens.ControlLightLight, f.Left, f.Bottom, f.Left, f.Top);
-				c.DrawLine(System.Drawing.SystemPens.ControlLightLight, f.Left, f.Top, f.Right, f.Top);
-				c.DrawLine(System.Drawing.SystemPens.ControlDarkDark, f.Right, f.Top, f.Right, f.Bottom);
-				e.Color=System.Drawing.SystemColors.ControlText;
+				brush.Color=System.Drawing.SystemColors.Control;
+				graphics.FillRectangle(brush, bounds);
+				graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, bounds.Left, bounds.Bottom, bounds.Left, bounds.Top);
+				graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, bounds.Left, bounds.Top, bounds.Right, bounds.Top);
+				graphics.DrawLine(System.Drawing.SystemPens.ControlDarkDark, bounds.Right, bounds.Top, bounds.Right, bounds.Bottom);
+				brush.Color=System.Drawing.SystemColors.ControlText;
 			}
 			else
 			{
-				e.Color=System.Drawing.SystemColors.GrayText;
-				c.DrawLine(System.Drawing.SystemPens.GrayText, f.Right, f.Top + 2, f.Right, f.Bottom - 4);
+				brush.Color=System.Drawing.SystemColors.GrayText;
+				graphics.DrawLine(System.Drawing.SystemPens.GrayText, bounds.Right, bounds.Top + 2, bounds.Right, bounds.Bottom - 4);
 			}
-			c.DrawString(OwnerForm.Text, Strip.Font, e, m, Strip.LabelFormat);
+			graphics.DrawString(OwnerForm.Text, Strip.Font, brush, labelRect, Strip.LabelFormat);
 		}
 	}
 }
@@ -60,97 +60,97 @@ namespace TabRendering
 		internal bool IsSelected;
 		internal System.Drawing.Size TextSize;
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-		internal TabItemRenderer(Xceed.Chart.UIControls.TabPage c, TabControls.TabStripBase e)
+		internal TabItemRenderer(Xceed.Chart.UIControls.TabPage page, TabControls.TabStripBase strip)
 		{
-			Page=c;
-			Strip=e;
+			Page=page;
+			Strip=strip;
 			// -1 marks a tab with no image, so GetTabImage returns null.
 			ImageIndex=-1;
 			TextSize=System.Drawing.Size.Empty;
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-		internal TabItemRenderer(TabControls.TabStripBase c)
+		internal TabItemRenderer(TabControls.TabStripBase strip)
 		{
-			Strip=c;
+			Strip=strip;
 			ImageIndex=-1;
 			TextSize=System.Drawing.Size.Empty;
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-		internal virtual void Paint(System.Drawing.Graphics c, System.Drawing.SolidBrush e)
+		internal virtual void Paint(System.Drawing.Graphics graphics, System.Drawing.SolidBrush brush)
 		{
-			Rectangle f=Bounds;
-			Rectangle g=GetTextRectangle();
+			Rectangle bounds=Bounds;
+			Rectangle textRect=GetTextRectangle();
 			// The strip must sit two levels below a TabControl. Any other grandparent makes this
 			// cast throw.
-			Xceed.Chart.UIControls.TabAlign m=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
-			Pen o=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).DarkBorderPen;
-			Pen r=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).LightBorderPen;
+			Xceed.Chart.UIControls.TabAlign align=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
+			Pen darkPen=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).DarkBorderPen;
+			Pen lightPen=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).LightBorderPen;
 			if (IsSelected)
 			{
-				e.Color=Strip.TabBackColor;
-				c.FillRectangle(e, f);
-				switch (m)
+				brush.Color=Strip.TabBackColor;
+				graphics.FillRectangle(brush, bounds);
+				switch (align)
 				{
 					case Xceed.Chart.UIControls.TabAlign.Top:
-						c.DrawLine(r, f.Left, f.Bottom, f.Left, f.Top);
-						c.DrawLine(r, f.Left, f.Top, f.Right, f.Top);
-						c.DrawLine(o, f.Right, f.Top, f.Right, f.Bottom);
+						graphics.DrawLine(lightPen, bounds.Left, bounds.Bottom, bounds.Left, bounds.Top);
+						graphics.DrawLine(lightPen, bounds.Left, bounds.Top, bounds.Right, bounds.Top);
+						graphics.DrawLine(darkPen, bounds.Right, bounds.Top, bounds.Right, bounds.Bottom);
 						break;
 					case Xceed.Chart.UIControls.TabAlign.Bottom:
-						c.DrawLine(r, f.Left, f.Top, f.Left, f.Bottom);
-						c.DrawLine(o, f.Left, f.Bottom, f.Right, f.Bottom);
-						c.DrawLine(o, f.Right, f.Top, f.Right, f.Bottom);
+						graphics.DrawLine(lightPen, bounds.Left, bounds.Top, bounds.Left, bounds.Bottom);
+						graphics.DrawLine(darkPen, bounds.Left, bounds.Bottom, bounds.Right, bounds.Bottom);
+						graphics.DrawLine(darkPen, bounds.Right, bounds.Top, bounds.Right, bounds.Bottom);
 						break;
 					case Xceed.Chart.UIControls.TabAlign.Left:
-						c.DrawLine(r, f.Left, f.Top, f.Left, f.Bottom);
-						c.DrawLine(r, f.Left, f.Top, f.Right, f.Top);
-						c.DrawLine(o, f.Left, f.Bottom, f.Right, f.Bottom);
+						graphics.DrawLine(lightPen, bounds.Left, bounds.Top, bounds.Left, bounds.Bottom);
+						graphics.DrawLine(lightPen, bounds.Left, bounds.Top, bounds.Right, bounds.Top);
+						graphics.DrawLine(darkPen, bounds.Left, bounds.Bottom, bounds.Right, bounds.Bottom);
 						break;
 					case Xceed.Chart.UIControls.TabAlign.Right:
-						c.DrawLine(r, f.Left, f.Top, f.Right, f.Top);
-						c.DrawLine(o, f.Right, f.Top, f.Right, f.Bottom);
-						c.DrawLine(o, f.Left, f.Bottom, f.Right, f.Bottom);
+						graphics.DrawLine(lightPen, bounds.Left, bounds.Top, bounds.Right, bounds.Top);
+						graphics.DrawLine(darkPen, bounds.Right, bounds.Top, bounds.Right, bounds.Bottom);
+						graphics.DrawLine(darkPen, bounds.Left, bounds.Bottom, bounds.Right, bounds.Bottom);
 						break;
 				}
 				if (Strip.Focused)
 				{
-					Rectangle s=Bounds;
-					s.Inflate(-2, -2);
+					Rectangle focusRect=Bounds;
+					focusRect.Inflate(-2, -2);
 					// Alpha 155 lets the focus frame blend with the tab background. It is drawn 2
 					// pixels inside the bounds so it clears the border lines.
-					System.Drawing.Color v=System.Drawing.Color.FromArgb(155, System.Windows.Forms.ControlPaint.Dark(Strip.TabBackColor));
-					System.Drawing.Pen w=new System.Drawing.Pen(v);
-					c.DrawRectangle(w, s);
+					System.Drawing.Color focusColor=System.Drawing.Color.FromArgb(155, System.Windows.Forms.ControlPaint.Dark(Strip.TabBackColor));
+					System.Drawing.Pen focusPen=new System.Drawing.Pen(focusColor);
+					graphics.DrawRectangle(focusPen, focusRect);
 					// This pen is created on every paint, so it is disposed here. The SystemPens
 					// used elsewhere are shared and are never disposed.
-					w.Dispose();
-					s.Inflate(2, 2);
+					focusPen.Dispose();
+					focusRect.Inflate(2, 2);
 				}
-				e.Color=System.Drawing.SystemColors.ControlText;
+				brush.Color=System.Drawing.SystemColors.ControlText;
 			}
 			else
 			{
-				e.Color=System.Drawing.SystemColors.GrayText;
-				switch (m)
+				brush.Color=System.Drawing.SystemColors.GrayText;
+				switch (align)
 				{
 					case Xceed.Chart.UIControls.TabAlign.Top:
 						// This separator is inset 2 pixels on the strip side and 4 on the other.
 						// The Bottom case mirrors it.
-						c.DrawLine(System.Drawing.SystemPens.GrayText, f.Right, f.Top + 2, f.Right, f.Bottom - 4);
+						graphics.DrawLine(System.Drawing.SystemPens.GrayText, bounds.Right, bounds.Top + 2, bounds.Right, bounds.Bottom - 4);
 						break;
 					case Xceed.Chart.UIControls.TabAlign.Bottom:
-						c.DrawLine(System.Drawing.SystemPens.GrayText, f.Right, f.Top + 4, f.Right, f.Bottom - 2);
+						graphics.DrawLine(System.Drawing.SystemPens.GrayText, bounds.Right, bounds.Top + 4, bounds.Right, bounds.Bottom - 2);
 						break;
 					case Xceed.Chart.UIControls.TabAlign.Left:
-						c.DrawLine(System.Drawing.SystemPens.GrayText, f.Left + 2, f.Bottom, f.Right - 4, f.Bottom);
+						graphics.DrawLine(System.Drawing.SystemPens.GrayText, bounds.Left + 2, bounds.Bottom, bounds.Right - 4, bounds.Bottom);
 						break;
 					case Xceed.Chart.UIControls.TabAlign.Right:
-						c.DrawLine(System.Drawing.SystemPens.GrayText, f.Left + 4, f.Bottom, f.Right - 2, f.Bottom);
+						graphics.DrawLine(System.Drawing.SystemPens.GrayText, bounds.Left + 4, bounds.Bottom, bounds.Right - 2, bounds.Bottom);
 						break;
 
 				}
 			}
-			if (m == Xceed.Chart.UIControls.TabAlign.Left || m == Xceed.Chart.UIControls.TabAlign.Right)
+			if (align == Xceed.Chart.UIControls.TabAlign.Left || align == Xceed.Chart.UIControls.TabAlign.Right)
 			{
 				// LabelFormat belongs to the strip and every tab shares it, so the vertical flag
 				// is set or cleared on each paint. Otherwise one tab's direction would carry over
@@ -161,24 +161,24 @@ namespace TabRendering
 			{
 				Strip.LabelFormat.FormatFlags &= (~System.Drawing.StringFormatFlags.DirectionVertical);
 			}
-			System.Drawing.Image x=GetTabImage();
-			if (x != null)
+			System.Drawing.Image image=GetTabImage();
+			if (image != null)
 			{
-				Rectangle y=GetImageRectangle();
+				Rectangle imageRect=GetImageRectangle();
 				// The last argument draws the icon disabled on unselected tabs, to match their
 				// grey label.
-				Xceed.Chart.UIControls.DrawHelper.DrawImage(c, x, y, 0, 0, false, !IsSelected);
-				switch (m)
+				Xceed.Chart.UIControls.DrawHelper.DrawImage(graphics, image, imageRect, 0, 0, false, !IsSelected);
+				switch (align)
 				{
 					case Xceed.Chart.UIControls.TabAlign.Top:
 					case Xceed.Chart.UIControls.TabAlign.Bottom:
 						// The text box moves past the icon plus a 2-pixel gap, along the direction
 						// the label runs.
-						g.Offset(y.Width + 2, 0);
+						textRect.Offset(imageRect.Width + 2, 0);
 						break;
 					case Xceed.Chart.UIControls.TabAlign.Left:
 					case Xceed.Chart.UIControls.TabAlign.Right:
-						g.Offset(0, y.Height + 2);
+						textRect.Offset(0, imageRect.Height + 2);
 						break;
 				}
 				// Alignment is shared the same way. Near keeps the label just after the icon, and
@@ -189,7 +189,7 @@ namespace TabRendering
 			{
 				Strip.LabelFormat.Alignment = System.Drawing.StringAlignment.Center;
 			}
-			c.DrawString(Page.Title, Strip.Font, e, g, Strip.LabelFormat);
+			graphics.DrawString(Page.Title, Strip.Font, brush, textRect, Strip.LabelFormat);
 		}
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal System.Drawing.Image GetTabImage()
@@ -209,20 +209,20 @@ namespace TabRendering
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal System.Drawing.Rectangle GetImageRectangle()
 		{
-			Xceed.Chart.UIControls.TabAlign c=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
-			System.Drawing.Size e=Strip.IconSize;
-			Rectangle f=Bounds;
-			switch (c)
+			Xceed.Chart.UIControls.TabAlign align=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
+			System.Drawing.Size iconSize=Strip.IconSize;
+			Rectangle bounds=Bounds;
+			switch (align)
 			{
 				case Xceed.Chart.UIControls.TabAlign.Top:
 				case Xceed.Chart.UIControls.TabAlign.Bottom:
 					// The icon sits 4 pixels from the leading edge and is centred across the
-					// strip. With a 24-pixel-high tab and a 16-pixel icon, its top is at f.Top +
+					// strip. With a 24-pixel-high tab and a 16-pixel icon, its top is at bounds.Top +
 					// 4.
-					return new Rectangle(f.Left + 4, f.Top + (f.Height - e.Height)/2, e.Width, e.Height);
+					return new Rectangle(bounds.Left + 4, bounds.Top + (bounds.Height - iconSize.Height)/2, iconSize.Width, iconSize.Height);
 				case Xceed.Chart.UIControls.TabAlign.Left:
 				case Xceed.Chart.UIControls.TabAlign.Right:
-					return new Rectangle(f.Left + (f.Width - e.Width)/2, f.Top + 4, e.Width, e.Height);
+					return new Rectangle(bounds.Left + (bounds.Width - iconSize.Width)/2, bounds.Top + 4, iconSize.Width, iconSize.Height);
 			}
 			// Only reached for a value outside the four alignments.
 			return System.Drawing.Rectangle.Empty;
@@ -230,27 +230,27 @@ namespace TabRendering
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
 		internal System.Drawing.Rectangle GetTextRectangle()
 		{
-			Xceed.Chart.UIControls.TabAlign c=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
-			Rectangle e=Bounds;
-			Rectangle f=System.Drawing.Rectangle.Empty;
-			int g;
-			switch (c)
+			Xceed.Chart.UIControls.TabAlign align=((Xceed.Chart.UIControls.TabControl)Strip.Parent.Parent).TabAlignment;
+			Rectangle bounds=Bounds;
+			Rectangle textRect=System.Drawing.Rectangle.Empty;
+			int offset;
+			switch (align)
 			{
 				case Xceed.Chart.UIControls.TabAlign.Top:
-					g=(e.Width - TextSize.Width)/2;
-					f=new Rectangle(e.Left + g, e.Top, TextSize.Width, e.Height);
+					offset=(bounds.Width - TextSize.Width)/2;
+					textRect=new Rectangle(bounds.Left + offset, bounds.Top, TextSize.Width, bounds.Height);
 					break;
 				case Xceed.Chart.UIControls.TabAlign.Bottom:
-					g=(e.Width - TextSize.Width)/2;
-					f=new Rectangle(e.Left + g, e.Top, TextSize.Width, e.Height);
+					offset=(bounds.Width - TextSize.Width)/2;
+					textRect=new Rectangle(bounds.Left + offset, bounds.Top, TextSize.Width, bounds.Height);
 					break;
 				case Xceed.Chart.UIControls.TabAlign.Left:
 				case Xceed.Chart.UIControls.TabAlign.Right:
-					g=(e.Height - TextSize.Width)/2;
-					f=new Rectangle(e.Left, e.Top + g, e.Width, TextSize.Width);
+					offset=(bounds.Height - TextSize.Width)/2;
+					textRect=new Rectangle(bounds.Left, bounds.Top + offset, bounds.Width, TextSize.Width);
 					break;
 			}
-			return f;
+			return textRect;
 		}
 	}
 }
