@@ -61,8 +61,8 @@ namespace Xceed.Chart.UIControls
 			bool selected = (item.FillColor == this.SelectionColor);
 			bool isCategoryItem = item.Param is CategoryListBoxItem;
 			SolidBrush brush = new SolidBrush(item.FillColor);
-			Rectangle iteboxuRect = this.GetItemRectangle(index);
-			Rectangle markRect    = new Rectangle(iteboxuRect.Left, iteboxuRect.Top, BandWidth, iteboxuRect.Height);
+			Rectangle itemRect = this.GetItemRectangle(index);
+			Rectangle markRect    = new Rectangle(itemRect.Left, itemRect.Top, BandWidth, itemRect.Height);
 
 			// Sub-item rows blank the band with the window colour, then fill only the indented
 			// remainder.
@@ -74,21 +74,21 @@ namespace Xceed.Chart.UIControls
 				brush.Color = item.FillColor;
 
 				// Move to the left and narrow the rectangle.
-				iteboxuRect.X     += BandWidth;
-				iteboxuRect.Width -= BandWidth;
+				itemRect.X     += BandWidth;
+				itemRect.Width -= BandWidth;
 			}
 
-			Rectangle imageRect  = this.GetImageRect(iteboxuRect);
-			Rectangle imageFrame = new Rectangle(imageRect.Left - 3, iteboxuRect.Top, 25, iteboxuRect.Height);
+			Rectangle imageRect  = this.GetImageRect(itemRect);
+			Rectangle imageFrame = new Rectangle(imageRect.Left - 3, itemRect.Top, 25, itemRect.Height);
 			// Text starts 3 pixels past the 25-pixel image frame; its width is measured from the
 			// control width, not the row.
-			Rectangle textRect   = new Rectangle(imageFrame.Right + 3, iteboxuRect.Top, this.Width - imageRect.Right, iteboxuRect.Height);
+			Rectangle textRect   = new Rectangle(imageFrame.Right + 3, itemRect.Top, this.Width - imageRect.Right, itemRect.Height);
 			
-			g.FillRectangle(brush, iteboxuRect);
+			g.FillRectangle(brush, itemRect);
 			
 			if (selected)
 			{
-				DrawSelectionRectangle(g, iteboxuRect);
+				DrawSelectionRectangle(g, itemRect);
 				if (! isCategoryItem)
 				{
 					// Draws image 5 twice, offset by one pixel each way, to mark the selected
@@ -118,13 +118,13 @@ namespace Xceed.Chart.UIControls
 			// then inset 2 more on each side.
 			if (selected && this.Focused && this.FocusRectVisible)
 			{				
-				iteboxuRect.Width  -= 1;
-				iteboxuRect.Height -= 1;
-				iteboxuRect.Inflate(-2, -2);
+				itemRect.Width  -= 1;
+				itemRect.Height -= 1;
+				itemRect.Inflate(-2, -2);
 
 				System.Drawing.Color dimmedColor  = Color.FromArgb(155, SystemColors.ControlDarkDark);
 				Pen focusRectanglePen = new Pen(dimmedColor);
-				g.DrawRectangle(focusRectanglePen, iteboxuRect);
+				g.DrawRectangle(focusRectanglePen, itemRect);
 				focusRectanglePen.Dispose();
 			}
 		}
