@@ -77,14 +77,14 @@ namespace Xceed.Chart.UIControls
 		{
 			if (width > base.Width && Strip.Left < 0)
 			{
-				int num = width - base.Width;
-				if (Strip.Left + num > 0)
+				int growth = width - base.Width;
+				if (Strip.Left + growth > 0)
 				{
 					Strip.Left = 0;
 				}
 				else
 				{
-					Strip.Left += num;
+					Strip.Left += growth;
 				}
 			}
 			base.SetBoundsCore(x, y, width, height, specified);
@@ -108,10 +108,10 @@ namespace Xceed.Chart.UIControls
 			{
 				ScrollRightButton.Parent = ButtonsPanel;
 			}
-			int num = 3 * ButtonSize.Width + 6;
-			if (ButtonsPanel.Width != num)
+			int panelWidth = 3 * ButtonSize.Width + 6;
+			if (ButtonsPanel.Width != panelWidth)
 			{
-				ButtonsPanel.Width = num;
+				ButtonsPanel.Width = panelWidth;
 			}
 			if (ButtonsPanel.Height != base.Height)
 			{
@@ -123,13 +123,13 @@ namespace Xceed.Chart.UIControls
 		internal override void UpdateButtons()
 		{
 			UpdateButtonsPanel();
-			int num2 = (ButtonsPanel.Height - ButtonSize.Height) / 2;
-			Point location3 = new Point(1, num2);
-			ScrollLeftButton.Bounds = new Rectangle(location3, ButtonSize);
-			location3.X += ButtonSize.Width + 1;
-			ScrollRightButton.Bounds = new Rectangle(location3, ButtonSize);
-			location3.X += ButtonSize.Width + 1;
-			CloseButton.Bounds = new Rectangle(location3, ButtonSize);
+			int offset = (ButtonsPanel.Height - ButtonSize.Height) / 2;
+			Point location = new Point(1, offset);
+			ScrollLeftButton.Bounds = new Rectangle(location, ButtonSize);
+			location.X += ButtonSize.Width + 1;
+			ScrollRightButton.Bounds = new Rectangle(location, ButtonSize);
+			location.X += ButtonSize.Width + 1;
+			CloseButton.Bounds = new Rectangle(location, ButtonSize);
 			UpdateButtonsState();
 		}
 
@@ -159,23 +159,23 @@ namespace Xceed.Chart.UIControls
 
 		protected override void OnButtonScrollLeft_Click(EventArgs e)
 		{
-			int num = ScrollStep;
-			if (Strip.Left + num > 0)
+			int step = ScrollStep;
+			if (Strip.Left + step > 0)
 			{
-				num = -Strip.Left;
+				step = -Strip.Left;
 			}
-			ShiftStripRight(num);
+			ShiftStripRight(step);
 			UpdateButtonsState();
 		}
 
 		protected override void OnButtonScrollRight_Click(EventArgs e)
 		{
-			int num = ScrollStep;
-			if (Strip.Right - num < ButtonsPanel.Left)
+			int step = ScrollStep;
+			if (Strip.Right - step < ButtonsPanel.Left)
 			{
-				num = Strip.Right - ButtonsPanel.Left;
+				step = Strip.Right - ButtonsPanel.Left;
 			}
-			ShiftStripLeft(num);
+			ShiftStripLeft(step);
 			UpdateButtonsState();
 		}
 

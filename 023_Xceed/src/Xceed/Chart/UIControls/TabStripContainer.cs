@@ -112,14 +112,14 @@ namespace Xceed.Chart.UIControls
 				// Left 0, not +20.
 				if (width > base.Width && Strip.Left < 0)
 				{
-					int num = width - base.Width;
-					if (Strip.Left + num > 0)
+					int growth = width - base.Width;
+					if (Strip.Left + growth > 0)
 					{
 						Strip.Left = 0;
 					}
 					else
 					{
-						Strip.Left += num;
+						Strip.Left += growth;
 					}
 				}
 				break;
@@ -128,14 +128,14 @@ namespace Xceed.Chart.UIControls
 				// Same rule on the vertical axis for side-aligned tabs.
 				if (height > base.Height && Strip.Top < 0)
 				{
-					int num3 = height - base.Height;
-					if (Strip.Top + num3 > 0)
+					int growth = height - base.Height;
+					if (Strip.Top + growth > 0)
 					{
 						Strip.Top = 0;
 					}
 					else
 					{
-						Strip.Top += num3;
+						Strip.Top += growth;
 					}
 				}
 				break;
@@ -197,14 +197,14 @@ namespace Xceed.Chart.UIControls
 		internal virtual void UpdateButtonsPanel()
 		{
 			TabAlign tabAlign = ((TabControl)base.Parent).TabAlign;
-			int num = 0;
+			int buttonCount = 0;
 			if (ShowCloseButton)
 			{
 				if (CloseButton.Parent == null)
 				{
 					CloseButton.Parent = ButtonsPanel;
 				}
-				num++;
+				buttonCount++;
 			}
 			if (ShowScrollButtons)
 			{
@@ -216,15 +216,15 @@ namespace Xceed.Chart.UIControls
 				{
 					ScrollRightButton.Parent = ButtonsPanel;
 				}
-				num += 2;
+				buttonCount += 2;
 			}
 			switch (tabAlign)
 			{
 			case TabAlign.Top:
 			case TabAlign.Bottom:
-				if (num > 0)
+				if (buttonCount > 0)
 				{
-					ButtonsPanel.Width = num * ButtonSize.Width + 6;
+					ButtonsPanel.Width = buttonCount * ButtonSize.Width + 6;
 					ButtonsPanel.Height = base.Height;
 					ButtonsPanel.Location = new Point(base.Width - ButtonsPanel.Width, 0);
 				}
@@ -235,11 +235,11 @@ namespace Xceed.Chart.UIControls
 				break;
 			case TabAlign.Left:
 			case TabAlign.Right:
-				if (num > 0)
+				if (buttonCount > 0)
 				{
 					// ButtonSize.Width is used for the vertical extent, so the buttons are taken
 					// to be square.
-					ButtonsPanel.Height = num * ButtonSize.Width + 6;
+					ButtonsPanel.Height = buttonCount * ButtonSize.Width + 6;
 					ButtonsPanel.Width = base.Width;
 					ButtonsPanel.Location = new Point(0, base.Height - ButtonsPanel.Height);
 				}
@@ -263,31 +263,31 @@ namespace Xceed.Chart.UIControls
 			case TabAlign.Top:
 			case TabAlign.Bottom:
 			{
-				int num3 = (ButtonsPanel.Height - ButtonSize.Height) / 2;
-				Point location2 = new Point(1, num3);
+				int offset = (ButtonsPanel.Height - ButtonSize.Height) / 2;
+				Point location = new Point(1, offset);
 				if (ShowScrollButtons)
 				{
-					ScrollLeftButton.Bounds = new Rectangle(location2, ButtonSize);
-					location2.X += ButtonSize.Width + 1;
-					ScrollRightButton.Bounds = new Rectangle(location2, ButtonSize);
-					location2.X += ButtonSize.Width + 1;
+					ScrollLeftButton.Bounds = new Rectangle(location, ButtonSize);
+					location.X += ButtonSize.Width + 1;
+					ScrollRightButton.Bounds = new Rectangle(location, ButtonSize);
+					location.X += ButtonSize.Width + 1;
 				}
-				CloseButton.Bounds = new Rectangle(location2, ButtonSize);
+				CloseButton.Bounds = new Rectangle(location, ButtonSize);
 				break;
 			}
 			case TabAlign.Left:
 			case TabAlign.Right:
 			{
-				int num2 = (ButtonsPanel.Width - ButtonSize.Width) / 2;
-				Point location2 = new Point(num2, 1);
+				int offset = (ButtonsPanel.Width - ButtonSize.Width) / 2;
+				Point location = new Point(offset, 1);
 				if (ShowScrollButtons)
 				{
-					ScrollLeftButton.Bounds = new Rectangle(location2, ButtonSize);
-					location2.Y += ButtonSize.Height + 1;
-					ScrollRightButton.Bounds = new Rectangle(location2, ButtonSize);
-					location2.Y += ButtonSize.Height + 1;
+					ScrollLeftButton.Bounds = new Rectangle(location, ButtonSize);
+					location.Y += ButtonSize.Height + 1;
+					ScrollRightButton.Bounds = new Rectangle(location, ButtonSize);
+					location.Y += ButtonSize.Height + 1;
 				}
-				CloseButton.Bounds = new Rectangle(location2, ButtonSize);
+				CloseButton.Bounds = new Rectangle(location, ButtonSize);
 				break;
 			}
 			}
@@ -422,7 +422,7 @@ namespace Xceed.Chart.UIControls
 
 		protected virtual void OnButtonScrollLeft_Click(EventArgs e)
 		{
-			int num = ScrollStep;
+			int step = ScrollStep;
 			TabAlign tabAlign = ((TabControl)base.Parent).TabAlign;
 			switch (tabAlign)
 			{
@@ -430,19 +430,19 @@ namespace Xceed.Chart.UIControls
 			case TabAlign.Bottom:
 				// Clamps the step so Left never goes above 0. Example: Left -25 with step 40 moves
 				// the strip by only 25.
-				if (Strip.Left + num > 0)
+				if (Strip.Left + step > 0)
 				{
-					num = -Strip.Left;
+					step = -Strip.Left;
 				}
-				ShiftStripRight(num);
+				ShiftStripRight(step);
 				break;
 			case TabAlign.Left:
 			case TabAlign.Right:
-				if (Strip.Top + num > 0)
+				if (Strip.Top + step > 0)
 				{
-					num = -Strip.Top;
+					step = -Strip.Top;
 				}
-				ShiftStripDown(num);
+				ShiftStripDown(step);
 				break;
 			}
 			UpdateButtonsState();
@@ -455,7 +455,7 @@ namespace Xceed.Chart.UIControls
 
 		protected virtual void OnButtonScrollRight_Click(EventArgs e)
 		{
-			int num = ScrollStep;
+			int step = ScrollStep;
 			TabAlign tabAlign = ((TabControl)base.Parent).TabAlign;
 			switch (tabAlign)
 			{
@@ -463,19 +463,19 @@ namespace Xceed.Chart.UIControls
 			case TabAlign.Bottom:
 				// Clamps the step so the strip's end stops at the button panel's edge rather than
 				// leaving a gap.
-				if (Strip.Right - num < ButtonsPanel.Left)
+				if (Strip.Right - step < ButtonsPanel.Left)
 				{
-					num = Strip.Right - ButtonsPanel.Left;
+					step = Strip.Right - ButtonsPanel.Left;
 				}
-				ShiftStripLeft(num);
+				ShiftStripLeft(step);
 				break;
 			case TabAlign.Left:
 			case TabAlign.Right:
-				if (Strip.Bottom - num < ButtonsPanel.Top)
+				if (Strip.Bottom - step < ButtonsPanel.Top)
 				{
-					num = Strip.Bottom - ButtonsPanel.Top;
+					step = Strip.Bottom - ButtonsPanel.Top;
 				}
-				ShiftStripUp(num);
+				ShiftStripUp(step);
 				break;
 			}
 			UpdateButtonsState();
