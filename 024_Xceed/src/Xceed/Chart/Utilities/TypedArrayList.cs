@@ -255,8 +255,7 @@ namespace Xceed.Chart.Utilities
 			// Walking upward reads each item before its slot is overwritten.
 			for (int index = startIndex; index < startIndex + itemCount; index++)
 			{
-				object tempObj = this[index];
-				this[index - 1] = tempObj;
+				this[index - 1] = this[index];
 			}
 		}
 
@@ -283,8 +282,7 @@ namespace Xceed.Chart.Utilities
 			// Walking downward keeps each item from being overwritten before it is moved.
 			for (int index = startIndex + itemCount - 1; index >= startIndex; index--)
 			{
-				object tempObj = this[index];
-				this[index + 1] = tempObj;
+				this[index + 1] = this[index];
 			}
 		}
 
