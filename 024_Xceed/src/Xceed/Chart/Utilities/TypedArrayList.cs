@@ -144,7 +144,7 @@ namespace Xceed.Chart.Utilities
 			{
 				// Each item becomes fBase raised to that item; with fBase 10, the values 0, 1 and
 				// 2 become 1, 10 and 100.
-				this[i] = Math.Pow((double)fBase, (double)this[i]);						
+				this[i] = Math.Pow(fBase, (double)this[i]);						
 			}
 		}
 		[MethodImpl(MethodImplOptions.NoInlining)] public double GetMinValueDbl()
