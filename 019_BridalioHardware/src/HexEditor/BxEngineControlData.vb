@@ -1,4 +1,4 @@
-' Minimal form of the engine-map search data (issue 14 completes the engine-map views and search).
+' Minimal form of the engine-map search data.
 Imports System.Collections.ObjectModel
 
 ''' <summary>
@@ -140,7 +140,7 @@ End Class
 
 ''' <summary>
 ''' Tells which manufacturer's layout a map follows: Bosch maps are preceded by their axis sizes
-''' in the word before them. Minimal form; issue 14 completes the analysis.
+''' in the word before them. Minimal form.
 ''' </summary>
 Public Class BxMapManufacturerAnalyser
 

@@ -1,4 +1,4 @@
-' Minimal form of the internal test environment settings dialog (issue 14).
+' Minimal form of the internal test environment settings dialog.
 
 ''' <summary>The settings of the internal test environment (test and debug features).</summary>
 Public Class TestSettings
