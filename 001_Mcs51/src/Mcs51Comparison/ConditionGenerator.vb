@@ -195,7 +195,7 @@ Friend Class ConditionGenerator
                          ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                          ExpressionType.DATA
                         e.SwapOperands()
-                        Return New WK3fmZmKReSXIBTFAd8.DirectValueBranchEncoder(segment)
+                        Return New Mcs51.Encoders.DirectValueBranch.DirectValueBranchEncoder(segment)
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
@@ -262,7 +262,7 @@ Friend Class ConditionGenerator
                         ' Example: "X <= A" becomes "A >= X", which ge maps to
                         ' AccumulatorDirectBranchEmitter as well.
                         e.SwapOperands()
-                        Return New z3HV5jRIDHkXWx8xJ6m.AccumulatorDirectBranchEmitter(segment)
+                        Return New Mcs51.Emitters.AccumulatorDirect.AccumulatorDirectBranchEmitter(segment)
 
 
                     Case ExpressionType.AtR0,
@@ -295,7 +295,7 @@ Friend Class ConditionGenerator
                 Select Case e.GetRight().Typ
                     Case ExpressionType.Accu
                         e.SwapOperands()
-                        Return New UBaskCRybaF6AMkuBBV.ImmediateCompareBranchEmitter(segment)
+                        Return New Mcs51.Emitters.ImmediateCompare.ImmediateCompareBranchEmitter(segment)
 
                     Case ExpressionType.Constant,
                          ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
@@ -322,7 +322,7 @@ Friend Class ConditionGenerator
                 Select Case e.GetRight().Typ
                     Case ExpressionType.Accu
                         e.SwapOperands()
-                        Return New nD2UcIRin5YOMNTEoFI.OffsetImmediateBranchEmitter(segment)
+                        Return New Mcs51.Emitters.OffsetImmediate.OffsetImmediateBranchEmitter(segment)
 
 
                     Case ExpressionType.Constant,
@@ -353,7 +353,7 @@ Friend Class ConditionGenerator
                         ' Example: "#5 <= A" becomes "A >= #5", matching the ge entry for Accu
                         ' against ConstantData.
                         e.SwapOperands()
-                        Return New aoGn2fRsQBE9XqDQGp9.AccumulatorImmediateBranchEmitter(segment)
+                        Return New Mcs51.Emitters.AccumulatorImmediate.AccumulatorImmediateBranchEmitter(segment)
 
 
                     Case ExpressionType.Constant,
@@ -365,7 +365,7 @@ Friend Class ConditionGenerator
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
                         e.SwapOperands()
-                        Return New mPSUE8RgjdxsRmJUDPb.IndirectImmediateBranchEmitter(segment)
+                        Return New Mcs51.Emitters.IndirectImmediate.IndirectImmediateBranchEmitter(segment)
 
                     ' As in every table, two ConstantData operands give Nothing.
                     Case ExpressionType.ConstantData
@@ -434,7 +434,7 @@ Friend Class ConditionGenerator
 
 
                     Case ExpressionType.ConstantData
-                        Return New WK3fmZmKReSXIBTFAd8.DirectValueBranchEncoder(segment)
+                        Return New Mcs51.Encoders.DirectValueBranch.DirectValueBranchEncoder(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
@@ -564,18 +564,18 @@ Friend Class ConditionGenerator
                         ExpressionType.Constant,
                         ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                         ExpressionType.DATA
-                        Return New z3HV5jRIDHkXWx8xJ6m.AccumulatorDirectBranchEmitter(segment)
+                        Return New Mcs51.Emitters.AccumulatorDirect.AccumulatorDirectBranchEmitter(segment)
 
                     Case ExpressionType.ConstantData
-                        Return New aoGn2fRsQBE9XqDQGp9.AccumulatorImmediateBranchEmitter(segment)
+                        Return New Mcs51.Emitters.AccumulatorImmediate.AccumulatorImmediateBranchEmitter(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
-                        Return New nD2UcIRin5YOMNTEoFI.OffsetImmediateBranchEmitter(segment)
+                        Return New Mcs51.Emitters.OffsetImmediate.OffsetImmediateBranchEmitter(segment)
 
 
                     Case ExpressionType.AtR0, ExpressionType.AtR1
-                        Return New UBaskCRybaF6AMkuBBV.ImmediateCompareBranchEmitter(segment)
+                        Return New Mcs51.Emitters.ImmediateCompare.ImmediateCompareBranchEmitter(segment)
 
 
                     Case Else
@@ -634,11 +634,11 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
-                        Return New eC37H9RuVVJVqhv91ea.DualOffsetBranchEmitter(segment)
+                        Return New Mcs51.Emitters.DualOffset.DualOffsetBranchEmitter(segment)
 
 
                     Case ExpressionType.ConstantData
-                        Return New mPSUE8RgjdxsRmJUDPb.IndirectImmediateBranchEmitter(segment)
+                        Return New Mcs51.Emitters.IndirectImmediate.IndirectImmediateBranchEmitter(segment)
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
@@ -932,7 +932,7 @@ Friend Class ConditionGenerator
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
-                        Return New GXjdXlRK6efwicZPOS1.RegisterCompareGenerator(segment)
+                        Return New App.Codegen.RegisterCompare.RegisterCompareGenerator(segment)
 
 
                     Case ExpressionType.AtR0, ExpressionType.AtR1
@@ -966,13 +966,13 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
-                        Return New BaWimpR4yKmt6Oabkc6.DirectCompareBranchEmitter(segment)
+                        Return New Mcs51.Emitters.DirectCompare.DirectCompareBranchEmitter(segment)
 
 
                     ' Same-kind direct pair; left as written.
                     Case ExpressionType.Constant,
                          ExpressionType.DATA
-                        Return New F2Y6p5RtFYjN9rig0FG.DirectPairBranchEmitter(segment)
+                        Return New Mcs51.Emitters.DirectPair.DirectPairBranchEmitter(segment)
 
 
                     Case Else
@@ -1005,7 +1005,7 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
-                        Return New oQp4N1R75RvYUtJMBCp.OffsetPairBranchEmitter(segment)
+                        Return New Mcs51.Emitters.OffsetPair.OffsetPairBranchEmitter(segment)
 
 
                     Case Else
@@ -1016,26 +1016,26 @@ Friend Class ConditionGenerator
                 Select Case e.GetRight().Typ
                     Case ExpressionType.Accu
                         e.SwapOperands()
-                        Return New GXjdXlRK6efwicZPOS1.RegisterCompareGenerator(segment)
+                        Return New App.Codegen.RegisterCompare.RegisterCompareGenerator(segment)
 
 
                     Case ExpressionType.Constant,
                          ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7,
                          ExpressionType.DATA
-                        Return New BaWimpR4yKmt6Oabkc6.DirectCompareBranchEmitter(segment)
+                        Return New Mcs51.Emitters.DirectCompare.DirectCompareBranchEmitter(segment)
 
 
                     Case ExpressionType.AtR0,
                          ExpressionType.AtR1
-                        Return New oQp4N1R75RvYUtJMBCp.OffsetPairBranchEmitter(segment)
+                        Return New Mcs51.Emitters.OffsetPair.OffsetPairBranchEmitter(segment)
 
 
                     Case ExpressionType.ConstantData
-                        Return New zPwQjeRPIoFvAwX90h2.RegisterCompareBranchEmitter(segment)
+                        Return New Mcs51.Emitters.RegisterCompare.RegisterCompareBranchEmitter(segment)
 
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
-                        Return New lChTN8RYYvOZkuRddmy.IndirectCompareBranchEmitter(segment)
+                        Return New Mcs51.Emitters.IndirectCompare.IndirectCompareBranchEmitter(segment)
 
 
                     Case Else
@@ -1069,7 +1069,7 @@ Friend Class ConditionGenerator
 
                     Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
                         e.SwapOperands()
-                        Return New zPwQjeRPIoFvAwX90h2.RegisterCompareBranchEmitter(segment)
+                        Return New Mcs51.Emitters.RegisterCompare.RegisterCompareBranchEmitter(segment)
 
 
                     Case Else

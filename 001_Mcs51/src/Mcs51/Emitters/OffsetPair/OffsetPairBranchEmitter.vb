@@ -3,7 +3,7 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace oQp4N1R75RvYUtJMBCp
+Namespace Mcs51.Emitters.OffsetPair
     Friend Class OffsetPairBranchEmitter
         Implements IResolver
 

@@ -3,7 +3,7 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace GXjdXlRK6efwicZPOS1
+Namespace App.Codegen.RegisterCompare
 ''' <summary>
 ''' Emits a jump taken when A differs from Rn. XRL overwrites A, so ACC is pushed and then popped on
 ''' both paths.

@@ -3,7 +3,7 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace zPwQjeRPIoFvAwX90h2
+Namespace Mcs51.Emitters.RegisterCompare
     Friend Class RegisterCompareBranchEmitter
         Implements IResolver
 

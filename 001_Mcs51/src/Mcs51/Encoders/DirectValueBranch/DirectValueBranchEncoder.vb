@@ -3,7 +3,7 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace WK3fmZmKReSXIBTFAd8
+Namespace Mcs51.Encoders.DirectValueBranch
     Friend Class DirectValueBranchEncoder
         Implements IResolver
 

@@ -3,7 +3,7 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace F2Y6p5RtFYjN9rig0FG
+Namespace Mcs51.Emitters.DirectPair
     ''' <summary>
     ''' Compares two masked operand values and returns where the branch target gets patched.
     ''' </summary>

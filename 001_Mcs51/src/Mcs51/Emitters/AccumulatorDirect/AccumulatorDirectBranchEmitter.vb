@@ -3,7 +3,7 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace z3HV5jRIDHkXWx8xJ6m
+Namespace Mcs51.Emitters.AccumulatorDirect
     Friend Class AccumulatorDirectBranchEmitter
         Implements IResolver
 

@@ -3,7 +3,7 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace eC37H9RuVVJVqhv91ea
+Namespace Mcs51.Emitters.DualOffset
     Friend Class DualOffsetBranchEmitter
         Implements IResolver
 

@@ -3,11 +3,8 @@ Imports Conditions
 Imports BranchFixups
 Imports Mcs51.Emitters
 
-Namespace lChTN8RYYvOZkuRddmy
-    ''' <summary>
-    ''' Both operands come from Typ rather than Value, so no constant is emitted.
-    ''' </summary>
-    Friend Class IndirectCompareBranchEmitter
+Namespace Mcs51.Emitters.DirectCompare
+    Friend Class DirectCompareBranchEmitter
         Implements IResolver
 
         Private _segment As CodeSegment
@@ -23,19 +20,20 @@ Namespace lChTN8RYYvOZkuRddmy
 
             Dim bytes() As Byte
 
-            ' Both bytes rebase Typ by 4: a Typ of 4 leaves the bases &HE8 and &H68 unchanged.
+            ' Typ is rebased by 4: a Typ of 6 gives &HEA. Sums above 255 make CByte throw.
             Dim first As Byte = CByte(&HE8US + condition.GetLeft().Typ - 4)
-            Dim second As Byte = CByte(&H68US + condition.GetRight().Typ - 4)
+            ' Only the low 8 bits of Value are emitted.
+            Dim second As Byte = CByte(condition.GetRight().Value And &HFFUS)
 
             Dim ret As BranchFixup
 
             If condition.IsNegated() Then
-                bytes = New Byte() {&HC0, &HE0, first, second, &H70, &H4, &HD0, &HE0, &H80, &H5, &HD0, &HE0, &H2, &H0, &H0}
+                bytes = New Byte() {&HC0, &HE0, first, &HB5, second, &H4, &HD0, &HE0, &H80, &H5, &HD0, &HE0, &H2, &H0, &H0}
                 ' Offset 13 is the two trailing zero bytes of this 15-byte array.
                 ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 13, condition.GetPosition())
             Else
-                bytes = New Byte() {&HC0, &HE0, first, second, &H70, &H4, &HD0, &HE0, &H80, &H4, &HD0, &HE0, &H80, &H0}
-                ' A single placeholder byte at offset 13 ends this 14-byte form.
+                bytes = New Byte() {&HC0, &HE0, first, &HB5, second, &H4, &HD0, &HE0, &H80, &H4, &HD0, &HE0, &H80, &H0}
+                ' The 14-byte form has one placeholder byte, also at offset 13.
                 ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 13, condition.GetPosition())
             End If
 
