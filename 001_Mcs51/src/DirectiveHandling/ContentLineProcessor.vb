@@ -17,8 +17,8 @@ Friend Class ContentLineProcessor
     ''' Always returns True, so this ends the chain for every line that reaches it.
     ''' </summary>
     Public Overrides Function ProcessLine(ByVal line As BxAssemblerLine) As Boolean
-        Dim output As adIfyGfGmugy2fh0P96.OutputBuffer = mPP.GetOutput()
-        Dim macros As DZTPuOfaCsVZbA75rsg.MacroSubstitutor = mPP.GetMacroSubstitutor()
+        Dim output As OutputBuffering.OutputBuffer = mPP.GetOutput()
+        Dim macros As MacroSubstitution.MacroSubstitutor = mPP.GetMacroSubstitutor()
         Dim handled As Boolean = macros.Substitute(line.Content)
         If Not handled Then
             ' Inside a suppressed block the line becomes empty rather than being dropped.

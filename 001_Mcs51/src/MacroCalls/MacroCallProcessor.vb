@@ -28,11 +28,11 @@ Partial Friend Class MacroCallProcessor
             params(i) = params(i).ToUpper
         Next
 
-        Dim lineInfo As GJZZJffeDfcdoGHbiHm.AssemblerContext = mPP.GetContext()
+        Dim lineInfo As PreprocessorContext.AssemblerContext = mPP.GetContext()
         ' The label and parameters are uppercased, so macro names are matched without regard to
         ' case.
-        Dim macro As New Ol9vqmfLD5YN6FZCUng.MacroCall(label.ToUpper, params)
-        Dim ev As New ikPfvOf0Z8rEnb1bhwH.MacroInvocation(lineInfo.GetPosition().GetFile(), lineInfo.GetPosition().GetLine(), macro)
+        Dim macro As New WrittenMacroCalls.MacroCall(label.ToUpper, params)
+        Dim ev As New MacroInvocations.MacroInvocation(lineInfo.GetPosition().GetFile(), lineInfo.GetPosition().GetLine(), macro)
         ' The call line is written as an empty line, and the expansion is left to the macro
         ' substitutor.
         mPP.GetOutput().WriteEmptyLine()

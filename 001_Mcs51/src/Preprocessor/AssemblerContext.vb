@@ -1,4 +1,4 @@
-Namespace GJZZJffeDfcdoGHbiHm
+Namespace PreprocessorContext
 ''' <summary>
 ''' Where the preprocessor is: the file and line of the line being processed.
 ''' </summary>

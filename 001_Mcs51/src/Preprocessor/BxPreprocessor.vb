@@ -19,10 +19,10 @@ Public Class BxPreprocessor
     Public Event RequestOfFile As EventHandler(Of BxPreprocessorRequestOfFileEventArgs)
 
     Private _chain As ILineProcessor
-    Private _output As adIfyGfGmugy2fh0P96.OutputBuffer
-    Private _context As GJZZJffeDfcdoGHbiHm.AssemblerContext
-    Private _conditionals As aS0DKXHAqpLVOorfJV7.ConditionalStack
-    Private _macros As DZTPuOfaCsVZbA75rsg.MacroSubstitutor
+    Private _output As OutputBuffering.OutputBuffer
+    Private _context As PreprocessorContext.AssemblerContext
+    Private _conditionals As ConditionalProcessing.ConditionalStack
+    Private _macros As MacroSubstitution.MacroSubstitutor
     Private _openFiles As List(Of String)
     Private _processedLines As Integer
 
@@ -50,10 +50,10 @@ Public Class BxPreprocessor
         Symbols.Clear()
         Errors.Clear()
         IncludeList.Clear()
-        _context = New GJZZJffeDfcdoGHbiHm.AssemblerContext()
-        _output = New adIfyGfGmugy2fh0P96.OutputBuffer(_context)
-        _conditionals = New aS0DKXHAqpLVOorfJV7.ConditionalStack()
-        _macros = New DZTPuOfaCsVZbA75rsg.MacroSubstitutor(Me)
+        _context = New PreprocessorContext.AssemblerContext()
+        _output = New OutputBuffering.OutputBuffer(_context)
+        _conditionals = New ConditionalProcessing.ConditionalStack()
+        _macros = New MacroSubstitution.MacroSubstitutor(Me)
         _openFiles = New List(Of String)()
         _processedLines = 0
         _chain = BxLineProcessorFactory.CreateChain(Me)
@@ -67,11 +67,11 @@ Public Class BxPreprocessor
         End If
 
         ' Blocks still open at the end of the main file.
-        For Each openBlock As GJZZJffeDfcdoGHbiHm.SourcePosition In _conditionals.OpenBlocks()
+        For Each openBlock As PreprocessorContext.SourcePosition In _conditionals.OpenBlocks()
             Errors.Add(openBlock.GetFile(), openBlock.GetLine(), 0, StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError000)
         Next
         If _macros.IsRecording Then
-            Dim definition As GJZZJffeDfcdoGHbiHm.SourcePosition = _macros.RecordingPosition()
+            Dim definition As PreprocessorContext.SourcePosition = _macros.RecordingPosition()
             Errors.Add(definition.GetFile(), definition.GetLine(), 0, StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError000)
         End If
 
@@ -123,19 +123,19 @@ Public Class BxPreprocessor
         _chain.ProcessLine(line)
     End Sub
 
-    Friend Function GetOutput() As adIfyGfGmugy2fh0P96.OutputBuffer
+    Friend Function GetOutput() As OutputBuffering.OutputBuffer
         Return _output
     End Function
 
-    Friend Function GetContext() As GJZZJffeDfcdoGHbiHm.AssemblerContext
+    Friend Function GetContext() As PreprocessorContext.AssemblerContext
         Return _context
     End Function
 
-    Friend Function GetConditionals() As aS0DKXHAqpLVOorfJV7.ConditionalStack
+    Friend Function GetConditionals() As ConditionalProcessing.ConditionalStack
         Return _conditionals
     End Function
 
-    Friend Function GetMacroSubstitutor() As DZTPuOfaCsVZbA75rsg.MacroSubstitutor
+    Friend Function GetMacroSubstitutor() As MacroSubstitution.MacroSubstitutor
         Return _macros
     End Function
 

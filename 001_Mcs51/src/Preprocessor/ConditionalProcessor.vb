@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 Imports Bridalio.Localizer
 Imports Bridalio.MCS51.Assembler
 
-Namespace aS0DKXHAqpLVOorfJV7
+Namespace ConditionalProcessing
 ''' <summary>
 ''' Conditional assembly:
 '''     #if expression / #ifdef symbol / #ifndef symbol
@@ -26,7 +26,7 @@ Friend Class ConditionalProcessor
     Public Overrides Function HandleMatchingLine(ByVal m As Match, ByVal aLineContent As String) As Boolean
         Dim conditionals As ConditionalStack = mPP.GetConditionals()
         Dim argument As String = m.Groups("Argument").Value.Trim()
-        Dim position As GJZZJffeDfcdoGHbiHm.SourcePosition = mPP.GetContext().GetPosition()
+        Dim position As PreprocessorContext.SourcePosition = mPP.GetContext().GetPosition()
         Dim valid As Boolean = True
 
         Select Case m.Groups("Directive").Value.ToLowerInvariant()
@@ -58,7 +58,7 @@ Friend Class ConditionalProcessor
             Try
                 Return evaluator.Evaluate(expression)
             Catch ex As Exception When TypeOf ex Is ArgumentException OrElse TypeOf ex Is NotSupportedException OrElse TypeOf ex Is InvalidCastException OrElse TypeOf ex Is NullReferenceException OrElse TypeOf ex Is OverflowException
-                Dim position As GJZZJffeDfcdoGHbiHm.SourcePosition = mPP.GetContext().GetPosition()
+                Dim position As PreprocessorContext.SourcePosition = mPP.GetContext().GetPosition()
                 mPP.Errors.Add(position.GetFile(), position.GetLine(), 0, StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError000)
                 Return False
             End Try

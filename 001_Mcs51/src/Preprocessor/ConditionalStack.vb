@@ -1,4 +1,4 @@
-Namespace aS0DKXHAqpLVOorfJV7
+Namespace ConditionalProcessing
 ''' <summary>
 ''' The open #if blocks. A line is suppressed while any open block, or the branch of it the
 ''' preprocessor is in, is not taken.
@@ -6,7 +6,7 @@ Namespace aS0DKXHAqpLVOorfJV7
 Friend Class ConditionalStack
 
     Private Class Block
-        Public Position As GJZZJffeDfcdoGHbiHm.SourcePosition
+        Public Position As PreprocessorContext.SourcePosition
         ''' <summary>The enclosing blocks are all taken.</summary>
         Public ParentActive As Boolean
         ''' <summary>The current branch is taken.</summary>
@@ -23,7 +23,7 @@ Friend Class ConditionalStack
     End Function
 
     ''' <summary>Opens a block (#if, #ifdef, #ifndef) whose first branch is taken when condition is True.</summary>
-    Public Sub Open(ByVal position As GJZZJffeDfcdoGHbiHm.SourcePosition, ByVal condition As Boolean)
+    Public Sub Open(ByVal position As PreprocessorContext.SourcePosition, ByVal condition As Boolean)
         Dim parentActive As Boolean = Not IsSuppressed()
         _blocks.Add(New Block() With {.Position = position, .ParentActive = parentActive, .Active = condition, .Taken = condition})
     End Sub
@@ -57,7 +57,7 @@ Friend Class ConditionalStack
     End Function
 
     ''' <summary>Where each block still open was opened.</summary>
-    Public Function OpenBlocks() As List(Of GJZZJffeDfcdoGHbiHm.SourcePosition)
+    Public Function OpenBlocks() As List(Of PreprocessorContext.SourcePosition)
         Return _blocks.ConvertAll(Function(b) b.Position)
     End Function
 End Class

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports Bridalio.MCS51.Assembler
 
-Namespace qmymF9HbdIFnE3HpvjH
+Namespace DataDirectiveProcessing
 ''' <summary>
 ''' DB, DW and DS lines are assembled by the parser; the preprocessor passes them on unchanged.
 ''' </summary>

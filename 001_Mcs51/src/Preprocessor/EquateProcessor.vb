@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports Bridalio.MCS51.Assembler
 
-Namespace hqlvk1HZAGpUh0hGsI0
+Namespace EquateProcessing
 ''' <summary>
 ''' #define symbol [value] and #undef symbol set and remove preprocessor symbols, which #ifdef,
 ''' #ifndef and #if expressions read. A symbol defined without a value has the value -1 (true).

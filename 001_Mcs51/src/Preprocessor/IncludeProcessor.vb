@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 Imports Bridalio.Localizer
 Imports Bridalio.MCS51.Assembler
 
-Namespace QywJ9tHoReSBwrgnx56
+Namespace IncludeProcessing
 ''' <summary>
 ''' #include "file" and #include &lt;file&gt;: the lines of the file are processed in place of
 ''' the include line. A relative name is looked for next to the including file, then in the

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports Bridalio.MCS51.Assembler
 
-Namespace UHYg66HHXJT7Gu5Avbp
+Namespace ListingProcessing
 ''' <summary>
 ''' Listing and assembler control lines starting with '$' ($NOLIST, $TITLE(...), $MOD51 ...)
 ''' control no code; they are written as empty lines.

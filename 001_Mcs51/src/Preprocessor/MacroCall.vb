@@ -1,4 +1,4 @@
-Namespace Ol9vqmfLD5YN6FZCUng
+Namespace WrittenMacroCalls
 ''' <summary>
 ''' A macro call as written: the macro name and its arguments.
 ''' </summary>
@@ -21,16 +21,16 @@ Friend Class MacroCall
 End Class
 End Namespace
 
-Namespace ikPfvOf0Z8rEnb1bhwH
+Namespace MacroInvocations
 ''' <summary>
 ''' A macro call at a file and line.
 ''' </summary>
 Friend Class MacroInvocation
     Private _file As String
     Private _line As Integer
-    Private _macro As Ol9vqmfLD5YN6FZCUng.MacroCall
+    Private _macro As WrittenMacroCalls.MacroCall
 
-    Public Sub New(ByVal file As String, ByVal line As Integer, ByVal macro As Ol9vqmfLD5YN6FZCUng.MacroCall)
+    Public Sub New(ByVal file As String, ByVal line As Integer, ByVal macro As WrittenMacroCalls.MacroCall)
         _file = file
         _line = line
         _macro = macro
@@ -44,7 +44,7 @@ Friend Class MacroInvocation
         Return _line
     End Function
 
-    Public Function GetMacro() As Ol9vqmfLD5YN6FZCUng.MacroCall
+    Public Function GetMacro() As WrittenMacroCalls.MacroCall
         Return _macro
     End Function
 End Class

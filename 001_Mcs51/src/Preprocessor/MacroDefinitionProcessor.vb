@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports Bridalio.MCS51.Assembler
 
-Namespace zx2wQKHDSxcx1RMVJOV
+Namespace MacroDefinitionProcessing
 ''' <summary>
 ''' Macro definitions:
 '''     name MACRO [param [, param]...]
@@ -24,7 +24,7 @@ Friend Class MacroDefinitionProcessor
     End Sub
 
     Public Overrides Function ProcessLine(ByVal line As BxAssemblerLine) As Boolean
-        Dim macros As DZTPuOfaCsVZbA75rsg.MacroSubstitutor = mPP.GetMacroSubstitutor()
+        Dim macros As MacroSubstitution.MacroSubstitutor = mPP.GetMacroSubstitutor()
         If macros.IsRecording Then
             If EndPattern.IsMatch(line.Content) Then
                 macros.EndDefinition()

@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 Imports Bridalio.Localizer
 Imports Bridalio.MCS51.Assembler
 
-Namespace DZTPuOfaCsVZbA75rsg
+Namespace MacroSubstitution
 ''' <summary>
 ''' Keeps the macros defined so far. While a definition is open, each line of its body is
 ''' recorded instead of written out. A call expands the body with each parameter name replaced
@@ -14,7 +14,7 @@ Friend Class MacroSubstitutor
     Private Class MacroDefinition
         Public Name As String
         Public Parameters As String()
-        Public Position As GJZZJffeDfcdoGHbiHm.SourcePosition
+        Public Position As PreprocessorContext.SourcePosition
         Public Body As New List(Of String)
         Public BodyLines As New List(Of Integer)
     End Class
@@ -36,7 +36,7 @@ Friend Class MacroSubstitutor
     End Property
 
     ''' <summary>The header line of the definition being recorded.</summary>
-    Public Function RecordingPosition() As GJZZJffeDfcdoGHbiHm.SourcePosition
+    Public Function RecordingPosition() As PreprocessorContext.SourcePosition
         Return _recording.Position
     End Function
 
@@ -67,7 +67,7 @@ Friend Class MacroSubstitutor
     ''' Expands a macro call. An unknown macro, a wrong number of arguments or a macro that calls
     ''' itself is reported at the call.
     ''' </summary>
-    Public Sub AddInvocation(ByVal invocation As ikPfvOf0Z8rEnb1bhwH.MacroInvocation)
+    Public Sub AddInvocation(ByVal invocation As MacroInvocations.MacroInvocation)
         Dim name As String = invocation.GetMacro().GetLabel()
         Dim arguments As String() = invocation.GetMacro().GetParameters()
         Dim definition As MacroDefinition = Nothing

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports Bridalio.MCS51.Assembler
 
-Namespace U3WmCTHRDbJGEX8BdVQ
+Namespace OrgProcessing
 ''' <summary>
 ''' ORG lines are assembled by the parser; the preprocessor passes them on unchanged.
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports System.Text
 
-Namespace adIfyGfGmugy2fh0P96
+Namespace OutputBuffering
 ''' <summary>
 ''' The preprocessor's output text. Every line written belongs to the line the context is at;
 ''' when that is not the line after the previous one (another file, an include, a macro body),
@@ -8,17 +8,17 @@ Namespace adIfyGfGmugy2fh0P96
 ''' as "the next line is line n of file".
 ''' </summary>
 Friend Class OutputBuffer
-    Private _context As GJZZJffeDfcdoGHbiHm.AssemblerContext
+    Private _context As PreprocessorContext.AssemblerContext
     Private _text As New StringBuilder()
     Private _file As String
     Private _nextLine As Integer
 
-    Friend Sub New(ByVal context As GJZZJffeDfcdoGHbiHm.AssemblerContext)
+    Friend Sub New(ByVal context As PreprocessorContext.AssemblerContext)
         _context = context
     End Sub
 
     Public Sub WriteLine(ByVal text As String)
-        Dim position As GJZZJffeDfcdoGHbiHm.SourcePosition = _context.GetPosition()
+        Dim position As PreprocessorContext.SourcePosition = _context.GetPosition()
         If Not String.Equals(position.GetFile(), _file, StringComparison.Ordinal) OrElse position.GetLine() <> _nextLine Then
             _text.Append("$line ").Append(position.GetLine()).Append(" """).Append(position.GetFile()).Append(""""c).Append(vbLf)
             _file = position.GetFile()

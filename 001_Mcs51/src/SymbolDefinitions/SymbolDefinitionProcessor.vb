@@ -15,7 +15,7 @@ Partial Friend Class SymbolDefinitionProcessor
         Dim symbolMatch As Match
         Dim symbolName As String
         Dim symbolValue As Integer
-        Dim context As GJZZJffeDfcdoGHbiHm.AssemblerContext
+        Dim context As PreprocessorContext.AssemblerContext
         Dim isValid As Boolean
         Dim valueText As String
         Dim message As String

@@ -46,25 +46,25 @@ Public Class BxLineProcessorFactory
         Dim ret As New List(Of BxLineProcesssorBase)
 
         'include line processor
-        ret.Add(New QywJ9tHoReSBwrgnx56.IncludeProcessor(pp))
+        ret.Add(New IncludeProcessing.IncludeProcessor(pp))
 
         ret.Add(New OutputFlushing.FlushOutputProcessor(pp))
 
-        ret.Add(New zx2wQKHDSxcx1RMVJOV.MacroDefinitionProcessor(pp))
+        ret.Add(New MacroDefinitionProcessing.MacroDefinitionProcessor(pp))
 
         'ifdef line processor
-        ret.Add(New aS0DKXHAqpLVOorfJV7.ConditionalProcessor(pp))
+        ret.Add(New ConditionalProcessing.ConditionalProcessor(pp))
 
         ret.Add(New SymbolDefinitions.SymbolDefinitionProcessor(pp))
 
         'equ line processor
-        ret.Add(New hqlvk1HZAGpUh0hGsI0.EquateProcessor(pp))
+        ret.Add(New EquateProcessing.EquateProcessor(pp))
 
-        ret.Add(New U3WmCTHRDbJGEX8BdVQ.OrgProcessor(pp))
+        ret.Add(New OrgProcessing.OrgProcessor(pp))
 
-        ret.Add(New qmymF9HbdIFnE3HpvjH.DataDirectiveProcessor(pp))
+        ret.Add(New DataDirectiveProcessing.DataDirectiveProcessor(pp))
 
-        ret.Add(New UHYg66HHXJT7Gu5Avbp.ListingProcessor(pp))
+        ret.Add(New ListingProcessing.ListingProcessor(pp))
 
         ret.Add(New MacroCalls.MacroCallProcessor(pp))
 
