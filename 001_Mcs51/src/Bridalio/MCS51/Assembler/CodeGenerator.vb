@@ -389,7 +389,7 @@ Public Class CodeGenerator
         myRuleHandlers(31) = New Pop.PopInstruction(Me)
         myRuleHandlers(32) = New Push.PushInstruction(Me)
         myRuleHandlers(33) = New Global.Mcs51.Encoding.Return.ReturnInstruction(Me)
-        myRuleHandlers(34) = New gnI53FFtPqAlRPFu4NZ.ReturnFromInterruptInstruction(Me)
+        myRuleHandlers(34) = New Global.Mcs51.Encoding.ReturnFromInterrupt.ReturnFromInterruptInstruction(Me)
         myRuleHandlers(35) = New Global.Mcs51.Encoding.RotateLeftAccu.RotateLeftAccuInstruction(Me)
         myRuleHandlers(36) = New Global.Mcs51.Encoding.RotateLeftCarry.RotateLeftCarryInstruction(Me)
         myRuleHandlers(37) = New Global.Mcs51.Encoding.RotateRightAccu.RotateRightAccuInstruction(Me)

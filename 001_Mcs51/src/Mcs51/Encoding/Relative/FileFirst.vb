@@ -50,7 +50,7 @@ Friend Class ReturnInstruction
   End Sub
 End Class
 End Namespace
-Namespace gnI53FFtPqAlRPFu4NZ
+Namespace Mcs51.Encoding.ReturnFromInterrupt
 Friend Class ReturnFromInterruptInstruction
   Inherits CodeRules.AssemblerRuleBase
   '    * Constructor
