@@ -3,8 +3,6 @@ Imports Bridalio.Parser
 Imports CodedErrors
 Imports Conditions
 Imports BranchFixups
-Imports riBHLBH7BApEoHOgSZm
-Imports tsAmP2buAlR0ghACEwX
 Imports ErrorMessages = Bridalio.Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages
 
 Namespace Mcs51TokenHandlers
