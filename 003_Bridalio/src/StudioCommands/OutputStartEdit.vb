@@ -2,7 +2,6 @@ Imports Bridalio.Localizer
 Imports Bridalio.Software
 Imports Bridalio.Shared
 Imports Bridalio.Progstudio
-Imports XGV7189sfKLOJoAmCh
 Imports StudioCommands
 
 

@@ -1,6 +1,6 @@
 Imports Bridalio.Progstudio
 
-Namespace XGV7189sfKLOJoAmCh
+Namespace StudioCommands
     ''' <summary>
     ''' A step the IDE runs on itself (save all, ask to save, nothing); True lets the caller carry
     ''' on.

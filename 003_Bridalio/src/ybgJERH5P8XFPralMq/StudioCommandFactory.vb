@@ -1,4 +1,4 @@
-Imports XGV7189sfKLOJoAmCh
+Imports StudioCommands
 Imports SaveAllCommands
 Imports PromptSaveCommands
 Imports NoOpCommands
