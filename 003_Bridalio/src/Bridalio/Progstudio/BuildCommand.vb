@@ -90,7 +90,7 @@ Public Class BuildCommand
         Dim action As Integer = Bridalio.Software.Settings.ProgStudio.BuildandRun.ActionBeforeBuild
         ' The active-system check only runs when the before-build action succeeds. Either failure
         ' releases the busy flag, because nothing later would clear it.
-        If Not (ybgJERH5P8XFPralMq.BeforeBuildActionFactory.Create(action).Execute(ProgStudio) AndAlso ProjectValidation.ActiveSystemCheck.HasActiveSystem(ProgStudio)) Then
+        If Not (BeforeBuildActions.BeforeBuildActionFactory.Create(action).Execute(ProgStudio) AndAlso ProjectValidation.ActiveSystemCheck.HasActiveSystem(ProgStudio)) Then
             Me._IsBusy = False
             Exit Sub
         End If

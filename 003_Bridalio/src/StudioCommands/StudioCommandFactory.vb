@@ -3,7 +3,7 @@ Imports SaveAllCommands
 Imports PromptSaveCommands
 Imports NoOpCommands
 
-Namespace ybgJERH5P8XFPralMq
+Namespace BeforeBuildActions
 Friend NotInheritable Class BeforeBuildActionFactory
     Private Sub New()
     End Sub
