@@ -453,7 +453,7 @@ End Namespace
 Namespace Instructions
 
 ' DJNZ direct, rel
-Friend Class DecrementDirectJumpIfNotZero : Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+Friend Class DecrementDirectJumpIfNotZero : Inherits RelativeJumps.RelativeJumpInstruction
 
 	Public Sub New(ByVal sim As MCS51Simulator, ByVal value1 As Integer, ByVal value2 As Integer, ByVal value3 As Integer)
 		MyBase.New(sim, value1, value2, value3)
@@ -487,7 +487,7 @@ End Namespace
 Namespace Instructions
 
 ' DJNZ Rn, rel
-Friend Class DecrementRegisterJumpIfNotZero : Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+Friend Class DecrementRegisterJumpIfNotZero : Inherits RelativeJumps.RelativeJumpInstruction
 
 	Public Sub New(ByVal sim As MCS51Simulator, ByVal value1 As Integer, ByVal value2 As Integer, ByVal value3 As Integer)
 		MyBase.New(sim, value1, value2, value3)
@@ -651,7 +651,7 @@ End Namespace
 Namespace Instructions
 
 ' JB bit, rel
-Friend Class JumpIfBitSet : Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+Friend Class JumpIfBitSet : Inherits RelativeJumps.RelativeJumpInstruction
 
 	Public Sub New(ByVal sim As MCS51Simulator, ByVal value1 As Integer, ByVal value2 As Integer, ByVal value3 As Integer)
 		MyBase.New(sim, value1, value2, value3)

@@ -6,7 +6,7 @@ Namespace Instructions.Jbc
 ''' Executes JBC: jumps, and clears the addressed bit, only when that bit is set.
 ''' </summary>
 Friend Class JumpIfBitSetAndClear
-	Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+	Inherits RelativeJumps.RelativeJumpInstruction
 
     Public Sub New(ByVal System As MCS51Simulator, ByVal BaseAddress As Integer, ByVal HighByteMask As Integer, ByVal LowByteMask As Integer)
         MyBase.New(System, BaseAddress, HighByteMask, LowByteMask)

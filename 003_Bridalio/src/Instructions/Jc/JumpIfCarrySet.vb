@@ -6,7 +6,7 @@ Namespace Instructions.Jc
 ''' Executes JC: relative jump taken when the carry flag is set.
 ''' </summary>
 Friend Class JumpIfCarrySet
-	Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+	Inherits RelativeJumps.RelativeJumpInstruction
 
     Public Sub New(ByVal System As MCS51Simulator, ByVal BaseAddress As Integer, ByVal HighByteMask As Integer, ByVal LowByteMask As Integer)
         MyBase.New(System, BaseAddress, HighByteMask, LowByteMask)

@@ -7,7 +7,7 @@ Namespace Instructions.Jnb
 ''' written.
 ''' </summary>
 Friend Class JumpIfBitClear
-	Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+	Inherits RelativeJumps.RelativeJumpInstruction
 
 	Public Sub New(ByVal System As MCS51Simulator, ByVal BaseAddress As Integer, ByVal HighByteMask As Integer, ByVal LowByteMask As Integer)
 		MyBase.New(System, BaseAddress, HighByteMask, LowByteMask)

@@ -6,7 +6,7 @@ Namespace Instructions.Jnc
 ''' Executes JNC: relative jump taken when the carry flag at bit address 0xD7 is clear.
 ''' </summary>
 Friend Class JumpIfCarryClear
-	Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+	Inherits RelativeJumps.RelativeJumpInstruction
 
 	Public Sub New(ByVal System As MCS51Simulator, ByVal BaseAddress As Integer, ByVal HighByteMask As Integer, ByVal LowByteMask As Integer)
 		MyBase.New(System, BaseAddress, HighByteMask, LowByteMask)

@@ -6,7 +6,7 @@ Namespace Instructions.Jnz
 ''' Executes JNZ: relative jump taken when the accumulator (SFR 0xE0) is non-zero.
 ''' </summary>
 Friend Class JumpIfAccNotZero
-	Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+	Inherits RelativeJumps.RelativeJumpInstruction
 
 	Public Sub New(ByVal System As MCS51Simulator, ByVal BaseAddress As Integer, ByVal HighByteMask As Integer, ByVal LowByteMask As Integer)
 		MyBase.New(System, BaseAddress, HighByteMask, LowByteMask)

@@ -6,7 +6,7 @@ Namespace Instructions.Jz
 ''' Executes JZ: relative jump taken only when the accumulator (SFR 0xE0) holds zero.
 ''' </summary>
 Friend Class JumpIfAccZero
-	Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+	Inherits RelativeJumps.RelativeJumpInstruction
 
 	Public Sub New(ByVal System As MCS51Simulator, ByVal BaseAddress As Integer, ByVal HighByteMask As Integer, ByVal LowByteMask As Integer)
 		MyBase.New(System, BaseAddress, HighByteMask, LowByteMask)

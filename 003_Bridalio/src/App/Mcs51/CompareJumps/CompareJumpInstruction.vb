@@ -1,5 +1,5 @@
 Imports Bridalio.Progstudio
-Imports nZwQxVZ2aqJQF75qAs
+Imports RelativeJumps
 
 Namespace App.Mcs51.CompareJumps
 

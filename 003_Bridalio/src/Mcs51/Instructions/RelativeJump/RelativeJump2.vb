@@ -5,7 +5,7 @@ Namespace Mcs51.Instructions.RelativeJump
 ''' SJMP: two-byte relative jump.
 ''' </summary>
 Friend Class RelativeJump2
-    Inherits nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction
+    Inherits RelativeJumps.RelativeJumpInstruction
     Public Sub New(ByVal core As MCS51Simulator, ByVal opcode As Integer, ByVal opmask As Integer, ByVal n As Integer)
         MyBase.New(core, opcode, opmask, n)
     End Sub
@@ -18,7 +18,7 @@ Friend Class RelativeJump2
 
         ' The target is the address after this two-byte instruction plus the converted operand
         ' byte.
-        Me._simulator.Memory.ProgramSegment.Programcounter += 2 + nZwQxVZ2aqJQF75qAs.RelativeJumpInstruction.ToSignedOffset(CByte(datadirect))
+        Me._simulator.Memory.ProgramSegment.Programcounter += 2 + RelativeJumps.RelativeJumpInstruction.ToSignedOffset(CByte(datadirect))
     End Sub
 End Class
 End Namespace

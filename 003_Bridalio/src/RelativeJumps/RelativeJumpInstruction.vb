@@ -1,7 +1,7 @@
 Imports Bridalio.Progstudio
 Imports Instructions
 
-Namespace nZwQxVZ2aqJQF75qAs
+Namespace RelativeJumps
 
 Friend MustInherit Class RelativeJumpInstruction
 
