@@ -1,4 +1,4 @@
-Imports Bcg51yzqBvoNxaGoND
+Imports MotorolaSRecords
 
 Namespace Bridalio.Shared.CALTAVEX
     ''' <summary>

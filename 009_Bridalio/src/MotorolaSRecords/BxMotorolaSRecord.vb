@@ -6,7 +6,7 @@ Imports System.Text
 Imports System.Math
 Imports Bridalio.[Shared].CALTAVEX
 
-Namespace Bcg51yzqBvoNxaGoND
+Namespace MotorolaSRecords
 ''' <summary>
 ''' Only shared members and a private constructor, so the class is never instantiated.
 ''' </summary>
