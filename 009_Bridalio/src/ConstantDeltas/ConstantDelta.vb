@@ -52,7 +52,7 @@ Namespace ConstantDeltas
 			Me.m_Length = deltaOffset
 
 			'insertAfter
-			cnst.x9RblRoVsj(Me)
+			cnst.InsertAfter(Me)
 		End Sub
 
 		Public Overrides Function Append(ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer) As Integer
@@ -73,9 +73,9 @@ Namespace ConstantDeltas
 			End If
 
 			If deltaOffset = 0 Then
-				Me.tGtbE9wECP(BxPositionReferencePoint.Before, buffer, offset, count)
+				Me.InsertBytes(BxPositionReferencePoint.Before, buffer, offset, count)
 			ElseIf deltaOffset = Length Then
-				Me.tGtbE9wECP(BxPositionReferencePoint.After, buffer, offset, count)
+				Me.InsertBytes(BxPositionReferencePoint.After, buffer, offset, count)
 			Else
 				' This delta keeps deltaOffset bytes and the tail is placed before the data is;
 				' Length 100, deltaOffset 30 leaves 30 here and a 70-byte tail. A trailing run
@@ -84,11 +84,11 @@ Namespace ConstantDeltas
 				Me.m_Length = deltaOffset
 				If Me.IsTrailing Then
 					Dim cn As New ConstantDelta(Me.FillByte, cnst, True)
-					cn.x9RblRoVsj(Me)
+					cn.InsertAfter(Me)
 				Else
-					Me.PYPboqvj71(BxPositionReferencePoint.After, Me.m_Value, cnst)
+					Me.InsertFill(BxPositionReferencePoint.After, Me.m_Value, cnst)
 				End If
-				Me.tGtbE9wECP(BxPositionReferencePoint.After, buffer, offset, count)
+				Me.InsertBytes(BxPositionReferencePoint.After, buffer, offset, count)
 			End If
 
 			Return count
@@ -105,19 +105,19 @@ Namespace ConstantDeltas
 			If datum = Me.m_Value Then
 				Me.m_Length += count
 			ElseIf deltaOffset = 0 Then
-				Me.PYPboqvj71(BxPositionReferencePoint.Before, datum, count)
+				Me.InsertFill(BxPositionReferencePoint.Before, datum, count)
 			ElseIf deltaOffset = Me.m_Length Then
-				Me.PYPboqvj71(BxPositionReferencePoint.After, datum, count)
+				Me.InsertFill(BxPositionReferencePoint.After, datum, count)
 			Else
 				Dim cnst As Long = Me.m_Length - deltaOffset
 				Me.m_Length = deltaOffset
 				If Me.IsTrailing Then
 					Dim cn As New ConstantDelta(Me.FillByte, cnst, True)
-					cn.x9RblRoVsj(Me)
+					cn.InsertAfter(Me)
 				Else
-					Me.PYPboqvj71(BxPositionReferencePoint.After, Me.m_Value, cnst)
+					Me.InsertFill(BxPositionReferencePoint.After, Me.m_Value, cnst)
 				End If
-				Me.PYPboqvj71(BxPositionReferencePoint.After, datum, count)
+				Me.InsertFill(BxPositionReferencePoint.After, datum, count)
 			End If
 
 			Return count
@@ -147,8 +147,8 @@ Namespace ConstantDeltas
 				offset += 1
 			Next
 
-			If readCount < count AndAlso Me.sk6bcvQZcl() IsNot Nothing Then
-				readCount += Me.sk6bcvQZcl().h2AbWX8imr(0, buffer, offset, count - readCount)
+			If readCount < count AndAlso Me.NextDelta IsNot Nothing Then
+				readCount += Me.NextDelta.ReadChained(0, buffer, offset, count - readCount)
 			End If
 
 			Return readCount
@@ -173,8 +173,8 @@ Namespace ConstantDeltas
 
 			' The excess goes on to the next delta, and this delta leaves the list only after
 			' that, once its Length reaches 0.
-			If rmv < count AndAlso Me.sk6bcvQZcl() IsNot Nothing Then
-				rmv += Me.sk6bcvQZcl().Remove(0, count - rmv)
+			If rmv < count AndAlso Me.NextDelta IsNot Nothing Then
+				rmv += Me.NextDelta.Remove(0, count - rmv)
 			End If
 
 			If Me.m_Length = 0 Then
@@ -201,11 +201,11 @@ Namespace ConstantDeltas
 			' The data is placed Before while this delta is still in the list; the Remove
 			' afterwards may drop it.
 			If deltaOffset = 0 Then
-				Me.tGtbE9wECP(BxPositionReferencePoint.Before, buffer, offset, count)
+				Me.InsertBytes(BxPositionReferencePoint.Before, buffer, offset, count)
 				Me.Remove(deltaOffset, count)
 			ElseIf deltaOffset = Me.Length OrElse (deltaOffset + count) >= Me.m_Length Then
 				Me.Remove(deltaOffset, count)
-				Me.tGtbE9wECP(BxPositionReferencePoint.After, buffer, offset, count)
+				Me.InsertBytes(BxPositionReferencePoint.After, buffer, offset, count)
 			Else
 				' Length 100, deltaOffset 30, count 20 gives a 30-byte head and a 50-byte tail;
 				' the 20 overwritten bytes are dropped.
@@ -215,13 +215,13 @@ Namespace ConstantDeltas
 				If cnst > 0 Then
 					If Me.IsTrailing Then
 						Dim cn As New ConstantDelta(Me.FillByte, cnst, True)
-						cn.x9RblRoVsj(Me)
+						cn.InsertAfter(Me)
 					Else
-						Me.PYPboqvj71(BxPositionReferencePoint.After, Me.m_Value, cnst)
+						Me.InsertFill(BxPositionReferencePoint.After, Me.m_Value, cnst)
 					End If
 				End If
 
-				Me.tGtbE9wECP(BxPositionReferencePoint.After, buffer, offset, count)
+				Me.InsertBytes(BxPositionReferencePoint.After, buffer, offset, count)
 			End If
 
 			Return count
@@ -265,10 +265,10 @@ Namespace ConstantDeltas
 			' Off offset 0 the run is split first. The function has no Return, so its result is 0.
 			Dim cnst As New DocumentDeltas.WrappedDocumentDelta(file, 0, file.Length, True)
 			If deltaOffset = 0 Then
-				cnst.no1bw5YF7d(Me)
+				cnst.InsertBefore(Me)
 			Else
 				Me.SplitAt(deltaOffset)
-				cnst.x9RblRoVsj(Me)
+				cnst.InsertAfter(Me)
 			End If
 
 		End Function

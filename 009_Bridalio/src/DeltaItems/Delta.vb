@@ -5,8 +5,8 @@ Namespace DeltaItems
     ''' A node of the circular doubly linked delta list of a byte view (HugeFileDocument). A
     ''' SentinelDelta closes the ring, so a linked delta never has a Nothing neighbour; an unlinked
     ''' delta has both links set to Nothing.
-    ''' Some delta files call the members by other names (NextDelta as HeadDelta or sk6bcvQZcl,
-    ''' InsertAfter as x9RblRoVsj ...); those names are kept below as plain forwards.
+    ''' Some delta files call the members by other names (NextDelta as HeadDelta, InsertBytes as
+    ''' InsertBeside ...); those names are kept below as plain forwards.
     ''' </summary>
     Friend MustInherit Class Delta
 
@@ -172,34 +172,6 @@ Namespace DeltaItems
         Protected Sub InsertFillBeside(ByVal insertLocation As BxPositionReferencePoint, ByVal value As Byte, ByVal count As Long)
             InsertFill(insertLocation, value, count)
         End Sub
-
-        Public Sub x9RblRoVsj(ByVal aDelta As Delta)
-            InsertAfter(aDelta)
-        End Sub
-
-        Public Sub no1bw5YF7d(ByVal aDelta As Delta)
-            InsertBefore(aDelta)
-        End Sub
-
-        Protected Sub tGtbE9wECP(ByVal insertLocation As BxPositionReferencePoint, ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer)
-            InsertBytes(insertLocation, buffer, offset, count)
-        End Sub
-
-        Protected Sub PYPboqvj71(ByVal insertLocation As BxPositionReferencePoint, ByVal value As Byte, ByVal count As Long)
-            InsertFill(insertLocation, value, count)
-        End Sub
-
-        Public Function sk6bcvQZcl() As Delta
-            Return NextDelta
-        End Function
-
-        Public Function HhsbZIcyxZ() As Delta
-            Return PreviousDelta
-        End Function
-
-        Public Function h2AbWX8imr(ByVal deltaOffset As Long, ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer) As Integer
-            Return ReadChained(deltaOffset, buffer, offset, count)
-        End Function
 
 #End Region
 

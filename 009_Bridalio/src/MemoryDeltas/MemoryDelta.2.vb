@@ -69,7 +69,7 @@ Namespace MemoryDeltas
 		End Function
 
 		''' <summary>
-		''' Moves the bytes from deltaIndex to the end into a new delta passed to x9RblRoVsj with
+		''' Moves the bytes from deltaIndex to the end into a new delta passed to InsertAfter with
 		''' Me. deltaIndex equal to Count is accepted and gives an empty tail.
 		''' </summary>
 		Private Sub SplitAt(ByVal deltaIndex As Long)
@@ -83,7 +83,7 @@ Namespace MemoryDeltas
 			Me.m_Data.CopyTo(index, buffer, 0, buffer.Length)
 			Dim cnst As DeltaItems.Delta = DeltaBase.FromBytes(buffer, 0, buffer.Length)
 			Me.m_Data.RemoveRange(index, buffer.Length)
-			cnst.x9RblRoVsj(Me)
+			cnst.InsertAfter(Me)
 
 			Me.m_Length = Me.m_Data.Count
 		End Sub
@@ -121,14 +121,14 @@ Namespace MemoryDeltas
 				Me.m_Data.InsertRange(CInt(deltaOffset), CreateFilled(datum, count))
 			ElseIf deltaOffset = 0 Then
 				' Runs over 20 bytes become their own delta; shorter ones are first offered to
-				' HhsbZIcyxZ() through Append, and only the refused part becomes a new delta.
+				' PreviousDelta through Append, and only the refused part becomes a new delta.
 				If count > 20 Then
-					DeltaBase.FromRepeatedByte(datum, count).no1bw5YF7d(Me)
+					DeltaBase.FromRepeatedByte(datum, count).InsertBefore(Me)
 				Else
 					Dim split() As Byte = CreateFilled(datum, count)
-					Dim inserted As Integer = Me.HhsbZIcyxZ().Append(split, 0, split.Length)
+					Dim inserted As Integer = Me.PreviousDelta.Append(split, 0, split.Length)
 					If inserted < count Then
-						DeltaBase.FromRepeatedByte(datum, count - inserted).no1bw5YF7d(Me)
+						DeltaBase.FromRepeatedByte(datum, count - inserted).InsertBefore(Me)
 					End If
 				End If
 			Else
@@ -136,7 +136,7 @@ Namespace MemoryDeltas
 				If Me.RemainingCapacity >= count Then
 					Me.m_Data.AddRange(CreateFilled(datum, count))
 				Else
-					DeltaBase.FromRepeatedByte(datum, count).x9RblRoVsj(Me)
+					DeltaBase.FromRepeatedByte(datum, count).InsertAfter(Me)
 				End If
 			End If
 			Me.m_Length = Me.m_Data.Count
@@ -162,9 +162,9 @@ Namespace MemoryDeltas
 			ElseIf deltaOffset = 0 Then
 				' Append may take only part; the rest starts at offset + inserted in the source
 				' buffer.
-				Dim inserted As Integer = Me.HhsbZIcyxZ().Append(buffer, offset, count)
+				Dim inserted As Integer = Me.PreviousDelta.Append(buffer, offset, count)
 				If inserted < count Then
-					DeltaBase.FromBytes(buffer, offset + inserted, count - inserted).no1bw5YF7d(Me)
+					DeltaBase.FromBytes(buffer, offset + inserted, count - inserted).InsertBefore(Me)
 				End If
 			Else
 				Me.SplitAt(deltaOffset)
@@ -172,7 +172,7 @@ Namespace MemoryDeltas
 					Me.m_Data.AddRange(CopySegment(buffer, offset, count))
 				Else
 					Dim data As DeltaItems.Delta = DeltaBase.FromBytes(buffer, offset, count)
-					data.x9RblRoVsj(Me)
+					data.InsertAfter(Me)
 				End If
 			End If
 			Me.m_Length = Me.m_Data.Count
@@ -195,22 +195,22 @@ Namespace MemoryDeltas
 			End If
 
 			Dim readed As Integer
-			' Reads what this delta holds, then goes on through the deltas from sk6bcvQZcl until
+			' Reads what this delta holds, then goes on through the deltas from NextDelta until
 			' count is met or IsSentinel. Example: 10 bytes held, deltaOffset 6, count 12 gives 4
 			' here and 8 from the following deltas.
 			Dim cnt As Integer = CInt(Math.Min(Me.m_Data.Count - deltaOffset, count))
 			Me.m_Data.CopyTo(CInt(deltaOffset), buffer, offset, cnt)
 			readed = cnt
 			If readed < count Then
-				Dim nextc As DeltaItems.Delta = Me.sk6bcvQZcl()
+				Dim nextc As DeltaItems.Delta = Me.NextDelta
 				While Not nextc.IsSentinel AndAlso readed < count
 					Dim available As Integer = count - readed
 					If available >= nextc.Length Then
-						readed += nextc.h2AbWX8imr(0, buffer, offset + readed, CInt(nextc.Length))
+						readed += nextc.ReadChained(0, buffer, offset + readed, CInt(nextc.Length))
 					Else
-						readed += nextc.h2AbWX8imr(0, buffer, offset + readed, available)
+						readed += nextc.ReadChained(0, buffer, offset + readed, available)
 					End If
-					nextc = nextc.sk6bcvQZcl()
+					nextc = nextc.NextDelta
 				End While
 			End If
 
@@ -238,7 +238,7 @@ Namespace MemoryDeltas
 			If deltaOffset = 0 AndAlso count >= Me.m_Data.Count Then
 				exp -= Me.m_Data.Count
 
-				Dim dx As DeltaItems.Delta = Me.sk6bcvQZcl()
+				Dim dx As DeltaItems.Delta = Me.NextDelta
 				Me.RemoveMeFromList()
 
 				While exp > 0 AndAlso Not TypeOf dx Is SentinelDeltas.SentinelDelta
@@ -246,7 +246,7 @@ Namespace MemoryDeltas
 					' by its own Remove, which must take exactly the rest.
 					If dx.Length < exp Then
 						exp -= dx.Length
-						Dim n As DeltaItems.Delta = dx.sk6bcvQZcl()
+						Dim n As DeltaItems.Delta = dx.NextDelta
 						dx.RemoveMeFromList()
 						dx = n
 					Else
@@ -264,7 +264,7 @@ Namespace MemoryDeltas
 				removed = Math.Min(Me.m_Data.Count - deltaOffset, count)
 				Me.m_Data.RemoveRange(CInt(deltaOffset), CInt(removed))
 				If removed < count Then
-					removed += Me.sk6bcvQZcl().Remove(0, count - removed)
+					removed += Me.NextDelta.Remove(0, count - removed)
 				End If
 			End If
 			Me.m_Length = Me.m_Data.Count
@@ -288,9 +288,9 @@ Namespace MemoryDeltas
 
 			Dim data As DeltaItems.Delta = Me
 			' Overwriting from 0 through the end makes Remove drop this delta, so the new bytes
-			' are anchored on HhsbZIcyxZ() captured beforehand.
+			' are anchored on PreviousDelta captured beforehand.
 			If deltaOffset = 0 And count >= Me.Length Then
-				data = HhsbZIcyxZ()
+				data = PreviousDelta
 			End If
 
 			' A remove followed by an insert at the same offset; when count bytes exist from
@@ -301,7 +301,7 @@ Namespace MemoryDeltas
 				Insert(deltaOffset, buffer, offset, count)
 			Else
 				Dim cnst As DeltaItems.Delta = DeltaBase.FromBytes(buffer, offset, count)
-				cnst.x9RblRoVsj(data)
+				cnst.InsertAfter(data)
 			End If
 
 			Me.m_Length = Me.m_Data.Count
@@ -369,15 +369,15 @@ Namespace MemoryDeltas
 
 			Dim file As BxBinaryDocument = BxFileIO.LoadFile(binaryFile, HexFileFormat.Auto)
 
-			' The whole file is wrapped as one delta. At offset 0 it goes to no1bw5YF7d; elsewhere
-			' this delta is split first and the file passed to x9RblRoVsj with the head. Returns
+			' The whole file is wrapped as one delta. At offset 0 it goes to InsertBefore; elsewhere
+			' this delta is split first and the file passed to InsertAfter with the head. Returns
 			' 0, not the inserted length.
 			Dim cnst As New WrappedDocumentDelta(file, 0, file.Length, True)
 			If deltaOffset = 0 Then
-				cnst.no1bw5YF7d(Me)
+				cnst.InsertBefore(Me)
 			Else
 				SplitAt(deltaOffset)
-				cnst.x9RblRoVsj(Me)
+				cnst.InsertAfter(Me)
 			End If
 
 			Return 0
