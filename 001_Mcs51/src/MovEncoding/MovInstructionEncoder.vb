@@ -337,7 +337,7 @@ Friend Class MovInstructionEncoder
       aCodeLine = token.Location.OriginalLineNumber
       expressionValue = CType(expressionToken.UserObject, ExpressionValue)
       ' An unknown identifier here goes to PendingReferences at the current segment position
-      ' without +1. A known value with a PostExpression is handed to kMLbeZNtoP as a word_value at
+      ' without +1. A known value with a PostExpression is handed to Symbols.AddFixup as a word_value at
       ' +1, which is where HH sits.
       If (expressionValue.Typ = ExpressionType.UnknownIdentifier) Then
         'Relocate later
@@ -451,7 +451,7 @@ Friend Class MovInstructionEncoder
             End If
             ' The operand stays a Constant with value 0. The next pass then dispatches to
             ' Generate_2Operand_Constant, and CheckDATAConstant accepts it, because the real
-            ' address was handed to kMLbeZNtoP above.
+            ' address was handed to Symbols.AddFixup above.
             leftOperand = New ExpressionValue(leftOperand, ExpressionType.Constant, 0, leftOperand.Text, leftOperand.Token)
             Continue While
           End If
