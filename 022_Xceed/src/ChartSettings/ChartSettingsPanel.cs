@@ -1,4 +1,4 @@
-namespace ChartSettings2
+namespace ChartSettings
 {
 	using System;
 	using System.Drawing;
