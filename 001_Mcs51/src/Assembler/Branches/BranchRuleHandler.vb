@@ -290,15 +290,17 @@ Namespace Assembler.Branches
             'Statement separator
             _code.VisitToken(e.Tokens(5))
 
-            ' Unlike the other rules, this entry is added even when EmitDebugInfo is off.
-            Dim length As Integer
-            Dim startColumn As Integer = CType(e.Tokens(6), TerminalToken).Location.OriginalColumnNumber
-            Dim startLine As Integer = CType(e.Tokens(6), TerminalToken).Location.OriginalLineNumber
-            Dim startFile As String = CType(e.Tokens(6), TerminalToken).Location.OriginalFilePath
-            ' The span length is the length of a fixed string-table entry, not a length measured
-            ' from the source.
-            length = StringTable.GetString(4558).Length
-            _code.DebugInfo.Add(New DebugInfoEntry(_code.Segment.CursorPosition(), startFile, startLine, startColumn, length, True, True, False, False))
+            ' As in the other rules, this entry is added only when EmitDebugInfo is on.
+            If _code.EmitDebugInfo Then
+                Dim length As Integer
+                Dim startColumn As Integer = CType(e.Tokens(6), TerminalToken).Location.OriginalColumnNumber
+                Dim startLine As Integer = CType(e.Tokens(6), TerminalToken).Location.OriginalLineNumber
+                Dim startFile As String = CType(e.Tokens(6), TerminalToken).Location.OriginalFilePath
+                ' The span length is the length of a fixed string-table entry, not a length measured
+                ' from the source.
+                length = StringTable.GetString(4558).Length
+                _code.DebugInfo.Add(New DebugInfoEntry(_code.Segment.CursorPosition(), startFile, startLine, startColumn, length, True, True, False, False))
+            End If
 
             'Jump long
             Try
