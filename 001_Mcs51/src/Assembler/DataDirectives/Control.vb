@@ -450,6 +450,7 @@ Namespace Assembler.AddressDirectives
                 Case Else
                     errorText = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError010
                     program.AddError(errorText, sourceCodeSymbol.Location)
+                    Return
             End Select
 
 
