@@ -148,9 +148,24 @@ Friend Class MovHandler
         jumpAdr.SetAddress(_CodeGenerator.Segment.CursorPosition())
         Dim backJumpInfo As BranchFixup
 
-        ' Body size plus 10 bytes is compared with 127, the farthest forward signed 8-bit offset.
-        ' A 118-byte body gives 128 and selects the longer form.
-        Dim useTwoByteJump As Boolean = If(MemoryUsageCalculator.CalcMemoryUsageOfNode(nodeRule.Tokens(8)) + 10 > 127, True, False)
+        ' Body size plus the trailer size (10 bytes, or 11 to 12 for a direct-address variable with
+        ' a step above 1 or below -1) is compared with 127, the farthest forward signed 8-bit offset.
+        ' With a 10-byte trailer a 118-byte body gives 128 and selects the longer form.
+        Dim trailerSize As Integer = 10
+        Select Case DirectCast(nodeRule.Tokens(1).UserObject, ExpressionValue).Typ
+            Case ExpressionType.aR0,
+                 ExpressionType.aR1,
+                 ExpressionType.aR2,
+                 ExpressionType.aR3,
+                 ExpressionType.aR4,
+                 ExpressionType.aR5,
+                 ExpressionType.aR6,
+                 ExpressionType.aR7,
+                 ExpressionType.DATA,
+                 ExpressionType.Constant
+                trailerSize = If(count > 1, 11, If(count < -1, 12, 10))
+        End Select
+        Dim useTwoByteJump As Boolean = If(MemoryUsageCalculator.CalcMemoryUsageOfNode(nodeRule.Tokens(8)) + trailerSize > 127, True, False)
 
         Try
             ' A positive step loops while the variable is at most the bound, a negative one while
