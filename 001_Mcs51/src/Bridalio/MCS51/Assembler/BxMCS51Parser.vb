@@ -389,13 +389,17 @@ Namespace Bridalio.MCS51.Assembler
 
                             Return x
                         Catch ex As DetailedException
+                            Dim Errortext As String = Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError001
+                            Dim t1 As TerminalToken = DirectCast(nonterminal.Tokens(1), NonterminalToken).GetFirstTerminalToken()
+                            Me.ErrorList.Add(t1.Location.OriginalFilePath, t1.Location.OriginalLineNumber, t1.Location.ColumnNr, Errortext)
+                            Return New ExpressionValue(ExpressionType.Constant, 1, "+Parser error", nonterminal)
                         End Try
                     Else
                         Try
                             Return Expression.EvaluateMinusExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
                         Catch ex As ArgumentNullException
                             Dim Errortext As String = Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError001
-                            Dim t2 As TerminalToken = DirectCast(nonterminal.Tokens(1), TerminalToken)
+                            Dim t2 As TerminalToken = DirectCast(nonterminal.Tokens(1), NonterminalToken).GetFirstTerminalToken()
                             Me.ErrorList.Add(t2.Location.OriginalFilePath, t2.Location.OriginalLineNumber, t2.Location.OriginalColumnNumber, Errortext)
                             Return New ExpressionValue(ExpressionType.Constant, 1, "-Parser error", nonterminal)
                         End Try
@@ -787,7 +791,7 @@ Namespace Bridalio.MCS51.Assembler
 
             Public Overloads Function [Equals](x As Object, y As Object) As Boolean Implements IEqualityComparer.Equals
                 If TypeOf x Is String AndAlso TypeOf y Is String Then
-                    String.Equals(CStr(x), CStr(y), StringComparison.CurrentCultureIgnoreCase)
+                    Return String.Equals(CStr(x), CStr(y), StringComparison.CurrentCultureIgnoreCase)
                 End If
                 Return x.Equals(y)
             End Function
