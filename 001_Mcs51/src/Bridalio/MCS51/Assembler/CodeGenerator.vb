@@ -633,9 +633,9 @@ Public Class CodeGenerator
         End If
 
         Dim message = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError001 & " """ & unknownIdentifier & """."
-        ' The pattern is not anchored, so any identifier containing a digit gets AsmError031 in
-        ' place of AsmError001.
-        If Regex.IsMatch(unknownIdentifier, "\d+") Then
+        ' The pattern is anchored at the start, so only a name beginning with a digit (a number
+        ' literal) gets AsmError031 in place of AsmError001.
+        If Regex.IsMatch(unknownIdentifier, "^\d") Then
             ' yes, numbers are still not a constant expression.
             message = StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError031
         End If
