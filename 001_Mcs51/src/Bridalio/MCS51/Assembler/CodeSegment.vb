@@ -99,6 +99,7 @@ Namespace Bridalio.MCS51.Assembler
         BxFileIO.SaveFile(path, fileFormat, dataBytes, maxIndex + 1, intelRecordLength)
       Catch _
       ex As Exception
+        Throw
       End Try
 
     End Sub
@@ -210,6 +211,7 @@ Namespace Bridalio.MCS51.Assembler
           Throw New CodedException(CursorPosition(), message)
         End If
 
+        SetByteAt(CursorPosition(), dataBytes(Adresse))
         _usedArray(CursorPosition()) = True
 
         If LowestUsedAddress = -1 Then
@@ -220,7 +222,6 @@ Namespace Bridalio.MCS51.Assembler
 
         _highestUsedAddress = Math.Max(_highestUsedAddress, CursorPosition())
 
-        SetByteAt(CursorPosition(), dataBytes(Adresse))
         ' The cursor wraps from FFFFH back to 0.
         SetCursorPosition((CursorPosition() + 1) And &HFFFF)
 
