@@ -123,7 +123,7 @@ Namespace Bridalio.MCS51.Assembler
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return (CStr(_programOffset) & _filePath & CStr(_lineNumber) & CStr(_columnNumber) & CStr(_spanLength) & CStr(Me.BreakpointInfo)).GetHashCode()
+            Return (CStr(_programOffset) & CStr(_lineNumber) & CStr(_columnNumber) & CStr(_spanLength)).GetHashCode() Xor StringComparer.InvariantCultureIgnoreCase.GetHashCode(_filePath)
         End Function
 
         Public Overloads Function Equals(ByVal other As DebugInfoEntry) As Boolean Implements IEquatable(Of DebugInfoEntry).Equals
