@@ -214,6 +214,10 @@ Public Class MCS51Assembler
         ' The progress values 33, 66, 99 and 100 mark stage ends only. The ProgressChanged handler
         ' passes on just the message text.
         worker.ReportProgress(33, String.Format(pPreprocessorFormat, pPreprocessorResult.ProcessedLines, pTimeDiff.TotalSeconds))
+        If worker.CancellationPending Then
+            e.Cancel = True
+            Exit Sub
+        End If
 
         'start the parser process
         pAssembleTime = Now
@@ -221,6 +225,10 @@ Public Class MCS51Assembler
         pParserResult = pParser.Parse()
         pTimeDiff = Now.Subtract(pAssembleTime)
         worker.ReportProgress(66, String.Format(pParserFormat, pTimeDiff.TotalSeconds))
+        If worker.CancellationPending Then
+            e.Cancel = True
+            Exit Sub
+        End If
 
         'start the code generator
         pAssembleTime = Now
@@ -303,13 +311,20 @@ Public Class MCS51Assembler
     Private Sub backgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles backgroundWorker.RunWorkerCompleted
         Dim pEventArgs As AssemblerCompleteEventArgs
         If e.Error IsNot Nothing Then
-            pEventArgs = New AssemblerCompleteEventArgs(MCS51AssemblerOutput.Empty)
+            ' A new empty output, so the error is not added to the shared Empty.
+            pEventArgs = New AssemblerCompleteEventArgs(New MCS51AssemblerOutput(Nothing, Nothing, Nothing, New BxAssemblerErrorList, String.Empty, New Dictionary(Of Integer, Integer), Nothing))
             pEventArgs.Output.ErrorList.Add("", -1, -1, "Error in Backgroundprocess!")
-            ' The error is rethrown on the thread that handles completion. AssemblerCompleted is
-            ' then not raised and backgroundRunning stays True.
-            Throw e.Error
+            ' The error is reported through AssemblerCompleted, and backgroundRunning is cleared.
+            backgroundRunning = False
+            Me.OnAssembleingCompleted(pEventArgs)
+            Return
         End If
-        ' DoWork sets e.Result on every path that does not throw, so the cast gets an
+        If e.Cancelled Then
+            backgroundRunning = False
+            Me.OnAssembleingCompleted(New AssemblerCompleteEventArgs(MCS51AssemblerOutput.Empty))
+            Return
+        End If
+        ' DoWork sets e.Result on every path that does not throw or cancel, so the cast gets an
         ' MCS51AssemblerOutput here.
         pEventArgs = New AssemblerCompleteEventArgs(CType(e.Result, MCS51AssemblerOutput))
         ' The flag is cleared before the event is raised, so a completion handler may call Start
@@ -342,12 +357,11 @@ Public Class MCS51Assembler
     ''' <remarks></remarks>
     Public Sub Start(ByVal entryFilePath As String, ByVal outDir As String, ByVal lowerBound As Integer, ByVal upperBound As Integer, ByVal createPreprocessorOutput As Boolean)
         'If the backgroundWorker is doing nothing now, start the assembleing and raise AssembleStarted-Event
-        If Not Me.backgroundRunning Then
+        If Not Me.backgroundRunning AndAlso Not Me.backgroundWorker.IsBusy Then
             ' The packing order must match the fields DoWork reads from the SymbolEntry.
             ' RunWorkerAsync throws if the worker is still busy.
             Me.backgroundWorker.RunWorkerAsync(New SymbolEntry(outDir, entryFilePath, lowerBound, upperBound, createPreprocessorOutput))
-            ' Start is ignored while this flag is set. The flag, not IsBusy, decides whether a new
-            ' run begins.
+            ' Start is ignored while this flag is set or the worker is still busy.
             Me.backgroundRunning = True
             Me.OnAssembleingStarted(EventArgs.Empty)
         End If
@@ -424,7 +438,7 @@ Public Class MCS51Assembler
         If Me.backgroundRunning Then
             'Cancel the process
             Me.backgroundWorker.CancelAsync()
-            ' Clearing the flag at once lets Start be called before DoWork has actually returned.
+            ' Clearing the flag at once does not start a new run before DoWork has returned.
             Me.backgroundRunning = False
         End If
     End Sub
