@@ -106,7 +106,7 @@ Namespace Bridalio.MCS51.Assembler
 					End If
 				Next
 
-				DebugSymbols.Add("DPTR", New MemorySymbol("Accu", MemorySegment.Data, &HE0))
+				DebugSymbols.Add("A", New MemorySymbol("Accu", MemorySegment.Data, &HE0))
 				DebugSymbols.Add("CY", New MemorySymbol("Carry", MemorySegment.Bit, &HD7))
 
 				DebugSymbols.Add("R0", New RegisterSymbol("R0", Register.R0))
