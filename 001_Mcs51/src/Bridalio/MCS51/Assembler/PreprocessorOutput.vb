@@ -94,7 +94,7 @@ Public Class PreprocessorOutput
             If LastInfo IsNot Nothing Then
                 Return LastInfo
             End If
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End If
 
         Return Nothing
