@@ -86,7 +86,7 @@ Public Class StripAssembler
             End Select
             idx += 1
         End While
-        If (idx = aSourceLine.Length) Then
+        If Not done Then
             ret = aSourceLine
         Else
             ' After stopping at ';', idx is one past it, so idx - 1 cuts just before the ';'. For
