@@ -40,9 +40,9 @@ Friend Class DataDefinitionAction
                 Else
 
                     ' Überlauf-Prüfung
-                    If expr.Value > &HFF Then
+                    If expr.Value > &HFF OrElse expr.Value < 0 Then
                         ' The overflow is reported, but the symbol is still defined with the low
-                        ' byte, so 0x123 becomes 0x23. Negative values pass this check and are
+                        ' byte, so 0x123 becomes 0x23. Negative values are reported the same way and
                         ' masked too, so -1 gives 0xFF.
                         errorMessage = Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError012
                         _parser.ErrorList.Add(filepath, LineNumber, column, errorMessage)
