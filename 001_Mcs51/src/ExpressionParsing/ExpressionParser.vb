@@ -89,7 +89,7 @@ Class ExpressionParser
 	End Sub
 
 	Private Sub HandleLexicalError()
-		Debugger.Break()
+		HandleInvalidToken()
 	End Sub
 
 	Private Sub HandleNotLoadedError()
@@ -115,11 +115,11 @@ Class ExpressionParser
 
 		' The node text is cut from the parsed line, from the first node's start to the last
 		' node's end. Example: first.Column 12 with columnStart 10 gives start 2. last.Column 14
-		' with one-character text gives 15, which stays under the cap on a 20-character line, so
-		' the slice is 13 characters. Substring throws ArgumentOutOfRangeException if the end
+		' with one-character text gives 5, which stays under the cap on a 20-character line, so
+		' the slice is 3 characters. Substring throws ArgumentOutOfRangeException if the end
 		' falls before the start.
 		Dim start As Integer = Math.Max(first.Column - columnStart, 0)
-		Dim endR As Integer = Math.Min(last.Column + last.Text.Length, currentParser.LineText.Length - 1)
+		Dim endR As Integer = Math.Min(last.Column - columnStart + last.Text.Length, currentParser.LineText.Length)
 		Dim nodeText As String = currentParser.LineText.Substring(start, endR - start)
 
 		' The merged node takes its file, line and column from the first node.
@@ -385,10 +385,15 @@ Class ExpressionParser
 
 				ElseIf op.Text = ResourceStrings.StringTable.GetString(13020) Then
 
-					' VB's / divides as Double and CInt rounds half to even, so 7 / 2 gives 4 but
-					' 5 / 2 gives 2. A zero divisor yields an infinite or NaN Double, and CInt
-					' then throws OverflowException.
-					currentParser.TokenSyntaxNode = CreateValueNode(left, right, CInt(left.Value / right.Value))
+					' Integer division truncates toward zero, so 7 / 2 gives 3 and 5 / 2 gives 2.
+					' A zero divisor is recorded as an error and the quotient keeps its default 0.
+					Dim quotient As Integer
+					If right.Value = 0 Then
+						codeGen.ErrorList.Add(FileName, right.Line, right.Column, Strings.Assembler.ErrorsWarningsMessages.AsmError018)
+					Else
+						quotient = left.Value \ right.Value
+					End If
+					currentParser.TokenSyntaxNode = CreateValueNode(left, right, quotient)
 
 				End If
 
@@ -626,8 +631,13 @@ Class ExpressionParser
 			Case ResourceStrings.StringTable.GetString(13984)
 				Dim tokenText As String = currentParser.TokenText
 				' Integer.Parse takes decimal text under the current culture. Text beyond the
-				' Integer range throws OverflowException, and nothing in Evaluate catches it.
-				Dim num As Integer = Integer.Parse(tokenText)
+				' Integer range is recorded as an error and num keeps its default 0.
+				Dim num As Integer
+				Try
+					num = Integer.Parse(tokenText)
+				Catch ex As OverflowException
+					codeGen.ErrorList.Add(FileName, currentParser.LineNumber + lineOffset - 1, currentParser.TokenCharPosition + columnStart - 1, Strings.Assembler.ErrorsWarningsMessages.AsmError000)
+				End Try
 
 				currentParser.TokenSyntaxNode = New ValueNode(tokenText, Me.FileName, currentParser.LineNumber + lineOffset - 1, currentParser.TokenCharPosition + columnStart - 1, num)
 
@@ -661,7 +671,7 @@ Class ExpressionParser
 					Dim lastSymbol As GoldParser.Symbol = currentParser.TokenSymbol
 					Dim lastSyntaxNode As Object = currentParser.TokenSyntaxNode
 
-					codeGen.ErrorList.Add(FileName, currentParser.LineNumber, columnStart, message)
+					codeGen.ErrorList.Add(FileName, lineOffset + currentParser.LineNumber - 1, columnStart, message)
 
 					currentParser.TokenSyntaxNode = New ValueNode(tokenText, Me.FileName, lineOffset + currentParser.LineNumber, columnStart + currentParser.CharPosition - 1, 1)
 				End If
@@ -734,8 +744,8 @@ Class ExpressionParser
 
 		Dim done As Boolean = False
 
-		' Only Accept and SyntaxError end the loop; every other message goes to its handler and
-		' parsing resumes.
+		' Only Accept, LexicalError and SyntaxError end the loop; every other message goes to its
+		' handler and parsing resumes.
 		While Not done
 
 			Dim response As GoldParser.ParseMessage = currentParser.Parse()
@@ -763,6 +773,7 @@ Class ExpressionParser
 
 				Case ParseMessage.LexicalError
 					HandleLexicalError()
+					done = True
 
 				Case ParseMessage.NotLoadedError
 					HandleNotLoadedError()
