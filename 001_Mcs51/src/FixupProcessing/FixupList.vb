@@ -30,8 +30,10 @@ Namespace FixupProcessing
 						Throw New NotSupportedException("BytesPerValueCount != 1 && BytesPerValueCount != 2")
 					End If
 				Catch exp As InvalidCastException
+					anCodeGenerator.ErrorList.Add(lentry.SourceText, lentry.Displacement, lentry.BeginIndex, Bridalio.Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError101)
 				Catch exp As Exception
 					MsgBox("Type-Error in For-Next-Loop", MsgBoxStyle.Critical)
+					anCodeGenerator.ErrorList.Add(lentry.SourceText, lentry.Displacement, lentry.BeginIndex, Bridalio.Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError101)
 				End Try
 
 			Next
