@@ -259,6 +259,11 @@ Friend Class ShortJumpInstruction
         Case ExpressionType.LABEL
           Dim newAdr As Integer
           newAdr = Me.ComputeRelativeOffset(exp.Value)
+          ' A target out of the signed 8-bit reach is reported; the bytes are still emitted.
+          If newAdr - 2 < -128 OrElse newAdr - 2 > 127 Then
+            exprText = Strings.Assembler.ErrorsWarningsMessages.AsmError015
+            .AddError(exprText, term.Location)
+          End If
           ' SJMP is two bytes and the 8051 measures its offset from the byte after it, so 2 is
           ' taken off the distance from the opcode. At 0x0100 jumping to 0x0110 the byte is 0x0E;
           ' jumping back to 0x00F0 it is -18, masked to 0xEE.
@@ -348,7 +353,7 @@ Friend Class NonterminalRule47Handler
             ' This is reported only when no expression is left to resolve later.
             .AddUnknownIdentifierError(exp.StringLiteral, term.Location)
           End If
-          rVal = New Byte() {0, 0}
+          rVal = New Byte() {&H95, CByte(exp.Value And &HFF)}
         Case Else
           err = Strings.Assembler.ErrorsWarningsMessages.AsmError002
           .AddError(err, term.Location)
