@@ -36,7 +36,7 @@ Partial Friend NotInheritable Class InstructionEncoder
 
         Case ExpressionType.AtR0, ExpressionType.AtR1
           ' Relies on AtR1 directly following AtR0 in ExpressionType, giving E6h or E7h.
-          e.LoadContent(CByte(&HE6 + (.Typ - ExpressionType.AtR0)), CByte(.Value And &HFF))
+          e.LoadContent(CByte(&HE6 + (.Typ - ExpressionType.AtR0)))
 
         Case ExpressionType.Bool
           If .Value = 0 Then
@@ -181,7 +181,12 @@ Partial Friend NotInheritable Class InstructionEncoder
           Dim exchangeIndirect As Byte = CByte(&HC6 + (.Typ - ExpressionType.AtR0))
           ' XCH A,@Ri, MOV Rn,A, XCH A,@Ri copies the byte into Rn and restores both A and the
           ' memory cell.
-          e.LoadContent(exchangeIndirect, CByte(&HF8 + bR), exchangeIndirect)
+          If bR = CInt(.Typ - ExpressionType.AtR0) Then
+            ' The pointer register is also the destination, so A is saved on the stack instead.
+            e.LoadContent(&HC0, &HE0, CByte(&HE6 + bR), CByte(&HF8 + bR), &HD0, &HE0)
+          Else
+            e.LoadContent(exchangeIndirect, CByte(&HF8 + bR), exchangeIndirect)
+          End If
 
         Case ExpressionType.Bool
           If .Value = 0 Then
