@@ -110,6 +110,9 @@ Namespace Mcs51.Instructions.Anl
                             ' Five tokens select 0x82. Six tokens, with one extra token before the
                             ' bit operand, select 0xB0.
                             fx = New Byte() {CByte(IIf((e.Tokens.Length = 5), &H82, &HB0)), CByte(val.Value And 255)}
+                            If String.IsNullOrEmpty(val.PostExpression) = False Then
+                                gen.Symbols.AddFixup(gen.ProgramCounter, val.PostExpression, gen.ProgramCounter + 1, 1, origLine, term.Location.ColumnNr, term.Location.OriginalFilePath)
+                            End If
                         Case ExpressionType.UnknownIdentifier
                             gen.AddError(Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError001 & val.Text, term.Location)
                             fx = New Byte() {0, 0}
