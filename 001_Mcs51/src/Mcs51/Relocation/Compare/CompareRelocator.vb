@@ -28,12 +28,12 @@ Namespace Mcs51.Relocation.Compare
             Dim result As BranchFixup
 
             If code.IsNegated() Then
-                operand = New Byte() {&HC0, &HE0, REG_LEFT, &HB5, defVal, &H5, &HD0, &HE0, &H2, &H0, &H0, &HC0, &HE0} 'label without byte
+                operand = New Byte() {&HC0, &HE0, REG_LEFT, &HB5, defVal, &H5, &HD0, &HE0, &H2, &H0, &H0, &HD0, &HE0} 'label without byte
                 ' The two-byte target is at indices 9 and 10, with two more bytes after it. The
                 ' offset must be kept in step if any byte before it is added or removed.
                 result = New BranchFixup(BranchKind.BranchKind.Absolute, _codeSegment.CursorPosition() + 9, code.GetPosition())
             Else
-                operand = New Byte() {&HC0, &HE0, REG_LEFT, &HB5, defVal, &H4, &HD0, &HE0, &H80, &H0, &HC0, &HE0} 'label is byte
+                operand = New Byte() {&HC0, &HE0, REG_LEFT, &HB5, defVal, &H4, &HD0, &HE0, &H80, &H0, &HD0, &HE0} 'label is byte
                 ' The one-byte target is at index 9 of 12, again followed by two bytes.
                 result = New BranchFixup(BranchKind.BranchKind.Relative, _codeSegment.CursorPosition() + 9, code.GetPosition())
             End If
