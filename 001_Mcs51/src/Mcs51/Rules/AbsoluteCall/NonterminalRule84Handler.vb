@@ -65,7 +65,7 @@ Namespace Mcs51.Rules.AbsoluteCall '' ACALL addr11
                 End If
             End If
 
-            Dim msb As Byte = CByte((adr >> 5 And &HE0) Or &H11)
+            Dim msb As Byte = CByte((adr >> 3 And &HE0) Or &H11)
             Dim lsb As Byte = CByte(adr And &HFF)
 
             If cg.EmitDebugInfo = True Then

@@ -66,7 +66,7 @@ Namespace Mcs51.Rules.AjmpLabel '' AJMP addr11
                 End If
             End If
 
-            Dim opcode() As Byte = New Byte() {CByte((adr >> 5 And &HE0) Or &H1), CByte(adr And &HFF)}
+            Dim opcode() As Byte = New Byte() {CByte((adr >> 3 And &HE0) Or &H1), CByte(adr And &HFF)}
             EmitNonterminal(node, opcode)
             cg = Nothing
         End Sub
