@@ -26,9 +26,13 @@ Namespace Mcs51.Rules.PageCallOperand '' acall addr11
             Dim cg As CodeGenerator = GetCodeGenerator() 'Uppress 'accessing member of local instance thru instance of weak type'-warning
             Dim opcode_1 As Byte
             Select Case op1.Typ
-                ' The value is masked to one byte before the range check below, so 0x105 becomes 5
-                ' and passes.
+                ' The value is range-checked before it is masked to one byte, so 0x105 is
+                ' rejected.
                 Case ExpressionType.Bool, ExpressionType.Constant
+                    If op1.Value > &H7 Then
+                        cg.AddError(ErrorsWarningsMessages.AsmError002, mnToken.Location)
+                        Return
+                    End If
                     opcode_1 = CByte(op1.Value And &HFF)
                 Case ExpressionType.StrLiteral
                     If op1.StringLiteral.Length <> 1 Then
@@ -58,6 +62,7 @@ Namespace Mcs51.Rules.PageCallOperand '' acall addr11
                 Case ExpressionType.StrLiteral
                     If op2.StringLiteral.Length <> 1 Then
                         cg.AddError(ErrorsWarningsMessages.AsmError002, mnToken.Location)
+                        Return
                     End If
                     opcode_2 = CByte(Asc(op2.StringLiteral(0)) And &HFF)
                 ' The low byte stays 0 here. A fixup keyed to the current PC is queued to fill it
