@@ -27,12 +27,15 @@ Namespace Mcs51.Rules.PageJumpOperand '' ajmp addr11
             Select Case op1.Typ
                 Case ExpressionType.Bool, ExpressionType.Constant
                     opcode_1 = CByte(op1.Value And &HFF)
+                    If op1.Value > &HFF Then
+                        cg.AddError(ErrorsWarningsMessages.AsmError002, t.Location)
+                    End If
 
                 Case ExpressionType.StrLiteral
                     If op1.StringLiteral.Length <> 1 Then
                         cg.AddError(ErrorsWarningsMessages.AsmError002, t.Location)
                     End If
-                    opcode_1 = CByte(Asc(op1.StringLiteral(0)) And &HFF)
+                    If op1.StringLiteral.Length > 0 Then opcode_1 = CByte(Asc(op1.StringLiteral(0)) And &HFF)
 
                 Case Else
                     cg.AddError(ErrorsWarningsMessages.AsmError002, t.Location)
@@ -55,7 +58,7 @@ Namespace Mcs51.Rules.PageJumpOperand '' ajmp addr11
                     If op2.StringLiteral.Length <> 1 Then
                         cg.AddError(ErrorsWarningsMessages.AsmError002, t.Location)
                     End If
-                    opcode_2 = CByte(Asc(op2.StringLiteral(0)) And &HFF)
+                    If op2.StringLiteral.Length > 0 Then opcode_2 = CByte(Asc(op2.StringLiteral(0)) And &HFF)
                 ' Any other operand type, including unresolved names, is reported as unknown and
                 ' nothing is emitted.
                 Case Else
