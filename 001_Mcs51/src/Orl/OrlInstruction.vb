@@ -102,7 +102,7 @@ Namespace Orl
                                 code.Symbols.AddFixup(code.ProgramCounter, source.PostExpression, code.ProgramCounter + 2, 1, iLineNumber, token.Location.ColumnNr, token.Location.OriginalFilePath)
                             End If
                         Case ExpressionType.UnknownIdentifier   ' forward references
-                            code.AddUnknownIdentifierError(source.StringLiteral, token.Location)
+                            code.AddUnknownIdentifierError(source.Text, token.Location)
                             ops = {0, 0}
                         Case Else
                             code.AddError(StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError002, token.Location)
