@@ -30,11 +30,11 @@ Namespace Mcs51.Emitters.IndirectImmediate
             Dim ret As BranchFixup
 
             If condition.IsNegated() Then
-                bytes = New Byte() {first, second, &H3, &H80, &H5, &H50, &H3, &H2, &H0, &H0}
+                bytes = New Byte() {first, second, &H2, &H80, &H5, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 8 is the two trailing zero bytes of this 10-byte array.
                 ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 8, condition.GetPosition())
             Else
-                bytes = New Byte() {first, second, &H3, &H80, &H2, &H40, &H0}
+                bytes = New Byte() {first, second, &H2, &H80, &H2, &H40, &H0}
                 ' The 7-byte form has one placeholder at offset 6.
                 ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 6, condition.GetPosition())
             End If
