@@ -191,7 +191,7 @@ Public Class FastMonitor
         ' channel surface
         r = _gridArea
 
-        g.FillRectangle(New SolidBrush(Color.WhiteSmoke), r)
+        g.FillRectangle(Brushes.WhiteSmoke, r)
 
         Dim pn As New Pen(Color.LightGray, 1)
         pn.DashPattern = {4, 2}
@@ -242,9 +242,10 @@ Public Class FastMonitor
         ' and right edge.
         g.DrawString(formatTimeValue(ts_left), Font, Brushes.Black, _timescaleArea, sf)
         sf.Alignment = StringAlignment.Center
-        g.DrawString(formatTimeValue(ts_center), Font, Brushes.Black, _timescaleArea, sf.Clone)
+        g.DrawString(formatTimeValue(ts_center), Font, Brushes.Black, _timescaleArea, sf)
         sf.Alignment = StringAlignment.Far
-        g.DrawString(formatTimeValue(ts_right), Font, Brushes.Black, _timescaleArea, sf.Clone)
+        g.DrawString(formatTimeValue(ts_right), Font, Brushes.Black, _timescaleArea, sf)
+        sf.Dispose()
 
     End Sub
 
@@ -325,6 +326,7 @@ Public Class FastMonitor
         dTracer2PositionMs = (dDistanceMs / _dCyclceTime)
         CurrentLength = String.Format("Dk31BO4o0PVeZkyCiZ", formatTimeValue(dCurrentLengthMs), formatTimeValue(dTracer1PositionMs), formatTimeValue(dTracer2PositionMs), formatTimeValue(aMsPerNs))
         g.DrawString(CurrentLength, Font, Brushes.Black, _upperInfoArea, sf)
+        sf.Dispose()
 
     End Sub
 
