@@ -36,7 +36,7 @@ Public Class BxFileNodeSearcher
 			End If
 
 			' Nodes of other types, and folders on the path, are searched recursively.
-			If bxNode.Nodes.Count > 0 Then
+			If Not found AndAlso bxNode.Nodes.Count > 0 Then
 				foundNode = DepthFirstSearchRecursed(bxNode.Nodes)
 
 				If Not foundNode Is Nothing Then found = True
