@@ -61,7 +61,7 @@ Public Class BuildCommand
             Return fForceBuild
         End Get
         Set(ByVal value As Boolean)
-            fForceBuild = True
+            fForceBuild = value
         End Set
     End Property
 
