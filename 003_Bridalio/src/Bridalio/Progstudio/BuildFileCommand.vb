@@ -87,6 +87,8 @@ Public Class BuildFileCommand
             System.Windows.Forms.Application.DoEvents()
             If Compiler.ErrorList.Count > 0 Then
                 ShowCompilerErrors(Compiler.ErrorList)
+            Else
+                ProgStudio.WindowErrors.List.ClearAllEntrys()
             End If
         End If
 
