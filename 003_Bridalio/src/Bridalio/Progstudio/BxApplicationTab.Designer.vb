@@ -313,7 +313,7 @@ Partial Class BxApplicationTab
         Me.Label3.AutoSize = True
         Me.Label3.Font = New System.Drawing.Font("", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label3.ForeColor = System.Drawing.Color.DarkRed
-        Me.Label3.Location = New System.Drawing.Point(452, 3)
+        Me.Label3.Location = New System.Drawing.Point(213, 116)
         Me.Label3.Name = ""
         Me.Label3.Size = New System.Drawing.Size(199, 16)
         Me.Label3.TabIndex = 3
