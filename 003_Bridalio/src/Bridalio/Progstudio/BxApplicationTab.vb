@@ -70,7 +70,8 @@ Public Class BxApplicationTab
     Private Sub OnSelectedSystemChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         _selectedSystem = _systemPropertyControl.SelectedSystem
 
-        ' If nothing is selected, the controls keep the previous system's values.
+        ' If nothing is selected, the controls keep the previous system's values but are disabled.
+        Me.Enabled = _selectedSystem IsNot Nothing
         If _selectedSystem IsNot Nothing Then
             LoadSystemSettings(_selectedSystem)
         End If
@@ -95,6 +96,7 @@ Public Class BxApplicationTab
                     OnSelectedSystemChanged(Me, EventArgs.Empty)
                 Else
                     _selectedSystem = Nothing
+                    Me.Enabled = False
                 End If
             End If
         End Set
