@@ -38,6 +38,9 @@ Public Class BxCompileSystemOptions
     ''' </summary>
     Private Sub BxComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BxComboBox1.SelectedIndexChanged
         ' Clear our panel 
+        Do While Me.Panel2.Controls.Count > 0
+            Me.Panel2.Controls(0).Dispose()
+        Loop
         Me.Panel2.Controls.Clear()
 
         If Me.BxComboBox1.SelectedIndex = 0 Then
