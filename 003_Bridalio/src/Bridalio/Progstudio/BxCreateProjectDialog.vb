@@ -105,6 +105,9 @@ Public Class BxCreateProjectDialog
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()
             Catch ex As Exception
+                Me.Cursor = Cursors.Default
+                Me.Enabled = True
+                MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 
