@@ -164,6 +164,7 @@ Public Class BxDebugger
 		Else
 			ProgStudio.OutputList.AddLine(Strings.Debug.InitializationOfDebuggerFailed)
 			Mode = BxDebuggerMode.Malfunction
+			Mode = BxDebuggerMode.Off
 		End If
 
 	End Sub
@@ -308,7 +309,7 @@ Public Class BxDebugger
 
 	Sub Go(waitForBreakOrEnd As Boolean)
 		' Setting Initialize runs InitializeDebugger inside the setter, so afterwards Mode is
-		' already Ready or Malfunction.
+		' already Ready, or Off after a malfunction.
 		If Mode = BxDebuggerMode.Off Then
 			Mode = BxDebuggerMode.Initialize
 		End If
@@ -330,6 +331,7 @@ Public Class BxDebugger
 			'Start the debugger
 			_LookupTable.SyncBreakpointIndicators(ProgStudio.BreakpointList.GetBreakpointIndicators(ProgStudio))
 			_CurrentSourceEntries = _LookupTable.GetSourceLineMarksAt(0)
+			_CurrentSourceEntriesIndex = -1
 			While Not _CurrentSourceEntries Is Nothing AndAlso _CurrentSourceEntries.Count - 1 > _CurrentSourceEntriesIndex AndAlso Not stp
 				_CurrentSourceEntriesIndex += 1
 				With _CurrentSourceEntries(_CurrentSourceEntriesIndex)
@@ -674,6 +676,10 @@ Public Class BxDebugger
 		End If
 	End Sub
 	Private Sub myDebuggerBackgroundWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles myDebuggerBackgroundWorker.RunWorkerCompleted
+		If Not e Is Nothing AndAlso Not e.Error Is Nothing Then
+			ProgStudio.OutputList.AddLine(e.Error.Message)
+			ProgStudio.WindowOutput.Open(CType(3, TD.SandDock.WindowOpenMethod))
+		End If
 		Mode = BxDebuggerMode.Off
 		With ProgStudio
 			.Mode = ProgStudioMode.DesignMode
@@ -719,11 +725,16 @@ Public Class BxDebugger
 	Protected Overrides Sub Dispose(disposing As Boolean)
 		If Not Me.disposed Then
 			If disposing Then
-				If Not myDebuggerBackgroundWorker Is Nothing Then myDebuggerBackgroundWorker.Dispose()
+				If Not myDebuggerBackgroundWorker Is Nothing Then
+					_breakInstructionPending = False
+					myDebuggerBackgroundWorker.CancelAsync()
+					myDebuggerBackgroundWorker.Dispose()
+				End If
 				myDebuggerBackgroundWorker = Nothing
 			End If
 		End If
 		Me.disposed = True
+		MyBase.Dispose(disposing)
 	End Sub
 #End Region
 End Class
