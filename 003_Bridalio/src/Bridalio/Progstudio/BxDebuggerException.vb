@@ -23,7 +23,7 @@ Public Class BxDebuggerException
 	''' Ausnahme als Bibliotheksobjekt
 	''' </summary>
 	Public Overrides Function ToString() As String
-		Dim result = "Message: "
+		Dim result = "Message: " + Message + Environment.NewLine
 		result += "Method : " + MethodName + Environment.NewLine
 		' The base ToString appends type, message, any inner exception and the stack trace.
 		result += MyBase.ToString()
