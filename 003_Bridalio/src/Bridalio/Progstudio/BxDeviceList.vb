@@ -91,6 +91,7 @@ Public Class BxDeviceList
             manager.UpdateProgrammerCollection()
 
             ListBox1.BeginUpdate()
+            Try
 
             ListBox1.Items.Clear()
 
@@ -102,7 +103,9 @@ Public Class BxDeviceList
 
             Next
 
-            ListBox1.EndUpdate()
+            Finally
+                ListBox1.EndUpdate()
+            End Try
         Finally
             Me.UpdateDeviceListButton.Enabled = True
         End Try
