@@ -86,8 +86,6 @@ Public Class BxErrorWindow
         Else
             MyBase.Open()
         End If
-
-        MyBase.Open()
     End Sub
 
 
