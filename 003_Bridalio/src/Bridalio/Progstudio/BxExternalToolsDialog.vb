@@ -311,7 +311,8 @@ Public Class BxExternalToolsDialog : Inherits BxForm
     End Sub
 
     Private Sub Help_Click(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
-        System.Diagnostics.Debugger.Break()
+        hlpevent.Handled = True
+        If _ps IsNot Nothing Then _ps.Commands(PsCommands.OpenHelp).Execute()
     End Sub
 
     ''' <summary>
