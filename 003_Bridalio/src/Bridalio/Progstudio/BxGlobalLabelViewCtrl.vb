@@ -150,6 +150,8 @@ Public Class BxGlobalLabelViewCtrl
         Try
             asm51.Start(system.GetAssemblerEntryFile, system.Out.FileSystemPath, 0, ProgStudio.Projectmanager1.ActiveSystem.Config.MemorySize, system.Config.CreatePreprozessorOutput)
         Catch exp As Exception
+            SetGuiToAnalysenData()
+            MsgBox(exp.Message, MsgBoxStyle.Exclamation, AppContext.AppInfo.AppInfo.Info.ProductName)
 
         End Try
     End Sub
