@@ -285,6 +285,18 @@ Public Class BuildTests
     End Sub
 
     <Fact>
+    Public Sub BridalioCSystemLinksToAModuleNamedAfterTheSystem()
+        Dim system As Systemnode = OpenCProject()
+
+        Build(ProgramFolder)
+
+        Dim linked As String = Path.Combine(system.Out.FileSystemPath, system.Name & ".a51")
+        Assert.True(File.Exists(linked), OutputLines() & vbLf & String.Join(vbLf, ErrorRows()))
+        Assert.False(File.Exists(Path.Combine(system.Out.FileSystemPath, ".a51")))
+        Assert.Contains(system.Name & ".a51", _ide.Ui(Function() Labels(system.Out)).Split(","c))
+    End Sub
+
+    <Fact>
     Public Sub BridalioCLibrarySystemBuildsALibraryNamedAfterTheSystem()
         Dim system As Systemnode = OpenCProject()
         _ide.Ui(Sub() system.Config.CreateLibrary = True)

@@ -21,7 +21,7 @@ Public Class BxC51LinkExecuteableStrategy
 
     Private Sub SetupLinker(ByVal objectFiles() As IO.FileInfo)
         Dim outputFilename As String
-        outputFilename = IO.Path.Combine(Me.system.Out.FileSystemPath, ".a51")
+        outputFilename = IO.Path.Combine(Me.system.Out.FileSystemPath, Me.system.Name + ".a51")
         Dim cfg As New BxLinkerConfig(New IO.FileInfo(outputFilename))
         cfg.CreateCallGraphLog = system.Config.CreateCallGraphLogFile
         cfg.InputFiles.AddRange(objectFiles)
