@@ -199,6 +199,9 @@ Namespace Bridalio.Progstudio
             ' Rebuilds the list from scratch. Subscribers are notified only after all folders are
             ' scanned.
             Me.Clear()
+            Me._defaultManufacturer = Nothing
+            Me._default8051 = Nothing
+            Me._default8052 = Nothing
             Me.microcontrollerPath = BxProgStudio.GetMicrocontrollerPath()
             ' Include paths of the chips are relative to this folder, so the assembler searches it.
             If Not Bridalio.MCS51.Assembler.BxAssemblerSearchDirs.GetInstance().Contains(Me.microcontrollerPath) Then Bridalio.MCS51.Assembler.BxAssemblerSearchDirs.GetInstance().Add(Me.microcontrollerPath)
