@@ -54,6 +54,7 @@ Public Class BxMemoryView
         If ProgStudio Is Nothing Then Throw New NotSupportedException("Calling UpdateView of BxMemoryView when not assigned to a BxProgSTudio instance.")
         If Not inProc Then
             inProc = True
+            Try
 
             Dim scrollpos, selStart, selLength As Int32
             If restorePos Then
@@ -90,12 +91,14 @@ Public Class BxMemoryView
                     ' Setting Text moved the box back to the top. Scrolling down by the saved
                     ' vertical position (bar 1), used as a line count, brings the old view back.
                     SetScrollPos(TextBox1.Handle, 1, scrollpos, -1)
-                    SendMessage(TextBox1.Handle, EM_LINESCROLL, 1, scrollpos)
+                    SendMessage(TextBox1.Handle, EM_LINESCROLL, 0, scrollpos)
                 End If
             Catch ex As Exception
                 MsgBox("Error setting ScrollBar Position.", MsgBoxStyle.OkOnly, Nothing)
             End Try
-            inProc = False
+            Finally
+                inProc = False
+            End Try
         End If
     End Sub
 #End Region
