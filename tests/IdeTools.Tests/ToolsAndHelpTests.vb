@@ -148,6 +148,20 @@ Public Class ToolsAndHelpTests
     End Sub
 
     <Fact>
+    Public Sub MnemonicsViewerNamesEachOpcodeOnceWithItsInstruction()
+        Dim rows As Dictionary(Of String, String) = ide.MnemonicsViewer.listView.Items.Cast(Of ListViewItem)().ToDictionary(Function(i) i.SubItems(0).Text, Function(i) i.SubItems(1).Text)
+
+        Assert.Equal("ANL x,R0", rows("58"))
+        Assert.Equal("JZ addr", rows("60"))
+        Assert.StartsWith("ANL", rows("52"))
+        Assert.StartsWith("ANL", rows("53"))
+        Assert.NotEqual(rows("34"), rows("35"))
+        Assert.NotEqual(rows("94"), rows("95"))
+        Assert.StartsWith("XCHA", rows("C5"))
+        Assert.StartsWith("XRL", rows("65"))
+    End Sub
+
+    <Fact>
     Public Sub LabelViewListsTheLabelsOfTheAssembledFile()
         Dim chip As BxMcs51Chip = BxMcs51ChipManufacturerList.GetInstance().Default8052
         ide.Projectmanager1.NewProject(New Projectnode("Labels", "Labels", Path.Combine(NewFolder(), "Labels.prjx"), False, chip))

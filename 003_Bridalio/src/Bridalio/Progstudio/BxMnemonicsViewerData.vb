@@ -66,7 +66,7 @@ Public Class BxMnemonicsViewerData
         ' A step of 1 covers the eight register forms in one contiguous run, here 184 to 191,
         ' shown as B8 to BF.
         owner.listView.Items.AddRange(AddisItems_8(184, 1, "CLR R{0}", 3, 2, 0, 6))
-        owner.listView.Items.AddRange(AddisItems_8(89, 1, "ANL x,R{0}", 1, 1, 1, 4))
+        owner.listView.Items.AddRange(AddisItems_8(88, 1, "ANL x,R{0}", 1, 1, 1, 4))
         owner.listView.Items.AddRange(AddisItems_8(72, 1, "ORL x,R{0}", 1, 1, 1, 34))
         owner.listView.Items.AddRange(AddisItems_8(104, 1, "XRL x,R{0}", 1, 1, 1, 50))
         owner.listView.Items.AddRange(AddisItems_8(40, 1, "ADD A,R{0}", 1, 1, 2, 1))
@@ -106,8 +106,8 @@ Public Class BxMnemonicsViewerData
             AddisItem(86, "ANLx,@Rdatae", 1, 1, 1, 4), _
             AddisItem(87, "ANLx,data", 1, 1, 1, 4), _
             AddisItem(84, "ANLdatae,a", 2, 1, 1, 4), _
-            AddisItem(82, "ORLdata,A", 2, 1, 1, 4), _
-            AddisItem(83, "ORLdata,datae", 3, 2, 1, 4), _
+            AddisItem(82, "ANLdata,A", 2, 1, 1, 4), _
+            AddisItem(83, "ANLdata,datae", 3, 2, 1, 4), _
             AddisItem(69, "ORLA,dirdata", 2, 1, 1, 34), _
             AddisItem(70, "ORLA,@Rdatae", 1, 1, 1, 34), _
             AddisItem(71, "ORLA,data", 1, 1, 1, 34), _
@@ -128,11 +128,11 @@ Public Class BxMnemonicsViewerData
             AddisItem(38, "ADDA,@Rdatae", 1, 1, 2, 1), _
             AddisItem(39, "ADDA,data", 1, 1, 2, 1), _
             AddisItem(36, "ADDA,datae", 2, 1, 2, 1), _
-            AddisItem(53, "ADDCA,datae", 2, 1, 2, 2), _
+            AddisItem(53, "ADDCA,dirdata", 2, 1, 2, 2), _
             AddisItem(54, "ADDCA,@Rdatae", 1, 1, 2, 2), _
             AddisItem(55, "ADDCA,data", 1, 1, 2, 2), _
             AddisItem(52, "ADDCA,datae", 2, 1, 2, 2), _
-            AddisItem(149, "SUBBA,datae", 2, 1, 2, 46), _
+            AddisItem(149, "SUBBA,dirdata", 2, 1, 2, 46), _
             AddisItem(150, "SUBBA,@Rdatae", 1, 1, 2, 46), _
             AddisItem(151, "SUBBA,data", 1, 1, 2, 46), _
             AddisItem(148, "SUBBA,datae", 2, 1, 2, 46), _
@@ -187,13 +187,13 @@ Public Class BxMnemonicsViewerData
             AddisItem(240, "MOVX@DPTR,A", 1, 2, 4, 31), _
             AddisItem(192, "PUSH", 2, 2, 4, 37), _
             AddisItem(208, "POP", 2, 2, 4, 36), _
-            AddisItem(197, "XCHD,@R0", 2, 1, 4, 48), _
-            AddisItem(198, "XCHD,@R0", 1, 1, 4, 48), _
-            AddisItem(199, "XCHD,@R1", 1, 1, 4, 48), _
+            AddisItem(197, "XCHA,dir", 2, 1, 4, 48), _
+            AddisItem(198, "XCHA,@R0", 1, 1, 4, 48), _
+            AddisItem(199, "XCHA,@R1", 1, 1, 4, 48), _
             AddisItem(214, "XCHD,@R0", 1, 1, 4, 49), _
             AddisItem(215, "XCHD,@R1", 1, 1, 4, 49), _
             AddisItem(213, "DJNZdir,addr", 3, 2, 0, 14), _
-            AddisItem(101, "ORLdir,datae", 2, 1, 1, 50)})
+            AddisItem(101, "XRLA,dirdata", 2, 1, 1, 50)})
         ' Must pair with the BeginUpdate above. Otherwise the control stays in update mode and
         ' does not repaint.
         owner.listView.EndUpdate()
