@@ -67,7 +67,7 @@ Public Class BxPsLog
         Try
             If Settings.ProgStudio.Logging.Enabled = True Then
                 Dim Logger As Bridalio.Shared.Util.BxEasyLog = GetLoggerInstance()
-                Return Logger.TryWriteLine(format, args)
+                Return Logger.TryWriteLine(duration, format, args)
             End If
             Return True
         Catch ex As Exception
