@@ -39,6 +39,8 @@ Namespace Bridalio.Progstudio
                 path = Application.StartupPath.Substring(0, Application.StartupPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
                 If (path.EndsWith(IO.Path.DirectorySeparatorChar & "bin")) Then
                     path = IO.Path.Combine(path.Substring(0, path.LastIndexOf(IO.Path.DirectorySeparatorChar)), "Tools")
+                Else
+                    path = IO.Path.Combine(path, "Tools")
                 End If
             End If
             If (IO.Directory.Exists(path) = False) Then
