@@ -946,7 +946,7 @@ Partial Class BxProgStudio
         Me.OpenAstViewButton.Visible = False
         Me.BxSandbarMenuButton1.ExtraText = ""
         Me.BxSandbarMenuButton1.Image = My.Resources.bookmark_blue_16x16_32
-        Me.BxSandbarMenuButton1.Shortcut = System.Windows.Forms.Shortcut.CtrlShiftE
+        Me.BxSandbarMenuButton1.Shortcut = System.Windows.Forms.Shortcut.None
         Me.BxSandbarMenuButton1.Text = StringTable.StringTable.GetString(36758)
         Me.BxSandbarMenuButton1.TextStringID = 1742
         Me.BtnProject.Items.AddRange(New TD.SandBar.ToolbarItemBase() {Me.BtnAdd, Me.BtnAssembleActiveSystem, Me.BuildButtonForced, Me.BtnBuildAll, Me.BtnSetActive})
@@ -984,8 +984,8 @@ Partial Class BxProgStudio
         Me.BtnAddExistingFile.TextStringID = 722
         Me.ImportPs6FileBtn.ExtraText = ""
         Me.ImportPs6FileBtn.Image = My.Resources.file_unknown_add
-        Me.ImportPs6FileBtn.Shortcut = System.Windows.Forms.Shortcut.CtrlM
-        Me.ImportPs6FileBtn.Shortcut2 = System.Windows.Forms.Shortcut.CtrlE
+        Me.ImportPs6FileBtn.Shortcut = System.Windows.Forms.Shortcut.None
+        Me.ImportPs6FileBtn.Shortcut2 = System.Windows.Forms.Shortcut.None
         Me.ImportPs6FileBtn.Text = StringTable.StringTable.GetString(37050)
         Me.ImportPs6FileBtn.TextStringID = 1817
         Me.BtnNewSourceFile.BeginGroup = True
