@@ -121,6 +121,7 @@ Public Class BxProgStudioStartpage
     End Sub
 
     Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
+        MyBase.OnMouseWheel(e)
         ' A wheel scroll moves the content the same way, so it is repainted too.
         Invalidate()
     End Sub
