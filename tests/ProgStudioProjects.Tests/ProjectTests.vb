@@ -160,6 +160,43 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub ProjectWhoseActiveSystemFileIsMissingOpensWithTheOtherSystem()
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                _manager.NewProject(NewProject(folder, "Missing"))
+                _manager.AddNewSystem()
+                Dim project As Projectnode = _manager.Project
+                _manager.ActivateSystem(project(1))
+                Dim projectFile As String = project.FileSystemPath
+                Dim systemFile As String = project.GetSystemPath(project(1).Name)
+                _manager.CloseProject()
+                Assert.True(File.Exists(systemFile))
+                File.Delete(systemFile)
+
+                ' Declines to look for the missing system file and takes note that it is left out.
+                Dim answered As Integer
+                Using timer As New System.Windows.Forms.Timer With {.Interval = 50}
+                    AddHandler timer.Tick,
+                        Sub()
+                            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                If f.Modal Then
+                                    answered += 1
+                                    f.DialogResult = DialogResult.No
+                                End If
+                            Next
+                        End Sub
+                    timer.Start()
+                    Assert.True(_manager.OpenProject(projectFile))
+                End Using
+
+                Assert.Equal(2, answered)
+                Assert.Equal(1, _manager.Project.SystemCount)
+                Assert.Equal("Missing", _manager.Project(0).Name)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ShowAllFilesListsFilesOutsideTheProjectAndRefreshDropsDeletedOnes()
         _ide.Ui(
             Sub()

@@ -381,9 +381,9 @@ Namespace Bridalio.Progstudio
 
                 manager.OnOfferingListOfChannels(myChannellist)
 
-                ' Applied only when at least one system was loaded.
+                ' Applied only when the index lies within the loaded systems.
                 If intActSystemIndex >= 0 Then
-                    If edrvprojectnode.SystemCount > 0 Then
+                    If edrvprojectnode.SystemCount > intActSystemIndex Then
                         edrvprojectnode(intActSystemIndex).Active = True
                     End If
                 End If
@@ -433,7 +433,7 @@ Namespace Bridalio.Progstudio
                     Select Case SharedMethods.Msg(strErrMessage, msgStyle)
                         Case MsgBoxResult.Yes
                             mydlgOpenFileDialog = New OpenFileDialog()
-                            mydlgOpenFileDialog.Filter = fileName & ";" & fileName
+                            mydlgOpenFileDialog.Filter = fileName & "|" & fileName
                             If mydlgOpenFileDialog.ShowDialog() = DialogResult.OK Then
                                 'knoten im Baum eintragen
                                 CType(node, TreeNode).Nodes.Add(BxSystemXmlImExport.ImportSystemFromXml(manager, mydlgOpenFileDialog.FileName))
