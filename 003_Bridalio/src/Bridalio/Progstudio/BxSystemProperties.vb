@@ -41,7 +41,9 @@ Partial Public Class BxSystemProperties
         BxPropertiesTabControl1.Pages(1).Ctrl.Controls.Add(sysOptions)
         BxPropertiesTabControl1.Pages(2).Ctrl.Controls.Add(page)
 
-        BxPropertiesTabControl1.Pages(0).Ctrl.Controls.Add(page)
+        Dim sysOptionsPage As New BxSystemTabPage With {.TheSystem = pSelectedSystem, .Dock = DockStyle.Fill}
+        sysOptionsPage.BxChipSelection1.SelectedChip = pSelectedSystem.Chip
+        BxPropertiesTabControl1.Pages(0).AddPageControl(sysOptionsPage)
     End Sub
 
     ''' <summary>
