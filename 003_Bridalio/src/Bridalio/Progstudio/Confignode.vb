@@ -321,6 +321,9 @@ Namespace Bridalio.Progstudio
             anotherNode.UsedCompiler = Me.UsedCompiler
             anotherNode.XRamOffset = Me.XRamOffset
             anotherNode.XRamSize = Me.XRamSize
+            anotherNode.OverwritesEnabled = Me.OverwritesEnabled
+            anotherNode.XDataInitializationFile = Me.XDataInitializationFile
+            anotherNode.UseXDataInitializationFile = Me.UseXDataInitializationFile
 
             anotherNode.MemorySize = Me.MemorySize
         End Sub
