@@ -236,4 +236,19 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Ps6LabelsWithAQuestionMarkAreRenamedWhereTheyAreDefinedAndUsed()
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                Dim ps6 As String = Path.Combine(NewFolder(), "labels.ps6")
+                File.WriteAllText(ps6, "?A4: NOP" & vbCrLf & "     SJMP ?A4" & vbCrLf)
+                _manager.NewProject(NewProject(folder, "Import"))
+
+                Dim node As FileNode = _manager.ImportPS6File(ps6, _manager.Project(0).Src)
+
+                Assert.Equal("_A4: NOP" & vbCrLf & "     SJMP _A4" & vbCrLf, File.ReadAllText(node.FileSystemPath))
+                Assert.True(Bridalio.MCS51.Assembler.MCS51Assembler.Assemble(node.FileSystemPath).Success)
+            End Sub)
+    End Sub
 End Class

@@ -58,7 +58,7 @@ Namespace Bridalio.Progstudio
 
     Private Sub ChangeLabelName(ByVal labelName As String, ByVal allFiles As FileContentCollection)
 
-      Dim _LabelNameProtected As String = Regex.Replace(labelName, "[\0A4]", vbNullChar)
+      Dim _LabelNameProtected As String = Regex.Replace(labelName, "\?", "_")
 
       Dim _BandToHandleAsHere As String = "(?<type>((goto)|(CASE))\s+)?(?<nolinebreak>[^\n\d]*)(?<buchstabe>\" + labelName + ")"
 
