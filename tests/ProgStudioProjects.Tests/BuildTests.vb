@@ -249,6 +249,51 @@ Public Class BuildTests
         Assert.Contains("image.asm", _ide.Ui(Function() Labels(system.Out)))
     End Sub
 
+    <Fact>
+    Public Sub DisassemblerThatReportsMuchOnItsOutputLeavesTheIdeFree()
+        ' A D52 that writes more progress lines than a pipe holds before it writes its listing.
+        Dim tools As String = NewFolder()
+        Dim d52 As String = Path.Combine(tools, "d52")
+        Dim pidFile As String = Path.Combine(tools, "pid")
+        File.WriteAllText(d52, "#!/bin/sh" & vbLf & "echo $$ > '" & pidFile & "'" & vbLf &
+                          "i=0; while [ $i -lt 700 ]; do echo 'disassembling ....................................................................................................'; i=$((i+1)); done" & vbLf &
+                          "f=""$1""; { printf '%0198d' 0; printf '\n        NOP\n'; } > ""${f%.*}.ASM""" & vbLf)
+        Process.Start("chmod", "+x """ & d52 & """").WaitForExit()
+        Dim stored As String = Settings.ProgStudio.Disassembler.PathToD52
+        Settings.ProgStudio.Disassembler.PathToD52 = d52
+        Try
+            Dim system As Systemnode = OpenProject(False, "MAIN.ASM", "        NOP")
+            Dim hexFile As String = Path.Combine(system.Out.FileSystemPath, "image.hex")
+            File.WriteAllLines(hexFile, New String() {":03000000020100FA", ":00000001FF"})
+            Dim studio As BxProgStudio = _ide.Studio
+            _ide.Ui(Sub() studio.Projectmanager1.Tree.SelectedNode = studio.Projectmanager1.AddNewFile(system.Out, hexFile))
+
+            Dim finished As New ManualResetEventSlim()
+            Dim inTime As Boolean
+            Dim messages As List(Of String) = AnsweringDialogs(
+                Sub()
+                    _ide.Ui(Sub() studio.BeginInvoke(New Action(
+                        Sub()
+                            Try
+                                studio.Commands(PsCommands.Disassemble).Execute()
+                            Finally
+                                finished.Set()
+                            End Try
+                        End Sub)))
+                    inTime = finished.Wait(60000)
+                    ' A tool that hangs is ended, so the window thread runs on.
+                    If Not inTime Then Process.Start("kill", File.ReadAllText(pidFile).Trim()).WaitForExit()
+                    finished.Wait(30000)
+                End Sub)
+
+            Assert.True(inTime, "the IDE waited for the disassembler")
+            Assert.Empty(messages)
+            Assert.Contains("NOP", File.ReadAllText(Path.Combine(system.Out.FileSystemPath, "image.asm")))
+        Finally
+            Settings.ProgStudio.Disassembler.PathToD52 = stored
+        End Try
+    End Sub
+
     ''' <summary>The C compiler finds its grammar by its relative name, as the program started from its own folder does.</summary>
     Private Shared ReadOnly ProgramFolder As String = AppDomain.CurrentDomain.BaseDirectory
 

@@ -33,7 +33,6 @@ Public Class BxDisassembler
             startInfo.RedirectStandardOutput = True
             startInfo.CreateNoWindow = True
             Dim process As Process = System.Diagnostics.Process.Start(startInfo)
-            process.WaitForExit()
 
             ' Write output to console.
             Dim output As OutputList = progStudio.OutputList
@@ -42,6 +41,7 @@ Public Class BxDisassembler
                 output.AddLine(line)
                 line = process.StandardOutput.ReadLine()
             End While
+            process.WaitForExit()
 
             ' D52 writes its result beside the input with the same name and an .ASM extension;
             ' without that file the result is Nothing.
@@ -102,6 +102,7 @@ Public Class BxDisassembler
 
         If String.IsNullOrEmpty(pathToDIS8051) OrElse Not File.Exists(pathToDIS8051) Then
             MsgBox("dis8051.exe not found in PATH")
+            Directory.Delete(tempDirectory, True)
             Return Nothing
         End If
 
@@ -119,6 +120,7 @@ Public Class BxDisassembler
 
 invalidConfig:
         MsgBox(StringProvider.Strings.Disassembler.DisassemblerConfigurationIsInvalid, MsgBoxStyle.Critical, My.Application.Info.ProductName)
+        Directory.Delete(tempDirectory, True)
         Return String.Empty
 
 vaildConfig:
@@ -136,8 +138,11 @@ vaildConfig:
         st.UseShellExecute = False
         st.CreateNoWindow = True
         Dim p As Process = Process.Start(st)
-        ' Waits at most 10 seconds; the output file is checked either way.
-        p.WaitForExit(10000)
+        ' Waits at most 10 seconds, then ends the tool; the output file is checked either way.
+        If Not p.WaitForExit(10000) Then
+            p.Kill()
+            p.WaitForExit()
+        End If
 
         System.Environment.CurrentDirectory = oldDirectory
 
@@ -162,6 +167,7 @@ vaildConfig:
     Public Function Dissassemble(ByVal data As Byte()) As String
         Dim temp As String = String.Empty
         Dim srcPath As String = IO.Path.GetTempFileName()
+        Dim tmpPath As String = srcPath
         srcPath = IO.Path.ChangeExtension(srcPath, ".src")
 
         Try
@@ -173,6 +179,8 @@ vaildConfig:
             temp = Me.Dissassemble(srcPath)
         Finally
             IO.File.Delete(srcPath)
+            IO.File.Delete(IO.Path.ChangeExtension(srcPath, ".ASM"))
+            IO.File.Delete(tmpPath)
         End Try
 
         Return temp
@@ -214,9 +222,8 @@ Public NotInheritable Class DisassembleCommand
         Dim disFile As String = _
 disassembler.Dissassemble(Me.ProgStudio.Projectmanager1.SelectedFile.FileSystemPath)
 
-        ' Only Nothing skips the write; any other result, an empty string included, is stripped
-        ' and saved.
-        If disFile Is Nothing = False Then
+        ' Nothing or an empty string skips the write; any other result is stripped and saved.
+        If Not String.IsNullOrEmpty(disFile) Then
             ' An existing .asm beside the source is overwritten.
             Dim filepath As String = Path.ChangeExtension(Me.ProgStudio.Projectmanager1.SelectedFile.FileSystemPath, ".asm")
             File.WriteAllText(filepath, StripDisassemblyHeader(disFile))
@@ -269,7 +276,6 @@ Public Class BxInternDisassembleCommand
             startInfo.RedirectStandardOutput = True
             startInfo.CreateNoWindow = True
             Dim process As Process = System.Diagnostics.Process.Start(startInfo)
-            process.WaitForExit()
 
             ' Write output to console.
             Dim output As OutputList = ProgStudio.OutputList
@@ -278,6 +284,7 @@ Public Class BxInternDisassembleCommand
                 output.AddLine(line)
                 line = process.StandardOutput.ReadLine()
             End While
+            process.WaitForExit()
 
             If IO.File.Exists(asmFile) Then
                 ' The D52 output is renamed to the .asm_bak name, which is the file opened below.
@@ -286,7 +293,7 @@ Public Class BxInternDisassembleCommand
 
         End If
 
-        Me.ProgStudio.Projectmanager1.OpenFile(disFileName, TD.SandDock.WindowOpenMethod.DockAsTabbedDocument)
+        If File.Exists(disFileName) Then Me.ProgStudio.Projectmanager1.OpenFile(disFileName, TD.SandDock.WindowOpenMethod.DockAsTabbedDocument)
         File.Delete(tempFile)
         File.Delete(asmFile)
         File.Delete(disfilename)
