@@ -382,9 +382,9 @@ Public Class ErrorList
             Select Case selected.ImageIndex
                 Case 1
                     prefix = "Err"
-                Case 3
-                    prefix = "Wrn"
                 Case 2
+                    prefix = "Wrn"
+                Case 3
                     prefix = "Msg"
             End Select
             ' The running number is right-aligned to 4 characters, so "7" becomes "   7".
