@@ -70,7 +70,7 @@ Public Class ExternalRam
 
         Dim row = New FastRow()
         Dim addresscell = New FastTextCell()
-        addresscell.Text = col.ToString("$0000")
+        addresscell.Text = "$" & col.ToString("X4")
         addresscell.Readonly = True
         row.Cells.Add(addresscell)
 
