@@ -251,4 +251,43 @@ Public Class ProjectTests
                 Assert.True(Bridalio.MCS51.Assembler.MCS51Assembler.Assemble(node.FileSystemPath).Success)
             End Sub)
     End Sub
+
+    ''' <summary>Runs the work on the window thread, answering each message box it shows with the given answer.</summary>
+    Private Sub AnsweringMessageBoxes(answer As DialogResult, work As Action)
+        _ide.Ui(
+            Sub()
+                Using timer As New System.Windows.Forms.Timer With {.Interval = 50}
+                    AddHandler timer.Tick,
+                        Sub()
+                            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                If f.Modal Then f.DialogResult = answer
+                            Next
+                        End Sub
+                    timer.Start()
+                    work()
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FileRenamesOnDiskIncludingACaseOnlyRenameAndKeepsAnExistingTargetWhenAnsweredNo()
+        Dim src As Foldernode = Nothing
+        _ide.Ui(
+            Sub()
+                _manager.NewProject(NewProject(NewFolder(), "Rename"))
+                src = _manager.Project(0).Src
+                File.WriteAllText(Path.Combine(src.FileSystemPath, "other.asm"), "; other")
+            End Sub)
+        Dim names As Func(Of String) = Function() String.Join(",", Directory.GetFiles(src.FileSystemPath).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+        Dim renamed As Boolean
+
+        AnsweringMessageBoxes(DialogResult.No, Sub() renamed = DirectCast(src.Nodes(0), FileNode).TryPostParseText("other.asm"))
+        Assert.False(renamed)
+        Assert.Equal("MAIN.ASM,other.asm", names())
+        Assert.Equal("; other", File.ReadAllText(Path.Combine(src.FileSystemPath, "other.asm")))
+
+        AnsweringMessageBoxes(DialogResult.No, Sub() renamed = DirectCast(src.Nodes(0), FileNode).TryPostParseText("Main.asm"))
+        Assert.True(renamed)
+        Assert.Equal("Main.asm,other.asm", names())
+    End Sub
 End Class

@@ -123,9 +123,10 @@ Namespace Bridalio.Progstudio
                     If IO.File.Exists(newFileSystemPath) AndAlso String.Compare(newFileSystemPath, Me.FileSystemPath, True) <> 0 Then
                         If MsgBox(String.Format(Localizer.StringProvider.Strings.Files.Messages.FileXAlreadyExistsDelete, newFileSystemPath), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, My.Application.Info.ProductName) = MsgBoxResult.Yes Then
                             IO.File.Delete(newFileSystemPath)
-                            ' If the user answers No, the target file remains, and File.Move in
-                            ' TryMoveFileNode throws IOException.
-                            Me.RemoveDuplicatedOnTheSameBranch()
+                        Else
+                            ' If the user answers No, the target file remains and the rename is
+                            ' cancelled.
+                            Return False
                         End If
                     End If
 
@@ -222,12 +223,12 @@ Namespace Bridalio.Progstudio
             If mgr IsNot Nothing Then
 
 
-                ' The full path normalizes the old path before the case-insensitive comparison
+                ' The full path normalizes the old path before the case-sensitive comparison
                 ' with the combined new path.
                 Dim oldPath As String = IO.Path.GetFullPath(MyBase.FileSystemPath)
                 BxPsLog.TryWriteDebugLine("TryMoveFile {0} --> {1}", oldPath, newFilePath)
 
-                If String.Compare(newFilePath, oldPath, True) <> 0 Then
+                If String.Compare(newFilePath, oldPath, False) <> 0 Then
 
 
                     ' Listeners get the old path before the file moves. If File.Move throws,
@@ -241,6 +242,7 @@ Namespace Bridalio.Progstudio
 
                     Me.FileSystemPath = newFilePath
                     Me.Text = System.IO.Path.GetFileName(newFilePath)
+                    Me.RemoveDuplicatedOnTheSameBranch()
                     Me.ImageIndex = mgr.GetImageIndex(newFilePath)
                     Me.SelectedImageIndex = Me.ImageIndex
 
