@@ -290,4 +290,18 @@ Public Class ProjectTests
         Assert.True(renamed)
         Assert.Equal("Main.asm,other.asm", names())
     End Sub
+
+    <Fact>
+    Public Sub FolderFindsItsFilesByAWildcardPattern()
+        _ide.Ui(
+            Sub()
+                _manager.NewProject(NewProject(NewFolder(), "Pattern"))
+                Dim src As Foldernode = _manager.Project(0).Src
+                _manager.CreateNewFile(src, "table.inc")
+
+                Assert.Equal({"MAIN.ASM"}, src.GetFiles("*.asm").Select(Function(n) n.Text).ToArray())
+                Assert.Equal({"table.inc"}, src.GetFiles("table*").Select(Function(n) n.Text).ToArray())
+                Assert.Equal(2, src.GetFiles("*").Length)
+            End Sub)
+    End Sub
 End Class

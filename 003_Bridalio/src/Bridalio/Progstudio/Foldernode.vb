@@ -73,7 +73,7 @@ Namespace Bridalio.Progstudio
             ' The setter also sets Text and ToolTipText. The node has no children yet, so nothing
             ' is rebased.
             FileSystemPath = path
-            Locked = locked
+            Me.Locked = locked
             IsFolder = True
             [Readonly] = readonlyFlag
 
@@ -164,12 +164,12 @@ Namespace Bridalio.Progstudio
                     Dim filename As String = System.IO.Path.GetFileNameWithoutExtension(fnode.FileSystemPath)
                     Dim extention As String = System.IO.Path.GetExtension(fnode.FileSystemPath)
 
-                    ' the prefix should be same, or if the prefix is "*" it is left out.
-                    If prefix <> "*" AndAlso Not prefix.Equals(filename, StringComparison.InvariantCultureIgnoreCase) Then
+                    ' the prefix should be same, or if the prefix is empty it is left out.
+                    If prefix <> "" AndAlso Not prefix.Equals(filename, StringComparison.InvariantCultureIgnoreCase) Then
                         Continue For
                     End If
                     ' the postfix should be same, or if the postfix is "*", it is also left out.
-                    If postfix <> "*" AndAlso Not postfix.Equals(extention, StringComparison.CurrentCultureIgnoreCase) Then
+                    If postfix <> "*" AndAlso Not postfix.Substring(1).Equals(extention, StringComparison.CurrentCultureIgnoreCase) Then
                         Continue For
                     End If
 
@@ -239,9 +239,7 @@ Namespace Bridalio.Progstudio
 
                     Dim renamesucced As Boolean = False
 
-                    ' Only an IOException not matched by an earlier clause shows a message and
-                    ' returns False. The four earlier clauses are empty, so those exceptions fall
-                    ' through silently to Return renamesucced.
+                    ' Each handled exception shows a message and returns False.
                     Try
                         ' The directory is moved on disk before the node changes, so if Move
                         ' throws, the node keeps its old path and place.
@@ -287,17 +285,25 @@ Namespace Bridalio.Progstudio
                         End If
 
                     Catch ex As System.IO.DirectoryNotFoundException
+                        MsgBox(StringProvider.Strings.Files.Messages.InternalIOExceptionOccured & vbCrLf & ex.ToString(), MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, My.Application.Info.ProductName)
+                        Return False
                     Catch ex As System.IO.PathTooLongException
+                        MsgBox(StringProvider.Strings.Files.Messages.PathIsTooLongException, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, My.Application.Info.ProductName)
+                        Return False
                     Catch ex As ArgumentException
+                        MsgBox(StringProvider.Strings.Files.Messages.InvalidFilenamePleaseCorrectAndRetry, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, My.Application.Info.ProductName)
+                        Return False
                     Catch ex As UnauthorizedAccessException
+                        MsgBox(StringProvider.Strings.Files.Messages.InternalIOExceptionOccured & vbCrLf & ex.ToString(), MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, My.Application.Info.ProductName)
+                        Return False
                     Catch ex As System.IO.IOException
                         MsgBox(StringProvider.Strings.Files.Messages.InternalIOExceptionOccured & vbCrLf & ex.ToString(), MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, My.Application.Info.ProductName)
                         Return False
                     End Try
 
 
-                    ' renamesucced is set as soon as Move returns, so an exception caught by the
-                    ' empty clauses during the later tree updates still yields True.
+                    ' renamesucced is set as soon as Move returns; an exception caught above
+                    ' during the later tree updates yields False.
                     Return renamesucced
                 Catch ex As Exception
                     Return False
@@ -380,7 +386,7 @@ Namespace Bridalio.Progstudio
             End Try
 
             ' ask if the newly named folder exists
-            If System.IO.Directory.Exists(newDname) Then
+            If String.Compare(newDname, FileSystemPath, True) <> 0 AndAlso System.IO.Directory.Exists(newDname) Then
                 ' DefaultButton2 makes No the default answer. Yes deletes the existing directory
                 ' recursively and removes its node from the parent before the move. A failed
                 ' delete returns False and leaves that node in place.
