@@ -111,7 +111,7 @@ Partial Public NotInheritable Class StringProvider
                         Return GetString("Assembler.ErrorsWarningsMessages.AsmError013")
                     End Get
                 End Property
-                ''' <summary>Error 015: the target is outside the current 2 KB block</summary>
+                ''' <summary>Error 015: the jump target is out of reach (outside the current 2 KB block, or too far for a relative jump)</summary>
                 Public Shared ReadOnly Property AsmError015 As String
                     Get
                         Return GetString("Assembler.ErrorsWarningsMessages.AsmError015")
@@ -2134,6 +2134,24 @@ Partial Public NotInheritable Class StringProvider
                     Public Shared ReadOnly Property AddressOfLcdLine1 As String
                         Get
                             Return GetString("ProjectManager.Generator.LCD.AddressOfLcdLine1")
+                        End Get
+                    End Property
+                    ''' <summary>Address of line 2</summary>
+                    Public Shared ReadOnly Property AddressOfLcdLine2 As String
+                        Get
+                            Return GetString("ProjectManager.Generator.LCD.AddressOfLcdLine2")
+                        End Get
+                    End Property
+                    ''' <summary>Address of line 3</summary>
+                    Public Shared ReadOnly Property AddressOfLcdLine3 As String
+                        Get
+                            Return GetString("ProjectManager.Generator.LCD.AddressOfLcdLine3")
+                        End Get
+                    End Property
+                    ''' <summary>Address of line 4</summary>
+                    Public Shared ReadOnly Property AddressOfLcdLine4 As String
+                        Get
+                            Return GetString("ProjectManager.Generator.LCD.AddressOfLcdLine4")
                         End Get
                     End Property
                     ''' <summary>Connection</summary>

@@ -97,4 +97,14 @@ Public Class GeneratorTests
         Assert.Contains(lines, Function(l) l.Contains("DB 00h, 00h, 00h, 00h, 00h, 00h, 00h, 1Fh ; char 7"))
     End Sub
 
+    <Fact>
+    Public Sub LcdLineAddressLabelsNameTheirOwnLines()
+        Using wizard As Generator = NewWizard()
+            Assert.Equal(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine1, wizard.LabelAddressOfLine1.Text)
+            Assert.Equal(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine2, wizard.LabelAddressOfLine2.Text)
+            Assert.Equal(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine3, wizard.LabelAddressOfLine3.Text)
+            Assert.Equal(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine4, wizard.LabelAddressOfLine4.Text)
+            Assert.Equal(4, {wizard.LabelAddressOfLine1.Text, wizard.LabelAddressOfLine2.Text, wizard.LabelAddressOfLine3.Text, wizard.LabelAddressOfLine4.Text}.Distinct().Count())
+        End Using
+    End Sub
 End Class

@@ -318,6 +318,9 @@ INSERT INTO Strings VALUES (100312, 'ProjectManager.Generator.GenerateCodeForBri
 INSERT INTO Strings VALUES (100313, 'ProjectManager.Generator.GeneratorFrequencyDividerInfoText', 'Crystal {0} MHz, frequency divider 1:{1}', 'Quarz {0} MHz, Frequenzteiler 1:{1}');
 INSERT INTO Strings VALUES (100314, 'ProjectManager.Generator.InitializeBridalioISPBoard', 'initialize the ISP board', 'ISP-Board initialisieren');
 INSERT INTO Strings VALUES (100315, 'ProjectManager.Generator.LCD.AddressOfLcdLine1', 'Address of line 1', 'Adresse der Zeile 1');
+INSERT INTO Strings VALUES (100417, 'ProjectManager.Generator.LCD.AddressOfLcdLine2', 'Address of line 2', 'Adresse der Zeile 2');
+INSERT INTO Strings VALUES (100418, 'ProjectManager.Generator.LCD.AddressOfLcdLine3', 'Address of line 3', 'Adresse der Zeile 3');
+INSERT INTO Strings VALUES (100419, 'ProjectManager.Generator.LCD.AddressOfLcdLine4', 'Address of line 4', 'Adresse der Zeile 4');
 INSERT INTO Strings VALUES (100316, 'ProjectManager.Generator.LCD.ConnectionConfiguration', 'Connection', 'Anschluss');
 INSERT INTO Strings VALUES (100317, 'ProjectManager.Generator.LCD.CountOfDisplayLines', 'Number of display lines', 'Anzahl der Anzeigezeilen');
 INSERT INTO Strings VALUES (100318, 'ProjectManager.Generator.LCD.DataLines', 'Data lines', 'Datenleitungen');

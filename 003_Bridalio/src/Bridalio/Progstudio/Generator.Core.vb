@@ -179,9 +179,9 @@ Partial Public Class Generator
         LblLCDSendDelay.Text = StringProvider.Strings.ProjectManager.Generator.LCD.SendDelay
         LcdGroupCountOfDisplayLines.Text = StringProvider.Strings.ProjectManager.Generator.LCD.CountOfDisplayLines
         LabelAddressOfLine1.Text = StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine1
-        LabelAddressOfLine2.Text = StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine1
-        LabelAddressOfLine3.Text = StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine1
-        LabelAddressOfLine4.Text = StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine1
+        LabelAddressOfLine2.Text = StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine2
+        LabelAddressOfLine3.Text = StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine3
+        LabelAddressOfLine4.Text = StringProvider.Strings.ProjectManager.Generator.LCD.AddressOfLcdLine4
         LcdCheckboxUserChars.Text = StringProvider.Strings.ProjectManager.Generator.LCD.DefineSpecialCharacters
     End Sub
 
