@@ -107,4 +107,26 @@ Public Class GeneratorTests
             Assert.Equal(4, {wizard.LabelAddressOfLine1.Text, wizard.LabelAddressOfLine2.Text, wizard.LabelAddressOfLine3.Text, wizard.LabelAddressOfLine4.Text}.Distinct().Count())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CounterInterruptHandlersAskToHandleTheirOwnTimer()
+        Using wizard As Generator = NewWizard()
+            Click(Part(Of Bridalio.Progstudio.Timer)(wizard, "UpdateTimer").RadioCounter)
+            wizard.GenerateWizardCode()
+        End Using
+        Dim handlers As String = Generator.GeneratedData.FunctionDefinitionCode
+        Assert.Contains(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer0Interrupt, handlers)
+        Assert.DoesNotContain(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer1Interrupt, handlers)
+
+        Using wizard As Generator = NewWizard()
+            Dim timer1 As Bridalio.Progstudio.Timer = Part(Of Bridalio.Progstudio.Timer)(wizard, "PollTimer")
+            Click(timer1.RadioTimer)
+            Click(timer1.TimerMode1_16BitRadioButton)
+            timer1.TbDelay.Text = "20"
+            wizard.GenerateWizardCode()
+        End Using
+        handlers = Generator.GeneratedData.FunctionDefinitionCode
+        Assert.Contains(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer1Interrupt, handlers)
+        Assert.DoesNotContain(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer0Interrupt, handlers)
+    End Sub
 End Class

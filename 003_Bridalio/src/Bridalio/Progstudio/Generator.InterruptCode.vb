@@ -164,7 +164,7 @@ Namespace Bridalio.Progstudio
 
 					If Not myTimer0IsTimer Then
 						gInitCheck.AppendLine()
-						gInitCheck.AppendLine(IndentEightSpaces(StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer1Interrupt))
+						gInitCheck.AppendLine(IndentEightSpaces(StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer0Interrupt))
 						gInitCheck.AppendLine()
 					End If
 
@@ -264,7 +264,7 @@ Namespace Bridalio.Progstudio
 							gInitCheck.AppendLine(FormatInstructionLine(StringTable.StringTable.TwDuQa6R2s(69704), StringTable.StringTable.TwDuQa6R2s(69714), StringTable.StringTable.TwDuQa6R2s(69724)))
 						End If
 						gInitCheck.AppendLine()
-						gInitCheck.AppendLine(IndentEightSpaces(StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer0Interrupt))
+						gInitCheck.AppendLine(IndentEightSpaces(StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer1Interrupt))
 						gInitCheck.AppendLine()
 						gInitCheck.AppendLine(IndentFourSpaces(StringTable.StringTable.TwDuQa6R2s(69746)))
 					End If
