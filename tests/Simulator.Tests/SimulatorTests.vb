@@ -248,4 +248,11 @@ Public Class SimulatorTests
         Assert.Equal(New Integer() {4, 2}, stops.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub StepsOfASimulatorThatWasNeverLoadedAreTimed()
+        ' A new simulator steps through its empty code memory (NOPs) before any program is loaded.
+        Dim sim As New MCS51ExtendedSimulator()
+        Steps(sim, 150)
+        Assert.Equal(150, PC(sim))
+    End Sub
 End Class

@@ -48,6 +48,7 @@ Namespace Bridalio.Progstudio
 
         Private m_ExecutionTimes() As Integer
         Private m_ExecutionTimeIndex As Integer
+        Private m_ExecutionTimeCount As Integer
         Private m_MaxExecutionTime As Integer
         Public ReadOnly Property MaxExecutionTime() As Integer
             Get
@@ -68,7 +69,8 @@ Namespace Bridalio.Progstudio
                 For index = 0 To m_ExecutionTimes.Length - 1
                     total += m_ExecutionTimes(index)
                 Next
-                Return CInt(total / m_ExecutionTimes.Length)
+                If m_ExecutionTimeCount = 0 Then Return 0
+                Return CInt(total / m_ExecutionTimeCount)
             End Get
         End Property
 
@@ -120,7 +122,7 @@ Namespace Bridalio.Progstudio
             MyBase.New()
             m_UpdateInterval = 100
             m_Dispatcher = New Global.Mcs51Dispatch.InstructionDispatcher(Me)
-            m_StepsUntilMeasure = 100
+            m_StepsUntilMeasure = UpperLimit
             ' 100 slots, used as a ring buffer of timing samples.
             ReDim m_ExecutionTimes(99)
             m_MinExecutionTime = Integer.MaxValue
@@ -149,6 +151,7 @@ Namespace Bridalio.Progstudio
                 ' including the monitor updates.
                 m_ExecutionTimes(m_ExecutionTimeIndex) = CInt(elapsed.TotalMilliseconds)
                 m_ExecutionTimeIndex += 1
+                If m_ExecutionTimeCount < m_ExecutionTimes.Length Then m_ExecutionTimeCount += 1
                 ' The ring wraps after 100 samples and then overwrites the oldest.
                 If m_ExecutionTimeIndex = m_ExecutionTimes.Length Then m_ExecutionTimeIndex = 0
                 ' Min and max cover every sample since the last Reset.
@@ -191,6 +194,7 @@ Namespace Bridalio.Progstudio
             m_StepsUntilMeasure = UpperLimit
             ' Clearing the samples also resets AverageExecutionTime to 0.
             Array.Clear(m_ExecutionTimes, 0, m_ExecutionTimes.Length)
+            m_ExecutionTimeCount = 0
         End Sub
 
         ''' <summary>
