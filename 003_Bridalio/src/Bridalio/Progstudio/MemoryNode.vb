@@ -24,8 +24,8 @@ Public Class Memorynode
     Protected Overrides Sub OnValueChanged(ByVal e As System.EventArgs)
         MyBase.OnValueChanged(e)
         If BxProjectmanager.Communityver = True Then
-            ' Math.Max yields at least 2048 and Math.Min caps it at 2048, so myres is always 2048.
-            Dim myres As Integer = Math.Min(2048, Math.Max(Value \ 8, 2048))
+            ' Math.Max yields at least 2048 and Math.Min caps it at 2048, or at Value when Value is smaller.
+            Dim myres As Integer = Math.Min(Math.Min(2048, Value), Math.Max(Value \ 8, 2048))
             Dim mylastaddr As Integer = Value - 1
             ' With the default Value of 32768, this shows addresses 30720 to 32767.
             Dim myfirstaddr As Integer = Value - myres
