@@ -221,7 +221,7 @@ Partial Public Class ProgStudioOptionsDialog
 
     Private Sub InitializeWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles InitializeWorker.RunWorkerCompleted
         ' After a cancel, OK stays disabled and m_initialized stays False.
-        If e.Cancelled Then Exit Sub
+        If e.Cancelled OrElse Me.InitializeWorker.CancellationPending Then Exit Sub
         If Not e.Error Is Nothing Then Throw New InvalidOperationException
         Me.CategoryTreeview.Enabled = True
         ' OK is disabled in the designer until here, so changes are applied only to a fully built
