@@ -304,4 +304,20 @@ Public Class ProjectTests
                 Assert.Equal(2, src.GetFiles("*").Length)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ProjectRenameThatCannotMoveItsFileKeepsTheOldName()
+        _ide.Ui(
+            Sub()
+                Dim folder As String = NewFolder()
+                _manager.NewProject(NewProject(folder, "Kept"))
+                Dim project As Projectnode = _manager.Project
+                ' The project file cannot move onto a file of the new name.
+                File.WriteAllText(Path.Combine(folder, "Taken.bpr"), "")
+
+                Assert.False(project.TryPostParseText("Taken"))
+                Assert.Equal("Kept", project.Name)
+                Assert.True(File.Exists(project.FileSystemPath))
+            End Sub)
+    End Sub
 End Class

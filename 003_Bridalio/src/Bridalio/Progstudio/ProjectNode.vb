@@ -168,6 +168,8 @@ Public Class Projectnode
 
     Public Overrides Function TryPostParseText(ByVal text As String) As Boolean
         If IsNameValid(text) Then
+            Dim oldName As String = Name
+            Dim oldText As String = Me.Text
             Name = text
             Me.Text = text
 
@@ -179,7 +181,13 @@ Public Class Projectnode
                     newPath &= ".bpr"
                     ' Name and Text are already updated before the move; if no project file
                     ' exists, only the names change.
-                    IO.File.Move(Me.FileSystemPath, newPath)
+                    Try
+                        IO.File.Move(Me.FileSystemPath, newPath)
+                    Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                        Name = oldName
+                        Me.Text = oldText
+                        Return False
+                    End Try
                     Me.FileSystemPath = newPath
                 End If
             End If
