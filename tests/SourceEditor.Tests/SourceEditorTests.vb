@@ -235,4 +235,30 @@ Public Class SourceEditorTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub LabelListTakesTheFilteredNamesInTheOrderTheSortButtonNames()
+        Using menu As New SourceEditorTopMenu()
+            Dim fill As Reflection.MethodInfo = GetType(SourceEditorTopMenu).GetMethod("FillCombobox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim labels As Func(Of String()) = Function() menu.ComboboxHost.Combobox.Items.Cast(Of BxSourceEditorLabelInfo)().Select(Function(i) i.Text & "@" & i.Offset).ToArray()
+            Dim sortTo As Action(Of String) = Sub(name)
+                                                  While menu.SortButton.ToolTipText <> name
+                                                      menu.SortButton.PerformActivate()
+                                                  End While
+                                              End Sub
+            ' Sort order and filter are shared by every editor: both go back to the defaults.
+            menu.FilterButton.PerformActivate()
+            Try
+                sortTo(Bridalio.Localizer.StringProvider.Strings.Common.Ascending)
+                fill.Invoke(menu, New Object() {"beta: nop" & vbLf & "alpha: nop" & vbLf})
+                Assert.Equal({"alpha@10", "beta@0"}, labels())
+                sortTo(Bridalio.Localizer.StringProvider.Strings.Common.Descending)
+                fill.Invoke(menu, New Object() {"beta: nop" & vbLf & "alpha: nop" & vbLf})
+                Assert.Equal({"beta@0", "alpha@10"}, labels())
+            Finally
+                sortTo(Bridalio.Localizer.StringProvider.Strings.Common.Descending)
+                menu.FilterButton.PerformActivate()
+            End Try
+        End Using
+    End Sub
+
 End Class

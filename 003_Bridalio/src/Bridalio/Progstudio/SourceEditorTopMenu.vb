@@ -157,7 +157,7 @@ Namespace Bridalio.Progstudio
                 Text = Localizer.StringProvider.Strings.SearchReplaceAndFilter.FilterOn
                 ' Multiline makes ^ match at every line start. The greedy .* runs to the last
                 ' colon on that line.
-                _FilterRegEx = New Regex("^(.*)\:", RegexOptions.Compiled Or RegexOptions.Multiline)
+                _FilterRegEx = New Regex("^(?'Text'.*)\:", RegexOptions.Compiled Or RegexOptions.Multiline)
             Else
                 Image = My.Resources.funnel
                 Text = Localizer.StringProvider.Strings.SearchReplaceAndFilter.FilterOff
@@ -221,9 +221,9 @@ Namespace Bridalio.Progstudio
                     Case SortAlgorithm.None
                         result = 0
                     Case SortAlgorithm.Ascending
-                        result = x.Text.CompareTo(y.Text) * -1
-                    Case SortAlgorithm.Descending
                         result = x.Text.CompareTo(y.Text)
+                    Case SortAlgorithm.Descending
+                        result = x.Text.CompareTo(y.Text) * -1
                 End Select
                 Return result
             End Function
