@@ -129,4 +129,44 @@ Public Class GeneratorTests
         Assert.Contains(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer1Interrupt, handlers)
         Assert.DoesNotContain(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer0Interrupt, handlers)
     End Sub
+
+    Private Shared Function Reload(timer As Bridalio.Progstudio.Timer) As String
+        Return timer.HighByte.ToString("X2") & " " & timer.LoByte.ToString("X2")
+    End Function
+
+    <Fact>
+    Public Sub TimerReloadForNoDelayAndForADelayBeyondTheRange()
+        Using wizard As Generator = NewWizard()
+            Dim timer0 As Bridalio.Progstudio.Timer = Part(Of Bridalio.Progstudio.Timer)(wizard, "UpdateTimer")
+            Click(timer0.RadioTimer)
+            Click(timer0.TimerMode1_16BitRadioButton)
+            ' No delay gives the shortest one, a single cycle: reload FFFFh.
+            timer0.TbDelay.Text = "0"
+            Assert.Equal("FF FF", Reload(timer0))
+            ' A delay beyond the range is cut to the full 65536 cycles: reload 0000h.
+            timer0.TbDelay.Text = "100000000"
+            Assert.Equal("00 00", Reload(timer0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TimerDelayWithADecimalPointIsReadUnderAGermanCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using wizard As Generator = NewWizard()
+                Dim timer0 As Bridalio.Progstudio.Timer = Part(Of Bridalio.Progstudio.Timer)(wizard, "UpdateTimer")
+                Click(timer0.RadioTimer)
+                Click(timer0.TimerMode1_16BitRadioButton)
+                ' 0.5 ms is 1000 cycles of 0.5 µs: 65536 - 1000 = FC18h.
+                timer0.TbDelay.Text = "0.5"
+                Assert.Equal("FC 18", Reload(timer0))
+                timer0.TbDelay.Text = "0,5"
+                Assert.Equal("FC 18", Reload(timer0))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
 End Class

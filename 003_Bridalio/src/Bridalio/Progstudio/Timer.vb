@@ -68,7 +68,7 @@ Namespace Bridalio.Progstudio
         Friend Sub RecalculateTimings()
 
             ' Text that fails to parse counts as a delay of 0.
-            If Not Double.TryParse(TbDelay.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.CurrencyDecimalSeparator), System.Globalization.NumberStyles.Any, System.Globalization.NumberFormatInfo.InvariantInfo, _delayMs) Then
+            If Not Double.TryParse(TbDelay.Text.Replace(".", System.Globalization.NumberFormatInfo.CurrentInfo.CurrencyDecimalSeparator), System.Globalization.NumberStyles.Any, System.Globalization.NumberFormatInfo.CurrentInfo, _delayMs) Then
                 _delayMs = 0
             End If
 
@@ -139,12 +139,12 @@ Namespace Bridalio.Progstudio
                 sMin = (dMin * 1000000000).ToString("") & " ns"
             End If
 
-            ' Whole cycles for the requested delay, rounded by CInt. Example: 20 ms / 0.5 µs =
+            ' Whole cycles for the requested delay, rounded by CLng. Example: 20 ms / 0.5 µs =
             ' 40000.
-            Dim iRel As Integer = CInt(_delayMs / 1000 / dTicks)
+            Dim iRel As Long = CLng(Math.Min(Math.Pow(2, i), _delayMs / 1000 / dTicks))
 
-            ' Capped at the timer's full range of 2^i ticks.
-            iRel = CType(Math.Min(Math.Pow(2, i), iRel), Integer)
+            ' Capped between one tick and the timer's full range of 2^i ticks.
+            iRel = CType(Math.Max(1, Math.Min(Math.Pow(2, i), iRel)), Long)
 
             ' At least one tick, so a delay of 0 still reports one cycle.
             Dim dReachable As Double = Math.Max(CDbl(Math.Round(CType(iRel, Decimal))), 1) * dTicks
