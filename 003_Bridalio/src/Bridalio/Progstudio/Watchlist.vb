@@ -394,10 +394,10 @@ Public Partial Class Watchlist
             If sym.WordLength = WordLength.Byte Then
                 row.SetComment("Data")
             ElseIf sym.WordLength = WordLength.Word Then
-                row.SetComment("XData")
+                row.SetComment("Data")
             End If
         ElseIf sym.SegmentType = MemorySegment.SegXData Then
-            row.SetComment("Code")
+            row.SetComment("XData")
         End If
 
         row.UpdateLabel(sym.AddressString, Not sym.IsBitaddressable)
