@@ -320,4 +320,16 @@ Public Class ProjectTests
                 Assert.True(File.Exists(project.FileSystemPath))
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ExternalRamSettingShowsItsSizeAndOffsetInKilobytes()
+        _ide.Ui(
+            Sub()
+                Dim node As New XRamNode()
+                Assert.Equal("32kByte", node.Text)
+                node.XRamOffset = &H4000
+                Assert.Equal("32kByte (Offset: 16kByte)", node.Text)
+            End Sub)
+    End Sub
+
 End Class

@@ -52,9 +52,9 @@ Public Class XRamNode
     Protected Overrides Sub OnValueChanged(ByVal e As System.EventArgs)
         MyBase.OnValueChanged(e)
         If mXRamOffset = 0 Then
-            MyBase.Text = String.Format("{0}kByte", Value)
+            MyBase.Text = String.Format("{0}kByte", Value / 1024)
         Else
-            MyBase.Text = String.Format("{0}kByte (Offset: {1}kByte)", Value, mXRamOffset)
+            MyBase.Text = String.Format("{0}kByte (Offset: {1}kByte)", Value / 1024, mXRamOffset / 1024)
         End If
     End Sub
 
