@@ -46,7 +46,7 @@ Namespace Interop
         End Function
 
         <DllImport("user32.dll", CharSet:=CharSet.Auto, SetLastError:=True)> _
-        Public Shared Function EndPaint(ByVal hWnd As IntPtr, ByVal lpPaint As PaintStruct) As Boolean
+        Public Shared Function EndPaint(ByVal hWnd As IntPtr, ByRef lpPaint As PaintStruct) As Boolean
         End Function
 
         ''' <summary>
