@@ -255,4 +255,20 @@ Public Class SimulatorTests
         Steps(sim, 150)
         Assert.Equal(150, PC(sim))
     End Sub
+
+    <Fact>
+    Public Sub Timer2ReloadsOnAFallingEdgeOfT2exOnly()
+        ' MOV T2CON,#0Ch (TR2, EXEN2: reload mode) / NOP / NOP / NOP / CLR P1.1 (T2EX) / NOP
+        Dim sim = Load(&H75, &HC8, &HC, &H0, &H0, &H0, &HC2, &H91, &H0)
+        Steps(sim, 4)
+        ' T2EX stays high after the reset: the timer counts and asks for no reload.
+        Assert.True(sim.Memory.SFRSegment.TL2 >= 3)
+        Assert.False(sim.Memory.SFRSegment.EXF2)
+        Steps(sim, 1)
+        ' The falling edge reloads RCAP2 (0) and sets EXF2.
+        Assert.Equal(0, CInt(sim.Memory.SFRSegment.TL2))
+        Assert.True(sim.Memory.SFRSegment.EXF2)
+        Steps(sim, 1)
+        Assert.Equal(1, CInt(sim.Memory.SFRSegment.TL2))
+    End Sub
 End Class

@@ -13,6 +13,7 @@ Namespace Timer2Support
 
         Private mvwSFR As SFRSegment
         Protected _previousT2Pin As Boolean
+        Private _previousT2EXPin As Boolean
         Public Sub New(ByRef aSFRSegment As SFRSegment)
             mvwSFR = aSFRSegment
         End Sub
@@ -56,9 +57,9 @@ Namespace Timer2Support
                     mvwSFR.TL2 = CByte((val) And &HFF)
                 End If
             End If
-            ' Checked on every call, whether or not TR2 is set. Capture copies the timer into
-            ' RCAP2; reload copies RCAP2 into the timer. EXF2 is set either way.
-            If mvwSFR.EXEN2 AndAlso mvwSFR.T2EX Then
+            ' Checked on every call, whether or not TR2 is set: a falling edge on T2EX captures
+            ' the timer into RCAP2 or reloads RCAP2 into the timer. EXF2 is set either way.
+            If mvwSFR.EXEN2 AndAlso _previousT2EXPin AndAlso Not mvwSFR.T2EX Then
                 If mvwSFR.CPRL2 Then
                     mvwSFR.RCAPL = mvwSFR.TL2
                     mvwSFR.RCAPH = mvwSFR.TH2
@@ -70,6 +71,7 @@ Namespace Timer2Support
             End If
             ' remember T2 pin level for edge detection
             _previousT2Pin = mvwSFR.T2
+            _previousT2EXPin = mvwSFR.T2EX
         End Sub
     End Class
 End Namespace
