@@ -271,4 +271,14 @@ Public Class SimulatorTests
         Steps(sim, 1)
         Assert.Equal(1, CInt(sim.Memory.SFRSegment.TL2))
     End Sub
+
+    <Fact>
+    Public Sub Timer1InMode2WithReloadFFhRunsOnAcrossATwoCycleInstruction()
+        ' MOV TMOD,#20h / MOV TH1,#0FFh / MOV TL1,#0FFh / SETB TR1 / MOV 30h,#1 (two cycles) / NOP
+        Dim sim = Load(&H75, &H89, &H20, &H75, &H8D, &HFF, &H75, &H8B, &HFF, &HD2, &H8E, &H75, &H30, &H1, &H0)
+        Steps(sim, 6)
+        Assert.True(sim.Memory.SFRSegment.TF1)
+        Assert.Equal(1, CInt(sim.Memory.IDATASegment(&H30)))
+        Assert.Equal(15, PC(sim))
+    End Sub
 End Class

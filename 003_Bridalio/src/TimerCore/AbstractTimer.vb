@@ -174,7 +174,7 @@ Namespace Mode2Counters
                         .SetOverflowFlag(True)
                     End If
 
-                    .SetTl(CByte((.GetTh() + (regValue And &HFF))))
+                    .SetTl(CByte((.GetTh() + (regValue And &HFF)) And &HFF))
                 Else
                     .SetTl(CByte((regValue And &HFF)))
                 End If
