@@ -88,6 +88,17 @@ Public Class ToolsAndHelpTests
     End Sub
 
     <Fact>
+    Public Sub BackgroundToolLeavesTheIdeFreeAndShowsItsOutputWhenItEnds()
+        Dim tool As New ToolLauncher.ExternalToolMenuItem(ide, "Slow", "/bin/sh", "-c ""sleep 3; echo background-done""", "", True, False, False, True)
+        Dim watch As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
+        tool.PerformActivate()
+        Dim returnedAfter As Long = watch.ElapsedMilliseconds
+
+        Assert.True(returnedAfter < 2000, "the IDE waited " & returnedAfter & " ms for the tool")
+        Assert.True(WaitFor(Function() ide.OutputList.Lines.Any(Function(l) l.Contains("background-done"))))
+    End Sub
+
+    <Fact>
     Public Sub AboutShowsTheVersionAndThatTheLicenceServerRefusedTheActivation()
         Dim port As Integer
         Dim probe As New TcpListener(IPAddress.Loopback, 0)

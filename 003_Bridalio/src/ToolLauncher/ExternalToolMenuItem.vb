@@ -205,27 +205,49 @@ Friend Class ExternalToolMenuItem
                     psi.UseShellExecute = False
                     psi.CreateNoWindow = True
                     Dim p As Process = Process.Start(psi)
-
-                    Do
-                        ' ReadToEnd waits until the tool closes its standard output, and this runs
-                        ' on the calling thread.
-                        studio.OutputList.AddText(p.StandardOutput.ReadToEnd)
-                        Thread.Sleep(300)
-                    Loop While Not p.HasExited
-
-                    ' The output window opens only after the process has exited. The final read
-                    ' picks up anything still buffered.
-                    Me.studio.WindowOutput.Open(WindowOpenMethod.OnScreenActivate)
-                    studio.OutputList.AddText(p.StandardOutput.ReadToEnd)
+                    If BackgroundJob Then
+                        ' A background job is read on a worker thread, so the IDE stays usable.
+                        Dim reader As New Thread(AddressOf ReadCapturedOutput)
+                        reader.IsBackground = True
+                        reader.Start(p)
+                    Else
+                        ' Any other job holds the IDE until the tool ends.
+                        ShowCapturedOutput(ReadToExit(p))
+                    End If
 
                 Else
                     ' Without capture the tool is started and not waited for.
-                    Process.Start(psi)
+                    Using started As Process = Process.Start(psi)
+                    End Using
                 End If
             Catch ex As Exception
                 MsgBox(ex.ToString, MsgBoxStyle.Critical, AppContext.AppInfo.AppInfo.Info.ProductName)
             End Try
         End If
+    End Sub
+
+    Private Function ReadToExit(ByVal p As Process) As String
+        Using p
+            ' ReadToEnd waits until the tool closes its standard output.
+            Dim text As String = p.StandardOutput.ReadToEnd
+            p.WaitForExit()
+            Return text
+        End Using
+    End Function
+
+    Private Sub ReadCapturedOutput(ByVal state As Object)
+        Try
+            Dim text As String = ReadToExit(DirectCast(state, Process))
+            studio.BeginInvoke(New Action(Of String)(AddressOf ShowCapturedOutput), text)
+        Catch ex As Exception
+            MsgBox(ex.ToString, MsgBoxStyle.Critical, AppContext.AppInfo.AppInfo.Info.ProductName)
+        End Try
+    End Sub
+
+    Private Sub ShowCapturedOutput(ByVal text As String)
+        ' The output window opens only after the process has exited.
+        Me.studio.WindowOutput.Open(WindowOpenMethod.OnScreenActivate)
+        studio.OutputList.AddText(text)
     End Sub
 
     Private studio As BxProgStudio
