@@ -281,4 +281,25 @@ Public Class SimulatorTests
         Assert.Equal(1, CInt(sim.Memory.IDATASegment(&H30)))
         Assert.Equal(15, PC(sim))
     End Sub
+
+    <Fact>
+    Public Sub WatchRowKeepsItsBitsAddressAndCommentWhenWidenedAndCloned()
+        Dim row As New WatchGridRows.WatchValueRow()
+        row.Value = &H81
+        row.UpdateLabel("30h", False)
+        row.SetComment("Data")
+        row.SetWordLength(Bridalio.MCS51.Assembler.WordLength.Word)
+        ' The bit subrows run from bit 15 down to bit 0.
+        Dim bits As String = String.Concat(row.SubRows.Cast(Of Bridalio.Windows.Forms.Rows.FastRow)().Select(Function(r) CStr(DirectCast(r.Cells(1), Bridalio.Windows.Forms.Cells.FastIntegerCell).Value)))
+        Assert.Equal("0000000010000001", bits)
+
+        Dim copy As WatchGridRows.WatchValueRow = DirectCast(row.Clone(), WatchGridRows.WatchValueRow)
+        Assert.Equal("30H", DirectCast(copy.Cells(2), Bridalio.Windows.Forms.Cells.FastTextCell).Text)
+        Assert.Equal("Data", copy.GetComment())
+
+        row.SetWordLength(Bridalio.MCS51.Assembler.WordLength.None)
+        row.SetWordLength(Bridalio.MCS51.Assembler.WordLength.Word)
+        Assert.False(row.Cells(1).Readonly)
+    End Sub
+
 End Class

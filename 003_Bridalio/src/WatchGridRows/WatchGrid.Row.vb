@@ -179,10 +179,12 @@ Namespace WatchGridRows
                         Me.ValueCell.Readonly = False
                     Case WordLength.Word
                         Me.Value_Cell.ImageIndex = 4
+                        Me.ValueCell.Readonly = False
 
                 End Select
 
                 Me.InitSubRows()
+                Me.UpdateSubRowsValue()
 
                 If Not Me.GetSymbol() Is Nothing Then
 
@@ -256,6 +258,12 @@ Namespace WatchGridRows
             c.SetSymbol(Me.GetSymbol())
             c.SetValueBase(Me.GetValueBase())
             CType(c.Cells(0), FastTextCell).Text = CType(Cells(0), FastTextCell).Text
+            Dim bLSB As Boolean = True
+            If TypeOf (Me.GetSymbol()) Is MemorySymbol Then
+                bLSB = Not WatchGrid.IsBitAddressable(DirectCast(Me.GetSymbol(), MemorySymbol).Address)
+            End If
+            c.UpdateLabel(Me.m_AddressField, bLSB)
+            c.SetComment(Me.GetComment())
 
             Return c
         End Function
