@@ -127,8 +127,8 @@ Public Class BxInOutIntelHex
                             ' error.
                             If calculatedAddress >= 0 And calculatedAddress + userOffset < databuffer.Length Then
                                 databuffer(calculatedAddress + userOffset) = dataArray(i)
+                                maxAddress = Math.Max(maxAddress, calculatedAddress + userOffset)
                             End If
-                            maxAddress = Math.Max(maxAddress, calculatedAddress + userOffset)
                         Next i
                     Case 1
                         isEndOfFile = True
