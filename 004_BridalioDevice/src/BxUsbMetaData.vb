@@ -216,7 +216,7 @@ Public Class BxUsbMetaData
                     Dim counter As Integer = 1
                     ' The BxT1 do not always answer on the first hardware version cmd. Its luck-based. Thats why we try it some time.
                     Do
-                        If SendBxCommand(handle, &HC2, hardwareEndpoint, responseBuffer, responsesize) Then
+                        If SendBxCommand(handle, &HC2, hardwareEndpoint, responseBuffer, responsesize) AndAlso responsesize > 0 Then
                             ' The first reply byte is skipped; the rest is decoded as
                             ' Windows-1252.
                             HardwareVersion = Encoding.GetEncoding(1252).GetString(responseBuffer, 1, responsesize - 1)
@@ -229,11 +229,11 @@ Public Class BxUsbMetaData
                         End If
                     Loop While Not hwVersionRight AndAlso counter <= 10
 
-                    If SendBxCommand(handle, &HC1, hardwareEndpoint, responseBuffer, responsesize) Then
+                    If SendBxCommand(handle, &HC1, hardwareEndpoint, responseBuffer, responsesize) AndAlso responsesize > 0 Then
                         Serial = Encoding.GetEncoding(1252).GetString(responseBuffer, 1, responsesize - 1)
                     End If
 
-                    If SendBxCommand(handle, &HC3, hardwareEndpoint, responseBuffer, responsesize) Then
+                    If SendBxCommand(handle, &HC3, hardwareEndpoint, responseBuffer, responsesize) AndAlso responsesize > 0 Then
                         FirmwareVersion = Encoding.GetEncoding(1252).GetString(responseBuffer, 1, responsesize - 1)
                     End If
                     ' Set once the interface is claimed, even if a query failed. Each string stays
