@@ -24,6 +24,7 @@ Public Class BxUtil
         If _session IsNot Nothing Then
             _session.Close()
             _session.Dispose()
+            _session = Nothing
         End If
     End Sub
 
@@ -166,7 +167,7 @@ Public Class BxUtil
             aHexString = aHexString.Replace("-", "")
         End If
 
-        If Not Regex.IsMatch(aHexString, "([0-9A-Fa-f]{2}\s*)+") Then
+        If Not Regex.IsMatch(aHexString, "([0-9A-Fa-f]{2}\s*)+") OrElse Not Regex.IsMatch(aHexString, "^[0-9A-Fa-f\s]*$") Then
             Throw New FormatException("Argument isn't a valid hexstring")
         End If
 
@@ -197,9 +198,10 @@ Public Class BxUtil
 
         Dim final As String = ""
         Try
-            Dim run = Process.Start(sys)
-            run.WaitForExit()
-            final = run.StandardOutput.ReadToEnd()
+            Using run = Process.Start(sys)
+                run.WaitForExit()
+                final = run.StandardOutput.ReadToEnd()
+            End Using
         Catch wx As System.ComponentModel.Win32Exception
             final = "Windows"
         Catch ex As Exception
