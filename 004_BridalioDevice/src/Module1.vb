@@ -173,7 +173,7 @@ Module Module1
 
         If My.Application.CommandLineArgs.Contains("--json") Then
             Console.WriteLine("{")
-            Console.WriteLine(String.Format("  ""file"": ""{0}"",", path))
+            Console.WriteLine(String.Format("  ""file"": ""{0}"",", path.Replace("\", "\\").Replace("""", "\""")))
             Console.WriteLine(String.Format("  ""md5"": ""{0}"",", md5str))
             Console.WriteLine("  ""success"": true")
             Console.WriteLine("}")
