@@ -282,7 +282,11 @@ Namespace AST
                     If Me.Initializer IsNot Nothing AndAlso Me.Initializer._AT_ Then
                         Me.m_typeInfo.SetFlags(Me.m_typeInfo.Flags Or BxTypeNodeID.Absolute)
                         ' CUShort throws OverflowException for a value below 0 or above 65535.
-                        Me.m_typeInfo.MemoryOffset = CUShort(Me.Initializer.Expression.ConstantToken.ConstInfo.BoxedValue)
+                        Try
+                            Me.m_typeInfo.MemoryOffset = CUShort(Me.Initializer.Expression.ConstantToken.ConstInfo.BoxedValue)
+                        Catch ex As OverflowException
+                            BxCompiler.AddError(BxErrorID.DataAddressConstantIsOutOfRange, Me.DeclaredNameToken)
+                        End Try
                     End If
                 End If
             End If
