@@ -257,7 +257,7 @@ Namespace AST
                     Me.ElseBody.Process(definition)
                 End If
             ElseIf testExpResult.TypeInfo.IsUint8() Then
-                If testExpResult.TypeInfo.IsDirectAddressable Then
+                If testExpResult.TypeInfo.IsAcc Then
                     testExpResult.TypeInfo.IsAcc()
                     Dim relDistance As Integer
                     Dim afterbodyTarget As UInt16
@@ -287,12 +287,14 @@ Namespace AST
                     Dim jmpTarget As Integer = definition.MCS51Code.Offset()
                     Me.IfBody.Process(definition)
                     Dim endIFB As UInt16 = CType(definition.MCS51Code.Offset(), UInt16)
-                    relDistance = endIFB - jmpTarget
+                    relDistance = endIFB - jmpTarget + If(Me.ElseBody.GetAssumedCodeSize() > 127, 3, 2)
                     ' Wenn If größer 127 darf diese Soll NICHT kürzer sein!
                     If bodySize > 127 Then
                         If relDistance >= SByte.MinValue AndAlso relDistance <= SByte.MaxValue Then
                             BxCompiler.AddWarning("The condition for the first branch statement should be changed to 'if?.Z=0' and the preceeding 'JMP' instruction should be changed into a 'JNZ'.", Me.IfKeywordToken)
                         End If
+                    ElseIf relDistance > SByte.MaxValue Then
+                        BxCompiler.AddError(BxErrorID.RelativeJmpDestinationIsToFarAway, Me.IfKeywordToken)
                     End If
                     ' bodySize now holds the else estimate. It decides whether the jump closing
                     ' the then-branch, which skips the else-branch, is an LJMP or an SJMP.
@@ -312,7 +314,7 @@ Namespace AST
                     ' As with the then-branch, a long jump over a body that fits a signed byte
                     ' only warns, while a short jump that cannot reach is an error.
                     If bodySize > 127 Then
-                        If relElse < SByte.MaxValue Then
+                        If relElse <= SByte.MaxValue Then
                             BxCompiler.AddWarning("The first branch statement has a very large body. Use a less straight implementation which uses a while Statement the condition IF.ACC.0=1 and then DEC ACC.", Me.IfKeywordToken)
                         End If
                     Else
