@@ -61,7 +61,7 @@ Namespace AST
       ' -> Sicherheitshalber bei Vergleichen und -> 3 einplanen.
       Dim result As Integer
       result += 10
-      result += Me.Body.GetAssumedCodeSize
+      If Me.Body IsNot Nothing Then result += Me.Body.GetAssumedCodeSize
       Return result
     End Function
 
@@ -91,7 +91,7 @@ Namespace AST
           Dim diff As Integer = definition.MCS51Code.Offset - StartOffset
           ' SJMP reaches -128..127 relative to the byte after its 2-byte instruction, hence diff +
           ' 2. For example, a 10-byte body gives SJMP -12, landing on StartOffset.
-          If diff < SByte.MinValue OrElse diff > SByte.MaxValue Then
+          If diff < SByte.MinValue OrElse diff + 2 > SByte.MaxValue Then
             Dim temp As UInt16 = definition.MCS51Code.Offset + 1
             definition.MCS51Code.LJMP(CUShort(StartOffset))
           Else
@@ -141,7 +141,7 @@ Namespace AST
           ' Distance from the loop top to the end of the body. Adding the 2-byte SJMP gives the
           ' backward displacement. For example, 40 gives SJMP -42.
           Dim ls As Integer = definition.MCS51Code.Offset - StartOffset
-          If ls > SByte.MaxValue Then
+          If ls + 2 > SByte.MaxValue Then
             ls += 3
             Dim temp As UInt16 = definition.MCS51Code.Offset + 1
             definition.MCS51Code.LJMP(CUShort(StartOffset))
@@ -321,7 +321,7 @@ Namespace AST
       ' -> Sicherheitshalber bei Vergleichen und -> 3 einplanen.
       Dim size As Integer
       size += 10
-      size += Me.mCode.GetAssumedCodeSize
+      If Me.mCode IsNot Nothing Then size += Me.mCode.GetAssumedCodeSize
       Return size
     End Function
 
@@ -369,7 +369,8 @@ Namespace AST
     Public ReadOnly Property Body() As BxAstStatement
       Get
         Dim result As BxAstStatement = Nothing
-        If Subnodes.Count > 0 Then result = TryCast(Subnodes(0), BxAstStatement)
+        ' The declarations of rule 234 come first, so the body is the last subnode.
+        If Subnodes.Count > 0 Then result = TryCast(Subnodes(Subnodes.Count - 1), BxAstStatement)
         Return result
       End Get
     End Property
@@ -378,7 +379,8 @@ Namespace AST
       Select Case node.ReducedRule.TableIndex
         Case 234 '<ForStatement> ::= for '(' <MCForDeclarationList> ';' <CCExpression> ';' <MSForExpression> ')' <MSStatement>
           Me.mForKeyword = node.Tokens(0).BxToken
-          Subnodes.AddRange(BxAstHilfsfunktionen.GetAllDeclarations(node.Tokens(2).Reduction))
+          mDeclatarions = New List(Of BxAstDeclaration)(BxAstHilfsfunktionen.GetAllDeclarations(node.Tokens(2).Reduction))
+          Subnodes.AddRange(mDeclatarions)
           Me.mTestExpression = New ExpressionInfo(Nothing, Me)
           node.Tokens(3).Reduction.Visit(mTestExpression)
           Me.mForExpression = New ExpressionInfo(Nothing, Me)
@@ -456,7 +458,7 @@ Namespace AST
       size += 10
 
 
-      size += Body.GetAssumedCodeSize
+      If Body IsNot Nothing Then size += Body.GetAssumedCodeSize
 
       Return size
     End Function
