@@ -48,6 +48,9 @@ Namespace AST
         ''' </summary>
         Public ReadOnly Property Statement As BxAstStatement
             Get
+                If Me.Subnodes.Count = 0 Then
+                    Return Nothing
+                End If
                 Return TryCast(Me.Subnodes(0), BxAstStatement)
             End Get
         End Property
@@ -153,6 +156,9 @@ Namespace AST
         Public Overrides Function GetAssumedCodeSize() As Integer
 
             ' A label emits no code of its own, so its size is that of the labelled statement.
+            If Me.Statement Is Nothing Then
+                Return 0
+            End If
             Return Me.Statement.GetAssumedCodeSize
         End Function
 
