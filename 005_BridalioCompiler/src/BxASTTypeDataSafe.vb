@@ -166,8 +166,8 @@ Public Class BxASTTypeDataSafe
           Stop
         ' These memory-space keywords are resolved through the memory-space map by
         ' StorageClassModifierToMemorySpace rather than turned into flags.
-        Case StorageClass.bdata, StorageClass.data, StorageClass.idata, StorageClass.pdata, StorageClass.xdata
-          Stop
+        Case StorageClass.bdata, StorageClass.code, StorageClass.data, StorageClass.idata, StorageClass.pdata, StorageClass.xdata
+          ' Nothing to add to the flags.
         Case Else
           Stop
       End Select
@@ -230,7 +230,7 @@ Public Class BxASTTypeDataSafe
             mEnumType.Elements.Add(New KeyValuePair(Of String, Integer)(kvpEnumEntry.Key.Text, kvpEnumEntry.Value))
           Next
           mType = mEnumType
-          mType.Name = mEnumType.Name
+          mType.Name = mInput.Typename
           ' Enumerations always take 16 bits, whatever their values.
           mSize = 16
         Case TypeSpecifierKind.StructOrUnion
@@ -318,12 +318,12 @@ Public Class BxASTTypeDataSafe
               End If
             Case "float"
               mTypeFlags = mTypeFlags Or BxTypeNodeID.Float Or BxTypeNodeID.Arithmetic Or BxTypeNodeID.Scalar
-              mSize = 16
+              mSize = 32
               mTypeNames.Add(mInput.Typename)
             Case "long"
               If (mSize = 1) Then
                 BxCompiler.Singleton.ErrorList.Add(93, mInput.PhysicalToken, BxErrorType.Error)
-              ElseIf (mLongs > 2) Then
+              ElseIf (mLongs > 1) Then
                 BxCompiler.Singleton.ErrorList.Add(87, mInput.PhysicalToken, BxErrorType.Error)
               ElseIf (mIsSigned) Then
                 BxCompiler.Singleton.ErrorList.Add(91, mInput.PhysicalToken, BxErrorType.Error)
@@ -384,10 +384,12 @@ Public Class BxASTTypeDataSafe
       End Select
     Next
     If (mLastInputTypeKind = TypeSpecifierKind.TypeName) Then
-      mType.SetFlags(mTypeFlags)
+      ' The Typedef flag of a typedef name is not kept: a variable of that type would be taken
+      ' for a typedef itself.
+      mType.SetFlags((mType.Flags And Not BxTypeNodeID.Typedef) Or mTypeFlags)
     End If
     If (mLongs > 0) Then ' Assigning a name to the first "long int" is done in the post-processing block below
-      If ((mSize = 0) AndAlso (mTypeNames.Count = 0)) Then
+      If (mTypeNames.Count = 0) Then
         ' Type-Specifier = long
         mTypeNames.Add("int")
         mSize = 16
@@ -404,7 +406,6 @@ Public Class BxASTTypeDataSafe
         mTypeNames.Add("int")
         mSize = 16
       End If
-      mSize = mSize \ 2
       mType.Name = "signed " + mType.Name
     End If
     ' Prefixes are prepended, so "unsigned" ends up to the left of any "long" or "signed". The
