@@ -128,7 +128,7 @@ Public Class BxArrayTypeNode
         If ReferencedType IsNot Nothing Then
             ' The element type is cloned rather than shared with the original.
             pointer.ReferencedType = ReferencedType.Clone()
-            pointer.ReferencedType.Parent = Me
+            pointer.ReferencedType.Parent = pointer
         End If
 
         Return pointer
