@@ -74,6 +74,7 @@ Public Class C99Initializer
         If designator IsNot Nothing AndAlso designator.IsInitialized Then
             Me._designator = designator
         End If
+        Me._ast = ast
     End Sub
 
 #End Region
