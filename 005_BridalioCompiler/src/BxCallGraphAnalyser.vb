@@ -131,7 +131,7 @@ Friend Class BxCallGraphAnalyser
 
                     ' Data segments are matched by name suffix, case-sensitively, whatever
                     ' CaseSensitive says.
-                    If item.Name.EndsWith(CodeSegmentName) Then row.DATASegmentsOfFunction.Add(item)
+                    If item.Name.EndsWith(CodeSegmentName) AndAlso Not EndsWithLongerFunctionName(item.Name, CodeSegmentName) Then row.DATASegmentsOfFunction.Add(item)
                 Next
                 row.SegmentInfo = segment
                 row.functionName = CodeSegmentName
@@ -140,6 +140,23 @@ Friend Class BxCallGraphAnalyser
         Next
 
     End Sub
+
+    ''' <summary>
+    ''' True if the data segment name also ends with a longer code segment function name,
+    ''' which then owns that data segment instead.
+    ''' </summary>
+    Private Function EndsWithLongerFunctionName(ByVal dataName As String, ByVal functionName As String) As Boolean
+        For Each other As Omf51SegmentItem In mSegments(Omf51SegmentMemoryType.Code)
+            If other Is Nothing Then Continue For
+            Dim otherName As String = other.Name
+            If other.IsPrefixed Then
+                Dim firstSeparator As Integer = other.Name.IndexOf("_", 1) + 1
+                otherName = other.Name.Substring(firstSeparator, other.Name.IndexOf("_", firstSeparator + 1) - firstSeparator)
+            End If
+            If otherName.Length > functionName.Length AndAlso dataName.EndsWith(otherName) Then Return True
+        Next
+        Return False
+    End Function
 
     Public Function DoAnalyse() As BxCallGraphTable
         ' Clearing detaches the old rows from the table, so rows from an earlier run no longer
