@@ -84,13 +84,17 @@ Friend Class BxCallGraphTableRow
     End Function
 
     Public Function IsIndirectParent(ByVal tableIndex As Integer) As Boolean
+        Return IsAncestor(tableIndex, New BxIntegerSet)
+    End Function
+    Private Function IsAncestor(ByVal tableIndex As Integer, ByVal visited As BxIntegerSet) As Boolean
         Dim i As Integer
         Dim result As Boolean
-        Do Until result OrElse i >= ParentCallSet.Count - 1
-            If ParentCallSet(i) = i Then
+        Do Until result OrElse i >= ParentCallSet.Count
+            If ParentCallSet(i) = tableIndex Then
                 result = True
-            ElseIf Table IsNot Nothing Then
-                result = Table(ParentCallSet(i)).IsIndirectParent(tableIndex)
+            ElseIf Table IsNot Nothing AndAlso ParentCallSet(i) >= 0 AndAlso Not visited.Contains(ParentCallSet(i)) Then
+                visited.Add(ParentCallSet(i))
+                result = Table(ParentCallSet(i)).IsAncestor(tableIndex, visited)
             End If
             i += 1
         Loop
