@@ -139,13 +139,13 @@ Public Class BxCompilerErrorList
     If Not _StandardErrorMessages.Contains(id) Then
       Throw New NotSupportedException("Error id not found.")
     End If
-    Me.Add(New BxCompilerErrorItem(_StandardErrorMessages(id), filePath, line, column, typ))
+    Me.Add(New BxCompilerErrorItem(_StandardErrorMessages(id) & extra, filePath, line, column, typ))
   End Sub
 
   <DebuggerStepThrough()> _
   Public Overloads Sub Add(ByVal errorText As String, ByVal errorToken As BxToken, ByVal errorTyp As BxErrorType)
     If errorToken Is Nothing Then
-      Me.Add(New BxCompilerErrorItem(errorText, String.Empty, -1, -1, BxErrorType.Error))
+      Me.Add(New BxCompilerErrorItem(errorText, String.Empty, -1, -1, errorTyp))
     Else
       ' Here the token position is stored as is, without the +1 that the id-based overloads add.
       Me.Add(New BxCompilerErrorItem(errorText, DirectCast(errorToken.Position, BxRawTextPosition).FilePath, DirectCast(errorToken.Position, BxRawTextPosition).LineNumber, DirectCast(errorToken.Position, BxRawTextPosition).ColumnNumber, errorTyp))
