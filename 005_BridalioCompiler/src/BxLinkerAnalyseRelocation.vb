@@ -31,15 +31,17 @@ Partial Public Class BxLinker
                         Throw New NotImplementedException("")
                 End Select
 
-            ' Low and High take the same path and write the whole sum as one byte, so a sum above
-            ' 255 throws.
+            ' Low and High take the same path; Low writes the low byte of the sum and High its
+            ' high byte.
             Case Omf51ReferenceType.Low, Omf51ReferenceType.High
                 Select Case fixup.BlockID
                     Case Omf51BlockID.Segment
                         localModulIndex = localModul.Segments.IndexOfID(fixup.ID)
                         If (localModulIndex >= 0) Then
                             localFile = localModul.Segments(localModulIndex)
-                            content(fixup.ReferenceLocation) = CByte(localFile.Offset + fixup.Offset)
+                            Dim adress As Integer = localFile.Offset + fixup.Offset
+                            If fixup.ReferenceType = Omf51ReferenceType.High Then adress >>= 8
+                            content(fixup.ReferenceLocation) = CByte(adress And &HFF)
                         End If
 
                     ' With no block ID, the fixup ID is still looked up among the local module's
@@ -48,7 +50,9 @@ Partial Public Class BxLinker
                         localModulIndex = localModul.Segments.IndexOfID(fixup.ID)
                         If (localModulIndex >= 0) Then
                             localFile = localModul.Segments(localModulIndex)
-                            content(fixup.ReferenceLocation) = CByte(localFile.Offset + fixup.Offset)
+                            Dim adress As Integer = localFile.Offset + fixup.Offset
+                            If fixup.ReferenceType = Omf51ReferenceType.High Then adress >>= 8
+                            content(fixup.ReferenceLocation) = CByte(adress And &HFF)
                         End If
 
                     Case Else
@@ -124,7 +128,7 @@ Partial Public Class BxLinker
                                             ' found, but nothing is written and no error is
                                             ' reported.
                                             If publicSegment IsNot Nothing Then
-                                                Dim symbolAdress As Integer = publicSegment.Offset + publicSymbol.Offset
+                                                Dim symbolAdress As Integer = publicSegment.Offset + publicSymbol.Offset + fixup.Offset
                                                 Dim symbolBytes As Byte() = BitConverter.GetBytes(CUShort(symbolAdress))
                                                 content(fixup.ReferenceLocation) = symbolBytes(1)
                                                 content(fixup.ReferenceLocation + 1) = symbolBytes(0)
