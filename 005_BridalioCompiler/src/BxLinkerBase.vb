@@ -123,9 +123,10 @@ Partial Public Class BxLinker
             Linking = True
             m_lnkActions.Execute()
         Catch ex As Exception
-            ' Any exception from any step becomes this one error. Link then returns m_modul as it
-            ' stands, and PerformInit does not reset it.
-            Errors.Add(Compiler.BxErrorType.Error, "Linking failed due to exception")
+            ' Any exception from any step becomes this one error, with its message. Link then
+            ' returns Nothing, because m_modul may be partial or left from an earlier run.
+            Errors.Add(Compiler.BxErrorType.Error, "Linking failed due to exception: " & ex.Message)
+            Return Nothing
         Finally
             Linking = False
         End Try
