@@ -79,6 +79,11 @@ Public Class BxObjectMacro
             Return MyBase.Equals(obj)
         End If
 
+        ' Macros of different kinds are never equal.
+        If rhs.GetType() IsNot Me.GetType() Then
+            Return False
+        End If
+
         ' Comparing the counts first keeps the parallel walk in bounds; only token text is
         ' compared after that.
         If Replacement.Count <> rhs.Replacement.Count Then

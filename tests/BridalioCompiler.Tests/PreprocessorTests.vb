@@ -1,0 +1,23 @@
+Imports Bridalio.Compiler
+Imports Xunit
+
+''' <summary>
+''' The preprocessor's text output for a source file, and the errors it reports.
+''' </summary>
+Public Class PreprocessorTests
+
+    Private Shared Function Preprocess(ByVal text As String) As String
+        WriteSource("pp.c", text)
+        BxCompiler.Singleton.ErrorList.Clear()
+        Dim preprocessor As New BxPreprocessor()
+        preprocessor.ProcessInput(SourcePath("pp.c"))
+        Return preprocessor.LastTextOutput
+    End Function
+
+    <Fact>
+    Public Sub RedefiningAnObjectMacroAsAFunctionMacroIsAnError()
+        Preprocess("#define A 1" & vbLf & "#define A() 1" & vbLf & "A" & vbLf)
+        Assert.Equal(1, BxCompiler.Singleton.ErrorList.ErrorCount)
+    End Sub
+
+End Class
