@@ -91,7 +91,7 @@ Friend Class BxPPTokenizer
             cin = stream.GetChar()
             If BxTokenizerCharCodeHelper.IsHexDigit(cin) Then
                 text.Append(ChrW(cin))
-                remaining -= 1
+                digits -= 1
                 value = value * 16 + Integer.Parse(CStr(ChrW(cin)), NumberStyles.HexNumber)
             Else
                 ' At end of input nothing is appended, so -1 never reaches ChrW.
@@ -103,10 +103,12 @@ Friend Class BxPPTokenizer
             End If
         Loop
         Dim result As String
-        If value <> -1 Then
-            result = CStr(ChrW(value))
-        Else
+        If value = -1 OrElse value > &H10FFFF Then
             result = text.ToString()
+        ElseIf value > &HFFFF Then
+            result = Char.ConvertFromUtf32(value)
+        Else
+            result = CStr(ChrW(value))
         End If
         Return result
     End Function
@@ -600,7 +602,7 @@ Friend Class BxPPTokenizer
             builder.ClearAndSet("")
         Else
             reader.UngetChar()
-            builder.Clear()
+            builder.SetTo("#"c)
             reader.UngetChar()
         End If
         LastState = State.State22
@@ -865,16 +867,16 @@ Friend Class BxPPTokenizer
 
 #Region "Numbers ppNumber + Suffix and Sign"
     ''' <summary>
-    ''' A pp-number takes digits, identifier characters and dots. The exponent test comes after the
-    ''' identifier-head test, so it only sees characters that test rejects.
+    ''' A pp-number takes digits, identifier characters and dots. The exponent test comes before the
+    ''' identifier-head test, so a sign may follow an exponent letter.
     ''' </summary>
     Private Sub State32()
         Dim cin As Integer = reader.GetChar()
-        If BxTokenizerCharCodeHelper.IsDigit(cin) OrElse BxTokenizerCharCodeHelper.IsIdentifierHead(cin) OrElse cin = 46 Then
-            builder.Append(cin)
-        ElseIf BxTokenizerCharCodeHelper.IsppNumbereEpP(cin) Then
+        If BxTokenizerCharCodeHelper.IsppNumbereEpP(cin) Then
             builder.Append(cin)
             LastState = State.State33
+        ElseIf BxTokenizerCharCodeHelper.IsDigit(cin) OrElse BxTokenizerCharCodeHelper.IsIdentifierHead(cin) OrElse cin = 46 Then
+            builder.Append(cin)
         ElseIf cin = 92 Then
             LastState = State.State34
         Else
@@ -887,17 +889,18 @@ Friend Class BxPPTokenizer
     End Sub
 
     ''' <summary>
-    ''' Right after an exponent letter a sign may follow, as in 1e+5. Otherwise the number ends.
+    ''' Right after an exponent letter a sign may follow, as in 1e+5. Otherwise the character is
+    ''' handed back to State32, and the number ends only at end of input.
     ''' </summary>
     Private Sub State33()
         Dim cin As Integer = reader.GetChar()
         If BxTokenizerCharCodeHelper.IsSign(cin) OrElse BxTokenizerCharCodeHelper.IsDigit(cin) OrElse BxTokenizerCharCodeHelper.IsIdentifierHead(cin) Then
             builder.Append(cin)
             LastState = State.State32
+        ElseIf cin <> -1 Then
+            Me.reader.UngetChar()
+            LastState = State.State32
         Else
-            If cin <> -1 Then
-                Me.reader.UngetChar()
-            End If
             Me.SetToken(BxTokenID.ppNumber)
             Me.LastState = State.Done
         End If
