@@ -25,6 +25,7 @@ Partial Friend Class BxPP_RMIT
     ''' This is set by a separator and cleared by the next non-whitespace argument token.
     ''' </summary>
     Private argumentSeparated As Boolean
+    Private parenDepth As Integer
     Private argumentLists As New List(Of BxTokenList)
     Private replacementTokens As BxTokenList
     Private objectMacro As BxObjectMacro
@@ -53,6 +54,7 @@ Partial Friend Class BxPP_RMIT
         Me.TemporaryTokens.Clear()
         argumentLists.Clear()
         argumentLists.Add(New BxTokenList)
+        parenDepth = 0
     End Sub
 
     Public ReadOnly Property CurTok As BxToken
@@ -134,10 +136,20 @@ Partial Friend Class BxPP_RMIT
     End Sub
     Private Sub PutTokensBack()
         Dim start As LinkedListNode(Of BxToken)
-        Dim current = TemporaryTokens.Last
+        Dim current = TemporaryTokens.First
         If currentNode Is Nothing Then
             start = Me.Tokenlist.Last
-            Stop
+            If current IsNot Nothing Then
+                While current IsNot Nothing
+                    Me.Tokenlist.AddLast(current.Value)
+                    current = current.Next
+                End While
+                If start IsNot Nothing Then
+                    currentNode = start.Next.Next
+                Else
+                    currentNode = Me.Tokenlist.First.Next
+                End If
+            End If
         Else
             start = Me.currentNode
             If current IsNot Nothing AndAlso start IsNot Nothing Then
@@ -145,7 +157,7 @@ Partial Friend Class BxPP_RMIT
                 current = current.Next
                 While current IsNot Nothing
                     Me.Tokenlist.AddBefore(start, current.Value)
-                    current = current.Previous
+                    current = current.Next
                 End While
                 currentNode = newNode.Next
             End If
@@ -183,8 +195,8 @@ Partial Friend Class BxPP_RMIT
     End Sub
 
     ''' <summary>
-    ''' A newline, EOF or the end of the list abandons the invocation. A ')' is held but not
-    ''' stored in any argument, and moves on to expansion.
+    ''' A newline, EOF or the end of the list abandons the invocation. A ')' closing the
+    ''' invocation is held but not stored in any argument, and moves on to expansion.
     ''' </summary>
     Private Sub SkipWhitespace()
         If CurTok Is Nothing OrElse CurTok.ID = BxTokenID.Newline OrElse
@@ -193,10 +205,17 @@ Partial Friend Class BxPP_RMIT
         ElseIf CurTok.IsOpeningParenthesis() Then
             ' AddTempToken only holds the token, so '(' is added to the argument here.
             argumentLists(argumentLists.Count - 1).AddLast(CurTok)
+            parenDepth += 1
+            AddTempToken()
+        ElseIf CurTok.IsCloseingParenthesis() AndAlso parenDepth > 0 Then
+            argumentLists(argumentLists.Count - 1).AddLast(CurTok)
+            parenDepth -= 1
             AddTempToken()
         ElseIf CurTok.IsCloseingParenthesis() Then
             AddTempToken()
             SetState(BitState.PUT_ARGUMENT_BACK)
+        ElseIf parenDepth = 0 AndAlso CurTok.ID = BxTokenID.Punctuation AndAlso CurTok.Text = "," Then
+            SetState(BitState.NEW_ARGUMENT)
         ElseIf CurTok.ID = BxTokenID.Whitespace Then
             AddTempToken()
         Else
@@ -238,7 +257,7 @@ Partial Friend Class BxPP_RMIT
                     r.AddLast(t)
                 Next
                 If i < argumentLists.Count - 1 Then
-                    r.AddLast(New BxToken(r.Last.Value.Position, BxTokenID.Punctuation, PunctuatorText.Semicolonm, r.Last.Value.OriginalText))
+                    r.AddLast(New BxToken(r.Last.Value.Position, BxTokenID.Punctuation, ",", r.Last.Value.OriginalText))
                 End If
             Next
         End If
@@ -282,8 +301,7 @@ Partial Friend Class BxPP_RMIT
 
     ''' <summary>
     ''' The parameter node is replaced by its macro-expanded argument. e comes back ByRef at the
-    ''' first inserted token, or at the token after the parameter when the expansion is empty,
-    ''' and the caller resumes there without advancing.
+    ''' token after the inserted tokens, and the caller resumes there without advancing.
     ''' </summary>
     Private Sub ExpandArgument(ByRef e As LinkedListNode(Of BxToken))
         Dim expandedParameter = GetArgumentTokens(e)
@@ -292,10 +310,11 @@ Partial Friend Class BxPP_RMIT
         Dim pp As New BxPP_RMIT(pre)
         pp.Start(expandedParameter)
 
-        expandedParameter.InsertListAfter(e)
+        Dim parameterNode = e
         e = e.Next
+        expandedParameter.InsertListAfter(parameterNode)
 
-        e.List.Remove(e.Previous)
+        parameterNode.List.Remove(parameterNode)
     End Sub
 
     ''' <summary>
@@ -341,10 +360,13 @@ Partial Friend Class BxPP_RMIT
                     Dim p = GetArgumentTokens(current)
                     Dim s = p.ToString
                     Dim t As New BxToken(MemoWS(0).Value.Position, BxTokenID.StringLiteral, s, uPDswgOf(4170))
-                    replacementTokens.AddBefore(MemoWS(0), t)
+                    Dim stringNode = replacementTokens.AddBefore(MemoWS(0), t)
                     For Each tt In MemoWS
                         replacementTokens.Remove(tt)
                     Next
+                    current = stringNode
+                    MemoWS.Clear()
+                    foundXsharp = False
                 ElseIf current.Value.ID <> BxTokenID.Whitespace Then
                     ' Any other non-whitespace token cancels a pending #.
                     foundXsharp = False
@@ -398,10 +420,12 @@ Partial Friend Class BxPP_RMIT
             End While
             Dim Rigth = current
 
+            Dim leftEmpty As Boolean = False
+            Dim rightEmpty As Boolean = False
             If FunctionMacroToExpand.Parameter.ContainsText(Left.Value.Text) Then
                 Dim r = GetArgumentTokens(Left)
                 If r.Count = 0 Then
-                    Stop
+                    leftEmpty = True
                 Else
                     r.InsertListBefore(Left)
                     Left = Left.Previous
@@ -413,7 +437,7 @@ Partial Friend Class BxPP_RMIT
             If FunctionMacroToExpand.Parameter.ContainsText(Rigth.Value.Text) Then
                 Dim r = GetArgumentTokens(Rigth)
                 If r.Count = 0 Then
-                    Stop
+                    rightEmpty = True
                 Else
                     r.InsertListAfter(Rigth)
                     Rigth = Rigth.Next
@@ -421,7 +445,16 @@ Partial Friend Class BxPP_RMIT
                 End If
             End If
 
-            Dim tok = Left.Value.MeltToken(Rigth.Value)
+            Dim tok As BxToken
+            If leftEmpty AndAlso rightEmpty Then
+                tok = Nothing
+            ElseIf leftEmpty Then
+                tok = Rigth.Value
+            ElseIf rightEmpty Then
+                tok = Left.Value
+            Else
+                tok = Left.Value.MeltToken(Rigth.Value)
+            End If
             Left.List.Remove(Left)
             Rigth.List.Remove(Rigth)
             Xsharp.Value = tok
@@ -430,6 +463,7 @@ Partial Friend Class BxPP_RMIT
             ' Scanning resumes after the joined token. In "a ## b ## c" that token becomes the
             ' left operand of the second ##.
             current = Xsharp.Next
+            If tok Is Nothing Then replacementTokens.Remove(Xsharp)
 
         Loop
     End Sub
@@ -547,13 +581,14 @@ Partial Friend Class BxPP_RMIT
         replacementTokens = objectMacro.Replacement.CloneList()
         ConcatenateTokens()
         Dim current = replacementTokens.First
+        Dim rm = currentNode.Previous
         Try
             While current IsNot Nothing
                 AddBefore(current.Value)
                 current = current.Next
             End While
         Catch ex As Exception
-
+            Throw
         End Try
         Try
             If replacementTokens.Count = 0 Then
@@ -563,11 +598,15 @@ Partial Friend Class BxPP_RMIT
 
             Else
                 Me.Tokenlist.Remove(Me.currentNode)
-                currentNode = replacementTokens.First
+                If rm IsNot Nothing Then
+                    currentNode = rm.Next
+                Else
+                    currentNode = Me.Tokenlist.First
+                End If
             End If
         Catch ex As Exception
             currentNode = currentNode.Next
-
+            Throw
         End Try
 
 

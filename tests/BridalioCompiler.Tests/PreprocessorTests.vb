@@ -20,4 +20,12 @@ Public Class PreprocessorTests
         Assert.Equal(1, BxCompiler.Singleton.ErrorList.ErrorCount)
     End Sub
 
+    <Fact>
+    Public Sub MacroCallsInsideArgumentsExpand()
+        Assert.Equal("((1)>(((2)>(3)?(2):(3)))?(1):(((2)>(3)?(2):(3))))" & vbLf,
+                     Preprocess("#define MAX(a,b) ((a)>(b)?(a):(b))" & vbLf &
+                                "MAX(1,MAX(2,3))" & vbLf))
+        Assert.Empty(Errors())
+    End Sub
+
 End Class
