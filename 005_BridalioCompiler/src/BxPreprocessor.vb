@@ -289,7 +289,11 @@ Public Class BxPreprocessor
                 operators.Push(node.Value)
                 node = node.Next()
             End While
-            result = ParsePostfix(node)
+            If operators.Count > 0 Then
+                result = ParseUnary(node)
+            Else
+                result = ParsePostfix(node)
+            End If
             While operators.Count > 0
                 token = operators.Pop()
                 text = token.Text
@@ -362,7 +366,7 @@ Public Class BxPreprocessor
                             Exit While
                         End If
                     Else
-                        errors.Add(BxErrorID.UnknownIdentifierX, node.Value, BxErrorType.[Error], node.Value.Text)
+                        result = 0
                         node = node.Next
                         Exit While
                     End If
@@ -376,7 +380,12 @@ Public Class BxPreprocessor
                         If numberText.EndsWith("l", StringComparison.InvariantCultureIgnoreCase) Then
                             numberText = numberText.Substring(0, numberText.Length() - 1)
                         End If
-                        If Not Integer.TryParse(numberText, result) Then
+                        numberText = numberText.TrimEnd("u"c, "U"c, "l"c, "L"c)
+                        If numberText.StartsWith("0x", StringComparison.InvariantCultureIgnoreCase) Then
+                            If Not Integer.TryParse(numberText.Substring(2), System.Globalization.NumberStyles.AllowHexSpecifier, System.Globalization.CultureInfo.InvariantCulture, result) Then
+                                result = 1
+                            End If
+                        ElseIf Not Integer.TryParse(numberText, result) Then
                             result = 1
                         End If
                     End If
@@ -717,11 +726,13 @@ Public Class BxPreprocessor
 
         Dim node As LinkedListNode(Of BxToken)
         If l Is Nothing Then Throw New ArgumentNullException("l")
+        node = l.First
 
         Do While node IsNot Nothing
             If node.Value.ID = BxTokenID.Whitespace Then
+                Dim whitespace As LinkedListNode(Of BxToken) = node
                 node = node.Next
-                l.Remove(node.Previous)
+                l.Remove(whitespace)
             Else
                 PrepareToken(node.Value)
                 node = node.Next
@@ -837,6 +848,7 @@ Public Class BxPreprocessor
     End Sub
     Private Sub OnDefineDirective()
         pp_tokenizer.ReadToken()
+        MakroName_ = Nothing
         Dim t As BxToken = pp_tokenizer.PeekToken()
         If t.ID = BxTokenID.Whitespace Then
             state = PreprocessorState.WhitespaceBeforeMacroName
@@ -929,6 +941,7 @@ Public Class BxPreprocessor
             Loop
             If found Then
                 BxCompiler.AddError(BxErrorID.DuplicateArgumentNameInMacroParameterlistX, token, BxErrorType.Error, token.Text)
+                CleanupFormalArgumentReading()
                 state = PreprocessorState.SkipLine
             Else
                 formal_arg_list.AddLast(token)
@@ -1177,17 +1190,17 @@ Public Class BxPreprocessor
 
         PrepareTokens(ppTokens)
 
-        If evaluator.TryEvaluate(ppTokens, value) Then
-            Dim item As New ConditionState()
-            item.ParentActive = ifstack.AllActive()
-            item.ElseSeen = False
-            item.IsActive = item.ParentActive AndAlso (value <> 0)
-            item.DirectiveToken = directiveToken
-            item.BranchTaken = item.IsActive
-            ifstack.Push(item)
-        Else
-            MsgBox("Unable to evaluate #if expression")
+        If Not evaluator.TryEvaluate(ppTokens, value) Then
+            BxCompiler.AddError(BxErrorID.CriticalError, directiveToken)
+            value = 0
         End If
+        Dim item As New ConditionState()
+        item.ParentActive = ifstack.AllActive()
+        item.ElseSeen = False
+        item.IsActive = item.ParentActive AndAlso (value <> 0)
+        item.DirectiveToken = directiveToken
+        item.BranchTaken = item.IsActive
+        ifstack.Push(item)
 
         state = PreprocessorState.LineStart
     End Sub
@@ -1442,6 +1455,7 @@ Public Class BxPreprocessor
         Dim token As BxToken = pp_tokenizer.ReadToken()
         self_defined_tokens.AddLast(token)
         argument.AddLast(token)
+        last_token_is_preprocessor_whitespace = False
 
         If token.IsOpeningParenthesis() Then
             parenthesisDepth += 1
@@ -1539,6 +1553,7 @@ Public Class BxPreprocessor
         self_defined_tokens.AddLast(t)
         my_list.Clear()
         my_list.Add(New BxTokenList())
+        parenthesisDepth = 0
 
         If t.IsOpeningParenthesis() Then
             last_token_is_preprocessor_whitespace = False
@@ -1618,6 +1633,8 @@ Public Class BxPreprocessor
                     Continue While
                 End If
                 afterSharp = False
+            ElseIf token.ID <> BxTokenID.Whitespace Then
+                afterSharp = False
             End If
             node = node.Next
         End While
@@ -1683,7 +1700,7 @@ Public Class BxPreprocessor
                 node.List.Remove(node.Previous)
             End While
             Dim rightNode As LinkedListNode(Of BxToken) = node
-            If curFunctionMacro.Parameter.ContainsText(leftNode.Value.Text) Then
+            If curFunctionMacro IsNot Nothing AndAlso curFunctionMacro.Parameter.ContainsText(leftNode.Value.Text) Then
                 Dim leftArgument As BxTokenList = GetArgumentTokens(leftNode)
                 If leftArgument.Count = 0 Then
                     System.Diagnostics.Debugger.Break()
@@ -1693,7 +1710,7 @@ Public Class BxPreprocessor
                     leftNode.List.Remove(leftNode.Next)
                 End If
             End If
-            If curFunctionMacro.Parameter.ContainsText(rightNode.Value.Text) Then
+            If curFunctionMacro IsNot Nothing AndAlso curFunctionMacro.Parameter.ContainsText(rightNode.Value.Text) Then
                 Dim rightArgument As BxTokenList = GetArgumentTokens(rightNode)
                 If rightArgument.Count = 0 Then
                     System.Diagnostics.Debugger.Break()
@@ -1720,13 +1737,19 @@ Public Class BxPreprocessor
         StringizeArguments()
         node = expansionTokens.Last
         While node IsNot Nothing
-            pp_tokenizer.UnreadToken(node.Value)
+            Dim token As BxToken = node.Value.Clone()
+            token.MacroInvokes.Add(curFunctionMacro.Identifier.Text)
+            For Each invoke As String In invokedMacroName.MacroInvokes
+                token.MacroInvokes.Add(invoke)
+            Next
+            pp_tokenizer.UnreadToken(token)
             node = node.Previous
         End While
         state = PreprocessorState.CheckMacro
     End Sub
 
     Private Sub OnExpandObjectMacro()
+        curFunctionMacro = Nothing
         If curObjectMacro.Replacement IsNot Nothing Then
             expansionTokens = curObjectMacro.Replacement.CloneList()
             PasteTokens()

@@ -71,6 +71,45 @@ Public Class CompilerTests
     End Sub
 
     ''' <summary>
+    ''' An #if on a name no macro defines counts as 0, a hex constant and a function macro with two
+    ''' arguments evaluate, and a blank may end the condition's line.
+    ''' </summary>
+    <Fact>
+    Public Sub ConditionalDirectivesSelectTheirBlock()
+        Dim obj As String = Compile("select.c",
+            "#define SUM(a, b) a + b" & vbLf &
+            "#if DEBUG" & vbLf &
+            "data unsigned char trace;" & vbLf &
+            "#endif" & vbLf &
+            "#if 0x10 > 5 && SUM(1, 2) == 3 " & vbLf &
+            "data unsigned char level;" & vbLf &
+            "#endif" & vbLf &
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    level = 0x2A;" & vbLf &
+            "}" & vbLf)
+        Assert.Empty(Errors())
+        Assert.Equal(New String() {"level", "main"}, LoadModule(obj).PublicSymbols.Select(Function(p) p.Name).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Arguments that one macro hands on to another are pasted with their own spelling.
+    ''' </summary>
+    <Fact>
+    Public Sub MacroArgumentsPasteThroughAnotherMacro()
+        Dim obj As String = Compile("paste.c",
+            "#define CAT(a, b) a ## b" & vbLf &
+            "#define XCAT(a, b) CAT(a, b)" & vbLf &
+            "data unsigned char level;" & vbLf &
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    XCAT(lev, el) = 0x2A;" & vbLf &
+            "}" & vbLf)
+        Assert.Empty(Errors())
+        Assert.Equal(New Byte() {&H0, &H75, &H0, &H2A, &H22}, Code(LoadModule(obj), "main"))
+    End Sub
+
+    ''' <summary>
     ''' A syntax error and an undefined identifier are reported with their error's text at the
     ''' line and column (both counted from 1) of the token.
     ''' </summary>
