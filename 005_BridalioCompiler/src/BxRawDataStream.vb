@@ -138,12 +138,16 @@ Friend Class BxRawDataStream
         Dim cur As Integer
         If idx_char < gBridalio.Text.Length Then
             cur = AscW(gBridalio.Text.Chars(idx_char))
-            ' An LF directly after a backslash was a continuation that GetChar skipped, so the
-            ' backslash is stepped over as well.
-            If cur = AscW(ControlChars.Lf) AndAlso idx_char - 1 >= 0 AndAlso gBridalio.Text.Chars(idx_char - 1) = "\"c Then
+            ' An LF after a backslash and optional spaces was a continuation that GetChar
+            ' skipped, so the spaces and backslash are stepped over as well.
+            Dim back As Integer = idx_char - 1
+            While back >= 0 AndAlso gBridalio.Text.Chars(back) = " "c
+                back -= 1
+            End While
+            If cur = AscW(ControlChars.Lf) AndAlso back >= 0 AndAlso gBridalio.Text.Chars(back) = "\"c Then
                 ' follows a line continuation... skip it
                 idx_line = Math.Max(0, idx_line - 1)
-                idx_char -= 2
+                idx_char = back - 1
                 idx_col = GetOffset()
             ElseIf cur = AscW(ControlChars.Lf) Then
                 ' Math.Max keeps the line counters from going negative. The column is rebuilt

@@ -28,4 +28,9 @@ Public Class PreprocessorTests
         Assert.Empty(Errors())
     End Sub
 
+    <Fact>
+    Public Sub LineContinuationMayHaveSpacesAfterTheBackslash()
+        Assert.Equal("1 + 2" & vbLf, Preprocess("#define A 1 + \  " & vbLf & "2" & vbLf & "A" & vbLf))
+    End Sub
+
 End Class
