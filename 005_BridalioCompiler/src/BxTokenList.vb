@@ -187,8 +187,13 @@ Public Class BxTokenQueue
 
     For Each token As BxToken In tokens
       If token.ID = BxTokenID.StringLiteral Then
-        ' Only string literals are escaped and quoted; character constants go out as bare Text.
+        ' String literals are escaped and quoted.
         sb.Append(""""c & DoReplacements(token.Text) & """"c)
+      ElseIf token.ID = BxTokenID.CharacterConstant Then
+        ' A character constant keeps its quotes and any L prefix in its spelling, so only the
+        ' characters between the quotes are escaped.
+        Dim quote As Integer = token.Text.IndexOf("'"c)
+        sb.Append(token.Text.Substring(0, quote + 1) & DoReplacements(token.Text.Substring(quote + 1, token.Text.Length - quote - 2)) & "'"c)
       Else
         sb.Append(token.Text)
       End If

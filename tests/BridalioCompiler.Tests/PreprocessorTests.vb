@@ -33,4 +33,10 @@ Public Class PreprocessorTests
         Assert.Equal("1 + 2" & vbLf, Preprocess("#define A 1 + \  " & vbLf & "2" & vbLf & "A" & vbLf))
     End Sub
 
+    <Fact>
+    Public Sub CharacterConstantsAndEscapesAreWrittenBackAsSource()
+        Assert.Equal("x = 'b'; y = '\n'; s = ""A" & Char.ConvertFromUtf32(&H1F600) & """;" & vbLf,
+                     Preprocess("x = 'b'; y = '\n'; s = ""\u0041\U0001F600"";" & vbLf))
+    End Sub
+
 End Class
