@@ -402,7 +402,7 @@ Public Class BxTypeNode
       retval = False
     End If
 
-    Return False
+    Return retval
   End Function
   ''' <summary> Ermittelt ob zur Konvertierung ein Casten erforderlich ist</summary>
   ''' <param name="rvalue">Der Typ der Konvertiert werden soll.</param>
