@@ -203,9 +203,11 @@ Public NotInheritable Class BxAstHilfsfunktionen
     Private Function GetTypeOfCDeclaration(ByVal myDeclarationParts As DeclaratorInfo) As BxTypeNode
       Dim MyDeclaredStorageClassFlags As BxTypeNodeID = Me.TypeDataSafe.GetStorageClassFlags()
       Dim MyDeclaredQualifierFlags As BxTypeNodeID = Me.TypeDataSafe.GetQualifierFlag()
-      Dim MyDeclaredTypeSpecifierFlags As BxTypeNodeID = MyDeclaredStorageClassFlags Or MyDeclaredQualifierFlags
+      Dim MyDeclaredTypeSpecifierFlags As BxTypeNodeID = MyDeclaredStorageClassFlags
 
       Dim MyDeclaredBaseType As BxTypeNode = Me.TypeDataSafe.GetBaseType()
+      ' Qualifiers go on the base type: in "const int *p" const is set on int, not on the pointer.
+      MyDeclaredBaseType.SetFlags(MyDeclaredBaseType.Flags Or MyDeclaredQualifierFlags)
 
       Dim Tree As DerivedTypeTree = myDeclarationParts.GetDerivedTypeTree()
       Dim ResultTypeNode As BxTypeNode

@@ -125,7 +125,7 @@ Public Class EnumerationInfo
         End If
 
         For Each enum1 In Me.Elements
-            Dim NodeEnumerator As New TreeNode(enum1.Key.Text & " (" & CStr(enum1.Value), 13, 13)
+            Dim NodeEnumerator As New TreeNode(enum1.Key.Text & " (" & CStr(enum1.Value) & ")", 13, 13)
 
             NodeEnumerators.Nodes.Add(NodeEnumerator)
         Next
@@ -260,9 +260,10 @@ Public Class StructUnionElementInfo
                 NodeType = NodeDerived
             End If
 
-            ' Qualifiers and storage class go on the outermost node only. For "const int *p"
-            ' they are set on the pointer node, not on int.
-            NodeType.SetFlags(NodeType.Flags Or Me._TypeInfo.GetQualifierFlag() Or Me._TypeInfo.GetStorageClassFlags())
+            ' Qualifiers go on the base type and storage class on the outermost node. For
+            ' "const int *p" const is set on int, not on the pointer node.
+            NodeRoot.SetFlags(NodeRoot.Flags Or Me._TypeInfo.GetQualifierFlag())
+            NodeType.SetFlags(NodeType.Flags Or Me._TypeInfo.GetStorageClassFlags())
             Result.Add(New KeyValuePair(Of String, BxTypeNode)(DeclaratorName, NodeType))
 
         Next

@@ -225,13 +225,14 @@ Namespace AST
     End Function
 
     ''' <summary>
-    ''' Hangs the declared base type below the declarator's derived types and adds the storage-class
-    ''' and qualifier flags to the result. Unlike GetTypeOfCDeclaration nothing is cloned, so the
-    ''' flags are set on the type nodes themselves.
+    ''' Hangs the declared base type below the declarator's derived types, adds the qualifier flags
+    ''' to the base type and the storage-class flags to the result. Unlike GetTypeOfCDeclaration
+    ''' nothing is cloned, so the flags are set on the type nodes themselves.
     ''' </summary>
     Private Sub BuildType()
-      Dim typeSpecifierFlags As BxTypeNodeID = Me.TypeDataSafe.GetQualifierFlag() Or Me.TypeDataSafe.GetStorageClassFlags()
+      Dim typeSpecifierFlags As BxTypeNodeID = Me.TypeDataSafe.GetStorageClassFlags()
       Dim baseType As BxTypeNode = Me.TypeDataSafe.GetBaseType()
+      baseType.SetFlags(baseType.Flags Or Me.TypeDataSafe.GetQualifierFlag())
 
       Dim derivedTypeTree As DerivedTypeTree = Me.m_DeclaratorInfo.GetDerivedTypeTree()
       Dim lastTypeNode As BxTypeNode
