@@ -264,8 +264,8 @@ Public Class DeclaratorInfo
             result.Append("* ")
         Next
 
-        If (Me.Name IsNot Nothing) Then
-            result.Append(Me.Name)
+        If (Me._name IsNot Nothing) Then
+            result.Append(Me._name)
         Else
             result.Append("(" & Me._declarator.GetTypeDeclaratorText & ")")
         End If
@@ -343,16 +343,16 @@ Public Class DeclaratorInfo
             'Der TypeInfo erhält die Information über eventuelle Arrays, Pointer und Funktionen!
             Dim arrayNode As New BxArrayTypeNode
             arrayNode.SetFlags(BxTypeNodeID.Array Or BxTypeNodeID.Derived Or BxTypeNodeID.Aggregate)
-            ' The top array node takes the size of the last rank and the loop walks backwards.
-            ' Example: ranks [3][4] give a top node of size 4 referencing a node of size 3.
-            arrayNode.Size = Me._tokenList(Me._tokenList.Count - 1).ArraySize
+            ' The top array node takes the size of the first rank and the loop walks forwards.
+            ' Example: ranks [3][4] give a top node of size 3 referencing a node of size 4.
+            arrayNode.Size = Me._tokenList(0).ArraySize
             If (topDeep Is Nothing) Then
                 topDeep = arrayNode
             Else
                 lastDeep.ReferencedType = arrayNode
             End If
 
-            For index = Me._tokenList.Count - 2 To 0 Step -1
+            For index = 1 To Me._tokenList.Count - 1
                 Dim newDeep As New BxArrayTypeNode
                 newDeep.SetFlags(BxTypeNodeID.Array Or BxTypeNodeID.Derived Or BxTypeNodeID.Aggregate)
                 newDeep.Size = Me._tokenList(index).ArraySize
