@@ -81,8 +81,6 @@ Public Class ExpressionInfo
             Dim signature As BxAstDeclarationBase = mAST.DoSymbolLookup(token.Text)
             If signature Is Nothing Then
                 BxCompiler.AddError(BxErrorID.IdentifierMissing, token)
-            Else
-                System.Diagnostics.Debugger.Break()
             End If
         End Set
     End Property
@@ -373,10 +371,10 @@ Public Class ExpressionInfo
             result = Me.ConstantToken.Text
         ElseIf Me.Operator Is Nothing AndAlso Me.Operands.Count > 0 Then
             result = Me.Operands(0).ToString()
+        ElseIf Me.Operator Is Nothing Then
         ElseIf Me.Operator.Category = BxOperatorCategory.Prefix AndAlso Me.Operands.Count > 0 Then
-            ' The format arguments are swapped so that the operator text comes before the
-            ' operand.
-            result = [String].Format("{1}{0}", Me.Operator.Signature.Text, Me.Operands(0).ToString())
+            ' The operator text comes before the operand.
+            result = [String].Format("{0}{1}", Me.Operator.Signature.Text, Me.Operands(0).ToString())
         ElseIf Me.Operator.Category = BxOperatorCategory.Postfix AndAlso Me.Operands.Count > 0 Then
             result = [String].Format("{0}{1}", Me.Operands(0).ToString(), Me.Operator.Signature.Text)
         ElseIf Me.Operands.Count > 0 Then
@@ -393,6 +391,7 @@ Public Class ExpressionInfo
         ' Identifier and constant nodes are leaves, so they get no child nodes.
         If Not Me.IdentifierToken Is Nothing Then
         ElseIf Not Me.ConstantToken Is Nothing Then
+        ElseIf Me.Operator Is Nothing Then
         ElseIf Me.Operator.Typ = BxOperator.SubexpressionGrouping Then
             Dim upper As System.Windows.Forms.TreeNode = Me.Operands(0).ToTreeNode()
             upper.Text = "("c & upper.Text & ")"c
