@@ -182,6 +182,7 @@ Namespace Parser
 
         Private Sub LoadCompiledGrammar(ByVal p_filename As String)
             Dim reader As BxGrammarReader = New BxGrammarReader(p_filename)
+            Try
             ' Record order matters. Table counts must come before symbols, rules and LR tables,
             ' and symbols before rules and LR tables, because those records look up mSymbols.
             While (reader.MoveNext)
@@ -270,7 +271,9 @@ Namespace Parser
                 End Select
 
             End While
-            reader.Close()
+            Finally
+                reader.Close()
+            End Try
         End Sub
 
 #Region "follow"
