@@ -45,7 +45,7 @@ Public Class BxFunctionTypeNode
             Dim TextForArgumentNode As String
             i += 1
             If Argument.Declaration Is Nothing Then
-                TextForArgumentNode = "[Arg" + CStr(i)
+                TextForArgumentNode = "[Arg" + CStr(i) + "]"
             Else
                 TextForArgumentNode = "Argument " + CStr(i) + ": " + Argument.Declaration.Name
             End If
