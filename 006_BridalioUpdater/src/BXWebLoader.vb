@@ -71,7 +71,9 @@ Public Class BXWebLoader
         Catch ex As Exception
             ' The replacement client is wired to the same handlers through WithEvents but has no
             ' proxy until the next call assigns one.
-            _myWebClient = New Net.WebClient
+            If Not _myWebClient.IsBusy Then
+                _myWebClient = New Net.WebClient
+            End If
             RaiseEvent DownloadFileComplete(Me, New AsyncCompletedEventArgs(ex, False, Nothing))
         End Try
     End Sub
