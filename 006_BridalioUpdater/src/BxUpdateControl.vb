@@ -73,9 +73,13 @@ Public Class BXUpdateControl
             Dim rule As FileSystemAccessRule = TryCast(rules(i), FileSystemAccessRule)
             If rule IsNot Nothing Then
                 If rule.IdentityReference.Value = currentUser.User.Value Then
+                    If rule.AccessControlType = AccessControlType.Deny Then
+                        If (rule.FileSystemRights And FileSystemRights.FullControl) <> 0 Then
+                            Return False
+                        End If
                     ' All FullControl bits must be present; a rule granting only Modify or Write
                     ' does not count.
-                    If (rule.FileSystemRights And FileSystemRights.FullControl) = FileSystemRights.FullControl Then
+                    ElseIf (rule.FileSystemRights And FileSystemRights.FullControl) = FileSystemRights.FullControl Then
                         Return True
                     End If
                 End If
