@@ -537,6 +537,7 @@ Public Class Form1
         If Not _isShadowCopy AndAlso Not _disableShadowCopy Then
             MsgBox(Lang.GetString(BxUpdaterStringID.InvalidApplicationStartMessage), MsgBoxStyle.Critical, Application.ProductName)
             Close()
+            Return
         End If
         InitializeShadowCopy()
         MyBase.OnShown(e)
@@ -668,7 +669,7 @@ Public Class Form1
             'we resize the form too.
             MyBase.Height += newgrouphight - oldgrouphight
         End If
-        _incSpeed = Math.Max(_incSpeed + 2, 12)
+        _incSpeed = Math.Min(_incSpeed + 2, 12)
         If ProxySettings.Height = 0 OrElse ProxySettings.Height = 180 Then
             Timer1.Enabled = False
             If _openDrawer Then

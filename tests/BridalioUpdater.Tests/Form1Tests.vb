@@ -51,6 +51,21 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub ProxySettingsDrawerOpensInStepsOfAtMost12Pixels()
+        Using form As New Form1()
+            Dim drawer = CType(GetType(Form1).GetProperty("ProxySettings", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form), System.Windows.Forms.Control)
+            Dim steps As New List(Of Integer)
+            Do
+                Dim before As Integer = drawer.Height
+                Run(form, "Timer1_Tick", Nothing, EventArgs.Empty)
+                steps.Add(drawer.Height - before)
+            Loop Until drawer.Height = 180 OrElse steps.Count = 100
+            Assert.Equal(180, drawer.Height)
+            Assert.All(steps, Sub(s) Assert.InRange(s, 1, 12))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DownloadedSetupIsCheckedAgainstTheServedSha1()
         Dim setup As String = Path.GetTempFileName()
         File.WriteAllText(setup, "setup")
