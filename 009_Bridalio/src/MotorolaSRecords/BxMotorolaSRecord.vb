@@ -115,8 +115,8 @@ Friend NotInheritable Class BxMotorolaSRecord
                                     FlagNeueLoeschung = True
                                 Case "3"c
                                     ' Address in 8 Digits
-                                    '   Adresse = Char 6-11
-                                    Dim text3 As String = Text(6) & Text(7) & Text(8) & Text(9) & Text(10) & Text(11)
+                                    '   Adresse = Char 4-11
+                                    Dim text3 As String = Text(4) & Text(5) & Text(6) & Text(7) & Text(8) & Text(9) & Text(10) & Text(11)
                                     AdressTemp = Integer.Parse(text3, NumberStyles.HexNumber)
                                     '   Checksumme über Char 4-11
                                     Dim text4 As String = Text(4) & Text(5) & Text(6) & Text(7) & Text(8) & Text(9) & Text(10) & Text(11)
@@ -273,7 +273,7 @@ Friend NotInheritable Class BxMotorolaSRecord
                                         dataStart = 10
                                         hasData = True
                                     Case "3"c
-                                        Dim text3 As String = line(6) & line(7) & line(8) & line(9) & line(10) & line(11)
+                                        Dim text3 As String = line(4) & line(5) & line(6) & line(7) & line(8) & line(9) & line(10) & line(11)
                                         address = Integer.Parse(text3, NumberStyles.HexNumber)
                                         Dim text4 As String = line(4) & line(5) & line(6) & line(7) & line(8) & line(9) & line(10) & line(11)
                                         Dim temp As UInt32 = UInt32.Parse(text4, NumberStyles.HexNumber)
