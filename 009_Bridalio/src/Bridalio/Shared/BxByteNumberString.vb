@@ -18,17 +18,17 @@ Public Class BxByteNumberString
         If Value <> 0 Then
             If (Value Mod 1024 = 0) Then
                 Unit = "K"
-                Value = CInt(Value / 1024)
+                Value = Value \ 1024
             End If
 
             If (Value Mod 1024 = 0) Then
                 Unit = "M"
-                Value = CInt(Value / 1024)
+                Value = Value \ 1024
             End If
 
             If (Value Mod 1024 = 0) Then
                 Unit = "G"
-                Value = CInt(Value / 1024)
+                Value = Value \ 1024
             End If
         End If
 
