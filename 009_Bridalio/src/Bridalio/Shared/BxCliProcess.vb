@@ -123,6 +123,7 @@ Public Class BxCliProcess
         Me.BackgroundProcess.ReportProgress(2, result)
 
         e.Result = proc.ExitCode
+        proc.Dispose()
     End Sub
 
     Private Sub BackgroundProcess_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundProcess.ProgressChanged
@@ -130,8 +131,13 @@ Public Class BxCliProcess
     End Sub
 
     Private Sub BackgroundProcess_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundProcess.RunWorkerCompleted
-        ' ExitCode is valid only after Exits has been raised.
-        Me.myExitCode = CInt(e.Result)
+        ' ExitCode is valid only after Exits has been raised; it is -1 when the program could not
+        ' be started or read.
+        If e.Error Is Nothing Then
+            Me.myExitCode = CInt(e.Result)
+        Else
+            Me.myExitCode = -1
+        End If
         RaiseEvent Exits(Me, EventArgs.Empty)
     End Sub
 
