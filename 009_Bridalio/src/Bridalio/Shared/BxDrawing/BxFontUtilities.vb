@@ -5,6 +5,7 @@ Public Class BxFontUtilities
 
     Private Declare Function SelectObject Lib "gdi32.dll" (ByVal hdc As IntPtr, ByVal hObject As IntPtr) As IntPtr
     Private Declare Function GetOutlineTextMetrics Lib "gdi32.dll" Alias "GetOutlineTextMetricsA" (ByVal hdc As IntPtr, ByVal cbData As Integer, ByVal lpotm As IntPtr) As IntPtr
+    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
 
     ''' <summary>
     ''' Format is "Family,Size,Unit,Style", for example "Arial,9.75,3,1" for a bold 9.75 pt font.
@@ -44,7 +45,8 @@ Public Class BxFontUtilities
     Public Shared Function ReadPanoseNumber(ByVal g As System.Drawing.Graphics, ByVal font As Font) As PanoseFontFamilyType
         Dim ptrFont As IntPtr = g.GetHdc()
 
-        Dim ptrOldFont As IntPtr = SelectObject(ptrFont, font.ToHfont())
+        Dim ptrHFont As IntPtr = font.ToHfont()
+        Dim ptrOldFont As IntPtr = SelectObject(ptrFont, ptrHFont)
 
         ' With a null buffer the call returns the required buffer size.
         Dim pAddrOTM As IntPtr = GetOutlineTextMetrics(ptrFont, 0, IntPtr.Zero)
@@ -65,6 +67,7 @@ Public Class BxFontUtilities
 
         '4. Wiederherstellen des ursprünglichen Fonts
         SelectObject(ptrFont, ptrOldFont)
+        DeleteObject(ptrHFont)
 
         ' GetHdc locks the Graphics, so it cannot draw until the HDC is released.
         g.ReleaseHdc(ptrFont)
