@@ -91,11 +91,13 @@ Public Class BxEPT1CRC16BackgroundCalculator
 		Dim cBackgroundWorker As BackgroundWorker = CType(sender, BackgroundWorker)
 		Dim weHaveAlreadyTheResults As Boolean
 		If Not String.IsNullOrEmpty(mChecksumPackage.GetIdentifyString()) Then
-			If mKnownEPT1Results.ContainsKey(mChecksumPackage.GetIdentifyString()) Then
-				mChecksumPackage.ChipEPT1CRC16 = mKnownEPT1Results(mChecksumPackage.GetIdentifyString())
-				' Ergebnis bereits bekannt
-				weHaveAlreadyTheResults = True
-			End If
+			SyncLock mKnownEPT1Results
+				If mKnownEPT1Results.ContainsKey(mChecksumPackage.GetIdentifyString()) Then
+					mChecksumPackage.ChipEPT1CRC16 = mKnownEPT1Results(mChecksumPackage.GetIdentifyString())
+					' Ergebnis bereits bekannt
+					weHaveAlreadyTheResults = True
+				End If
+			End SyncLock
 		End If
 
 		' Uses the byte-array overload. A Nothing ByteArray throws there, and Completed is then
@@ -111,7 +113,9 @@ Public Class BxEPT1CRC16BackgroundCalculator
 				' Only arrays of at least 64 KiB (65,536 bytes) are cached; smaller ones are
 				' recomputed every time.
 				If Not mChecksumPackage.ByteArray.Length < 64 * 1024 Then
-					mKnownEPT1Results.Add(mChecksumPackage.GetIdentifyString(), mChecksumPackage.ChipEPT1CRC16)
+					SyncLock mKnownEPT1Results
+						mKnownEPT1Results(mChecksumPackage.GetIdentifyString()) = mChecksumPackage.ChipEPT1CRC16
+					End SyncLock
 				End If
 			End If
 		End If
