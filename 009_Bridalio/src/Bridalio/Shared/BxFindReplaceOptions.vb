@@ -216,6 +216,10 @@ Public Class BxFindReplaceOptions
         End If
     End Function
 
+    Public Overrides Function GetHashCode() As Integer
+        Return GetHashCode(Me)
+    End Function
+
     ''' <summary>
     ''' A constant keeps the hash consistent with the field-by-field comparison, so equal instances
     ''' always hash alike.
