@@ -8,6 +8,8 @@ Public Class BxProcess
         processInfo.CreateNoWindow = True
 
         Dim startedProcess As Process = Process.Start(processInfo)
+        ' The error stream is read in the background so the process never blocks on a full error pipe.
+        startedProcess.StandardError.ReadToEndAsync()
 
         Dim line As String
         ' ReadLine blocks until a line or the end of the stream, so lines are passed to lineAction
