@@ -16,4 +16,27 @@ Public Class TextAndProcessTests
         Assert.Equal({"done"}, lines.ToArray())
     End Sub
 
+    ''' <summary>
+    ''' In a plain-text replace a "$" in the replacement is inserted as written: "0x0F" replaced by
+    ''' "$0F" gives "$0F", not the match followed by "F".
+    ''' </summary>
+    <Fact>
+    Public Sub PlainTextReplacementKeepsItsDollarSign()
+        Dim searcher As New BxTextSearcher() With {.Text = "MOV A,#0x0F"}
+        Dim options As New BxFindReplaceOptions() With {.FindReplaceMethod = SearchAlgorithm.FullText, .SearchPattern = "0x0F", .ReplacePattern = "$0F"}
+        Assert.Equal(1, searcher.ReplaceAll(options))
+        Assert.Equal("MOV A,#$0F", searcher.Text)
+    End Sub
+
+    ''' <summary>
+    ''' Repeated Find moves on to the next match instead of returning the same one again.
+    ''' </summary>
+    <Fact>
+    Public Sub RepeatedFindMovesToTheNextMatch()
+        Dim searcher As New BxTextSearcher() With {.Text = "NOP" & vbLf & "NOP" & vbLf & "RET"}
+        Dim options As New BxFindReplaceOptions() With {.FindReplaceMethod = SearchAlgorithm.FullText, .SearchPattern = "NOP"}
+        Assert.Equal(0L, searcher.Find(options).Offset)
+        Assert.Equal(4L, searcher.Find(options).Offset)
+    End Sub
+
 End Class

@@ -30,7 +30,7 @@ Public Class BxTextSearcher
     End Property
 
     ''' <summary>
-    ''' Resumes at mLastOffset, which holds the index where the previous match began.
+    ''' Resumes at mLastOffset, which holds where the previous match began (searching up) or ended (searching down).
     ''' </summary>
     Public Overloads Function Find(Options As BxFindReplaceOptions) As BxFindReplaceResult Implements ISupportTextSearch.Find
         Return Find(Options, CLng(mLastOffset))
@@ -72,7 +72,7 @@ Public Class BxTextSearcher
             If m.Success Then
                 res = New BxFindReplaceResult(m.Index, m.Value, False, secondTry, m.Value)
                 ' Only a hit moves mLastOffset. A miss leaves it where it was.
-                mLastOffset = m.Index
+                mLastOffset = If(options.SearchUp, m.Index, If(m.Index + m.Length >= Text.Length, 0, m.Index + m.Length))
             End If
         End If
         Return res
@@ -189,9 +189,9 @@ Public Class BxTextSearcher
         Select Case options.FindReplaceMethod
             Case SearchAlgorithm.RegularExpressions
             Case SearchAlgorithm.Wildcards
-                pattern = Regex.Replace(pattern, "\$", "$$")
+                pattern = Regex.Replace(pattern, "\$", "$$$$")
             Case SearchAlgorithm.FullText
-                pattern = Regex.Replace(pattern, "\$", "$$")
+                pattern = Regex.Replace(pattern, "\$", "$$$$")
             Case Else
                 Throw New NotSupportedException("Es wurde eine nicht Unterstützte Suchmethode ausgewählt")
         End Select
