@@ -41,7 +41,7 @@ Public Class BxLongSpanCollection
 
         For Each Item As BxLongSpanWithTag In Me
             If Item.Intersects(NextAddr) Then
-                NextAddr = Item.First
+                NextAddr = Math.Max(Item.First, StartAddress)
             End If
             If Item.Start > StartAddress Then
                 NextAddr = Math.Min(NextAddr, Item.Start)
