@@ -77,10 +77,12 @@ Public Class BxSpan(Of T As IComparable, TC As {ICalculator(Of T), New})
     Public Sub Extend(ByVal range As BxSpan(Of T, TC))
         Dim newStart As T = Calc.Min(First, range.First)
         Dim newEnd As T = Calc.Max(Last, range.Last)
-        ' When both ends coincide, the old Length is kept.
+        ' When both ends coincide, the old Length is kept as its absolute value.
         If newStart.CompareTo(newEnd) <> 0 Then
             _length = Calc.Subtract(newEnd, newStart)
             _length = Calc.Increment(_length)
+        Else
+            _length = Calc.Abs(_length)
         End If
         _start = newStart
     End Sub
