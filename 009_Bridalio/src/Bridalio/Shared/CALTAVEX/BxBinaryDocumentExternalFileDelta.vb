@@ -237,13 +237,14 @@ Namespace Bridalio.Shared.CALTAVEX
 #Region "Clone"
         ''' <summary>
         ''' The range is copied into a new temporary file, so the clone does not read from the
-        ''' source file afterwards. The temporary file is not deleted here.
+        ''' source file afterwards. The temporary file is deleted here only when the copy fails.
         ''' </summary>
         Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As BxBinaryDocumentDelta
             Dim xTemp As String = System.IO.Path.GetTempFileName
             Dim bytesCopied As Long = BxFileIO.CopyFile(Me.FilePath, Me.FileOffset + aDeltaIndex, xTemp, 0, aLength)
 
             If Not (bytesCopied = aLength) Then
+                IO.File.Delete(xTemp)
                 Throw New IO.IOException("Unable to clone ExternalFileEditDelta")
             End If
 
