@@ -51,7 +51,7 @@ Namespace Bridalio.[Shared].CALTAVEX
                     ' FileMode.Open starts at position 0, so without the seek the data would
                     ' overwrite the start of the file.
                     fs.Seek(0, SeekOrigin.End)
-                    fs.Write(array, offset, count)
+                    fs.Write(array, offset, appendedBytes)
                 End Using
             End If
             Return appendedBytes
@@ -346,6 +346,8 @@ Namespace Bridalio.[Shared].CALTAVEX
             Dim wrappedDeltas As New BxBinaryDocumentWrappedDocumentDelta(doc, 0, doc.Length, True)
             If offsetInDelta = 0 Then
                 wrappedDeltas.InsertBefore(Me)
+            ElseIf offsetInDelta = Me.Length Then
+                wrappedDeltas.InsertAfter(Me)
             Else
                 SplitDeltaAt(offsetInDelta)
                 wrappedDeltas.InsertAfter(Me)
