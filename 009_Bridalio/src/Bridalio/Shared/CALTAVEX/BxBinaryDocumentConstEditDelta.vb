@@ -295,7 +295,7 @@ Namespace Bridalio.[Shared].CALTAVEX
                 Throw (New ArgumentNullException("aBinaryFilePath"))
             End If
             If Not System.IO.File.Exists(aBinaryFilePath) Then
-                Throw (New System.IO.FileNotFoundException("FileEditDelta.Insert(binaryFile) failed.", "aBinaryFilePath"))
+                Throw (New System.IO.FileNotFoundException("FileEditDelta.Insert(binaryFile) failed.", aBinaryFilePath))
             End If
 
             ' The whole loaded file becomes one wrapped delta. The return value is that delta's

@@ -339,7 +339,7 @@ Namespace Bridalio.[Shared].CALTAVEX
                 Throw (New ArgumentNullException("aFile"))
             End If
             If Not System.IO.File.Exists(aFile) Then
-                Throw (New System.IO.FileNotFoundException("FileEditDelta.Insert(binaryFile) failed.", "aBinaryFilePath"))
+                Throw (New System.IO.FileNotFoundException("FileEditDelta.Insert(binaryFile) failed.", aFile))
             End If
 
             Dim doc As BxBinaryDocument = BxFileIO.LoadFile(aFile, HexFileFormat.Auto)

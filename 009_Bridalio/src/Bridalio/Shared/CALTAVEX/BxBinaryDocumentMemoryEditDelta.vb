@@ -378,7 +378,7 @@ Namespace Global.Bridalio.[Shared].CALTAVEX
             If aFile Is Nothing Then Throw New ArgumentNullException(NameOf(aFile))
 
             If Not (File.Exists(aFile)) Then
-                Throw New FileNotFoundException("MemoryEditDelta.Insert(binaryFile) failed.", "aBinaryFilePath")
+                Throw New FileNotFoundException("MemoryEditDelta.Insert(binaryFile) failed.", aFile)
             End If
             Dim document As BxBinaryDocument = BxFileIO.LoadFile(aFile, HexFileFormat.Auto)
             Dim aNewDelta As New BxBinaryDocumentWrappedDocumentDelta(document, 0, document.Length, True)

@@ -206,7 +206,7 @@ Friend Class BxBinaryDocumentOriginalFileDelta
         If aFile Is Nothing Then Throw New ArgumentNullException(NameOf(aFile))
 
         If Not (File.Exists(aFile)) Then
-            Throw New FileNotFoundException("OriginalFileDelta.Insert(binaryFile) failed.", "aBinaryFilePath")
+            Throw New FileNotFoundException("OriginalFileDelta.Insert(binaryFile) failed.", aFile)
         End If
         Dim document As BxBinaryDocument = BxFileIO.LoadFile(aFile, HexFileFormat.Auto)
         Dim aNewDelta As New BxBinaryDocumentWrappedDocumentDelta(document, 0, document.Length, True)

@@ -136,7 +136,7 @@ Friend Class BxBinaryDocumentOriginalFileDeltaMemory
         End If
 
         If Not System.IO.File.Exists(aFile) Then
-            Throw New FileNotFoundException("failed to insert a document into the originalFileDelta", "aBinaryFilePath")
+            Throw New FileNotFoundException("failed to insert a document into the originalFileDelta", aFile)
         End If
 
         ' The file is loaded as its own document and wrapped as a whole. An empty file adds no
