@@ -173,7 +173,6 @@ Friend Class BxBinaryDocumentOriginalFileDeltaMemory
     ''' </summary>
     Public Overrides Function Read(deltaOffset As Long, array() As Byte, offset As Integer, count As Integer) As Integer
         Dim deltaLen = _containedData.Length
-        Dim arrLen = array.Length
 
         If (deltaOffset < 0 OrElse deltaOffset > deltaLen) OrElse (deltaLen > 0 AndAlso deltaOffset = deltaLen) Then
             Throw New ArgumentOutOfRangeException(paramName:="deltaOffset")
@@ -182,6 +181,7 @@ Friend Class BxBinaryDocumentOriginalFileDeltaMemory
         If array Is Nothing Then
             Throw New ArgumentNullException(paramName:="array")
         End If
+        Dim arrLen = array.Length
 
         If (offset < 0 OrElse offset > arrLen) OrElse (arrLen > 0 AndAlso arrLen = offset) Then
             Throw New ArgumentOutOfRangeException(paramName:="offset")
