@@ -334,7 +334,7 @@ Namespace Bridalio.Shared.CALTAVEX
             Dim result As HexFileFormat = HexFileFormat.StraightHex
             Dim hdigits As Integer
             Dim bHaveNewline As Boolean = False
-            Dim i As Integer
+            Dim i As Integer = offset
 
             While (i < length) AndAlso (result = HexFileFormat.StraightHex)
                 Select Case buffer(i)
@@ -427,7 +427,7 @@ Namespace Bridalio.Shared.CALTAVEX
                         Case Is < 32, Is > 126
                             Return False
                     End Select
-                    If inJedecArea Then
+                    If inJedecArea AndAlso jedecAreaEnded = False Then
                         checksum += value
                     ElseIf jedecAreaEnded AndAlso fuseListChecksum < 0 Then
                         'This must be the Fuse List Checksum or random chars after tailing with a soh do not concern us.
@@ -546,6 +546,7 @@ Namespace Bridalio.Shared.CALTAVEX
                         ' Address
                         iFileReadChecksum += 1
                     ElseIf Regex.IsMatch(line, "^\$S[0-9A-Fa-f]{4},$") Then
+                        iFileReadChecksum += 1
                     ElseIf Regex.IsMatch(line, "^\s*(?<data>([0-9a-fA-F]{2}\s*){1,32})(?<etx>\cC?)\s*$") Then
                         ' Hex, check: 1-32
                         iFileReadHexLines += 1
@@ -557,9 +558,8 @@ Namespace Bridalio.Shared.CALTAVEX
                 Loop
             End Using
 
-            ' Needs etxreached, at least one hex line of 1 to 32 pairs, at least one $A line
-            ' (counted in iFileReadChecksum), and at most one unrecognised line. $S lines count
-            ' toward none of these.
+            ' Needs etxreached, at least one hex line of 1 to 32 pairs, at least one $A or $S line
+            ' (counted in iFileReadChecksum), and at most one unrecognised line.
             If (etxreached) AndAlso (iFileReadHexLines > 0) AndAlso (iFileReadUnknownLines <= 1) AndAlso
                (iFileReadChecksum > 0) Then
                 Return HexFileFormat.AsciiHex

@@ -1,0 +1,30 @@
+Imports System.IO
+Imports Bridalio.Shared.CALTAVEX
+Imports Xunit
+
+Public Class HexFileLoadTests
+
+    Private Shared Function WriteTemp(ext As String, lines As String()) As String
+        Dim file As String = HexFileIOTests.TempFile(ext)
+        IO.File.WriteAllText(file, String.Join(vbLf, lines) & vbLf)
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' The $A start-address line is optional: a file with data and its $S sum alone is found to be
+    ''' ASCII hex and loads.
+    ''' </summary>
+    <Fact>
+    Public Sub AsciiHexWithoutAnAddressLineIsDetected()
+        Dim file As String = WriteTemp(".dat", {ChrW(2), "01 02 03", ChrW(3), "$S0006,"})
+        Try
+            Assert.Equal(HexFileFormat.AsciiHex, BxFileFormatDetection.GetHexFileFormat(file))
+            Using doc As BxBinaryDocument = BxFileIO.LoadFile(file)
+                Assert.Equal(New Byte() {1, 2, 3}, doc.ReadAll())
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+End Class
