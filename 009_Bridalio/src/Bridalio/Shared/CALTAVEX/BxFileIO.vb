@@ -276,7 +276,10 @@ Public Class BxFileIO
     Public Shared Function ImageFromFile(ByVal aFileName As String) As System.Drawing.Image
         If aFileName Is Nothing Then Throw New ArgumentNullException("aFileName")
         Using fs As New IO.FileStream(aFileName, IO.FileMode.Open, IO.FileAccess.Read)
-            Return System.Drawing.Image.FromStream(fs)
+            Dim ms As New IO.MemoryStream
+            CopyStream(fs, ms)
+            ms.Position = 0
+            Return System.Drawing.Image.FromStream(ms)
         End Using
     End Function
     Public Shared Function BinaryCompare(ByVal fileA As String, ByVal fileB As String) As Boolean
@@ -294,12 +297,12 @@ Public Class BxFileIO
             .UseShellExecute = False
             .CreateNoWindow = True
         End With
-        Dim proc As System.Diagnostics.Process
-        proc = System.Diagnostics.Process.Start(procStartInfo)
-        proc.WaitForExit()
-        ' fc returns exit code 0 only when the files match. Any other code gives False, including
-        ' when fc cannot open a file.
-        Return proc.ExitCode = 0
+        Using proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(procStartInfo)
+            proc.WaitForExit()
+            ' fc returns exit code 0 only when the files match. Any other code gives False, including
+            ' when fc cannot open a file.
+            Return proc.ExitCode = 0
+        End Using
     End Function
 
     ''' <summary>
