@@ -27,4 +27,17 @@ Public Class HexFileLoadTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' An ASCII-hex file whose $S sum does not match its data is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub AsciiHexWithAWrongChecksumIsRefused()
+        Dim file As String = WriteTemp(".ahx", {ChrW(2), "$A0000,", "01 02 03", ChrW(3), "$S0007,"})
+        Try
+            Assert.Throws(Of FormatException)(Function() BxFileIO.LoadFile(file, HexFileFormat.AsciiHex))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

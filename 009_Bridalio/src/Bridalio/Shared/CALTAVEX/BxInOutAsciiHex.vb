@@ -132,6 +132,7 @@ Public Class BxInOutAsciiHex
                         Continue Do
                     Else
                         'fail
+                        Throw New FormatException("The ASCII HEX File " & aFilePath & " has a checksum mismatch. Loading failed.")
                     End If
                 Else
                     ' Any other line, a blank one included, aborts the load with FormatException.
