@@ -8,14 +8,14 @@ Public Class BxInOutBinary
 	Friend Shared Sub LoadBinaryFile(ByVal filename As String, ByRef databuffer() As Byte, ByVal useroffset As Integer,
 									 ByVal preserve As Boolean, ByVal databufferByteCount As Integer,
 									 ByVal bufferOverSize As Integer)
-		Dim s1 As New IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
+		Using s1 As New IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read)
 		Dim oldSize As Integer = databufferByteCount
 
 		If preserve Then
 			' Example: oldSize 100, useroffset 200, a 50-byte file and no oversize give 250 bytes.
 			' Bytes 100..199 stay 0xFF and the file lands at 200..249.
 			ReDim Preserve databuffer(CInt(Math.Max(s1.Length + useroffset, oldSize) + bufferOverSize - 1))
-			For i As Integer = oldSize To useroffset
+			For i As Integer = oldSize To useroffset - 1
 				databuffer(i) = &HFF
 			Next
 		Else
@@ -26,6 +26,7 @@ Public Class BxInOutBinary
 
 		s1.Read(databuffer, useroffset, CInt(s1.Length))
 		s1.Close()
+		End Using
 	End Sub
 
 	Friend Shared Sub SaveBinary(ByVal fileName As String, ByVal databuffer() As Byte,
