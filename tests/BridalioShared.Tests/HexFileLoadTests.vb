@@ -40,4 +40,33 @@ Public Class HexFileLoadTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' An Intel-hex record whose checksum does not match its bytes is refused, not loaded.
+    ''' </summary>
+    <Fact>
+    Public Sub IntelHexRecordWithAWrongChecksumIsRefused()
+        Dim file As String = WriteTemp(".hex", {":03000000010203F6", ":00000001FF"})
+        Try
+            Assert.Throws(Of BxIntelHexFormatException)(Function() BxFileIO.LoadFile(file, HexFileFormat.Intel))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Data at an extended linear address past the 16 MiB load buffer is left out and does not
+    ''' stretch the buffer: the buffer ends after the last byte that was stored.
+    ''' </summary>
+    <Fact>
+    Public Sub IntelHexDataPastTheBufferDoesNotGrowIt()
+        Dim file As String = WriteTemp(".hex", {":0400000001020304F2", ":020000040200F8", ":02000000AABB99", ":00000001FF"})
+        Try
+            Dim buffer(0) As Byte
+            BxFileIO.LoadFile(file, HexFileFormat.Intel, buffer)
+            Assert.Equal(New Byte() {1, 2, 3, 4}, buffer)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

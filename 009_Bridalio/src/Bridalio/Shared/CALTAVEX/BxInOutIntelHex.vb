@@ -84,6 +84,13 @@ Namespace Bridalio.[Shared].CALTAVEX
                         Catch e As System.ArgumentOutOfRangeException
                             Throw New BxIntelHexFormatException("invalid chksum in intel hex file: index out of range, line-number: " & lineCount)
                         End Try
+                        Dim recordSum As Integer = 0
+                        For ci As Integer = 0 To byteCount + 4
+                            recordSum += Int32.Parse(line.Substring(1 + (ci * 2), 2), System.Globalization.NumberStyles.HexNumber)
+                        Next
+                        If (recordSum And 255) <> 0 Then
+                            Throw New BxIntelHexFormatException("invalid chksum in intel hex file: checksum mismatch, line-number: " & lineCount)
+                        End If
 
                         'data
                         Select Case recordTyp
@@ -240,12 +247,20 @@ Namespace Bridalio.[Shared].CALTAVEX
                             buffoffset += 1
                         Next
 
+                        Dim lineSum As Integer = 0
+                        For idx As Integer = 1 To 2 * (byteCount + 4) + 1 Step 2
+                            lineSum += CInt("&H" + line(idx) + line(idx + 1))
+                        Next
+                        If (lineSum And 255) <> 0 Then
+                            Throw New Exception("Checksum error")
+                        End If
+
                         Select Case typ
                             Case 0  'normal data record
                                 ' Place the data in the DataBuffer array at the appropriate location.
                                 For idx As Integer = 0 To byteCount - 1
                                     If eAddress <> 0 Then
-                                        curAddress = CType(eAddress + address + idx And &HFFFFFFFF, Int32)
+                                        curAddress = BitConverter.ToInt32(BitConverter.GetBytes((eAddress + address + idx) And &HFFFFFFFFL), 0)
                                     ElseIf sAddress <> 0 Then
                                         curAddress = address + idx
                                         curAddress = CType(curAddress + sAddress, Int32)
@@ -255,9 +270,8 @@ Namespace Bridalio.[Shared].CALTAVEX
 
                                     If curAddress >= 0 And curAddress + userOffset < databuffer.Length Then
                                         databuffer(curAddress + userOffset) = recordBuffer(idx)
+                                        endAddress = Math.Max(endAddress, curAddress + userOffset)
                                     End If
-
-                                    endAddress = Math.Max(endAddress, curAddress + userOffset)
 
                                 Next idx
 
