@@ -160,7 +160,7 @@ Namespace Bridalio.[Shared].CALTAVEX
             If _fuseCount = -1 Then
                 _fuseCount = &H4000
                 _fuseCountEstimated = True
-            Else
+            ElseIf Not _initializedFuseList Then
                 _fuseCountEstimated = False
             End If
             If _defaultFuseState = -1 Then
@@ -176,12 +176,12 @@ Namespace Bridalio.[Shared].CALTAVEX
             Do
                 Dim ch As Int32 = fs.ReadByte()
                 If ch >= Asc("0"c) AndAlso ch <= Asc("1"c) Then
-                    SetBit(addr, ch = Asc("1"c))
-                    addr += 1
-                    If addr > _fuseCount Then
+                    If addr >= _fuseCount Then
                         _fuseCount += &H4000
                         RedimFuseList()
                     End If
+                    SetBit(addr, ch = Asc("1"c))
+                    addr += 1
                 End If
                 finished = ch = Asc("*"c) OrElse ch = -1
             Loop Until finished
