@@ -28,6 +28,7 @@ Namespace Bridalio.Shared.CALTAVEX
             Dim myFileStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
             Dim MyBuffStream As New BufferedStream(myFileStream)
             Dim myStreamReader As New StreamReader(MyBuffStream)
+            Try
 
             'Daten ermittlung
             Dim selector As Integer = databufferByteCount
@@ -114,6 +115,9 @@ Namespace Bridalio.Shared.CALTAVEX
             Else
                 ReDim Preserve databuffer(maxAddresUsed + 1 + bufferOverSize - 1)
             End If
+            Finally
+                myFileStream.Close()
+            End Try
         End Sub
 
         Friend Shared Sub SaveTektronixFile(ByVal filename As String, ByVal databuffer() As Byte, ByVal databufferByteCount As Integer)
