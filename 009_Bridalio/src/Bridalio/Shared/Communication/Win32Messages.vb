@@ -1,5 +1,6 @@
 Imports System
 Imports System.Runtime.InteropServices
+Imports System.Runtime.Serialization
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Windows.Forms
 
@@ -11,10 +12,41 @@ Public Class Win32Messages
     Private Shared Function DeserializeBinaryToObject(Of T)(ByVal binary() As Byte) As T
         Using smrStream As New MemoryStream(binary)
             Dim bf As New BinaryFormatter()
+            bf.Binder = New AllowedTypesBinder(GetType(T))
 
             Return CType(bf.Deserialize(smrStream), T)
         End Using
     End Function
+
+    Private NotInheritable Class AllowedTypesBinder
+        Inherits SerializationBinder
+
+        Private ReadOnly _root As Type
+
+        Public Sub New(ByVal root As Type)
+            _root = root
+        End Sub
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName, False)
+            If t Is Nothing OrElse Not IsAllowed(t) Then Throw New SerializationException("Type not allowed: " & typeName)
+            Return t
+        End Function
+
+        Private Function IsAllowed(ByVal t As Type) As Boolean
+            If t.IsArray Then Return IsAllowed(t.GetElementType())
+            If t Is _root Then Return True
+            If t.Assembly IsNot GetType(Object).Assembly AndAlso t.Assembly Is _root.Assembly Then Return True
+            If t.IsPrimitive OrElse t.IsEnum OrElse t Is GetType(String) OrElse t Is GetType(Decimal) OrElse t Is GetType(DateTime) OrElse t Is GetType(TimeSpan) OrElse t Is GetType(Guid) Then Return True
+            If t.IsGenericType AndAlso (t.Namespace = "System.Collections.Generic" OrElse t.GetGenericTypeDefinition() Is GetType(Nullable(Of ))) Then
+                For Each a As Type In t.GetGenericArguments()
+                    If Not IsAllowed(a) Then Return False
+                Next
+                Return True
+            End If
+            Return False
+        End Function
+    End Class
 
     Private Shared Function SerializeObjectToBinary(ByVal anObject As Object) As Byte()
         Dim bf As New BinaryFormatter()
