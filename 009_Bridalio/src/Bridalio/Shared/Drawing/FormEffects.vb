@@ -81,6 +81,7 @@ Public Class FormEffects
             ' Fraction of the fade time elapsed. Example: 0 to 1 over 500 ms with 250 ms elapsed
             ' gives opacity 0.5.
             Dim pctComplete As Double = Now().Subtract(mStartFadeTime).TotalMilliseconds / mFadeTimeMilliseconds
+            If pctComplete > 1.0 Then pctComplete = 1.0
             mOpacity = mStartOpacity + (pctComplete * (mEndOpacity - mStartOpacity))
 
             ' Clamping keeps Opacity within 0..1. The clamped value is still assigned after
@@ -88,10 +89,10 @@ Public Class FormEffects
             If mOpacity < 0.0 Then
                 mOpacity = 0.0
                 Finished()
-            End If
-
-            If mOpacity > 1.0 Then
+            ElseIf mOpacity > 1.0 Then
                 mOpacity = 1.0
+                Finished()
+            ElseIf pctComplete >= 1.0 Then
                 Finished()
             End If
 
@@ -129,7 +130,13 @@ Public Class FormEffects
         Next
 
         Dim fd1 As FadeDetails = New FadeDetails()
+        FadeDetailList.Add(fd1)
+        AddHandler fd1.FadeFinished, AddressOf FadeDetails_FadeFinished
         fd1.Fade(Form, DelayTimeMilliseconds, StartOpacity, EndOpacity, FadeTimeMilliseconds)
+    End Sub
+
+    Private Shared Sub FadeDetails_FadeFinished(ByVal sender As Object)
+        FadeDetailList.Remove(sender)
     End Sub
 
 End Class
