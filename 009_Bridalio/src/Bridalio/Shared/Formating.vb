@@ -368,7 +368,11 @@ Public Class Formating
 
         Text = Text.Replace(" ", "")
 
-        ReDim Array(CInt(Text.Length / 2 - 1))
+        If Text.Length Mod 2 <> 0 Then
+            Return Nothing
+        End If
+
+        ReDim Array(Text.Length \ 2 - 1)
         a = 0
 
         n = 0
