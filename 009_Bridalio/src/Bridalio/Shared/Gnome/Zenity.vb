@@ -80,7 +80,7 @@ Public Class Zenity
 
     If Not String.IsNullOrEmpty(filepath) Then
       ' Preselects the starting folder and file name in the dialog.
-      zenityArguments += " --filename='" + filepath + "'"
+      zenityArguments += " --filename='" + filepath.Replace("'", "'\''") + "'"
     End If
 
     zenityArguments += ConvertFilter(filter)
@@ -94,7 +94,7 @@ Public Class Zenity
   ''' <param name="text">The warning message to be displayed.</param>
   Public Shared Sub ShowInfoDialog(ByVal text As String)
     ' Shared, so no Zenity instance is needed; the text is placed inside double quotes.
-    Dim params As String = String.Format("--info --text=""{0}""", text)
+    Dim params As String = String.Format("--info --text=""{0}""", text.Replace("\", "\\").Replace("""", "\"""))
     BxShell.Execute("zenity", params)
   End Sub
 End Class
