@@ -79,6 +79,9 @@ Public Class MultiTextFileSearcher
 
     Public Sub ClearFilelist()
         ListOfSystemFiles.Clear()
+        indexOfStartFile = 0
+        IndexOfCurrentFile = 0
+        CurrentText = Nothing
     End Sub
 
     Public ReadOnly Property CurrentFilePath As String
@@ -151,7 +154,7 @@ Public Class MultiTextFileSearcher
                 End Using
             Else
                 CurrentText = File.ReadAllText(ListOfSystemFiles(IndexOfCurrentFile))
-                If _actiproConformSearch AndAlso Array.IndexOf(ActiproExtentions, ext) >= 0 Then
+                If _actiproConformSearch AndAlso Array.IndexOf(ActiproExtentions, ext.ToLowerInvariant()) >= 0 Then
                     CurrentText = System.Text.RegularExpressions.Regex.Replace(CurrentText, vbCr, "")
                 End If
             End If
@@ -173,9 +176,10 @@ Public Class MultiTextFileSearcher
         searcher.Text = CurrentText
 
         If String.IsNullOrEmpty(CurrentText) = False Then
-            ' Clamps the offset to 0..Length-1. Example: length 10 turns offset 25 into 9 and -3
-            ' into 0. With empty text the offset is kept.
-            offset = Math.Min(CurrentText.Length - 1, Math.Max(offset, 0))
+            ' Clamps the offset to 0..Length-1 upward and 0..Length downward. Example: length 10
+            ' turns offset 25 into 9 upward, 10 downward, and -3 into 0. With empty text the offset
+            ' is kept.
+            offset = Math.Min(If(options.SearchUp, CurrentText.Length - 1, CurrentText.Length), Math.Max(offset, 0))
         End If
         searcher.StartOffset = offset
         'file_searche_1
@@ -188,7 +192,9 @@ Public Class MultiTextFileSearcher
             If result.Success Then
                 ende = True
             ElseIf result.Success = False OrElse (result IsNot Nothing AndAlso (result.Rounded OrElse result.CrossedDocumentBounds)) Then
-                result = searcher.Find(options, offset)
+                ' Downward from the end of the text there is nothing left in this file; the searcher
+                ' would clamp the offset back to the last character and return the same hit again.
+                result = If(Not options.SearchUp AndAlso offset >= Len(CurrentText), BxFindReplaceResult.Successless, searcher.Find(options, offset))
                 If result.Success Then
                     ' A hit that wrapped inside the file is dropped so the search moves on to the
                     ' next file instead.
