@@ -113,10 +113,12 @@ Public Class Multimedia
     End Sub
 
     Private Shared Sub Play(ByVal Filepath As String)
-      Dim Filestream As New FileStream(Filepath, FileMode.Open, FileAccess.Read, FileShare.Read)
-      Dim Player As New SoundPlayer(Filestream)
-      ' PlaySync blocks the calling thread until the sound has finished.
-      Player.PlaySync()
+      Using Filestream As New FileStream(Filepath, FileMode.Open, FileAccess.Read, FileShare.Read)
+        Using Player As New SoundPlayer(Filestream)
+          ' PlaySync blocks the calling thread until the sound has finished.
+          Player.PlaySync()
+        End Using
+      End Using
     End Sub
 
   End Class
