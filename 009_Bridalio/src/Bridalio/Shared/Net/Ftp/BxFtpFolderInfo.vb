@@ -47,7 +47,7 @@ Public Class BxFtpFolderElement
 
     Public ReadOnly Property IsFolder As Boolean
         Get
-            Return Permission.StartsWith("d")
+            Return Permission IsNot Nothing AndAlso Permission.StartsWith("d")
         End Get
     End Property
 
@@ -78,11 +78,11 @@ Public Class BxFtpFolderElement
             End If
             myName = match.Groups("name").Value
         End If
-        myUrl = New Uri(myUrl.AbsoluteUri & Name & "/")
+        myUrl = New Uri(myUrl.AbsoluteUri & Uri.EscapeDataString(If(Name, "")) & "/")
     End Sub
 
     Public Function CompareTo(other As BxFtpFolderElement) As Integer Implements IComparable(Of BxFtpFolderElement).CompareTo
-        Return Name.CompareTo(other.Name)
+        Return String.Compare(Name, other.Name)
     End Function
 End Class
 
