@@ -129,7 +129,7 @@ Public Class Multimedia
     Public Shared Function FindExecutable(
       <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpFile As String,
       <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpDirectory As String,
-         lpResult As StringBuilder) As Long
+         lpResult As StringBuilder) As IntPtr
 
     End Function
 

@@ -8,6 +8,7 @@ Imports System.Security.Permissions
 Namespace Bridalio.Shared
 
 Public Class SafeNativeMethods
+    <StructLayoutAttribute(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
     Public Structure SHFILEINFO
         Public hIcon As IntPtr
         Public iIcon As Integer
@@ -193,7 +194,7 @@ SetLastError:=True, EntryPoint:="SendMessage")>
     ''' <summary>
     ''' Called with cbData 0 and lpOtm zero, it returns the buffer size needed.
     ''' </summary>
-    <DllImport("gdi32.dll", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
+    <DllImport("gdi32.dll", EntryPoint:="GetOutlineTextMetricsA", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
     Public Shared Function GetOutLineTextMetrics(ByVal hdc As IntPtr, ByVal cbData As Integer, ByVal lpOtm As IntPtr) As Integer
     End Function
 
@@ -324,8 +325,13 @@ SetLastError:=True, EntryPoint:="SendMessage")>
     ''' <summary>
     ''' A result greater than 32 means success. lpResult must hold at least 260 characters.
     ''' </summary>
-    Public Declare Function FindExecutable Lib "shell32.dll" Alias "FindExecutableA" (ByVal lpFile As String, ByVal lpDirectory As String,
+    Public Shared Function FindExecutable(ByVal lpFile As String, ByVal lpDirectory As String,
     ByVal lpResult As System.Text.StringBuilder) As Long
+        Return FindExecutableNative(lpFile, lpDirectory, lpResult).ToInt64()
+    End Function
+
+    Private Declare Function FindExecutableNative Lib "shell32.dll" Alias "FindExecutableA" (ByVal lpFile As String, ByVal lpDirectory As String,
+    ByVal lpResult As System.Text.StringBuilder) As IntPtr
 
 
     <DllImport("shell32.dll", CharSet:=CharSet.Auto)>
