@@ -39,14 +39,14 @@ Public Class ScreenShotGenerator
     Public Shared SaveExtension As String
 
     Public Shared Function GetScreenshot(ByVal formOrControl As Control) As Image
-        ' Needs a parent control. For a top-level form, Parent is Nothing and this line throws.
-        Dim Location As Point = formOrControl.Parent.PointToScreen(formOrControl.Location)
+        ' For a top-level form, Parent is Nothing and its Location is already in screen coordinates.
+        Dim Location As Point = If(formOrControl.Parent Is Nothing, formOrControl.Location, formOrControl.Parent.PointToScreen(formOrControl.Location))
 
         Return GetScreenshot(Location, formOrControl.Size)
     End Function
 
     Public Shared Function GetScreenshot(ByVal formOrControl As Control, ByVal SizeExtend As SizeExtendParameters) As Image
-        Dim Location As Point = formOrControl.Parent.PointToScreen(formOrControl.Location)
+        Dim Location As Point = If(formOrControl.Parent Is Nothing, formOrControl.Location, formOrControl.Parent.PointToScreen(formOrControl.Location))
 
         Return GetScreenshot(Location, formOrControl.Size, SizeExtend)
     End Function
@@ -68,7 +68,7 @@ Public Class ScreenShotGenerator
             Location = formOrControl.Parent.PointToScreen(formOrControl.Location)
             ' Only the listed image names get the mirror adjustment. The margin swap changes the
             ' caller's SizeExtend object, so reusing it swaps the margins back.
-            If formOrControl.Left > formOrControl.Right Then
+            If formOrControl.Parent.PointToScreen(New Point(1, 0)).X < formOrControl.Parent.PointToScreen(Point.Empty).X Then
                 'attention mirrored control
                 Select Case imageName
                     Case "HexEditor", "ChipProd", "ChipProg", "ChipRead", "ChipCopy", "SoftwareOptionsGeneral", "SoftwareOptionsLanguage", "SoftwareOptionsAdvanced"
