@@ -57,9 +57,10 @@ Public Class BxHammingProvider
     End Function
 
     ''' <summary>
-    ''' Number of data cells a page is split into for ECC. Halves the count when the last cell's
-    ''' third ECC byte would fall at or past the page end. Example: page 528, spare 16, parts 4
-    ''' gives 512 + 3*4 + 6 + 2 = 532, which is &gt;= 528, so 2 is returned.
+    ''' Number of data cells a page is split into for ECC. Halves the count, and checks again, while
+    ''' the last cell's third ECC byte would fall at or past the page end. Example: page 528, spare
+    ''' 16, parts 4 gives 512 + 3*4 + 6 + 2 = 532, which is &gt;= 528; parts 2 gives 512 + 8 + 6 + 2
+    ''' = 528, still &gt;= 528; parts 1 gives 520, so 1 is returned.
     ''' </summary>
     Public Shared Function GetPartialPagesPerPageForECCCalculation(ByVal wordsPerPage As Integer, ByVal spareWordsPerPage As Integer, ByVal partialPagesPerPages As Integer) As Integer
         ' Any zero argument skips the alignment test, which divides by partialPagesPerPages. Or
@@ -75,7 +76,7 @@ Public Class BxHammingProvider
             'Rückverfolgung zur Startdefinition
             If lEccStartPosTest >= wordsPerPage Then
                 'Wechseln wegen Datenkollision auf halbe Datenwortanzahl
-                Return CInt(partialPagesPerPages / 2)
+                Return GetPartialPagesPerPageForECCCalculation(wordsPerPage, spareWordsPerPage, CInt(partialPagesPerPages / 2))
             Else
                 'EccstartPos OK
                 Return partialPagesPerPages

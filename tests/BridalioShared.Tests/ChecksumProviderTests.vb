@@ -1,0 +1,35 @@
+Imports System.IO
+Imports System.Text
+Imports Bridalio.Shared.Security
+Imports Xunit
+
+''' <summary>
+''' More checksum cases: data handed over in parts, slices and incomplete blocks.
+''' </summary>
+Partial Public Class ChecksumTests
+
+    ''' <summary>
+    ''' A 528-byte page asked to be split into 4 cells gets a layout whose ECC bytes stay inside
+    ''' the page; the code written there repairs a flipped bit.
+    ''' </summary>
+    <Fact>
+    Public Sub HammingCodeOfAPageAskedForFourCellsStaysInsideThePage()
+        Dim pages(1055) As Byte
+        For i As Integer = 0 To pages.Length - 1
+            pages(i) = If(i Mod 528 < 512, CByte((i * 7 + 1) And &HFF), CByte(&HFF))
+        Next
+        Dim hamming As New BxHammingProvider()
+        hamming.InsertHammingECC(pages, 528, 16, 4)
+        Assert.Equal(CByte((528 * 7 + 1) And &HFF), pages(528))
+        Dim damaged As Byte() = CType(pages.Clone(), Byte())
+        damaged(528 + 40) = damaged(528 + 40) Xor CByte(1 << 2)
+
+        hamming.VerifyHammingECC(damaged, 0, 528, 16, 4)
+
+        Assert.Equal(1, hamming.HammingErrorCount)
+        Assert.Equal(BxHammingErrorType.CorrectableOneBitError, hamming(0).ErrorType)
+        Assert.Equal(568L, hamming(0).ErrorWordAddress)
+        Assert.Equal(pages, damaged)
+    End Sub
+
+End Class
