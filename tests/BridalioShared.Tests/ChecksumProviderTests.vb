@@ -9,6 +9,18 @@ Imports Xunit
 Partial Public Class ChecksumTests
 
     ''' <summary>
+    ''' CRC-16 of "123456789" fed in two parts is the CRC of the whole, BB3D.
+    ''' </summary>
+    <Fact>
+    Public Sub Crc16OfDataFedInTwoPartsIsTheCrcOfTheWhole()
+        Dim data As Byte() = Encoding.ASCII.GetBytes("123456789")
+        Dim crc As New CRC16HashProvider()
+        crc.TransformBlock(data, 0, 5, Nothing, 0)
+        crc.TransformFinalBlock(data, 5, 4)
+        Assert.Equal(New Byte() {&HBB, &H3D}, crc.Hash)
+    End Sub
+
+    ''' <summary>
     ''' A 528-byte page asked to be split into 4 cells gets a layout whose ECC bytes stay inside
     ''' the page; the code written there repairs a flipped bit.
     ''' </summary>

@@ -31,7 +31,6 @@ Public Class CRC16HashProvider : Inherits HashAlgorithm
 	''' <param name="ibStart">The offset into the byte array from which to begin using data. </param>
 	''' <param name="cbSize">The number of bytes in the byte array to use as data. </param>
 	Protected Overrides Sub HashCore(ByVal array() As Byte, ByVal ibStart As Integer, ByVal cbSize As Integer)
-		crc_result = 0
 		For ctr As Int32 = ibStart To ibStart + cbSize - 1
 			crc_result = CalcCRC16(crc_result, array(ctr), &HA001%)
 		Next
@@ -53,6 +52,7 @@ Public Class CRC16HashProvider : Inherits HashAlgorithm
 	''' Initializes an implementation of the <see cref="T:System.Security.Cryptography.HashAlgorithm" /> class.
 	''' </summary>
 	Public Overrides Sub Initialize()
+		crc_result = 0
 
 	End Sub
 End Class
