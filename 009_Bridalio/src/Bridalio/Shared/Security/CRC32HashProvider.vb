@@ -89,9 +89,9 @@ Public Class CRC32HashProvider
 		_CRC32_Alt = -1
 
 		_Table_Alt = BuildTable(_Polynomial)
-		' HashCore reads only _Table, which is built from &HEDB88320, the reflected IEEE 802.3
-		' CRC-32 polynomial.
-		_Table = InitializeTable(&HEDB88320UI)
+		' HashCore reads only _Table, which is built from _Polynomial (by default &HEDB88320, the
+		' reflected IEEE 802.3 CRC-32 polynomial).
+		_Table = InitializeTable(BitConverter.ToUInt32(BitConverter.GetBytes(_Polynomial), 0))
 	End Sub
 
 	''' <summary>
