@@ -8,6 +8,29 @@ Imports Xunit
 ''' </summary>
 Partial Public Class ChecksumTests
 
+    Private Shared Function Pattern(length As Integer) As Byte()
+        Dim data(length - 1) As Byte
+        For i As Integer = 0 To length - 1
+            data(i) = CByte((i * 29 + 7) And &HFF)
+        Next
+        Return data
+    End Function
+
+    ''' <summary>
+    ''' A stream that hands out at most 100 bytes per Read, as a pipe or a network stream may.
+    ''' </summary>
+    Private Class PieceStream
+        Inherits MemoryStream
+
+        Public Sub New(data As Byte())
+            MyBase.New(data)
+        End Sub
+
+        Public Overrides Function Read(buffer() As Byte, offset As Integer, count As Integer) As Integer
+            Return MyBase.Read(buffer, offset, Math.Min(count, 100))
+        End Function
+    End Class
+
     ''' <summary>
     ''' CRC-16 of "123456789" fed in two parts is the CRC of the whole, BB3D.
     ''' </summary>
@@ -18,6 +41,18 @@ Partial Public Class ChecksumTests
         crc.TransformBlock(data, 0, 5, Nothing, 0)
         crc.TransformFinalBlock(data, 5, 4)
         Assert.Equal(New Byte() {&HBB, &H3D}, crc.Hash)
+    End Sub
+
+    ''' <summary>
+    ''' The EPT1CRC16 of a stream that hands out its bytes in pieces covers all of them.
+    ''' </summary>
+    <Fact>
+    Public Sub Ept1Crc16OfAStreamReadInPiecesCoversAllItsBytes()
+        Dim data As Byte() = Pattern(512)
+        Using stream As New PieceStream(data)
+            Assert.Equal(ChecksumProvider.CalculateChecksum(ChecksumProvider.HashAlgorithm.EPT1CRC16, data),
+                         ChecksumProvider.CalculateChecksum(ChecksumProvider.HashAlgorithm.EPT1CRC16, stream))
+        End Using
     End Sub
 
     ''' <summary>

@@ -118,7 +118,12 @@ Public Class ChecksumProvider
 			End If
 			'Hier wg. mögl. Verschnitt erzwingen, dass der Stream in eine ByteArray vollständig eingelesen wird.
 			Dim bytes(0 To CInt(inputStream.Length) - 1) As Byte
-			inputStream.Read(bytes, 0, bytes.Length)
+			Dim readTotal As Integer = 0
+			Do While readTotal < bytes.Length
+				Dim readCount As Integer = inputStream.Read(bytes, readTotal, bytes.Length - readTotal)
+				If readCount = 0 Then Exit Do
+				readTotal += readCount
+			Loop
 			checksumHashByte = hashProvider.ComputeHash(bytes, 0, bytes.Length)
 		End If
 		' Hash bytes become uppercase hex without separators, e.g. {&H1A, &H2B} gives "1A2B".
@@ -219,7 +224,7 @@ Public Class ChecksumProvider
 		End Try
 
 		Dim chkArgs As ChecksumArguments = CType(e.Argument, ChecksumArguments)
-		' Any exception leaves e.Result as Nothing. The completion handler still runs, sets
+		' Any exception is passed on to the worker's Error. The completion handler still runs, sets
 		' BackgroundChecksumResult to Nothing and notifies the observer.
 		Try
 			Using bxDoc As New BxBinaryDocument(chkArgs.BinaryDocument)
@@ -230,14 +235,19 @@ Public Class ChecksumProvider
 				End Using
 			End Using
 		Catch ex As Exception
-			'No Exception handling for now, just ignore the background exception
+			'Pass the background exception on to the worker's Error
+			Throw
 		End Try
 	End Sub
 
 	Private Shared Sub backgroundWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bWorker.RunWorkerCompleted
 		' The result is stored before Notify is called, so the observer can read
 		' BackgroundChecksumResult from there. The next run overwrites it.
-		BackgroundChecksumResult = CType(e.Result, String)
+		If e.Error Is Nothing Then
+			BackgroundChecksumResult = CType(e.Result, String)
+		Else
+			BackgroundChecksumResult = Nothing
+		End If
 		mCallbackObserver.Notify(Nothing)
 	End Sub
 
