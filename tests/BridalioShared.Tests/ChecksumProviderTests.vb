@@ -44,6 +44,31 @@ Partial Public Class ChecksumTests
     End Sub
 
     ''' <summary>
+    ''' EPT1CRC16 runs over the complete 256-byte blocks only: 700 bytes give the checksum of
+    ''' their first 512.
+    ''' </summary>
+    <Fact>
+    Public Sub Ept1Crc16CountsOnlyTheCompleteBlocks()
+        Dim data As Byte() = Pattern(700)
+        Dim firstTwoBlocks(511) As Byte
+        Array.Copy(data, firstTwoBlocks, 512)
+        Assert.Equal(ChecksumProvider.CalculateChecksum(ChecksumProvider.HashAlgorithm.EPT1CRC16, firstTwoBlocks),
+                     ChecksumProvider.CalculateChecksum(ChecksumProvider.HashAlgorithm.EPT1CRC16, data))
+    End Sub
+
+    ''' <summary>
+    ''' EPT1CRC16 of a slice (offset 16, length 512) is the checksum of the slice's bytes.
+    ''' </summary>
+    <Fact>
+    Public Sub Ept1Crc16OfASliceCoversTheSliceBytes()
+        Dim data As Byte() = Pattern(600)
+        Dim slice(511) As Byte
+        Array.Copy(data, 16, slice, 0, 512)
+        Assert.Equal(ChecksumProvider.CalculateChecksum(ChecksumProvider.HashAlgorithm.EPT1CRC16, slice),
+                     ChecksumProvider.CalculateChecksum(ChecksumProvider.HashAlgorithm.EPT1CRC16, data, 16, 512))
+    End Sub
+
+    ''' <summary>
     ''' The EPT1CRC16 of a stream that hands out its bytes in pieces covers all of them.
     ''' </summary>
     <Fact>

@@ -41,9 +41,9 @@ Public Class EPT1CRC16HashProvider
 	''' <param name="cbSize">The number of bytes in the byte array to use as data. </param>
 	Protected Overrides Sub HashCore(ByVal array() As Byte, ByVal ibStart As Integer, ByVal cbSize As Integer)
 
-		' pageStep is cbSize / 256 rounded to the nearest integer, not truncated: 512 gives 2, 600
-		' gives 2, 700 gives 3. noblock is True when cbSize is not a multiple of 256.
-		Dim pageStep As Int32 = CType(cbSize / _Ept1ArrayBlockLength, Int32)
+		' pageStep is cbSize / 256 truncated, so only complete blocks count: 512 gives 2, 600
+		' gives 2, 700 gives 2. noblock is True when cbSize is not a multiple of 256.
+		Dim pageStep As Int32 = cbSize \ _Ept1ArrayBlockLength
 		Dim noblock As Boolean = If(pageStep = cbSize / _Ept1ArrayBlockLength, False, True)
 
 		' Blocks are hashed from the last to the first, with the bytes inside each block in
@@ -54,7 +54,7 @@ Public Class EPT1CRC16HashProvider
 			For j As Int32 = 0 To _Ept1ArrayBlockLength - 1
 				'Hier die Sonderroutine zum Abhandeln des Pagetables einbauen
 				If noblock Then
-					If arrayOffset + j > array.Length - 1 Then
+					If arrayOffset + j > cbSize - 1 Then
 						' Es gibt keine BLocks mehr, daher abbrechen (breack funktioniert in der ganzen berechung nicht)
 						' Ich erwarte hier eine Ungültige Flash table ihm hexfile
 						' EPT1CHeckum normaler weise so berechnen als wenn es gültig wäre, 
@@ -65,7 +65,7 @@ Public Class EPT1CRC16HashProvider
 
 				' The old low byte moves to the high half with the new byte below it, and the old
 				' high byte selects the table entry.
-				Dim data As UInt16 = CType(_CRC16 << 8, UInt16) Or CType(array(arrayOffset + j), UInt16)
+				Dim data As UInt16 = CType(_CRC16 << 8, UInt16) Or CType(array(ibStart + arrayOffset + j), UInt16)
 				_CRC16 >>= 8
 				_CRC16 = CType(data Xor _Table(_CRC16), UInt16)
 			Next j
