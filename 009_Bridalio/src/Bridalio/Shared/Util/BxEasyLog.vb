@@ -43,12 +43,6 @@ Public Class BxEasyLog
       Throw New NullReferenceException("The Property LoggingFolder must be set before the first use of the logger")
     End If
 
-    ' This check uses the path as given; the creation block below runs only when the expanded full
-    ' path names a folder that does not exist.
-    If Not Directory.Exists(folderPath) Then
-      Throw New IOException("logging folder does not exist")
-    End If
-
     Dim loggingFolder As String = folderPath
     loggingFolder = Global.System.Environment.ExpandEnvironmentVariables(loggingFolder)
     loggingFolder = Path.GetFullPath(loggingFolder)
@@ -69,6 +63,11 @@ Public Class BxEasyLog
           Directory.CreateDirectory(pathToCreate)
         End If
       Next
+    End If
+
+    ' This check uses the expanded full path, after the creation block above has run.
+    If Not Directory.Exists(loggingFolder) Then
+      Throw New IOException("logging folder does not exist")
     End If
 
     ' One file per product and day: product name, a dash and the date as yyyyMMdd, so a new day
