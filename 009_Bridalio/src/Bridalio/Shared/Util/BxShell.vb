@@ -16,13 +16,14 @@ Namespace Bridalio.Shared.Util
             startInfo.RedirectStandardOutput = True
             startInfo.UseShellExecute = False
 
-            Dim proc As Process = Process.Start(startInfo)
-            ' Reading to the end before WaitForExit keeps a child that fills the output pipe from
-            ' blocking while we wait.
-            Dim output As String = proc.StandardOutput.ReadToEnd
-            proc.WaitForExit()
+            Using proc As Process = Process.Start(startInfo)
+                ' Reading to the end before WaitForExit keeps a child that fills the output pipe from
+                ' blocking while we wait.
+                Dim output As String = proc.StandardOutput.ReadToEnd
+                proc.WaitForExit()
 
-            Return output
+                Return output
+            End Using
         End Function
 
     End Class
