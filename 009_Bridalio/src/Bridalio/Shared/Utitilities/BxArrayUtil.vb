@@ -116,9 +116,8 @@ Namespace Bridalio.Shared.Utitilities
     End Sub
 
     ''' <summary>
-    ''' Fills a 1024-element template once, then copies it block by block. Buffer.BlockCopy counts
-    ''' bytes and accepts only primitive element types, so indices equal byte offsets only for
-    ''' single-byte T such as Byte.
+    ''' Fills a 1024-element template once, then copies it block by block. Array.Copy counts
+    ''' elements, so any element type T is filled completely.
     ''' </summary>
     Public Shared Sub SetEachValue(Of T)(ByVal anArray As T(), ByVal aValue As T)
       If anArray Is Nothing Then Throw New ArgumentNullException("anArray")
@@ -132,14 +131,14 @@ Namespace Bridalio.Shared.Utitilities
 
       i = anArray.Length
       ' i becomes the largest multiple of 1024 not above the length, and the remainder is copied
-      ' first. Example: length 2500 gives i = 2048 and a 452-byte tail.
+      ' first. Example: length 2500 gives i = 2048 and a 452-element tail.
       i = i - anArray.Length Mod tempByteArraySize
-      System.Buffer.BlockCopy(tempByteArray, 0, anArray, i, anArray.Length - i)
+      Array.Copy(tempByteArray, 0, anArray, i, anArray.Length - i)
 
       ' The end bound i - 1024 is evaluated once before i is reused as the counter, so for 2048
       ' the blocks start at 0 and 1024. Lengths under 1024 skip this loop.
       For i = 0 To i - tempByteArraySize Step tempByteArraySize
-        System.Buffer.BlockCopy(tempByteArray, 0, anArray, i, tempByteArraySize)
+        Array.Copy(tempByteArray, 0, anArray, i, tempByteArraySize)
       Next i
     End Sub
 
