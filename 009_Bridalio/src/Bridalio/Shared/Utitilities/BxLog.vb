@@ -23,7 +23,7 @@ Public Class BxLog
             Try
                 If LogFileStreamWriter Is Nothing Then
                     Dim fi As New FileInfo(StartupLogFile)
-                    If fi.IsReadOnly Then
+                    If fi.Exists AndAlso fi.IsReadOnly Then
                         ' A read-only file turns logging off for the rest of the run.
                         CreateStartupLogFile = False
                         Return
