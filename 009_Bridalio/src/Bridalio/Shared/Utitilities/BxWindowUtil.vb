@@ -34,11 +34,11 @@ Public Class BxWindowUtil
     End Function
 
     ''' <summary>
-    ''' True only when the owner lookup returns the handle itself.
+    ''' True only when the owner lookup returns no owner.
     ''' </summary>
     Private Shared Function IsMainWindow(ByVal hwnd As IntPtr) As Boolean
         Return SafeNativeMethods.WindowFunctions.GetWindow( _
-            hwnd, SafeNativeMethods.WindowFunctions.GetWindow_Cmd.GW_OWNER) = hwnd
+            hwnd, SafeNativeMethods.WindowFunctions.GetWindow_Cmd.GW_OWNER) = IntPtr.Zero
     End Function
 
     ''' <summary>
@@ -71,8 +71,7 @@ Public Class BxWindowUtil
     Public Shared Function IsOwnerWindow(ByVal hwnd As IntPtr) As Boolean
         Dim retval As IntPtr
         retval = SafeNativeMethods.WindowFunctions.GetWindow(hwnd, SafeNativeMethods.WindowFunctions.GetWindow_Cmd.GW_OWNER)
-        MsgBox("retval=" & retval.ToInt32())
-        Return retval = hwnd
+        Return retval = IntPtr.Zero
     End Function
 End Class
 End Namespace
