@@ -201,7 +201,13 @@ Public Class BxReport
             For Each FilePath In Attachments
                 ' A failed upload shows a modal message box and the loop moves on to the next
                 ' file. The report still returns its GUID.
-                If Not AttachFile(strBuGGuid, FilePath) Then MsgBox("failed to upload the bug attachment: " + FilePath)
+                Dim Uploaded As Boolean = False
+                Try
+                    Uploaded = AttachFile(strBuGGuid, FilePath)
+                Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                    Uploaded = False
+                End Try
+                If Not Uploaded Then MsgBox("failed to upload the bug attachment: " + FilePath)
             Next
 
 
