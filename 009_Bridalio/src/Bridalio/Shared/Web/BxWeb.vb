@@ -9,7 +9,7 @@ Imports System.Collections.Specialized
 Namespace Bridalio.Shared.Web
 Public Class BxWeb
     ''' <summary>
-    ''' One client shared by all posts. 50 * 1000 ms gives a 50-second timeout.
+    ''' One client shared by all posts without a proxy. 50 * 1000 ms gives a 50-second timeout.
     ''' </summary>
     Private Shared ReadOnly _httpClient As New Global.System.Net.Http.HttpClient With {
         .Timeout = TimeSpan.FromMilliseconds(50 * 1000)
@@ -35,8 +35,8 @@ Public Class BxWeb
                 End If
             Next
 
-            Using _data = New FormUrlEncodedContent(kvDataToBePosted)
-                Using _response = _httpClient.PostAsync(url, _data).GetAwaiter.GetResult
+            Using _data = New FormUrlEncodedContent(kvDataToBePosted), _proxyClient As HttpClient = If(proxy Is Nothing, Nothing, New HttpClient(New HttpClientHandler With {.Proxy = proxy, .UseProxy = True}, True) With {.Timeout = _httpClient.Timeout})
+                Using _response = If(_proxyClient, _httpClient).PostAsync(url, _data).GetAwaiter.GetResult
                     Dim ResponseString = _response.Content.ReadAsStringAsync.GetAwaiter.GetResult
                     Dim Server As String = String.Empty
                     Dim o As IEnumerable(Of String) = Nothing
