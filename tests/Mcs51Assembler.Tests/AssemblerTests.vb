@@ -184,6 +184,154 @@ Public Class AssemblerTests
     End Sub
 
     <Fact>
+    Public Sub AbsoluteCallAndJumpPutAddressBits8To10IntoTheOpcode()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "       ORG 300h",
+            "       ACALL 345h",
+            "       AJMP 345h")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Equal("", Errors(output))
+        ' Address bits 8 to 10 of 345h (011) are the top three opcode bits: 71h for ACALL, 61h for AJMP.
+        AssertBytes(HexFileBytes(output, folder), &H300, &H71, &H45, &H61, &H45)
+    End Sub
+
+    <Fact>
+    Public Sub IfRegisterUnequalToAVariablePopsTheAccumulatorOnBothPaths()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "VAR    DATA 30h",
+            "       IF R2 <> VAR THEN",
+            "       NOP",
+            "       END IF",
+            "       RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Equal("", Errors(output))
+        AssertBytes(HexFileBytes(output, folder), 0,
+                    &HC0, &HE0, &HEA, &HB5, &H30, &H4,           ' PUSH ACC / MOV A,R2 / CJNE A,VAR,+4
+                    &HD0, &HE0, &H80, &H3,                       ' equal: POP ACC / SJMP past the NOP
+                    &HD0, &HE0, &H0,                             ' unequal: POP ACC / NOP
+                    &H22)
+    End Sub
+
+    <Fact>
+    Public Sub IfIndirectAgainstImmediateSendsTheUnequalCaseToTheCarryTest()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "       IF @R0 >= #5 THEN",
+            "       NOP",
+            "       END IF",
+            "       RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Equal("", Errors(output))
+        AssertBytes(HexFileBytes(output, folder), 0,
+                    &HB6, &H5, &H2,                              ' CJNE @R0,#5 to the JC (its opcode)
+                    &H80, &H2, &H40, &H1, &H0,                   ' equal: SJMP to the NOP / JC past it / NOP
+                    &H22)
+    End Sub
+
+    <Fact>
+    Public Sub ForLoopsStartingFromAnIndirectOperandLoadTheByteItPointsAt()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "       FOR A = @R0 TO #5",
+            "       NOP",
+            "       NEXT",
+            "       FOR R0 = @R0 TO #5",
+            "       NOP",
+            "       NEXT",
+            "       RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Equal("", Errors(output))
+        AssertBytes(HexFileBytes(output, folder), 0,
+                    &HE6,                                        ' MOV A,@R0
+                    &HB4, &H5, &H2, &H80, &H2, &H50, &H5,        ' loop while A <= 5
+                    &H0, &H4, &H2, &H0, &H1,                     ' NOP / INC A / LJMP 0001h
+                    &HC0, &HE0, &HE6, &HF8, &HD0, &HE0,          ' PUSH ACC / MOV A,@R0 / MOV R0,A / POP ACC
+                    &HB8, &H5, &H2, &H80, &H2, &H50, &H5,        ' loop while R0 <= 5
+                    &H0, &H8, &H2, &H0, &H13,                    ' NOP / INC R0 / LJMP 0013h
+                    &H22)
+    End Sub
+
+    <Fact>
+    Public Sub ForLoopStepOfAByteVariableTakesTheLongExitWhenTheBodyNeedsIt()
+        Dim folder As String = NewFolder()
+        Dim lines As New List(Of String) From {"VAR    DATA 30h", "       FOR VAR = #0 TO #10 STEP 2"}
+        lines.AddRange(Enumerable.Repeat("       NOP", 117))
+        lines.Add("       NEXT")
+        lines.Add("       RET")
+        Dim main As String = WriteSource(folder, "main.a51", lines.ToArray())
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        ' The 117-byte body and the 11-byte step put the loop's end 128 bytes past the bound check.
+        Assert.Equal("", Errors(output))
+        Dim bytes = HexFileBytes(output, folder)
+        AssertBytes(bytes, 0,
+                    &H75, &H30, &H0,                             ' MOV VAR,#0
+                    &HC0, &HE0, &HD3, &HE5, &H30, &H94, &HA,     ' bound check: VAR - 10 - 1
+                    &HD0, &HE0, &H40, &H3, &H2, &H0, &H91)       ' JC into the body, else LJMP past the loop
+        AssertBytes(bytes, &H86,
+                    &HC5, &H30, &H24, &H2, &HC5, &H30, &H40, &H3, ' VAR += 2, JC +3 leaves on overflow
+                    &H2, &H0, &H3,                               ' LJMP back to the bound check
+                    &H22)
+    End Sub
+
+    <Fact>
+    Public Sub OrgWithoutAConstantAddressIsReportedAndTheCodeStaysWhereItWas()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "       NOP",
+            "       NOP",
+            "       ORG LATER",
+            "       MOV A,#1",
+            "LATER: RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Equal(3, output.ErrorList.Single().LineNumber)
+        AssertBytes(HexFileBytes(output, folder), 0, &H0, &H0, &H74, &H1, &H22)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownIdentifierWithADigitIsNamedInTheError()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "       ADD A,VAR1",
+            "       RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Contains("VAR1", output.ErrorList.Single().Description)
+    End Sub
+
+    <Fact>
+    Public Sub DebugSymbolsNameTheAccumulatorAndTheDataPointer()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51", "       RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Dim accu As MemorySymbol = Assert.IsType(Of MemorySymbol)(output.DebugSymbols("A"))
+        Assert.Equal(&HE0, accu.Address)
+        Assert.IsType(Of DPTRSymbol)(output.DebugSymbols("DPTR"))
+    End Sub
+
+    <Fact>
+    Public Sub CommentSignAtTheEndOfALineIsStripped()
+        Assert.Equal("       RET ", StripAssembler.StripComments("       RET ;"))
+        Assert.Equal("#include ""defs.inc""", StripAssembler.StripComments("#include ""defs.inc"";"))
+    End Sub
+
+    <Fact>
     Public Sub UndefinedLabelAndOutOfRangeJumpAreReportedAtTheirFileAndLine()
         Dim folder As String = NewFolder()
         WriteSource(folder, "far.inc",
@@ -242,6 +390,63 @@ Public Class AssemblerTests
 
         Assert.Equal("", Errors(output))
         AssertBytes(HexFileBytes(output, folder), 0, &HE4, &H22)
+    End Sub
+
+    ''' <summary>Queues what the background worker posts, for the test's thread to run as a window's thread would.</summary>
+    Private Class QueuedContext
+        Inherits SynchronizationContext
+
+        Private ReadOnly _posts As New System.Collections.Concurrent.BlockingCollection(Of Action)
+
+        Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
+            _posts.Add(Sub() d(state))
+        End Sub
+
+        ''' <summary>Runs the posted callbacks until finished is True; False when that takes 30 seconds.</summary>
+        Public Function RunUntil(finished As Func(Of Boolean)) As Boolean
+            Dim limit As DateTime = DateTime.Now.AddSeconds(30)
+            While Not finished()
+                Dim work As Action = Nothing
+                If _posts.TryTake(work, 100) Then
+                    work()
+                ElseIf DateTime.Now > limit Then
+                    Return False
+                End If
+            End While
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub AFailedBackgroundRunIsReportedAndTheNextStartRuns()
+        Dim folder As String = NewFolder()
+        WriteSource(folder, "defs.inc", "       NOP")
+        Dim main As String = WriteSource(folder, "main.a51", "#include ""defs.inc""", "       RET")
+        Dim assembler As New MCS51Assembler()
+        Dim editorFails As Boolean = True
+        Dim results As New List(Of MCS51AssemblerOutput)
+        AddHandler assembler.RequestFileFromAnotherThread,
+            Sub(sender, e)
+                If editorFails Then Throw New IOException(e.FilePath)
+            End Sub
+        AddHandler assembler.AssemblerCompleted, Sub(sender, e) results.Add(e.Output)
+        Dim context As New QueuedContext()
+        Dim previous As SynchronizationContext = SynchronizationContext.Current
+        SynchronizationContext.SetSynchronizationContext(context)
+        Try
+            assembler.Start(main, folder, 0, &HFFFF, False)
+            Assert.True(context.RunUntil(Function() results.Count = 1))
+            editorFails = False
+            assembler.Start(main, folder, 0, &HFFFF, False)
+            Assert.True(context.RunUntil(Function() results.Count = 2))
+        Finally
+            SynchronizationContext.SetSynchronizationContext(previous)
+        End Try
+
+        Assert.False(results(0).Success)
+        Assert.Equal(0, MCS51AssemblerOutput.Empty.ErrorList.Count)
+        Assert.True(results(1).Success, Errors(results(1)))
+        AssertBytes(HexFileBytes(results(1), folder), 0, &H0, &H22)
     End Sub
 
     <Fact>
