@@ -106,6 +106,30 @@ Public Class MainWindowTests
         Assert.Equal(StringProvider.Strings.Menus.File, ide.BtnFile.Text)
     End Sub
 
+    <Fact>
+    Public Sub ExternalRamWindowShowsHexAddresses()
+        Dim xram As ExternalRam = ide.ExternalRAMWindow
+        ' Row 3 holds the bytes from address 24 on.
+        Assert.Equal("$0018", DirectCast(xram.FastGrid1.Rows(3).Cells(0), Bridalio.Windows.Forms.Cells.FastTextCell).Text)
+    End Sub
+
+    <Fact>
+    Public Sub CopiedErrorListRowsNameTheirKind()
+        Dim list As ErrorList = ide.WindowErrors.List
+        list.ClearAllEntrys()
+        list.AddItem(Bridalio.Compiler.BxErrorType.Error, "an error", "", "", "", "Target")
+        list.AddItem(Bridalio.Compiler.BxErrorType.Warning, "a warning", "", "", "", "Target")
+        list.AddItem(Bridalio.Compiler.BxErrorType.Message, "a message", "", "", "", "Target")
+        list.SelectAllButton.PerformClick()
+        list.CopyButton.PerformClick()
+        list.ClearAllEntrys()
+
+        Dim rows As String() = Clipboard.GetText().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal({"Err", "Wrn", "Msg"}, rows.Select(Function(r) r.Substring(0, 3)).ToArray())
+        Assert.Contains("a warning", rows(1))
+        Assert.Contains("a message", rows(2))
+    End Sub
+
 End Class
 
 Public Class ExitTests
