@@ -139,12 +139,12 @@ Namespace Bridalio.Progstudio
                 sMin = (dMin * 1000000000).ToString("") & " ns"
             End If
 
-            ' Whole cycles for the requested delay, rounded by CLng. Example: 20 ms / 0.5 µs =
-            ' 40000.
+            ' Whole cycles for the requested delay, rounded by CLng and capped at the timer's full
+            ' range of 2^i ticks. Example: 20 ms / 0.5 µs = 40000.
             Dim iRel As Long = CLng(Math.Min(Math.Pow(2, i), _delayMs / 1000 / dTicks))
 
-            ' Capped between one tick and the timer's full range of 2^i ticks.
-            iRel = CType(Math.Max(1, Math.Min(Math.Pow(2, i), iRel)), Long)
+            ' At least one tick.
+            iRel = Math.Max(1L, iRel)
 
             ' At least one tick, so a delay of 0 still reports one cycle.
             Dim dReachable As Double = Math.Max(CDbl(Math.Round(CType(iRel, Decimal))), 1) * dTicks
