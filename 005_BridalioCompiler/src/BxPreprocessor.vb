@@ -376,11 +376,7 @@ Public Class BxPreprocessor
                     ElseIf TypeOf token.ConstInfo Is Constant(Of Double) Then
                         errors.Add(BxErrorID.FloatNumberNotValidForPreprocessorConstant, node.Value, BxErrorType.[Error])
                     Else
-                        Dim numberText As String = token.Text
-                        If numberText.EndsWith("l", StringComparison.InvariantCultureIgnoreCase) Then
-                            numberText = numberText.Substring(0, numberText.Length() - 1)
-                        End If
-                        numberText = numberText.TrimEnd("u"c, "U"c, "l"c, "L"c)
+                        Dim numberText As String = token.Text.TrimEnd("u"c, "U"c, "l"c, "L"c)
                         If numberText.StartsWith("0x", StringComparison.InvariantCultureIgnoreCase) Then
                             If Not Integer.TryParse(numberText.Substring(2), System.Globalization.NumberStyles.AllowHexSpecifier, System.Globalization.CultureInfo.InvariantCulture, result) Then
                                 result = 1
