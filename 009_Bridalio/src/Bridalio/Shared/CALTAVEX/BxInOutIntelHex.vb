@@ -84,11 +84,7 @@ Namespace Bridalio.[Shared].CALTAVEX
                         Catch e As System.ArgumentOutOfRangeException
                             Throw New BxIntelHexFormatException("invalid chksum in intel hex file: index out of range, line-number: " & lineCount)
                         End Try
-                        Dim recordSum As Integer = 0
-                        For ci As Integer = 0 To byteCount + 4
-                            recordSum += Int32.Parse(line.Substring(1 + (ci * 2), 2), System.Globalization.NumberStyles.HexNumber)
-                        Next
-                        If (recordSum And 255) <> 0 Then
+                        If RecordSumLowByte(line, byteCount) <> 0 Then
                             Throw New BxIntelHexFormatException("invalid chksum in intel hex file: checksum mismatch, line-number: " & lineCount)
                         End If
 
@@ -247,11 +243,7 @@ Namespace Bridalio.[Shared].CALTAVEX
                             buffoffset += 1
                         Next
 
-                        Dim lineSum As Integer = 0
-                        For idx As Integer = 1 To 2 * (byteCount + 4) + 1 Step 2
-                            lineSum += CInt("&H" + line(idx) + line(idx + 1))
-                        Next
-                        If (lineSum And 255) <> 0 Then
+                        If RecordSumLowByte(line, byteCount) <> 0 Then
                             Throw New Exception("Checksum error")
                         End If
 
@@ -339,6 +331,18 @@ Namespace Bridalio.[Shared].CALTAVEX
             End If
 
         End Sub
+
+        ''' <summary>
+        ''' The low byte of the sum of a record's count, address, type, data and checksum bytes;
+        ''' it is 0 for an intact record.
+        ''' </summary>
+        Private Shared Function RecordSumLowByte(ByVal line As String, ByVal byteCount As Integer) As Integer
+            Dim sum As Integer = 0
+            For ci As Integer = 0 To byteCount + 4
+                sum += Int32.Parse(line.Substring(1 + (ci * 2), 2), System.Globalization.NumberStyles.HexNumber)
+            Next
+            Return sum And 255
+        End Function
 
         Friend Shared Function CreateIntelHexRecord(ByVal buffer() As Byte, ByVal offset As Integer, ByVal length As Integer, ByVal typ As Integer, ByVal loadOffset As Integer) As String
             Dim chksum As Integer
