@@ -119,10 +119,9 @@ Friend NotInheritable Class BxMotorolaSRecord
                                     Dim text3 As String = Text(4) & Text(5) & Text(6) & Text(7) & Text(8) & Text(9) & Text(10) & Text(11)
                                     AdressTemp = Integer.Parse(text3, NumberStyles.HexNumber)
                                     '   Checksumme über Char 4-11
-                                    Dim text4 As String = Text(4) & Text(5) & Text(6) & Text(7) & Text(8) & Text(9) & Text(10) & Text(11)
                                     ' Parsed as UInt32 because eight hex digits can exceed
                                     ' Integer.MaxValue.
-                                    Dim temp As UInt32 = UInt32.Parse(text4, NumberStyles.HexNumber)
+                                    Dim temp As UInt32 = UInt32.Parse(text3, NumberStyles.HexNumber)
                                     CheckSum = ((temp >> 24) And 255UI) + ((temp >> 16) And 255UI) + ((temp >> 8) And 255UI) + (temp And 255UI)
                                     DataStart = 12
                                     FlagNeueLoeschung = True
@@ -275,8 +274,7 @@ Friend NotInheritable Class BxMotorolaSRecord
                                     Case "3"c
                                         Dim text3 As String = line(4) & line(5) & line(6) & line(7) & line(8) & line(9) & line(10) & line(11)
                                         address = Integer.Parse(text3, NumberStyles.HexNumber)
-                                        Dim text4 As String = line(4) & line(5) & line(6) & line(7) & line(8) & line(9) & line(10) & line(11)
-                                        Dim temp As UInt32 = UInt32.Parse(text4, NumberStyles.HexNumber)
+                                        Dim temp As UInt32 = UInt32.Parse(text3, NumberStyles.HexNumber)
                                         checkSum = ((temp >> 24) And 255UI) + ((temp >> 16) And 255UI) + ((temp >> 8) And 255UI) + (temp And 255UI)
                                         dataStart = 12
                                         hasData = True
