@@ -44,11 +44,12 @@ Public Class BxHttpUploadHelper
             Next
 
             ' Wait till completion.
-            Dim _response = _httpClient.PostAsync(url, content).GetAwaiter.GetResult
-            ' Make sure it's success.
-            ' You may want to display friendly message without throwing exception here.
-            _response.EnsureSuccessStatusCode()
-            Return _response.Content.ReadAsStringAsync.GetAwaiter.GetResult
+            Using _response = _httpClient.PostAsync(url, content).GetAwaiter.GetResult
+                ' Make sure it's success.
+                ' You may want to display friendly message without throwing exception here.
+                _response.EnsureSuccessStatusCode()
+                Return _response.Content.ReadAsStringAsync.GetAwaiter.GetResult
+            End Using
         End Using
     End Function
 End Class
