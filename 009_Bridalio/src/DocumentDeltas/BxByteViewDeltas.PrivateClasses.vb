@@ -389,8 +389,8 @@ Class WrappedDocumentDelta
             wList.InsertAfter(prev)
 
 
-            ' Returns the length of the newly built delta list.
-            Return CInt(wList.Length)
+            ' Returns the number of bytes written, which the new delta list holds in total.
+            Return count
 
         Else
             'guaranteed: the data which shall be written to the file fit in this delta (doesn't exceed the borders)
