@@ -150,7 +150,7 @@ Namespace FileDelta
 		Private Function InsertAtEnd(ByVal buffer() As Byte, ByVal bufferOffset As Integer, ByVal count As Integer) As Integer
 			Dim RemainingCapacity As Integer
 			Dim count_new As Integer
-			RemainingCapacity = CInt(Me.RemainingCapacity)
+			RemainingCapacity = CInt(Math.Max(0L, Me.RemainingCapacity))
 			If count > RemainingCapacity Then
 				count_new = count - RemainingCapacity
 				count = RemainingCapacity
@@ -346,6 +346,8 @@ Namespace FileDelta
 			Dim d As New DocumentDeltas.WrappedDocumentDelta(doc, 0, doc.Length, True)
 			If deltaOffset = 0L Then
 				d.InsertBefore(Me)
+			ElseIf deltaOffset = Me.Length Then
+				d.InsertAfter(Me)
 			Else
 				SplitAt(deltaOffset)
 				d.InsertAfter(Me)
