@@ -232,7 +232,7 @@ Namespace HexEditor.Segments
             If position = CType(0, Long) Then
                 InsertBytes(Bridalio.Shared.BxPositionReferencePoint.Before, buffer, offset, count)
                 Remove(position, count)
-            ElseIf position = CType(Length, Long) OrElse count - position >= _length Then
+            ElseIf position = CType(Length, Long) OrElse position + count >= _length Then
                 Remove(position, count)
                 InsertBytes(Bridalio.Shared.BxPositionReferencePoint.After, buffer, offset, count)
             Else
