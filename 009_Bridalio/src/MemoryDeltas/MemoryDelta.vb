@@ -163,7 +163,7 @@ Namespace MemoryDeltas
             ' rest. Example: 10 bytes, deltaOffset 7, count 5 copies 3 here and reads 2 from the
             ' next delta at its offset 0.
             Dim l As Integer = CInt(Math.Min(CLng(count), CLng(arrayLen - deltaOffset)))
-            Buffer.BlockCopy(Me.Mem, CInt(deltaOffset), buffer, offset, l)
+            System.Buffer.BlockCopy(Me.Mem, CInt(deltaOffset), buffer, offset, l)
             If count > l Then
                 l += Me.NextDelta.Read(0, buffer, offset + l, count - l)
             End If
