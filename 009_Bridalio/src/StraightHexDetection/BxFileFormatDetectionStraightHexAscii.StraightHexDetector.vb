@@ -12,12 +12,12 @@ Class StraightHexDetector
         If (offset < 0) OrElse (offset > buffer.Length - 1) Then Throw New ArgumentOutOfRangeException("offset")
         If (length < 0) OrElse (length > offset + buffer.Length) Then Throw New ArgumentOutOfRangeException("length")
         Dim digitCount As Integer 'hex digits in the current line
-        Dim i As Integer
-        ' Scanning runs from index 0 up to, but not including, index length.
+        Dim i As Integer = offset
+        ' Scanning runs from index offset up to, but not including, index offset + length.
         Dim retVal As Bridalio.Shared.HexFileFormat = Bridalio.Shared.HexFileFormat.StraightHex 'value to return, default straight hex
 #End Region
 
-        While (i < length) AndAlso (retVal = Bridalio.Shared.HexFileFormat.StraightHex)
+        While (i < offset + length) AndAlso (retVal = Bridalio.Shared.HexFileFormat.StraightHex)
             Select Case buffer(i)
                 Case 48 To 57, 65 To 70, 97 To 102
                     'hex digit
