@@ -76,7 +76,15 @@ Public Class BxRemoteControl
                 ' read again until it changes.
                 _remoteFileTimeStamp = theFileInfo.LastWriteTime
 
-                Using sr As New IO.StreamReader(theFileInfo.FullName)
+                Dim sr As IO.StreamReader
+                Try
+                    sr = New IO.StreamReader(theFileInfo.FullName)
+                Catch ex As IO.IOException
+                    ' The file is still in use. Clearing the timestamp lets the next tick read it.
+                    _remoteFileTimeStamp = Nothing
+                    Exit Sub
+                End Try
+                Using sr
                     Do Until sr.EndOfStream
                         If Not ParseCommands(sr.ReadLine) Then
                             Exit Do
@@ -119,11 +127,11 @@ Public Class BxRemoteControl
                 Exit Sub
             Else
                 ' DoEvents lets the window update between commands. It can also run the poll timer
-                ' or ProcessFinished in the middle of this loop, so the count is checked again
-                ' below.
+                ' or ProcessFinished in the middle of this loop, so the count and the wait flag
+                ' are checked again below.
                 Windows.Forms.Application.DoEvents()
             End If
-            If _commands.Count > 0 Then
+            If _commands.Count > 0 AndAlso Not _waitForProcessFinished Then
                 Dim cmd As BxRemoteCommand
                 cmd = _commands(0)
                 ' The command is removed before it runs, so a command that clears the queue or
