@@ -254,6 +254,7 @@ Partial Public Class MainForm
             _progExpressCloseWithoutSaveAfterError = True
 
             Me.Close()
+            Return
         End Try
 
         Label.Text = String.Empty
@@ -432,9 +433,9 @@ Partial Public Class MainForm
         BxLog.Write("Splash screen finished", False)
 
         SplashscreenFinished()
-        ' pepFileVersion is compared as a string under Option Compare Text, so the order is by
-        ' character, not by number: "10.0" < "2.41" is true, while "2.5" < "2.41" is false.
-        If (isFirstStart) OrElse (pepFileVersion < "2.41") Then
+        ' pepFileVersion is compared as a number, so "10.0" and "2.5" both count as newer than
+        ' "2.41". A value that is not a number falls back to the text comparison.
+        If (isFirstStart) OrElse (IsPepFileVersionOlder(pepFileVersion, "2.41")) Then
             ' Major version below 6 means Windows XP or older, where custom window decoration is
             ' forced on.
             If System.Environment.OSVersion.Version.Major < 6 Then
@@ -492,6 +493,7 @@ Partial Public Class MainForm
     End Sub
 
     Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
+        MyBase.OnShown(e)
         If My.Application.CommandLineArgs.Count > 0 Then
             BxLog.Write("Parse remote commands from the command line", False)
             RemoteControl.ParseCommands(BxRemoteControl.PrepareArgumentLine(My.Application.CommandLineArgs))
@@ -661,6 +663,16 @@ Partial Public Class MainForm
         Next
 
         Return False
+    End Function
+
+    Private Shared Function IsPepFileVersionOlder(ByVal fileVersion As String, ByVal referenceVersion As String) As Boolean
+        Dim fileNumber As Decimal
+        Dim referenceNumber As Decimal
+        If Decimal.TryParse(fileVersion, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, fileNumber) AndAlso
+           Decimal.TryParse(referenceVersion, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, referenceNumber) Then
+            Return fileNumber < referenceNumber
+        End If
+        Return fileVersion < referenceVersion
     End Function
 
     Private Sub SplashscreenFinished()
