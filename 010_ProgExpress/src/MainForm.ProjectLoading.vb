@@ -443,7 +443,7 @@ Partial Public Class MainForm
                                         If i = 0 Then
                                             cm.UserSettings.BufferFirstUsedWordAddress = CLng(BxValPlus(arg))
                                         Else
-                                            cm.UserSettings.BufferFirstUsedWordAddress = ChipOptions.ChipMemories(i).UserSettings.ChipMemoryLastUsedWordAddress + 1
+                                            cm.UserSettings.BufferFirstUsedWordAddress = ChipOptions.ChipMemories(i - 1).UserSettings.ChipMemoryLastUsedWordAddress + 1
                                         End If
                                         cm.UserSettings.UseSpecificBufferArea = True
                                     Next
