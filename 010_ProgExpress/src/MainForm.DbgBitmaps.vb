@@ -232,7 +232,7 @@ Partial Public Class MainForm
         ' Starts a real job on the programmer at index 0. The loop has no timeout: it keeps
         ' pumping events until that programmer reports NOP.
         _ucProgramChip.StartProcessClick()
-        Do Until BxUsbDeviceManager.Singleton.GetProgrammerFromCollection(0).CurrentProgrammerJob = JobID.NOP
+        Do Until BxUsbDeviceManager.Singleton.Count = 0 OrElse BxUsbDeviceManager.Singleton.GetProgrammerFromCollection(0).CurrentProgrammerJob = JobID.NOP
             Application.DoEvents()
         Loop
         ' The extra 300 ms pause comes before the next capture.
