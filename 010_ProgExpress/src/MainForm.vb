@@ -446,7 +446,7 @@ Partial Public Class MainForm
       ' to.
       If SaveChipInfoIntoFile <> "" Then
         Try
-          Dim MySw As New System.IO.StreamWriter(SaveChipInfoIntoFile, False)
+          Using MySw As New System.IO.StreamWriter(SaveChipInfoIntoFile, False)
           ' An ID of -1 or below means the chip was not recognized, and only a single line is
           ' written.
           If MyChip_ID > -1 Then
@@ -456,7 +456,7 @@ Partial Public Class MainForm
           Else
             MySw.WriteLine("Chip not recognized!")
           End If
-          MySw.Close()
+          End Using
         Catch ex As Exception
           BxMsgBox.ShowDialog(ex.Message)
         End Try
