@@ -87,18 +87,20 @@ Public Class RemoteControl
             ' When polling, the file is read again only after its write time changes. Loading
             ' without the check still records the time, so the next tick skips the same content.
             If CheckLastWriteTime AndAlso FInfo.LastWriteTime = LastWriteTime Then Exit Sub
-            LastWriteTime = FInfo.LastWriteTime
             r = New StreamReader(FInfo.FullName)
+            LastWriteTime = FInfo.LastWriteTime
 
             ' Reading stops at the first invalid line; the queue was already cleared by
             ' ExecuteCommand.
-            Do
-                If Not ExecuteCommand(r.ReadLine, False, False) Then
-                    Exit Do
-                End If
-            Loop Until r.EndOfStream
-
-            r.Close()
+            Try
+                Do Until r.EndOfStream
+                    If Not ExecuteCommand(r.ReadLine, False, False) Then
+                        Exit Do
+                    End If
+                Loop
+            Finally
+                r.Close()
+            End Try
 
             StartRemoteCommands()
         End If
