@@ -223,6 +223,7 @@ Partial Public Class SettingsGUI
         Dim AppName As String = My.Application.Info.ProductName.ToLower()
         'content items für cbo soundfile finished
         Dim soundfolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sounds")
+        Dim itemFolder As String = "Sounds"
         ' The first folder tried is "Sounds" under the application base directory.
         Dim sDir As New DirectoryInfo(soundfolder)
         If Not sDir.Exists Then
@@ -238,15 +239,18 @@ Partial Public Class SettingsGUI
                 Return
             End If
             soundfolder = altFolder
+            ' The players resolve a relative item against the base directory, so the items name
+            ' the folder found here in full.
+            itemFolder = sDir.FullName
         End If
 
-        ' Every file in the folder is added, whatever its extension. The item text is always
-        ' relative, for example "Sounds\done.wav". The lists are never cleared, so calling this
-        ' again adds duplicates.
+        ' Every file in the folder is added, whatever its extension. The item text is relative,
+        ' for example "Sounds\done.wav", unless the fallback folder is used. The lists are never
+        ' cleared, so calling this again adds duplicates.
         For Each fi As FileInfo In sDir.GetFiles()
-            cboSoundProcessFinishedPath.Items.Add(Path.Combine("Sounds", fi.Name))
+            cboSoundProcessFinishedPath.Items.Add(Path.Combine(itemFolder, fi.Name))
             'content items für cbo soundfile failed
-            cboSoundProcessFailedPath.Items.Add(Path.Combine("Sounds", fi.Name))
+            cboSoundProcessFailedPath.Items.Add(Path.Combine(itemFolder, fi.Name))
         Next
     End Sub
     Private Sub btnSoundFinishedTest_Click(sender As Object, e As EventArgs) Handles BxGdiButton5.ButtonClicked
