@@ -65,6 +65,8 @@ Partial Public Class SettingsGUI
             ProjectPasswordTextbox.Text = ""
         End If
         UpdateingProjectPassword = False
+        ' The box now holds the stored hash again, so earlier typing no longer counts.
+        PasswordChanged = False
 
         ' Same guard for the software password. Without it, its TextChanged handler would call
         ' UseSettings in the middle of loading and hash the stored hash.
