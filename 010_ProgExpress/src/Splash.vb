@@ -45,9 +45,9 @@ Public Class Splash
         If _isWindows Then
             myProcess = Process.Start(IO.Path.Combine(Application.StartupPath, "splash.exe"), arguments)
         Else
-            ' The relative name means splash.exe is resolved against the current directory, not
-            ' the startup path.
-            myProcess = Process.Start("mono", "splash.exe " & arguments)
+            ' The full path means splash.exe is resolved against the startup path, not the
+            ' current directory.
+            myProcess = Process.Start("mono", """" & IO.Path.Combine(Application.StartupPath, "splash.exe") & """ " & arguments)
         End If
 
         Select Case action
@@ -68,6 +68,8 @@ Public Class Splash
                     Thread.Sleep(50)
                 End If
         End Select
+
+        If myProcess IsNot Nothing Then myProcess.Dispose()
     End Sub
 
     Public Sub AllowCloseOnClick(value As Boolean)
