@@ -2,6 +2,7 @@ Friend Class BXUIPinCombobox
   Inherits BxUITextComboboxEditCtrl
 
   Private Shared sharedPinModes As String()
+  Private ownedFont As Font
 
   Public Sub New(ByVal host As IBxUIHost, layoutArea As Rectangle, ByVal text As String)
     MyBase.New(host, layoutArea, text)
@@ -18,11 +19,14 @@ Friend Class BXUIPinCombobox
   Protected Overrides Sub OnDrawingStateChange(ByVal state As BxUIState)
     MyBase.OnDrawingStateChange(state)
     ' Underline only while hot-lit; any other state restores regular style.
+    Dim previousFont = ownedFont
     If state.Contains(DrawItemState.HotLight) Then
       myFont = New Font(myFont, FontStyle.Underline)
     Else
       myFont = New Font(myFont, FontStyle.Regular)
     End If
+    ownedFont = myFont
+    If previousFont IsNot Nothing Then previousFont.Dispose()
     If Host IsNot Nothing Then Host.Invalidate()
   End Sub
 
