@@ -4,9 +4,9 @@
 <Flags()>
 Public Enum JtMoveOrientation
     ''' <summary>
-    ''' Values are implicit: Horizontal 0, Vertical 1, None 2.
+    ''' Values are explicit flags: None 0, Horizontal 1, Vertical 2.
     ''' </summary>
-    Horizontal
-    Vertical
-    None
+    Horizontal = 1
+    Vertical = 2
+    None = 0
 End Enum
