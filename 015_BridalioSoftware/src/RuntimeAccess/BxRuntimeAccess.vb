@@ -129,7 +129,7 @@ Public NotInheritable Class BxRuntimeAccess
                     End If
                     ' Single quotes are doubled so the value stays inside the SQL literal, for
                     ' example O'Neil becomes 'O''Neil'.
-                    sb.AppendLine("Replace INTO SettingsValue (SettingID, UserId, Value) VALUES (" & kv.Key & ", " & currentUserID & ", '" & kv.Value.Replace("'", "''") & "');")
+                    sb.AppendLine("Replace INTO SettingsValue (SettingID, UserId, Value, Type) VALUES (" & kv.Key & ", " & currentUserID & ", '" & kv.Value.Replace("'", "''") & "', COALESCE((SELECT Type FROM SettingsValue WHERE SettingID == " & kv.Key & " AND UserID == " & currentUserID & "), 0));")
                 Next
 
                 cmd.CommandText = sb.ToString
@@ -209,13 +209,16 @@ Public NotInheritable Class BxRuntimeAccess
         End If
         db = New SQLiteConnection(connStr)
         db.Open()
-        If _DBIsEmpty Then
-            CreateTables()
-        End If
-        CheckExportVersions()
-        CheckUserID()
-        InitializeLookup()
-        CloseAndDisposeDB()
+        Try
+            If _DBIsEmpty Then
+                CreateTables()
+            End If
+            CheckExportVersions()
+            CheckUserID()
+            InitializeLookup()
+        Finally
+            CloseAndDisposeDB()
+        End Try
     End Sub
 
 
@@ -263,7 +266,7 @@ Public NotInheritable Class BxRuntimeAccess
         If mSkipUserSettings = False Then
             Using cmd As SQLiteCommand = db.CreateCommand
                 cmd.CommandText = "SELECT SettingID, Value FROM SettingsValue WHERE UserID == " & currentUserID
-                Dim rdr As SQLiteDataReader = cmd.ExecuteReader
+                Using rdr As SQLiteDataReader = cmd.ExecuteReader
                 Dim id As Integer
                 Dim value As String
 
@@ -278,6 +281,7 @@ Public NotInheritable Class BxRuntimeAccess
                         _SettingsLookup.Add(id, value)
                     End If
                 End While
+                End Using
             End Using
         End If
     End Sub
@@ -452,7 +456,7 @@ Public NotInheritable Class BxRuntimeAccess
                 End If
             Next
             ' The new number is written in the same batch as the reset rows.
-            SB.AppendLine("INSERT INTO Exports (Nummer,UserID,Datum) VALUES (" & ExportNumber & ", " & currentUserID & ", datetime('now'));")
+            SB.AppendLine("INSERT OR REPLACE INTO Exports (Nummer,UserID,Datum) VALUES (" & ExportNumber & ", " & currentUserID & ", datetime('now'));")
             cmd.CommandText = SB.ToString
             cmd.ExecuteNonQuery()
         End Using
