@@ -63,8 +63,8 @@ Public Class BxSettingsItemEditor
         InitializeComponent()
 
         'Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        ComboBoxType.DataSource = mDb.GetDataTable("SELECT * FROM SettingsType")
         ComboBoxType.ValueMember = "id"
+        ComboBoxType.DataSource = mDb.GetDataTable("SELECT * FROM SettingsType")
         ComboBoxType.DisplayMember = "Name"
         ComboBoxKind.DataSource = mDb.GetDataTable("SELECT * FROM SettingsKind")
         ComboBoxKind.ValueMember = "id"
