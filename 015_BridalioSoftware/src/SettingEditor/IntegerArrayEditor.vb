@@ -14,7 +14,7 @@ Public Class IntegerArrayEditor
     Public Event ChangedProperty(ByVal sender As Object, ByVal e As EventArgs) Implements ITypeEditor.ChangedProperty
 
     Public Function Clone() As ITypeEditor Implements ITypeEditor.Clone
-        Dim c As New Software.SettingEditor.StringArrayEditor
+        Dim c As New Software.SettingEditor.IntegerArrayEditor
         c.TextBox1.Text = Me.TextBox1.Text
         Return c
     End Function
@@ -55,6 +55,7 @@ Public Class IntegerArrayEditor
         ' Setting Lines in LoadEditData also lands here, so a host wanting a clean state must
         ' clear Modified after loading.
         Modified = True
+        RaiseEvent ChangedProperty(Me, e)
     End Sub
 End Class
 End Namespace
