@@ -4,10 +4,12 @@ Namespace TypeConverter
         Public Shared Function Extract(ByVal value As String) As Integer()
 
             Dim arrValue() As String = Split(value, ";")
-            ' One element per ";"-separated part, so a trailing ";" adds a final element.
-            Dim ret(arrValue.GetUpperBound(0)) As Integer
+            ' One element per ";"-terminated part; the empty part after the trailing ";" is skipped.
+            Dim count As Integer = arrValue.Length
+            If count > 0 AndAlso arrValue(count - 1) = "" Then count -= 1
+            Dim ret(count - 1) As Integer
 
-            For i As Integer = 0 To arrValue.Length - 1
+            For i As Integer = 0 To count - 1
                 Dim val As String = arrValue(i).Replace("{59}", ";")
                 ret(i) = CInt(Bridalio.[Shared].Number.BxValPlus(val))
             Next
