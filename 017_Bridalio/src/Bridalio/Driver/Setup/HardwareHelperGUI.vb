@@ -370,6 +370,7 @@ Partial Public Class HardwareHelperGUI
 
     If e.Error IsNot Nothing Then
       MsgBox(e.Error.ToString(), MsgBoxStyle.Critical)
+      Finished = True
       Return
     End If
     Dim result As SearchDriverResult = e.Result
