@@ -78,8 +78,8 @@ static int install(const char *call, const char *inf)
     return code == ERROR_SUCCESS;
 }
 
-/* newdev.dll: installs a driver package. The wizard passes NeedReboot as a BOOL value (NULL). */
-int32_t DiInstallDriverA(int32_t hwnd, const char *infPath, int32_t flags, int32_t needReboot)
+/* newdev.dll: installs a driver package. The wizard passes NeedReboot by reference; it is left as it is. */
+int32_t DiInstallDriverA(int32_t hwnd, const char *infPath, int32_t flags, int32_t *needReboot)
 {
     (void)hwnd; (void)flags; (void)needReboot;
     return install("DiInstallDriverA", infPath);

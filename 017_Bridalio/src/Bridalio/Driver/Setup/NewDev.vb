@@ -5,7 +5,9 @@ Namespace Bridalio.Driver.Setup
     ''' error of that call.
     ''' </summary>
     Class NewDev
-        Declare Function GetLastError Lib "kernel32.dll" Alias "GetLastError" () As Long
+        Public Shared Function GetLastError() As Long
+            Return System.Runtime.InteropServices.Marshal.GetLastWin32Error()
+        End Function
         ' lpSource is a pointer (LPCVOID); an Object would go as a VARIANT, which Mono cannot marshal.
         Declare Function FormatMessage Lib "kernel32" Alias "FormatMessageA" (ByVal dwFlags As Long, ByVal lpSource As IntPtr, ByVal dwMessageId As Long, ByVal dwLanguageId As Long, ByVal lpBuffer As String, ByVal nSize As Long, ByVal Arguments As Long) As Long
 
@@ -21,8 +23,8 @@ Namespace Bridalio.Driver.Setup
                          ByRef needReboot As Boolean
                          ) As Boolean
 
-        Declare Function DiInstallDriver Lib "newdev" Alias "DiInstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByVal NeedReboot As Boolean) As Boolean
-        Declare Function DiUninstallDriver Lib "newdev" Alias "DiUninstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByVal NeedReboot As Boolean) As Boolean
+        Declare Function DiInstallDriver Lib "newdev" Alias "DiInstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByRef NeedReboot As Boolean) As Boolean
+        Declare Function DiUninstallDriver Lib "newdev" Alias "DiUninstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByRef NeedReboot As Boolean) As Boolean
         Declare Function DiUninstallDevice Lib "newdev" (ByVal HWND As Integer, ByVal DeviceInfoSet As String, ByVal DeviceInfoData As String, ByVal Flags As Integer, ByVal NeedReboot As Boolean) As Boolean
 
     End Class
