@@ -30,6 +30,9 @@ Namespace Bridalio.Driver.Setup
             key.SetValue("NoRepair", 1, RegistryValueKind.DWord)
 
             key.Flush()
+            key.Close()
+
+            Return True
 
         End Function
 
