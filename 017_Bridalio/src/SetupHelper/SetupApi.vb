@@ -8,7 +8,7 @@ Class SetupApi
     ''' <summary>
     ''' Declaration des SetupAPI Aufrufes zum Installieren von Treibern
     ''' </summary>
-    Public Declare Ansi Function SetupCopyOEMInf Lib "setupapi" Alias "SetupCopyOEMInfA" (ByRef infFilePath As String, ByRef OEMSoureMediaLocation As String, ByVal oemSourceMediaType As Integer, ByVal copyStyle As Integer, ByVal destinationFilePath As Text.StringBuilder, ByVal destinationFileNameSize As Integer, ByRef requiredSize As Integer, ByVal destinationInfFileNameComponent As Text.StringBuilder) As Boolean
+    Public Declare Ansi Function SetupCopyOEMInf Lib "setupapi" Alias "SetupCopyOEMInfA" (ByVal infFilePath As String, ByVal OEMSoureMediaLocation As String, ByVal oemSourceMediaType As Integer, ByVal copyStyle As Integer, ByVal destinationFilePath As Text.StringBuilder, ByVal destinationFileNameSize As Integer, ByRef requiredSize As Integer, ByVal destinationInfFileNameComponent As Text.StringBuilder) As Boolean
 
 End Class
 End Namespace
