@@ -20,6 +20,8 @@ Public Class UninstallManager
         regkey.SetValue("NoModify", 1, Microsoft.Win32.RegistryValueKind.DWord)
         regkey.SetValue("NoRepair", 1, Microsoft.Win32.RegistryValueKind.DWord)
         regkey.Flush()
+        regkey.Close()
+        Return True
     End Function
 End Class
 End Namespace
