@@ -59,13 +59,15 @@ Public Class WindowsVersion
                     Case 2 ' Windows 8
                         GetReadableName = "Windows 8"
                         AppendArchitecture(GetReadableName)
-                    ' Minor versions above 2 also yield "Windows 8", without a bitness suffix.
+                    ' Minor versions above 2 also yield "Windows 8", with a bitness suffix.
                     Case Is > 2 ' New windows version
                         GetReadableName = "Windows 8"
+                        AppendArchitecture(GetReadableName)
                 End Select
-            ' Major versions above 6 get this fixed text, also without a bitness suffix.
+            ' Major versions above 6 get this fixed text, also with a bitness suffix.
             Case Is > 6 ' Windows NT 7
                 GetReadableName = "Newer than Windows 7"
+                AppendArchitecture(GetReadableName)
         End Select
     End Function
 
@@ -110,7 +112,7 @@ Public Class WindowsVersion
 
     ''' <summary>
     ''' Maps the readable name to Inf2Cat OS tokens by substring. Example: "Windows XP (64 Bit)"
-    ''' gives "XP_X64". "Newer than Windows 7" matches "7" and gives "7_X86".
+    ''' gives "XP_X64". "Newer than Windows 7" matches "7" and gives "7_X64" or "7_X86".
     ''' </summary>
     Public Shared Function GetInf2CatOSName() As String
         Dim myOSName As String = WindowsVersion.GetReadableName()
@@ -147,8 +149,11 @@ Public Class WindowsVersion
                 Return "Server2003_X86"
             End If
         End If
-        ' Every unmatched name, including "Unknown" and any "Windows 8" name, falls back to this
-        ' value.
+        ' Every unmatched name, including "Unknown" and any "Windows 8" name, falls back to a
+        ' Windows 7 value of matching bitness.
+        If myOSName.Contains("64") Then
+            Return "7_X64"
+        End If
         Return "7_X86"
     End Function
 
