@@ -18,7 +18,7 @@ Public Class BXUpdateControl
         ' Hole ein WindowsIdentity-Objekt, das den aktuellen Benutzer repraesentiert.
         ' Aufgrund der IDisposable-Implementierung von WindowsIdentity 
         ' sollte Dispose beim abschliessenden Beenden verwendet werden.
-        Dim currentUser As WindowsIdentity = WindowsIdentity.GetCurrent()
+        Using currentUser As WindowsIdentity = WindowsIdentity.GetCurrent()
 
         ' Inherited rules are included, and identities come back as SIDs so they compare as
         ' strings with currentUser.User.Value.
@@ -37,6 +37,10 @@ Public Class BXUpdateControl
                     Continue For
                 End If
 
+                If currentAcessRule.AccessControlType = AccessControlType.Deny Then
+                    Return False
+                End If
+
                 ' Prüfen ob der Aktuelle Benutzer FullControll für den Ordner hat
                 If (currentAcessRule.FileSystemRights And FileSystemRights.FullControl) = FileSystemRights.FullControl Then
                     ' Read and write permissions
@@ -45,6 +49,7 @@ Public Class BXUpdateControl
                 End If
             End If
         Next
+        End Using
 
 
         Return False
@@ -96,7 +101,7 @@ Public Class BXUpdateControl
     ''' counts as unreachable.
     ''' </summary>
     Public Shared Function IsUpdateServerReachable() As Boolean
-        Dim ping As Ping = New Ping()
+        Using ping As Ping = New Ping()
         Dim reply As PingReply
         Try
             reply = ping.Send("www.update-host.example", 1500)
@@ -104,6 +109,7 @@ Public Class BXUpdateControl
         Catch ex As Exception
             Return False
         End Try
+        End Using
     End Function
 
 End Class
