@@ -75,9 +75,12 @@ Public Class BXWebLoader
             End If
             myWebClient.DownloadFileAsync(New System.Uri(myUrl), aFilePath)
         Catch ex As Exception
-            ' A fresh client replaces the one whose start failed; WithEvents moves the handlers
-            ' over to it.
-            myWebClient = New WebClient
+            ' A fresh client replaces the one whose start failed, unless it is still running a
+            ' download; WithEvents moves the handlers over to it.
+            If myWebClient Is Nothing OrElse Not myWebClient.IsBusy Then
+                If myWebClient IsNot Nothing Then myWebClient.Dispose()
+                myWebClient = New WebClient
+            End If
             RaiseEvent DownloadFileComplete(Me, New System.ComponentModel.AsyncCompletedEventArgs(ex, False, Nothing))
         End Try
     End Sub
@@ -101,7 +104,7 @@ Public Class BXWebLoader
     Private Sub myWebClient_DownloadStringCompleted(ByVal sender As Object, ByVal e As System.Net.DownloadStringCompletedEventArgs) Handles myWebClient.DownloadStringCompleted
         If e.Error IsNot Nothing Then
             ' Result is left empty here because reading e.Result throws once Error is set.
-            RaiseEvent DownloadComplete(Me, New System.ComponentModel.AsyncCompletedEventArgs(e.Error, False, ""))
+            RaiseEvent DownloadComplete(Me, New System.ComponentModel.AsyncCompletedEventArgs(e.Error, e.Cancelled, ""))
         Else
             RaiseEvent DownloadComplete(Me, New System.ComponentModel.AsyncCompletedEventArgs(e.Error, e.Cancelled, e.Result))
         End If
