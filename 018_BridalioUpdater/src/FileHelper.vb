@@ -30,7 +30,7 @@ Public Class FileHelper
 
         Dim proc As System.Diagnostics.ProcessStartInfo
         proc = New System.Diagnostics.ProcessStartInfo()
-        proc.Arguments = "/c assoc.pdf"
+        proc.Arguments = "/c assoc " + aExtention
         proc.FileName = "cmd.exe"
         proc.RedirectStandardOutput = True
         proc.UseShellExecute = False
@@ -42,13 +42,17 @@ Public Class FileHelper
             End While
             ' Output has the form ".txt=txtfile", so the extension needs its dot and the extra
             ' character skips the equals sign.
-            Dim tmp = cmd.StandardOutput.ReadToEnd.Substring(aExtention.Length + 1)
+            Dim assocOutput As String = cmd.StandardOutput.ReadToEnd
+            cmd.Dispose()
+            Dim tmp = assocOutput.Substring(aExtention.Length + 1)
             tmp = tmp.Trim
             If tmp.Length > 0 Then
                 proc.Arguments = "/c ftype " + tmp
                 cmd = System.Diagnostics.Process.Start(proc)
 
-                result = cmd.StandardOutput.ReadToEnd.Substring(tmp.Length + 1)
+                Dim ftypeOutput As String = cmd.StandardOutput.ReadToEnd
+                cmd.Dispose()
+                result = ftypeOutput.Substring(tmp.Length + 1)
                 ' A quoted command such as txtfile="C:\a\b.exe" "%1" yields C:\a\b.exe; unquoted
                 ' text stays whole.
                 Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(result, "^""([^""]*)"".*")
