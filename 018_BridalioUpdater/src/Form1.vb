@@ -605,14 +605,20 @@ Public Class Form1
         Dim proceed As Boolean = True
 
         Do
+            For Each p As Process In myLockingProcesses
+                p.Dispose()
+            Next
             myLockingProcesses.Clear()
 
             For Each p As Process In Process.GetProcesses
                 Try
                     If (p.MainModule.FileName.StartsWith(myUpdatePath)) Then
                         myLockingProcesses.Add(p)
+                    Else
+                        p.Dispose()
                     End If
                 Catch ex As Exception
+                    p.Dispose()
                 End Try
             Next
 
@@ -635,6 +641,10 @@ Public Class Form1
                 End If
             End If
         Loop While myLockingProcesses.Count > 0
+
+        For Each p As Process In myLockingProcesses
+            p.Dispose()
+        Next
 
         Return proceed
     End Function
@@ -766,6 +776,10 @@ Public Class Form1
                 MsgBox(e.Error.ToString, MsgBoxStyle.Critical)
             End If
 
+            If State = UpdateState.LoadingChangelog AndAlso File.Exists(myLocalChangelogPath) Then
+                File.Delete(myLocalChangelogPath)
+            End If
+
             Me.BxWebLoader1.Url = "http://updates.vendor.example/info/test.xml"
             Me.State = UpdateState.None
             MultifunctionButtonButton.Tag = Nothing
@@ -827,8 +841,13 @@ Public Class Form1
     End Sub
 
     Private Sub DownloadOfChangelogIsCompleted(ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        If (e.Error IsNot Nothing) Then
-            MsgBox(e.Error.Message, MsgBoxStyle.Critical, My.Application.Info.ProductName)
+        If (e.Error IsNot Nothing OrElse e.Cancelled) Then
+            If File.Exists(myLocalChangelogPath) Then
+                File.Delete(myLocalChangelogPath)
+            End If
+            If Not e.Cancelled Then
+                MsgBox(e.Error.Message, MsgBoxStyle.Critical, My.Application.Info.ProductName)
+            End If
             State = UpdateState.ReadyToDownloadSetup
         Else
             If File.Exists(myLocalChangelogPath) Then
