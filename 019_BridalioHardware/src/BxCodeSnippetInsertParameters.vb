@@ -303,7 +303,7 @@ next_rowDT:
 
                         ' Any index still left after the loop is beyond SignatureCount and stops
                         ' the compile.
-                        If cs.Code.IndexOf($"{name.ToString}[") > 0 Then
+                        If cs.Code.IndexOf($"{name.ToString}[") >= 0 Then
                             MsgBox($"Overflow at '{name.ToString}' parameter!")
                             csds.SetCompilerError(BxCsCompilerErrors.PreCompilerError)
                             Exit Sub
@@ -318,7 +318,7 @@ next_rowDT:
                         cs.Code = Replace(cs.Code, $"sizeof({name.ToString})", csds.ChipWorkData.SelectedChipVariantData.SignatureCount.ToString, 1, -1, CompareMethod.Text)
                         vParameterValue = ""
 
-                        If cs.Code.IndexOf($"{name.ToString}[") > 0 Then
+                        If cs.Code.IndexOf($"{name.ToString}[") >= 0 Then
                             MsgBox($"Overflow at '{name.ToString}' parameter!")
                             csds.SetCompilerError(BxCsCompilerErrors.PreCompilerError)
                             Exit Sub
