@@ -81,6 +81,11 @@ Public Class BxCsALU
         ' e) Calculate operations on several ValueB. The terms have been concatenated to ValueB using
         '      ReverseOperand2Value, Negate and CommandCandidateValue
         If NegateCommand Then
+            ' A "-" in front of a register or function operand cannot be encoded.
+            If OperandType = BxCsOperandType.Variable OrElse OperandType = BxCsOperandType.Function Then
+                CsDs.SetCompilerError(BxCsCompilerErrors.SyntaxError)
+                Exit Function
+            End If
             ' Negation is applied before folding, so "x = -5 + 2" folds to -3.
             ValueB *= -1
             NegateCommand = False
