@@ -57,6 +57,7 @@ Public Class BxCsDoLoop
                     End If
 
                     pCompileCommand = CsDs.GetNewSnippetCommand(BxCsCommands.ICJANE, BxCsSpecialCommands.None)
+                    JumpBehindCmpToAddr = pCompileCommand.csAddress
                     CsDs.TokenCompiled = True
                     CsDs.TokenConsumed = 7
 
