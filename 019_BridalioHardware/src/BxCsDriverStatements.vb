@@ -178,7 +178,7 @@ Public Class BxCsReturn
         ' A value after return is compiled into CompilerWorkingRegister. Only functions declared
         ' with a return value accept one.
         If CsDs.Token(1) <> ";" Then
-            If CsDs.CsInsideFunction.WithReturnValue Then
+            If CsDs.CsInsideFunction IsNot Nothing AndAlso CsDs.CsInsideFunction.WithReturnValue Then
                 CsDs.TokenConsumed = BxCsALU.Compile(CsDs, 0, CsDs.GetVariable("CompilerWorkingRegister"))
                 CsDs.TokenCompiled = True
             Else
