@@ -131,9 +131,8 @@ Public Class BxCsForLoop
         If CsDs.Token() = "}" Then
             CsDs.TokenConsumed = 1
             CsDs.TokenCompiled = True
-            If CsDs.GotoNextFreshToken() = False Then
-                Exit Sub
-            End If
+            ' The loop is finished below even when no token follows the closing brace.
+            CsDs.GotoNextFreshToken()
         End If
         ' Save the position behind the body, compile the step from ForInitBegin, then return.
         ' TokenConsumed = 0 keeps the restored position from moving.
