@@ -94,6 +94,12 @@ Public Class BxCsIfStatement
                         End If
                         ConnectList.Add(pCompileCommand)
 
+                        If CsDs.Token(2) = "Pin" Then
+                            CsDs.TokenConsumed = 9
+                        Else
+                            CsDs.TokenConsumed = 6
+                        End If
+
                         If pCompileCommand.CompareConstantFalse = True OrElse pCompareResultIsTrue = True Then
                             CsDs.SkipNextCommandOrBlock()
                         Else
@@ -101,11 +107,6 @@ Public Class BxCsIfStatement
                                 pCompareResultIsTrue = True
                             End If
                             pCompileCommand.JumpType = BxCsJumpType.If
-                            If CsDs.Token(2) = "Pin" Then
-                                CsDs.TokenConsumed = 9
-                            Else
-                                CsDs.TokenConsumed = 6
-                            End If
 
                             BxCsCompile.Compile(CsDs, True)
 
@@ -116,6 +117,13 @@ Public Class BxCsIfStatement
                                 If CsDs.GotoNextFreshToken() = False Then
                                     Exit Sub
                                 End If
+                            End If
+                        End If
+
+                        If CsDs.Token(0) = ";" Then
+                            If CsDs.Token(1) = "else" Then
+                                CsDs.TokenConsumed = 1
+                                CsDs.GotoNextFreshToken()
                             End If
                         End If
 
@@ -147,7 +155,7 @@ Public Class BxCsIfStatement
         Else
             ' Without an else, the compare jumps behind the body.
             If pCompileCommand.Command <> BxCsCommands.None Then
-                pCompileCommand.InsertJumpTarget(CsDs.SnippetCommands.Item(CsDs.SnippetCommands.Count - 1).GetFirstCsAddressBehind)
+                JumpBehindCmpToAddr = CsDs.SnippetCommands.Item(CsDs.SnippetCommands.Count - 1).GetFirstCsAddressBehind
             End If
         End If
 
