@@ -119,7 +119,7 @@ Public Class BxCsSwitchCase
         CsDs.TokenConsumed = 1
         CsDs.TokenCompiled = True
         If Not CsDs.GotoNextFreshToken() Then
-          Exit Sub
+          Exit While
         End If
       End If
     End While
