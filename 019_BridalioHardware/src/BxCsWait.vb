@@ -13,6 +13,7 @@ Public Class BxCsWait
     Dim WaitTimeInNs As Long
     Dim TimeBaseInTenNanoSeconts As Long
     Dim NextTokenIndex As Integer
+    Dim Value2InNs As Long
 
     Dim Value1Text As String = CsDs.Token(1)
     Dim OperandType As BxCsOperandType = BxCsUtilities.GetOperandType(CsDs, Value1Text)
@@ -38,7 +39,12 @@ Public Class BxCsWait
 
         ' time arithmetic = addition ?
         Case "+"
-          WaitTimeInNs = WaitTimeInNs + Number.ConvertWaitStringToNanoseconds(CsDs.Token(3))
+          Value2InNs = Number.ConvertWaitStringToNanoseconds(CsDs.Token(3))
+          If Value2InNs = -1 Then
+            CsDs.SetCompilerError(BxCsCompilerErrors.WrongParameterValue)
+            Exit Sub
+          End If
+          WaitTimeInNs = WaitTimeInNs + Value2InNs
           If CsDs.Token(4) <> ";" Then
             CsDs.SetCompilerError(BxCsCompilerErrors.MissingSemicolon)
             Exit Sub
@@ -47,7 +53,12 @@ Public Class BxCsWait
 
         ' time arithmetic = subtraction ?
         Case "-"
-          WaitTimeInNs = WaitTimeInNs - Number.ConvertWaitStringToNanoseconds(CsDs.Token(3))
+          Value2InNs = Number.ConvertWaitStringToNanoseconds(CsDs.Token(3))
+          If Value2InNs = -1 Then
+            CsDs.SetCompilerError(BxCsCompilerErrors.WrongParameterValue)
+            Exit Sub
+          End If
+          WaitTimeInNs = WaitTimeInNs - Value2InNs
           If CsDs.Token(4) <> ";" Then
             CsDs.SetCompilerError(BxCsCompilerErrors.MissingSemicolon)
             Exit Sub
