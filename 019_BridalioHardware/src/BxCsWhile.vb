@@ -44,9 +44,7 @@ Public Class BxCsWhile
       If CsDs.Token = "}" Then
         CsDs.TokenConsumed = 1
         CsDs.TokenCompiled = True
-        If Not CsDs.GotoNextFreshToken() Then
-          Exit Sub
-        End If
+        CsDs.GotoNextFreshToken()
       End If
 
       ' This back-jump returns to the condition at the loop top. It copies the source line and
