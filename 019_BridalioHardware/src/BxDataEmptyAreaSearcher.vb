@@ -15,9 +15,11 @@ Public Class BxDataEmptyAreaSearcher
             ' A run also closes at the last address, so a trailing run is kept.
             If WordValue <> LastAreaSize Or i = mEngineControlData.GetDataLastAddress Then
 
+                Dim RunStart As Integer = i - AreaSize
+                If WordValue = LastAreaSize Then AreaSize += 1
                 If AreaSize >= 128 Then
 
-                    Dim EmptyRange As New BxEngineDataRange(i - AreaSize, AreaSize)
+                    Dim EmptyRange As New BxEngineDataRange(RunStart, AreaSize)
                     mEngineControlData.AddEmptyRange(EmptyRange)
                 End If
                 AreaSize = 0
