@@ -289,7 +289,7 @@ Partial Public Class BxHardwareTestGui
         z = z + 1
 
         L_BX40.Items.Add("VPP = 16.49V")
-        BX40Messinfo(z) = "Pin 1: 16.59-16.69 Volt"
+        BX40Messinfo(z) = "Pin 1: 16.39-16.69 Volt"
         z = z + 1
 
         L_BX40.Items.Add("VPP = 17.52V")
@@ -888,7 +888,7 @@ Partial Public Class BxHardwareTestGui
 
         lstTestSteps.Items.Remove(lstTestSteps.SelectedItem)
 
-        If lstTestSteps.Items.Count > 0 Then
+        If indexToSelect >= 0 AndAlso lstTestSteps.Items.Count > 0 Then
             ' Math.Min keeps the same position or moves to the new last item. Deleting index 2 of
             ' three steps selects index 1.
             lstTestSteps.SetSelected(Math.Min(indexToSelect, lstTestSteps.Items.Count - 1), True)
