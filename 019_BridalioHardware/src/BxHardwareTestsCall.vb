@@ -32,7 +32,7 @@ Partial Public Class BxHardwareTestGui
             mTestFileName = SaveFileDialog1.FileName
         End If
         UpdateTestStep()
-        Dim writer As New System.IO.StreamWriter(mTestFileName)
+        Using writer As New System.IO.StreamWriter(mTestFileName)
         ' A programmer type must be selected, because mTestProgrammer is dereferenced here.
         writer.WriteLine("ProgrammerType: " & mTestProgrammer.ToString)
         For Each item As BxHardwareTestStep In lstTestSteps.Items
@@ -52,6 +52,7 @@ Partial Public Class BxHardwareTestGui
             PinCount += 1
         Next
         writer.Close()
+        End Using
         AddRecentTestFile(mTestFileName)
 
     End Sub
@@ -74,7 +75,7 @@ Partial Public Class BxHardwareTestGui
         ' This placeholder has zero pins, so lines before the first Test step do not hit
         ' Nothing. A Pin line there would fail on the empty pin array.
         Dim TestStep As New Bridalio.Hardware.BxHardwareTestStep(0)
-        Dim FileReader As New System.IO.StreamReader(Filename)
+        Using FileReader As New System.IO.StreamReader(Filename)
         lstTestSteps.Items.Clear()
 
         Do While Not FileReader.EndOfStream
@@ -145,6 +146,7 @@ Partial Public Class BxHardwareTestGui
         mModifiedStep = False
         If lstTestSteps.Items.Count > 0 Then lstTestSteps.SelectedIndex = 0
         FileReader.Close()
+        End Using
         AddRecentTestFile(Filename)
     End Sub
 
