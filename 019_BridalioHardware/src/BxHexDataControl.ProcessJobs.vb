@@ -405,8 +405,19 @@ Partial Public Class BxHexDataControl
                   'creating new tab
                   Dim newDocumentContainer As DockContent
                   newDocumentContainer = TryCast(ActiveHexEditor.Parent.Parent, DockContent)
+                  Dim oldDocument As BxHexDataDocument = TryCast(ActiveHexEditor.Parent, BxHexDataDocument)
                   newDocumentContainer.Controls.Remove(ActiveHexEditor.Parent)
                   NewHexEditor(newDocumentContainer, True)
+                  If oldDocument IsNot Nothing Then
+                     RemoveHandler oldDocument.HexEditor.ReadonlyChanged, AddressOf ReadonlyChanged
+                     RemoveHandler oldDocument.HexEditor.SelectionChanged, AddressOf EditorSelectionChanged
+                     RemoveHandler oldDocument.HexEditor.TopLineChanged, AddressOf EditorToplineChanged
+                     RemoveHandler oldDocument.HexEditor.UndoRedoManager.UndoRedoStackChanged, AddressOf HexEditor_UndoRedoStackChanged
+                     RemoveHandler oldDocument.HexEditor.KeyDown, AddressOf HexEditorForm_KeyDown
+                     RemoveHandler oldDocument.HexEditor.EditorTypeChanged, AddressOf ahexeditorType_changed
+                     RemoveHandler oldDocument.UpdateChecksumEvent, AddressOf DocumentUpdateChecksums
+                     oldDocument.Dispose()
+                  End If
                Else
                   _hexEditorLiveReadTarget = ActiveHexEditor
                End If
@@ -418,6 +429,7 @@ Partial Public Class BxHexDataControl
             End If
 
             ' This handler is removed in JobFinished when the read data is finally shown.
+            RemoveHandler SelectedProgrammer.ProgressStep, AddressOf ProgrammerReadJobProgress
             AddHandler SelectedProgrammer.ProgressStep, AddressOf ProgrammerReadJobProgress
          End If
 
