@@ -124,6 +124,7 @@ Partial Public Class BxHexDataControl
             WriteJobSetProtectionBits.Checked = WriteJobSetProtectionBits.Enabled And CBool(WriteJobSetProtectionBits.Tag)
 
             WriteJobVerifyChipOptions.Enabled = isConnected And _db.GetFunctionIsSupported(ChipVariantID, BxProgrammerJob.ReadChipOptions, model, forCodeSnippetProgrammer)
+            WriteJobVerifyChipOptions.Checked = WriteJobVerifyChipOptions.Enabled And CBool(WriteJobVerifyChipOptions.Tag)
             ' With a chip variant of -1 no chip defaults are read and the Checked values set above
             ' remain. These lines override the Checked values set earlier for program and set
             ' protection bits, so they must run after them.
@@ -131,7 +132,7 @@ Partial Public Class BxHexDataControl
                 Dim id = _db.GetChipIDFromChipVariantID(ChipVariantID)
                 WriteJobProgramButton.Checked = WriteJobProgramButton.Enabled And CBool(WriteJobProgramButton.Tag) And _db.GetDataInteger("SELECT ProgramChipWithBufferByDefaultOn FROM Chip WHERE ChipID = " & id, False) <> 0
                 WriteJobSetProtectionBits.Checked = WriteJobSetProtectionBits.Enabled And CBool(WriteJobSetProtectionBits.Tag) And _db.GetDataInteger("SELECT SetProtectionBitsByDefaultOn FROM Chip WHERE ChipID = " & id, False) <> 0
-                WriteJobVerifyChipOptions.Checked = WriteJobVerifyChipOptions.Enabled And CBool(WriteJobSetProtectionBits.Tag) And _db.GetDataInteger("SELECT SetProtectionBitsByDefaultOn FROM Chip WHERE ChipID = " & id, False) <> 0
+                WriteJobVerifyChipOptions.Checked = WriteJobVerifyChipOptions.Enabled And CBool(WriteJobVerifyChipOptions.Tag) And _db.GetDataInteger("SELECT SetProtectionBitsByDefaultOn FROM Chip WHERE ChipID = " & id, False) <> 0
             End If
             DeleteProtectionBitsButton.Enabled = DeleteProtectionBitsButton2.Enabled
             WriteJobRemoveProtectionBitsButton.Enabled = DeleteProtectionBitsButton2.Enabled
@@ -189,7 +190,7 @@ Partial Public Class BxHexDataControl
                     Dim f As DockContent = TryCast(thisForm, DockContent)
                     If f IsNot Nothing AndAlso f.Controls.Count > 0 Then
                         Dim c = TryCast(f.Controls(0), BxHexDataDocument)
-                        Dim hexdoc As BxHexeditor = c.HexEditor
+                        Dim hexdoc As BxHexeditor = If(c IsNot Nothing, c.HexEditor, Nothing)
                         If hexdoc IsNot Nothing AndAlso hexdoc IsNot ActiveHexEditor Then
                             ' Every other open hex document gets the active editor's selection and
                             ' top line.
