@@ -2343,16 +2343,16 @@ Partial Class BxHexDataControl
         Me.LeftDeltaPercentButton.Image = CType(resources.GetObject("LeftDeltaPercentButton.Image"), System.Drawing.Image)
         Me.LeftDeltaPercentButton.Name = "LeftDeltaPercentButton"
         Me.LeftDeltaPercentButton.Size = New System.Drawing.Size(196, 22)
-        Me.LeftDeltaPercentButton.Text = "Abweichung (Wert)"
-        Me.LeftDeltaPercentButton.TextStringID = 1324
+        Me.LeftDeltaPercentButton.Text = "Abweichung (Prozent)"
+        Me.LeftDeltaPercentButton.TextStringID = 1325
         '
         'LeftDeltaButton
         '
         Me.LeftDeltaButton.Image = CType(resources.GetObject("LeftDeltaButton.Image"), System.Drawing.Image)
         Me.LeftDeltaButton.Name = "LeftDeltaButton"
         Me.LeftDeltaButton.Size = New System.Drawing.Size(196, 22)
-        Me.LeftDeltaButton.Text = "Abweichung (Prozent)"
-        Me.LeftDeltaButton.TextStringID = 1325
+        Me.LeftDeltaButton.Text = "Abweichung (Wert)"
+        Me.LeftDeltaButton.TextStringID = 1324
         '
         'ToolStripSeparator11
         '
@@ -2438,16 +2438,16 @@ Partial Class BxHexDataControl
         Me.RightDeltaPercentButton.Image = CType(resources.GetObject("RightDeltaPercentButton.Image"), System.Drawing.Image)
         Me.RightDeltaPercentButton.Name = "RightDeltaPercentButton"
         Me.RightDeltaPercentButton.Size = New System.Drawing.Size(196, 22)
-        Me.RightDeltaPercentButton.Text = "Abweichung (Wert)"
-        Me.RightDeltaPercentButton.TextStringID = 1324
+        Me.RightDeltaPercentButton.Text = "Abweichung (Prozent)"
+        Me.RightDeltaPercentButton.TextStringID = 1325
         '
         'RightDeltaButton
         '
         Me.RightDeltaButton.Image = CType(resources.GetObject("RightDeltaButton.Image"), System.Drawing.Image)
         Me.RightDeltaButton.Name = "RightDeltaButton"
         Me.RightDeltaButton.Size = New System.Drawing.Size(196, 22)
-        Me.RightDeltaButton.Text = "Abweichung (Prozent)"
-        Me.RightDeltaButton.TextStringID = 1325
+        Me.RightDeltaButton.Text = "Abweichung (Wert)"
+        Me.RightDeltaButton.TextStringID = 1324
         '
         'ToolStripMenuItem1
         '
