@@ -29,7 +29,8 @@ Public Class BxMapRemoverOverlappingMap
 
                     If secondMap.ProbabilityTotal > firstMap.ProbabilityTotal Then
                         mEngineControlData.GetEngineMapCollection.Remove(firstMap)
-                        firstMapNumber += 1
+                        firstMapNumber -= 1
+                        Exit While
                     Else
                         mEngineControlData.GetEngineMapCollection.Remove(secondMap)
                         ' Stepping back offsets the removal shifting the next map into this index.
