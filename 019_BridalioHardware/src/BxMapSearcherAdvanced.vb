@@ -38,6 +38,7 @@ Public Class BxMapSearcherAdvanced
         minright = MinMapWidth
         maxright = 0
         lastcol = New BxMapRow(0)
+        Dim found As BxEngineMap = Nothing
 
         'Cols with the actual size loopen
         For col = 0 To 15
@@ -85,11 +86,14 @@ Public Class BxMapSearcherAdvanced
           If col >= 7 AndAlso minleft <> maxright + 1 AndAlso minright <> maxleft + 1 Then
             Dim result As New BxEngineMap(mEngineControlData.ActualMapType, start, actcol, col + 1, "AMS")
             result.Name = "Advanced"
-            mEngineControlData.AddEngineMap(result)
+            found = result
           End If
           cols.Add(row)
           lastcol = row
         Next
+        If found IsNot Nothing Then
+          mEngineControlData.AddEngineMap(found)
+        End If
         'Actcol
       Next
       'Start
