@@ -86,8 +86,12 @@ Class BxSilabsDll
     ''' <summary>
     ''' The returned ANSI char pointer is copied into a new managed String.
     ''' </summary>
-    <DllImport("SiUtil.Dll", EntryPoint:="GetDLLVersion", CharSet:=CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)>
     Public Shared Function GetDLLVersion() As String
+        Return Marshal.PtrToStringAnsi(GetDLLVersionPtr())
+    End Function
+
+    <DllImport("SiUtil.Dll", EntryPoint:="GetDLLVersion", CharSet:=CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)>
+    Private Shared Function GetDLLVersionPtr() As IntPtr
     End Function
 
     ''' <summary>
