@@ -254,6 +254,8 @@ Public MustInherit Class BxUsbDeviceBXT48
                 mSerialNumber = GetDeviceSerialNumber()
                 HardwareVersion = GetDeviceHardwareVersionNumber()
                 FirmwareVersion = GetDeviceFirmwareVersionNumber()
+                mProgrammerId = BxProgrammerUtilities.GetProgrammerIDFromModel(DeviceModel)
+                mName = BxProgrammerUtilities.GetBxProgrammerNameFromModel(DeviceModel, HardwareVersion)
                 Return
             End If
             mProgrammerId = BxProgrammerUtilities.GetProgrammerIDFromModel(DeviceModel)
