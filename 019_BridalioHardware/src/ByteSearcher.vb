@@ -287,7 +287,7 @@ Friend Class ByteSearcher
             Dim currentoffset = start + 1
 
             ' GetDataFrontEnd
-            ddEnd = Math.Max(CLng(start - scrubBuffer.Length - 1), 0)
+            ddEnd = Math.Max(CLng(start - scrubBuffer.Length + 1), 0)
 
             ' GetDataRange
             dddrange = CInt(Math.Min(CLng(scrubBuffer.Length), currentoffset - ddEnd))
@@ -330,11 +330,11 @@ Friend Class ByteSearcher
 
                 ' Backward, the new start lies at most one buffer minus the pattern and 64
                 ' bytes below the old one, and at least one byte lower; dddrange then makes
-                ' the read stop at ddOldEnd.
+                ' the read run matchArray.Length + 64 bytes past ddOldEnd, so windows overlap.
                 ddEnd = Math.Max(0L, Math.Min(ddEnd - scrubBuffer.Length + matchArray.Length + 64, ddEnd - 1))
 
                 ' CalculNextDD
-                dddrange = CInt(Math.Min(CLng(scrubBuffer.Length), ddOldEnd - ddEnd))
+                dddrange = CInt(Math.Min(CLng(scrubBuffer.Length), ddOldEnd - ddEnd + matchArray.Length + 64))
 
             Else
                 'ForwardCheck
@@ -439,6 +439,7 @@ Friend Class ByteSearcher
 
                     If HelpResult IsNot Nothing Then
                         HelpResult.CrossedDocumentBounds = True
+                        Return HelpResult
                     End If
 
                 Else
@@ -483,10 +484,10 @@ nextPriority:
                         ' Find the symbol forward
                         foundPos = myDocument.OffsetOf(FirstByteOfSearchPattern, SearchResultOffset, False)
 
-                        If NextSearchOffset > -1 Then
+                        If NextSearchOffset > -1 AndAlso foundPos > -1 Then
                             SearchResultOffset = Math.Min(foundPos, NextSearchOffset)
                         Else
-                            SearchResultOffset = foundPos
+                            SearchResultOffset = Math.Max(foundPos, NextSearchOffset)
                         End If
 
                     Else
@@ -585,7 +586,7 @@ nextPriority:
 
                                 If vArray_Search_cmp = SearchPatternBytes.Length - 1 Then
 
-                                    Dim newMatchStartOffset = vAaray_Word_cmp - vArray_Search_cmp + 1
+                                    Dim newMatchStartOffset = vAaray_Word_cmp - vArray_Search_cmp
                                     Dim searchReturnString = System.Text.Encoding.Default.GetString(vWord, newMatchStartOffset, SearchPatternBytes.Length)
 
                                     ' True when this hit is at the first position ever found,
@@ -601,7 +602,7 @@ nextPriority:
                                         mFirstFindPos = SearchResultOffset
                                     End If
 
-                                    Dim newOffset = SearchResultOffset + vAaray_Word_cmp - vArray_Search_cmp
+                                    Dim newOffset = vWordBegin + vAaray_Word_cmp - vArray_Search_cmp
                                     mFindReplaceLastResult = New BxFindReplaceResult(newOffset, searchReturnString, InitialFirstFindPosBool)
 
                                     Return mFindReplaceLastResult
