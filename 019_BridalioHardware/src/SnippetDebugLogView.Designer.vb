@@ -22,6 +22,7 @@ Partial Class SnippetDebugLogView
 
             If cmLog IsNot Nothing Then
                 RemoveHandler cmLog.Opening, AddressOf OnContextMenuOpening
+                cmLog.Dispose()
             End If
 
             If components IsNot Nothing Then
