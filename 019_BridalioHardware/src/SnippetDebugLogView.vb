@@ -109,9 +109,13 @@ Public Class SnippetDebugLogView
         ' Limit total entries
         If mAllEntries.Count > MaxLogEntries Then
             ' Drops the oldest entries so at most MaxLogEntries are kept. For example, at 5001
-            ' entries only index 0 is removed. Rows already in the list view stay until the next
-            ' refresh.
-            mAllEntries.RemoveRange(0, mAllEntries.Count - MaxLogEntries)
+            ' entries only index 0 is removed. Their rows are removed from the list view as well.
+            Dim removeCount = mAllEntries.Count - MaxLogEntries
+            Dim removed = mAllEntries.GetRange(0, removeCount)
+            mAllEntries.RemoveRange(0, removeCount)
+            Do While lvLog.Items.Count > 0 AndAlso removed.Contains(TryCast(lvLog.Items(0).Tag, SnippetDebugLogEventArgs))
+                lvLog.Items.RemoveAt(0)
+            Loop
         End If
 
         If ShouldShowEntry(e) Then
