@@ -268,11 +268,7 @@ Namespace MemoryDelta
 			' The whole file is loaded into memory. Files over Integer.MaxValue bytes fail in
 			' CInt.
 			Using fs As New FileStream(aBinaryFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-				Dim b() As Byte
-				b = New Byte(0 To CInt(fs.Length) - 1) {}
-				Dim l As Integer
-				l = fs.Read(b, 0, b.Length)
-				Me.MemoryArray = b
+				Me.MemoryArray = New BinaryReader(fs).ReadBytes(CInt(fs.Length))
 			End Using
 		End Sub
 

@@ -248,9 +248,7 @@ Namespace MemoryDeltas
             ' Loads the whole file into memory, and FileShare.ReadWrite lets other handles keep
             ' the file open for writing. A file longer than Integer.MaxValue makes CInt throw.
             Using fsToWrap As New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
-                Dim memTemp(CInt(fsToWrap.Length) - 1) As Byte
-                Dim bytesRead As Integer = fsToWrap.Read(memTemp, 0, memTemp.Length)
-                Me.Mem = memTemp
+                Me.Mem = New System.IO.BinaryReader(fsToWrap).ReadBytes(CInt(fsToWrap.Length))
             End Using
         End Sub
 

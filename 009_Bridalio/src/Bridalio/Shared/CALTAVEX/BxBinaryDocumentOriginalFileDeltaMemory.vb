@@ -311,9 +311,8 @@ Friend Class BxBinaryDocumentOriginalFileDeltaMemory
     ''' </summary>
     Public Sub New(filename As String)
         Using fs = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-            Dim b(0 To CInt(fs.Length - 1)) As Byte
-            fs.Read(b, 0, b.Length)
-            _containedData = b
+            ' ReadBytes reads until the count or the end, so a file that shrank keeps no zeros.
+            _containedData = New BinaryReader(fs).ReadBytes(CInt(fs.Length))
         End Using
     End Sub
 
