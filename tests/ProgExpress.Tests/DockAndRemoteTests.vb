@@ -78,6 +78,28 @@ Public Class DockAndRemoteTests
     End Sub
 
     <Fact>
+    Public Sub RemoteFileHeldOpenByItsWriterIsReadOnTheNextTick()
+        Run(_form, "ChangeMode", ProgExpressModeEnum.StartScreen, True)
+        Dim remote As Object = Part(_form, "RemoteControl")
+        Dim field = remote.GetType().GetField("_remoteFile", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim defaultFile = field.GetValue(remote)
+        Dim file As String = IO.Path.GetTempFileName()
+        field.SetValue(remote, file)
+        Try
+            Using writer As New IO.FileStream(file, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
+                Dim line = System.Text.Encoding.ASCII.GetBytes("mode read" & vbLf)
+                writer.Write(line, 0, line.Length)
+                writer.Flush()
+                Run(remote, "CheckRemoteFile", True)
+            End Using
+            Run(remote, "CheckRemoteFile", True)
+            Assert.Equal(ProgExpressModeEnum.ReadChip, _form.ProgExpressMode)
+        Finally
+            field.SetValue(remote, defaultFile)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SecondFileOpensInItsOwnTab()
         Dim first As String = WriteHexFile()
         Dim second As String = WriteHexFile()

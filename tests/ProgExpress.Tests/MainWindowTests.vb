@@ -213,6 +213,22 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ProjectPasswordIsNotHashedTwiceWhenTheSettingsAreShownAgain()
+        Dim page = CType(Part(_form, "_ucSoftwareOptions"), SettingsGUI)
+        Dim stored As String = HashAlgorithmForStrings.ConvertToHash("secret").Replace("-", "")
+        SettingsProject.LockPasswordHash = stored
+        Try
+            CType(Part(page, "ProjectPasswordTextbox"), TextBox).Text = "typed"
+            page.ShowSettings()
+            page.UseSettings()
+            Assert.Equal(stored, SettingsProject.LockPasswordHash)
+        Finally
+            SettingsProject.LockPasswordHash = ""
+            page.ShowSettings()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LicenceListShowsTheActivationTheCheckFound()
         Dim list = CType(Part(Part(_form, "_ucSoftwareOptions"), "ListView1"), ListView)
         Dim row = list.Items.Cast(Of ListViewItem).Single(Function(i) i.Tag IsNot Nothing)
