@@ -97,4 +97,31 @@ Public Class SettingsTests
         Assert.Equal(FormWindowState.Maximized, Settings.ProgStudio.Surface.LastWindowState)
     End Sub
 
+    <Fact>
+    Public Sub SavedChangeOutlastsAnOlderOrNewerSettingsFile()
+        Settings.Load()
+        Settings.ProgStudio.SourceEditor.TabWidth = 8
+        Settings.Save()
+
+        ' The file of the version before: its export number is lower, so the start migrates it.
+        RunSql("UPDATE Exports SET Nummer = 51")
+        Settings.Load()
+        Assert.Equal(8, Settings.ProgStudio.SourceEditor.TabWidth)
+
+        ' A newer version has run on the same file since.
+        RunSql("INSERT INTO Exports (Nummer, UserID, Datum) VALUES (53, 0, datetime('now'))")
+        Settings.Load()
+        Assert.Equal(8, Settings.ProgStudio.SourceEditor.TabWidth)
+    End Sub
+
+    Private Sub RunSql(sql As String)
+        Using db As New SQLiteConnection("Data Source=" & dbPath)
+            db.Open()
+            Using cmd As SQLiteCommand = db.CreateCommand()
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
 End Class
