@@ -103,7 +103,8 @@ Namespace Bridalio.Driver.Setup
 
         ''' <summary>
         ''' Checks run in order, so "7" is tested only after XP and Vista. Every unmatched name,
-        ''' including Windows 8, 10, 11 and "Unknown", falls back to "7_X86".
+        ''' including Windows 8, 10, 11 and "Unknown", falls back to the Windows 7 token of its
+        ''' bitness ("Unknown" gives "7_X86").
         ''' </summary>
         Public Shared Function GetInf2CatOSName() As String
             Dim OSName As String = GetReadableName()
@@ -133,6 +134,8 @@ Namespace Bridalio.Driver.Setup
                 Else
                     Return "Server2003_X86"
                 End If
+            ElseIf OSName.Contains("64") Then
+                Return "7_X64"
             Else
                 Return "7_X86"
             End If
