@@ -465,6 +465,7 @@ Partial Public Class HardwareHelperGUI
   Private Sub InstallDriverWorker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles InstallDriverWorker.RunWorkerCompleted
     If e.Error IsNot Nothing Then
       MsgBox(e.Error.ToString(), MsgBoxStyle.Critical)
+      Finished = True
       Return
     End If
     Dim result As InstallDriverResult = e.Result
