@@ -926,6 +926,9 @@ Public Class Form1
             If Not e.Cancelled Then
                 MsgBox(e.Error.ToString, MsgBoxStyle.Critical)
             End If
+            If State = UpdateState.LoadingChangelog AndAlso File.Exists(_myLocalChangelogPath) Then
+                File.Delete(_myLocalChangelogPath)
+            End If
             BxWebLoader1.Url = BXUpdateControl.ServerUrl("http://updates.example/info/test.xml")
             State = UpdateState.None
             MultifunctionButtonButton.Tag = Nothing
