@@ -64,7 +64,10 @@ Public Class BXUpdateControl
     Public Shared Function CurrentUserHasFullTrustForFolder(aDirectory As String) As Boolean
         Dim di As New DirectoryInfo(aDirectory)
         Dim acl As DirectorySecurity = di.GetAccessControl()
-        Dim currentUser As WindowsIdentity = WindowsIdentity.GetCurrent()
+        Dim currentUserSid As String
+        Using currentUser As WindowsIdentity = WindowsIdentity.GetCurrent()
+            currentUserSid = currentUser.User.Value
+        End Using
         ' Inherited rules are included, and identities come back as SIDs so they compare with the
         ' current user's SID; rules naming a group the user belongs to never match.
         Dim rules As AuthorizationRuleCollection =
@@ -72,7 +75,7 @@ Public Class BXUpdateControl
         For i As Integer = 0 To rules.Count - 1
             Dim rule As FileSystemAccessRule = TryCast(rules(i), FileSystemAccessRule)
             If rule IsNot Nothing Then
-                If rule.IdentityReference.Value = currentUser.User.Value Then
+                If rule.IdentityReference.Value = currentUserSid Then
                     If rule.AccessControlType = AccessControlType.Deny Then
                         If (rule.FileSystemRights And FileSystemRights.FullControl) <> 0 Then
                             Return False
