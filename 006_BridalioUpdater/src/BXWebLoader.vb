@@ -72,6 +72,7 @@ Public Class BXWebLoader
             ' The replacement client is wired to the same handlers through WithEvents but has no
             ' proxy until the next call assigns one.
             If Not _myWebClient.IsBusy Then
+                _myWebClient.Dispose()
                 _myWebClient = New Net.WebClient
             End If
             RaiseEvent DownloadFileComplete(Me, New AsyncCompletedEventArgs(ex, False, Nothing))
