@@ -85,4 +85,20 @@ Public Class Form1Tests
             File.Delete(setup)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ACancelledChangelogDownloadLeavesNoFileForTheLinkToOpen()
+        Dim changelog As String = Path.GetTempFileName()
+        Try
+            Using form As New Form1()
+                Dim stateProperty = GetType(Form1).GetProperty("State", BindingFlags.Instance Or BindingFlags.NonPublic)
+                stateProperty.SetValue(form, [Enum].Parse(stateProperty.PropertyType, "LoadingChangelog"))
+                Field(form, "_myLocalChangelogPath").SetValue(form, changelog)
+                Run(form, "FileDownloadComplete", Nothing, New ComponentModel.AsyncCompletedEventArgs(New Net.WebException("The request was canceled"), True, Nothing))
+                Assert.False(File.Exists(changelog))
+            End Using
+        Finally
+            File.Delete(changelog)
+        End Try
+    End Sub
 End Class

@@ -80,6 +80,13 @@ Public Class SilentInstallTests
     End Sub
 
     <Fact>
+    Public Sub A64BitWindows10GetsThe64BitInf2CatToken()
+        ' The wizard leaves out every driver whose ";Disallow:" line names this token.
+        Environment.SetEnvironmentVariable("WINDRIVERAPI_VERSION", "10.0.19045")
+        Assert.Equal("7_X64", WindowsVersion.GetInf2CatOSName())
+    End Sub
+
+    <Fact>
     Public Sub AnUnlistedWindowsVersionIsRefused()
         Environment.SetEnvironmentVariable("WINDRIVERAPI_VERSION", "6.0.6002")
         Assert.Equal(1, RunSilent())
