@@ -150,6 +150,12 @@ Public Class BxCsIfStatement
                     End If
                 Else
                     CsDs.SkipNextCommandOrBlock()
+                    If CsDs.Token(0) = ";" Then
+                        If CsDs.Token(1) = "else" Then
+                            CsDs.TokenConsumed = 1
+                            CsDs.GotoNextFreshToken()
+                        End If
+                    End If
                 End If
             Loop
         Else
