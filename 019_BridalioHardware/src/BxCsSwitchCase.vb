@@ -137,9 +137,7 @@ Public Class BxCsSwitchCase
       If CsDs.Token = "}" Then
         CsDs.TokenConsumed = 1
         CsDs.TokenCompiled = True
-        If Not CsDs.GotoNextFreshToken() Then
-          Exit Sub
-        End If
+        CsDs.GotoNextFreshToken()
       End If
     End If
 
