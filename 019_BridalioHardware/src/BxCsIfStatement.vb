@@ -62,13 +62,7 @@ Public Class BxCsIfStatement
             CsDs.SkipNextCommandOrBlock()
         End If
 
-        ' A single-statement body leaves its ";" current, so step over it to reach the else.
-        If CsDs.Token(0) = ";" Then
-            If CsDs.Token(1) = "else" Then
-                CsDs.TokenConsumed = 1
-                CsDs.GotoNextFreshToken()
-            End If
-        End If
+        StepOverSemicolonBeforeElse(CsDs)
 
         ' The Jump is emitted behind the then-body so that this body skips the else parts. Its
         ' target is set at the end, once the code behind the whole construct is known. A constant
@@ -120,12 +114,7 @@ Public Class BxCsIfStatement
                             End If
                         End If
 
-                        If CsDs.Token(0) = ";" Then
-                            If CsDs.Token(1) = "else" Then
-                                CsDs.TokenConsumed = 1
-                                CsDs.GotoNextFreshToken()
-                            End If
-                        End If
+                        StepOverSemicolonBeforeElse(CsDs)
 
                         If pCompileCommand.CompareConstantFalse = False And pCompileCommand.CompareConstantTrue = False Then
                             If CsDs.Token(0) = "else" Then
@@ -150,12 +139,7 @@ Public Class BxCsIfStatement
                     End If
                 Else
                     CsDs.SkipNextCommandOrBlock()
-                    If CsDs.Token(0) = ";" Then
-                        If CsDs.Token(1) = "else" Then
-                            CsDs.TokenConsumed = 1
-                            CsDs.GotoNextFreshToken()
-                        End If
-                    End If
+                    StepOverSemicolonBeforeElse(CsDs)
                 End If
             Loop
         Else
@@ -190,5 +174,17 @@ Public Class BxCsIfStatement
             pCompileCommand = pEndOf
             pCompileCommand.InsertJumpTarget(CsDs.SnippetCommands.Item(CsDs.SnippetCommands.Count - 1).GetFirstCsAddressBehind)
         Next
+    End Sub
+
+    ''' <summary>
+    ''' A single-statement body leaves its ";" current, so step over it to reach the else.
+    ''' </summary>
+    Private Shared Sub StepOverSemicolonBeforeElse(ByVal CsDs As BxCodeSnippetDataset)
+        If CsDs.Token(0) = ";" Then
+            If CsDs.Token(1) = "else" Then
+                CsDs.TokenConsumed = 1
+                CsDs.GotoNextFreshToken()
+            End If
+        End If
     End Sub
 End Class
