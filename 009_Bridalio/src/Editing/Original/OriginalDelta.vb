@@ -33,16 +33,7 @@ Namespace Editing.Original
             MyBase.New()
 
             Using stream As New FileStream(aFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                Dim buffer As Byte() = New Byte(CInt(stream.Length) - 1) {}
-                Dim bytesRead As Integer = 0
-                Dim chunk As Integer
-                Do
-                    chunk = stream.Read(buffer, bytesRead, buffer.Length - bytesRead)
-                    bytesRead += chunk
-                Loop While chunk > 0 AndAlso bytesRead < buffer.Length
-                If bytesRead < buffer.Length Then ReDim Preserve buffer(bytesRead - 1)
-
-                mOriginalDocument = buffer
+                mOriginalDocument = New BinaryReader(stream).ReadBytes(CInt(stream.Length))
             End Using
         End Sub
 
