@@ -4,11 +4,9 @@ Public Class MessageBoxListener
 
     Private Sub PoorManMessage(ByVal msg As String, ByVal ParamArray args() As Object)
         ' Trace text is used as a format string only when args are given.
-        If args Is Nothing OrElse args.Length = 0 Then
-            MsgBox(msg & vbCrLf & "OK to continue", vbInformation, My.Application.Info.ProductName)
-        Else
-            MsgBox(String.Format(msg & vbCrLf & "OK to continue", args), vbInformation, My.Application.Info.ProductName)
-        End If
+        Dim text As String = msg & vbCrLf & "OK to continue"
+        If args IsNot Nothing AndAlso args.Length > 0 Then text = String.Format(text, args)
+        MsgBox(text, vbInformation, My.Application.Info.ProductName)
     End Sub
 
     ''' <summary>
