@@ -33,17 +33,17 @@ namespace LongListDialog
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        protected override void Dispose(bool b)
+        protected override void Dispose(bool disposing)
         {
-            if (b && (this.components != null))
+            if (disposing && (this.components != null))
             {
                 this.components.Dispose();
             }
-            base.Dispose(b);
+            base.Dispose(disposing);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void OnFormLoad(object b, EventArgs c)
+        private void OnFormLoad(object sender, EventArgs e)
         {
             // Any failure while filling the list is shown in a message box instead of propagating,
             // leaving the dialog open with whatever rows were added.
@@ -88,7 +88,7 @@ namespace LongListDialog
         /// rows, so SelectedIndex can briefly be -1.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void OnListSelectionChanged(object b, EventArgs c)
+        private void OnListSelectionChanged(object sender, EventArgs e)
         {
             // MultiSelect is off, so at most one index is selected.
             if (this.listView.SelectedIndices.Count != 0)

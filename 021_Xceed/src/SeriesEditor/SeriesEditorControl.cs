@@ -50,13 +50,13 @@ namespace SeriesEditor
 			this.InitializeComponent();
 		}
 
-		protected override void Dispose( bool b )
+		protected override void Dispose( bool disposing )
 		{
-			if( b && (components != null) )
+			if( disposing && (components != null) )
 			{
 				components.Dispose();
 			}
-			base.Dispose( b );
+			base.Dispose( disposing );
 		}
 
 		#region Component Designer generated code
@@ -484,13 +484,13 @@ namespace SeriesEditor
 		}
 		#endregion
 		#region Event Handling
-		private void OnToolBarButtonClick( object b , ToolBarButtonClickEventArgs c )
+		private void OnToolBarButtonClick( object sender , ToolBarButtonClickEventArgs e )
 		{
 			if( series == null )
 			{
 				return;
 			}
-			if( c.Button == editDataSeriesButton )
+			if( e.Button == editDataSeriesButton )
 			{
 				// Grid edits are written into the series before the dialog reads its collection,
 				// so the dialog sees the current values.
@@ -522,30 +522,30 @@ namespace SeriesEditor
 		}
 		#endregion
 		#region UpdateObject / ChartObjectChanged
-		public override void UpdateObject( ref object b )
+		public override void UpdateObject( ref object obj )
 		{
 			// A null object makes this a no-op; otherwise the axis choices are applied first, then
 			// the grid values.
-			if( b == null )
+			if( obj == null )
 			{
 				return;
 			}
-			ApplyAxesDisplay( (SeriesBase)b );
-			UpdateGridSeries( (SeriesBase)b);
+			ApplyAxesDisplay( (SeriesBase)obj );
+			UpdateGridSeries( (SeriesBase)obj);
 		}
 
-		public override void UpdateFromObject( object b )
+		public override void UpdateFromObject( object obj )
 		{
 			// A null object clears the grids and hides the axes panel; the last series field keeps
 			// its previous value.
-			if( b == null )
+			if( obj == null )
 			{
 				generalPropertyGrid.SelectedObject = null;
 				axesPanel.Visible = false;
 				dataSeriesGrid.UpdateFromSeries( null );
 				return;
 			}
-			series = (SeriesBase)b;
+			series = (SeriesBase)obj;
 
 			// The tab control is hidden and its layout suspended while its pages are rebuilt, then
 			// shown again at the end.
@@ -597,20 +597,20 @@ namespace SeriesEditor
 			tabControl.Visible = true;
 		}
 
-		private void UpdateGridSeries( SeriesBase b )
+		private void UpdateGridSeries( SeriesBase editedSeries )
 		{
-			if( b == null )
+			if( editedSeries == null )
 			{
 				return;
 			}
-			dataSeriesGrid.UpdateSeries( b );
+			dataSeriesGrid.UpdateSeries( editedSeries );
 		}
 
-		private void ApplyAxesDisplay( SeriesBase b )
+		private void ApplyAxesDisplay( SeriesBase editedSeries )
 		{
 			// Pie, polar and radar series are left untouched here; UpdateAxesDisplay also hides
 			// the axes panel for them.
-			if( b is PieSeries || b is PolarSeries || b is RadarSeries )
+			if( editedSeries is PieSeries || editedSeries is PolarSeries || editedSeries is RadarSeries )
 			{
 				return;
 			}
@@ -618,21 +618,21 @@ namespace SeriesEditor
 			{
 				// The axis lists are cleared first and then rebuilt only from the current
 				// selections. Anything unchecked or set to None drops off the series.
-				b.OtherAxisIds.Clear();
-				b.VerticalAxisIds.Clear();
+				editedSeries.OtherAxisIds.Clear();
+				editedSeries.VerticalAxisIds.Clear();
 				//UpdateSeries axes
 				//XAxis
 				switch( xAxesComboBox.SelectedIndex )
 				{
 					case 1://PrimaryX
-						b.DisplayOnAxis( StandardAxis.PrimaryX , true );
+						editedSeries.DisplayOnAxis( StandardAxis.PrimaryX , true );
 						break;
 					case 2://SecondaryX
-						b.DisplayOnAxis( StandardAxis.SecondaryX , true );
+						editedSeries.DisplayOnAxis( StandardAxis.SecondaryX , true );
 						break;
 					case 3://Both X
-						b.DisplayOnAxis( StandardAxis.PrimaryX , true );
-						b.DisplayOnAxis( StandardAxis.SecondaryX , true );
+						editedSeries.DisplayOnAxis( StandardAxis.PrimaryX , true );
+						editedSeries.DisplayOnAxis( StandardAxis.SecondaryX , true );
 						break;
 					case 0://None
 						break;
@@ -641,14 +641,14 @@ namespace SeriesEditor
 				switch( yAxesComboBox.SelectedIndex )
 				{
 					case 1://PrimaryY
-						b.DisplayOnAxis( StandardAxis.PrimaryY , true );
+						editedSeries.DisplayOnAxis( StandardAxis.PrimaryY , true );
 						break;
 					case 2://SecondaryY
-						b.DisplayOnAxis( StandardAxis.SecondaryY , true );
+						editedSeries.DisplayOnAxis( StandardAxis.SecondaryY , true );
 						break;
 					case 3://Both Y
-						b.DisplayOnAxis( StandardAxis.PrimaryY , true );
-						b.DisplayOnAxis( StandardAxis.SecondaryY , true );
+						editedSeries.DisplayOnAxis( StandardAxis.PrimaryY , true );
+						editedSeries.DisplayOnAxis( StandardAxis.SecondaryY , true );
 						break;
 					case 0://None
 						break;
@@ -662,7 +662,7 @@ namespace SeriesEditor
 				foreach( object o in otherAxesListBox.CheckedItems )
 				{
 					int i = otherAxesListBox.Items.IndexOf( o );
-					b.DisplayOnAxis( i+t0 , true );
+					editedSeries.DisplayOnAxis( i+t0 , true );
 				}
 			}
 			catch( System.Exception ex )
@@ -779,7 +779,7 @@ namespace SeriesEditor
 		#endregion
 
 		#region miscelaneous event handling
-		private void OnPropertyValueChanged( object b , PropertyValueChangedEventArgs c )
+		private void OnPropertyValueChanged( object sender , PropertyValueChangedEventArgs e )
 		{
 			// The move and delete buttons are refreshed only when hosted in a
 			// SeriesCollectionForm, since a property edit may change whether the selected series
@@ -804,7 +804,7 @@ namespace SeriesEditor
 		}
 		#endregion
 
-		private void OnControlLoad( object b , System.EventArgs c )
+		private void OnControlLoad( object sender , System.EventArgs e )
 		{
 			System.Collections.ArrayList list = new ArrayList();
 			list.Add( generalPropertyGrid );

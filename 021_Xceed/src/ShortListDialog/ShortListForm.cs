@@ -32,17 +32,17 @@ namespace ShortListDialog
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        protected override void Dispose(bool b)
+        protected override void Dispose(bool disposing)
         {
-            if (b && (this.components != null))
+            if (disposing && (this.components != null))
             {
                 this.components.Dispose();
             }
-            base.Dispose(b);
+            base.Dispose(disposing);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void OnFormLoad(object b, EventArgs c)
+        private void OnFormLoad(object sender, EventArgs e)
         {
             ColumnHeader item = new ColumnHeader();
             // Four pixels narrower than the list so the single column fits inside the border
@@ -67,7 +67,7 @@ namespace ShortListDialog
         /// close box.
         /// </summary>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private void OnOkButtonClick(object b, EventArgs c)
+        private void OnOkButtonClick(object sender, EventArgs e)
         {
             // MultiSelect is off, so at most one index is selected; -1 marks an empty selection.
             if (this.listView.SelectedIndices.Count != 0)
