@@ -86,29 +86,29 @@ namespace TabControls
 
 		#region Overrides
 
-		protected override bool ProcessDialogKey(System.Windows.Forms.Keys c)
+		protected override bool ProcessDialogKey(System.Windows.Forms.Keys keyData)
 		{
 			// Arrow keys cycle tabs only while the strip has focus and holds at least one tab;
 			// otherwise the base dialog handling runs.
 			if( this.Focused == false ||
 				this.Tabs.Count == 0 )
-				return base.ProcessDialogKey (c);	
+				return base.ProcessDialogKey (keyData);	
 
 			TabItemRenderer item = this.SelectedTab;
 			
 			// If no tab is selected, IndexOf gives -1, so Left moves to -2 and Right moves to 0.
-			int i1 = this.Tabs.IndexOf( item );
-			switch( c )
+			int index = this.Tabs.IndexOf( item );
+			switch( keyData )
 			{
 				case Keys.Left:
 				{
 					// Left wraps from the first tab to the last. With 4 tabs, index 0 goes to 3.
-					if( i1 == 0 )
-						i1 = this.Tabs.Count - 1;
+					if( index == 0 )
+						index = this.Tabs.Count - 1;
 					else
-						i1--;
+						index--;
 
-					this.SetSelected( this.Tabs.GetItem( i1 ) );
+					this.SetSelected( this.Tabs.GetItem( index ) );
 					this.SelectionPending = false ;
 					this.RaiseSelectionChanged();
                     return true ;
@@ -117,17 +117,17 @@ namespace TabControls
 				{
 					// Right wraps from the last tab back to the first. With 4 tabs, index 3 goes
 					// to 0.
-					if( i1 == this.Tabs.Count - 1 )
-						i1 = 0 ;
+					if( index == this.Tabs.Count - 1 )
+						index = 0 ;
 					else
-						i1 ++ ;
-					this.SetSelected( this.Tabs.GetItem( i1 ) );
+						index ++ ;
+					this.SetSelected( this.Tabs.GetItem( index ) );
 					this.SelectionPending = false ;
 					this.RaiseSelectionChanged();
 					return true ;
 				}
 				default:
-					return base.ProcessDialogKey (c);	
+					return base.ProcessDialogKey (keyData);	
 			}
 		}
 
@@ -135,37 +135,37 @@ namespace TabControls
 		/// Repaints the selected tab so that its focus look appears. The same happens on losing
 		/// focus so that the look is removed.
 		/// </summary>
-		protected override void OnGotFocus(System.EventArgs c)
+		protected override void OnGotFocus(System.EventArgs e)
 		{
 			TabItemRenderer item = this.SelectedTab;
 			if( item != null )
 				this.Invalidate( item.Bounds );
 
-			base.OnGotFocus (c);
+			base.OnGotFocus (e);
 		}
 
-		protected override void OnLostFocus(System.EventArgs c)
+		protected override void OnLostFocus(System.EventArgs e)
 		{
 			TabItemRenderer item = this.SelectedTab;
 			if( item != null )
 				this.Invalidate( item.Bounds );
 
-			base.OnLostFocus (c);
+			base.OnLostFocus (e);
 		}
 
-		protected override void OnParentChanged(System.EventArgs c)
+		protected override void OnParentChanged(System.EventArgs e)
 		{
-			base.OnParentChanged (c);
+			base.OnParentChanged (e);
 			if( this.Parent != null )
 				this.ArrangeTabs();
 		}
 
-		protected override void OnMouseDown(System.Windows.Forms.MouseEventArgs c)
+		protected override void OnMouseDown(System.Windows.Forms.MouseEventArgs e)
 		{
-			if( c.Button != MouseButtons.Left )
+			if( e.Button != MouseButtons.Left )
 				return ;
 
-			Point p = new Point(c.X, c.Y);
+			Point p = new Point(e.X, e.Y);
 
 			TabItemRenderer item = this.TabAt( p );
 			if (item != null && item.IsSelected == false)
@@ -178,16 +178,16 @@ namespace TabControls
 			if( this.canSelect && !this.Focused )
 				this.Focus();
 
-			base.OnMouseDown (c);
+			base.OnMouseDown (e);
 		}
 
-		protected override void OnMouseUp(System.Windows.Forms.MouseEventArgs c)
+		protected override void OnMouseUp(System.Windows.Forms.MouseEventArgs e)
 		{
 			// Any cursor set while dragging is reset on every mouse-up, whichever button is
 			// released.
 			this.Cursor = Cursors.Default ;
 
-			if( c.Button != MouseButtons.Left )
+			if( e.Button != MouseButtons.Left )
 				return ;
 
 			// SetSelected only marks a change as pending. The event fires here, once, on
@@ -198,7 +198,7 @@ namespace TabControls
 			this.SelectionPending = false;
 		}
 
-		protected override void OnPaint(System.Windows.Forms.PaintEventArgs c)
+		protected override void OnPaint(System.Windows.Forms.PaintEventArgs e)
 		{
 			TabAlign align = ((TabControl)this.Parent.Parent).t9H3M7PAvB ;
 			Pen k1 = ((TabControl)this.Parent.Parent).yQ03kGAxri ;
@@ -208,11 +208,11 @@ namespace TabControls
 			SolidBrush db = new SolidBrush( SystemColors.Control );
 			Rectangle invalid;
 
-			Rectangle r1 = Rectangle.Empty;
+			Rectangle selectedBounds = Rectangle.Empty;
 
-			TabItemRenderer i2 = this.SelectedTab ;
-			if( i2 != null )
-				r1 = i2.Bounds ;
+			TabItemRenderer selected = this.SelectedTab ;
+			if( selected != null )
+				selectedBounds = selected.Bounds ;
 
 			foreach( TabItemRenderer item in this.Tabs )
 			{
@@ -220,57 +220,57 @@ namespace TabControls
 				// Inflated by one pixel so that borders drawn just outside a tab still repaint
 				// when the clip touches only that edge.
 				invalid.Inflate( 1, 1 ) ;
-				if( invalid.IntersectsWith( c.ClipRectangle ) == true )	
+				if( invalid.IntersectsWith( e.ClipRectangle ) == true )	
 				{
-					item.Paint( c.Graphics, db ) ;
+					item.Paint( e.Graphics, db ) ;
 				}
 			}
 
 			// Draws the baseline along the page side, leaving a gap under the selected tab so that
-			// it looks joined to its page. With no selection, r1 is empty and the line runs
-			// unbroken.
+			// it looks joined to its page. With no selection, selectedBounds is empty and the line
+			// runs unbroken.
 			switch (align)
 			{
 				case TabAlign.Top:
 				{
-					c.Graphics.DrawLine( k2, 0, this.Height-1, r1.Left-0, this.Height-1);
-					c.Graphics.DrawLine( k2, r1.Right+0+1, this.Height-1, this.Width, this.Height-1);
+					e.Graphics.DrawLine( k2, 0, this.Height-1, selectedBounds.Left-0, this.Height-1);
+					e.Graphics.DrawLine( k2, selectedBounds.Right+0+1, this.Height-1, this.Width, this.Height-1);
 					break ;
 				}
 				case TabAlign.Bottom:
 				{
-					c.Graphics.DrawLine( k1, 0, 0, r1.Left-0 , 0);
-					c.Graphics.DrawLine( k1, r1.Right+0+1, 0, this.Width, 0);
+					e.Graphics.DrawLine( k1, 0, 0, selectedBounds.Left-0 , 0);
+					e.Graphics.DrawLine( k1, selectedBounds.Right+0+1, 0, this.Width, 0);
 					break ;
 				}
 				case TabAlign.Left:
 				{
-					c.Graphics.DrawLine( k2, this.Width-1, this.Height-1, this.Width-1, r1.Bottom );
-					c.Graphics.DrawLine( k2, this.Width-1, r1.Top, this.Width-1, 0);
+					e.Graphics.DrawLine( k2, this.Width-1, this.Height-1, this.Width-1, selectedBounds.Bottom );
+					e.Graphics.DrawLine( k2, this.Width-1, selectedBounds.Top, this.Width-1, 0);
 					break ;
 				}
 				case TabAlign.Right:
 				{
-					c.Graphics.DrawLine( k1, 0, 0, 0, r1.Top);
-					c.Graphics.DrawLine( k1, 0, r1.Bottom, 0, this.Height);
+					e.Graphics.DrawLine( k1, 0, 0, 0, selectedBounds.Top);
+					e.Graphics.DrawLine( k1, 0, selectedBounds.Bottom, 0, this.Height);
 					break ;
 				}
 			}
 		}
 
-		protected override void OnMouseMove(System.Windows.Forms.MouseEventArgs c)
+		protected override void OnMouseMove(System.Windows.Forms.MouseEventArgs e)
 		{
-			Point p = new Point(c.X, c.Y);
+			Point p = new Point(e.X, e.Y);
 			TabItemRenderer item = this.TabAt( p );
 
 			// Without a left-button drag or a selection, the move only updates tooltips, and only
 			// while no button is held.
-			if( c.Button != MouseButtons.Left || this.SelectedTab == null ) //tooltips
+			if( e.Button != MouseButtons.Left || this.SelectedTab == null ) //tooltips
 			{
-				if( c.Button == MouseButtons.None && this.ShowToolTips == true )
+				if( e.Button == MouseButtons.None && this.ShowToolTips == true )
 					this.SetToolTip( item );
 
-				base.OnMouseMove (c);
+				base.OnMouseMove (e);
 				return ;
 			}
 
@@ -285,32 +285,32 @@ namespace TabControls
 
 			// Swaps happen only inside the visible area, which excludes the container's button
 			// panel.
-			Rectangle pr1 = this.GetVisibleBounds();
+			Rectangle visibleBounds = this.GetVisibleBounds();
 
-			if( pr1.Contains( p ) == false )
+			if( visibleBounds.Contains( p ) == false )
 			{
-				base.OnMouseMove (c);
+				base.OnMouseMove (e);
 				return ;
 			}
 
 			// swap
 
-			int i1 = this.Tabs.IndexOf( item );
-			int i2 = this.Tabs.IndexOf( this.SelectedTab );
+			int hoveredIndex = this.Tabs.IndexOf( item );
+			int selectedIndex = this.Tabs.IndexOf( this.SelectedTab );
  
 			// Swaps the hovered tab and the selected tab, using indices taken before either move.
-			this.Tabs.MoveTab( item, i2 );
-			this.Tabs.MoveTab( this.SelectedTab, i1 );
+			this.Tabs.MoveTab( item, selectedIndex );
+			this.Tabs.MoveTab( this.SelectedTab, hoveredIndex );
 
 			this.ArrangeTabs();
 			// Moves the pointer to the centre of the selected tab's new bounds so that it stays
 			// over the tab being dragged after the reflow.
-			Rectangle p3 = this.RectangleToScreen( this.SelectedTab.Bounds );
+			Rectangle screenBounds = this.RectangleToScreen( this.SelectedTab.Bounds );
 
-			Point p2 = new Point( p3.Left + p3.Width/2, p3.Top + p3.Height/2 );
-			Cursor.Position = p2 ;
+			Point centre = new Point( screenBounds.Left + screenBounds.Width/2, screenBounds.Top + screenBounds.Height/2 );
+			Cursor.Position = centre ;
 
-			base.OnMouseMove (c);
+			base.OnMouseMove (e);
 		}
 
 		#endregion

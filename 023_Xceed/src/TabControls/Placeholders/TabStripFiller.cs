@@ -30,17 +30,17 @@ namespace TabControls.Placeholders
 		/// <summary>
 		/// Keys are never handled here, so arrow keys go on to other controls.
 		/// </summary>
-		protected override bool ProcessDialogKey(System.Windows.Forms.Keys c)
+		protected override bool ProcessDialogKey(System.Windows.Forms.Keys keyData)
 		{
 			return false;
 		}
 
-		protected override void OnGotFocus(System.EventArgs c)
+		protected override void OnGotFocus(System.EventArgs e)
 		{
 			MessageBox.Show( "you should never see this message!!!!" );
 		}
 
-		protected override void OnLostFocus(System.EventArgs c)
+		protected override void OnLostFocus(System.EventArgs e)
 		{
 
 		}
@@ -49,29 +49,29 @@ namespace TabControls.Placeholders
 		/// Draws the baseline along the bottom only, because this variant always lays out
 		/// horizontally.
 		/// </summary>
-		protected override void OnPaint(System.Windows.Forms.PaintEventArgs c)
+		protected override void OnPaint(System.Windows.Forms.PaintEventArgs e)
 		{
 			SolidBrush db = new SolidBrush( SystemColors.Control );
 			Rectangle invalid;
 
-			Rectangle r1 = Rectangle.Empty;
+			Rectangle selectedBounds = Rectangle.Empty;
 
-			TabItemRenderer i2 = this.SelectedTab ;
-			if( i2 != null )
-				r1 = i2.Bounds ;
+			TabItemRenderer selected = this.SelectedTab ;
+			if( selected != null )
+				selectedBounds = selected.Bounds ;
 
 			foreach( TabItemRenderer item in this.Tabs )
 			{
 				invalid = item.Bounds;
 				invalid.Inflate( 1, 1 ) ;
-				if( invalid.IntersectsWith( c.ClipRectangle ) == true )	
+				if( invalid.IntersectsWith( e.ClipRectangle ) == true )	
 				{
-					item.Paint( c.Graphics, db ) ;
+					item.Paint( e.Graphics, db ) ;
 				}
 			}
 
-			c.Graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, 0, this.Height-1, r1.Left-0, this.Height-1);
-			c.Graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, r1.Right+0+1, this.Height-1, this.Width, this.Height-1);
+			e.Graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, 0, this.Height-1, selectedBounds.Left-0, this.Height-1);
+			e.Graphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, selectedBounds.Right+0+1, this.Height-1, this.Width, this.Height-1);
 
 		}
 
