@@ -31,12 +31,12 @@ namespace ToolBarDesign
 		#region Constructor & destructor
     [MethodImpl(MethodImplOptions.NoInlining)]
 		public override void 
-    Initialize(IComponent c) 
+    Initialize(IComponent component) 
 		{
       // The base must initialize first so GetService below can reach the design host's services.
-      base.Initialize(c); 
+      base.Initialize(component); 
 
-      this.toolBar = (ToolBar) c;
+      this.toolBar = (ToolBar) component;
       // Buttons added straight to the collection bypass ComponentAdded, so this handler sets their
       // parent and relayouts too.
       this.toolBar.Buttons.ObjectAdded += new EventHandler(this.OnButtonAdded);
@@ -53,17 +53,17 @@ namespace ToolBarDesign
 
     [MethodImpl(MethodImplOptions.NoInlining)]
 		protected override void 
-    PreFilterProperties(System.Collections.IDictionary c)
+    PreFilterProperties(System.Collections.IDictionary properties)
 		{
       // Hides these properties from the property grid; removal runs before the base filter so the
       // base still sees the rest.
-      c.Remove(GlyphCatalog.yW7t7vTF3T(3130));
-      c.Remove(GlyphCatalog.yW7t7vTF3T(3142));
-      c.Remove(GlyphCatalog.yW7t7vTF3T(3158));
-      c.Remove(GlyphCatalog.yW7t7vTF3T(3180));
-      c.Remove(GlyphCatalog.yW7t7vTF3T(3196));
+      properties.Remove(GlyphCatalog.yW7t7vTF3T(3130));
+      properties.Remove(GlyphCatalog.yW7t7vTF3T(3142));
+      properties.Remove(GlyphCatalog.yW7t7vTF3T(3158));
+      properties.Remove(GlyphCatalog.yW7t7vTF3T(3180));
+      properties.Remove(GlyphCatalog.yW7t7vTF3T(3196));
 
-			base.PreFilterProperties(c);
+			base.PreFilterProperties(properties);
 		}
 
 		/// <summary>
@@ -159,7 +159,7 @@ namespace ToolBarDesign
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected override void 
-    Dispose(bool c) 
+    Dispose(bool disposing) 
 		{ 
 			ISelectionService s = (ISelectionService) this.GetService(typeof(ISelectionService));
 			IComponentChangeService ch = (IComponentChangeService) this.GetService(typeof(IComponentChangeService));
@@ -169,23 +169,23 @@ namespace ToolBarDesign
 			ch.ComponentRemoving -= new ComponentEventHandler(this.OnComponentRemoving);
 			ch.ComponentAdded -= new ComponentEventHandler(this.OnComponentAdded);
 			
-			base.Dispose(c);
+			base.Dispose(disposing);
 		}
     #region Private methods
 
     [MethodImpl(MethodImplOptions.NoInlining)]
-    private void OnButtonAdded(object c, EventArgs e)
+    private void OnButtonAdded(object sender, EventArgs e)
     {
       // Throws if a non-button object is added, since the result of the cast is used without a
       // check.
-      var button = c as ToolBarButton;
+      var button = sender as ToolBarButton;
       button.ParentToolBar = toolBar;
       toolBar.ApplyLayout();
     }
 		
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void
-    OnSelectionChanged(object c, EventArgs e) 
+    OnSelectionChanged(object sender, EventArgs e) 
 		{
 			if (this.toolBar != null && (!this.toolBar.Disposing)) 
 			{
@@ -195,7 +195,7 @@ namespace ToolBarDesign
     
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void 
-    OnComponentAdded(object c, ComponentEventArgs e)
+    OnComponentAdded(object sender, ComponentEventArgs e)
     {
       var componentChangeService = (IComponentChangeService) this
         .GetService(typeof(IComponentChangeService));
@@ -228,7 +228,7 @@ namespace ToolBarDesign
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void 
-    OnComponentRemoving(object c, ComponentEventArgs e)
+    OnComponentRemoving(object sender, ComponentEventArgs e)
 		{
 			IComponentChangeService componentChangeService = (IComponentChangeService)
 				this.GetService(typeof(IComponentChangeService));
@@ -282,7 +282,7 @@ namespace ToolBarDesign
 
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void 
-    OnAddButton(object c, EventArgs e)
+    OnAddButton(object sender, EventArgs e)
     {
       IDesignerHost designerHost = (IDesignerHost)
         GetService(typeof(IDesignerHost));

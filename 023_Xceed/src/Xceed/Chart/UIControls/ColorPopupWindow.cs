@@ -325,7 +325,7 @@ namespace Xceed.Chart.UIControls
       PopulateColorItems();
     }
 
-    private void HandleButtonItemClicked( object c, EventArgs e )
+    private void HandleButtonItemClicked( object sender, EventArgs e )
     {
       ColorDialog dlg = new ColorDialog();
       dlg.FullOpen = true;
@@ -340,9 +340,9 @@ namespace Xceed.Chart.UIControls
       }
     }
 
-    private void HandleMenuItemClicked( object c, EventArgs e )
+    private void HandleMenuItemClicked( object sender, EventArgs e )
     {
-      ColorPopupItem item = c as ColorPopupItem;
+      ColorPopupItem item = sender as ColorPopupItem;
       // Clicking the swatch that is already selected raises no event and leaves the popup open.
       if ( selectedColor != item.Color )
       {
