@@ -22,9 +22,9 @@ namespace BubbleChartAdapters
 		}
 
 
-		public override void UpdateBackpointers( IRebindableParent b )
+		public override void UpdateBackpointers( IRebindableParent parent )
 		{
-			base.UpdateBackpointers( b );
+			base.UpdateBackpointers( parent );
 			// Cached so the overrides below can reach the bubble-specific members without casting
 			// on every call.
 			this.bubbleSeries = (BubbleSeries)this.ParentSeries;

@@ -30,9 +30,9 @@ namespace Chart.FloatBarPoints
 		}
 		
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public override void UpdateBackpointers( IRebindableParent b )
+		public override void UpdateBackpointers( IRebindableParent parent )
 		{
-			base.UpdateBackpointers (b);
+			base.UpdateBackpointers (parent);
 			// Requires the parent series to be a FloatBarSeries; any other type throws an
 			// InvalidCastException here.
 			floatBarSeries = (Xceed.Chart.Core.FloatBarSeries) this.m_parentSeries;

@@ -57,19 +57,19 @@ public class BackWall : VerticalWall
 
 	[ System.Runtime.CompilerServices.MethodImpl (
 	  System.Runtime.CompilerServices.MethodImplOptions.NoInlining ) ]
-	void RenderStandardWall ( SceneGL d )
+	void RenderStandardWall ( SceneGL scene )
 	{
-		if ( !d.CanRenderFE(FillSettings) )
+		if ( !scene.CanRenderFE(FillSettings) )
 			return;
 
-		d.ActivateFillEffect ( FillSettings );
-		d.SetEventSink ( InteractivitySettings, 0 );
+		scene.ActivateFillEffect ( FillSettings );
+		scene.SetEventSink ( InteractivitySettings, 0 );
 
 		// Pushes the wall's filled faces slightly back in depth so the border and grid lines drawn
 		// later in RenderLines win the depth test and don't flicker against the fill.
-		d.PolygonOffsetNF ( 1f, 2f );
+		scene.PolygonOffsetNF ( 1f, 2f );
 
-		GLQuad q = d.Quad;
+		GLQuad q = scene.Quad;
 
 		ChartWall leftWall = OwnerChart.Wall ( ChartWallType.Left );
 		ChartWall rightWall = OwnerChart.Wall ( ChartWallType.Right );
@@ -90,7 +90,7 @@ public class BackWall : VerticalWall
 		float rightThresholdX = OwnerChart.m_thresholdRightX;
 		float floorThresholdY = OwnerChart.m_thresholdFloorY;
 
-		SetFrontBackTextureFace ( d );
+		SetFrontBackTextureFace ( scene );
 
 		// back plane
 		q.v1.SetXYZ ( leftAbsX, bottomAbsY, backAbsZ );
@@ -216,7 +216,7 @@ public class BackWall : VerticalWall
         // switches the texture face first, so the texture is mapped to that face's plane.
         if (Thickness > 0)
         {
-            SetTopBottomTextureFace(d);
+            SetTopBottomTextureFace(scene);
 
             q.v1.SetXYZ(leftThresholdX, topAbsY, backAbsZ);
             q.v2.SetXYZ (leftAbsX, topAbsY, backAbsZ);
@@ -255,7 +255,7 @@ public class BackWall : VerticalWall
             q.Render();
             
             
-            SetLeftRightTextureFace(d);
+            SetLeftRightTextureFace(scene);
 
             q.v1.SetXYZ(leftThresholdX, floorThresholdY, frontAbsZ);
             q.v2.SetXYZ(leftThresholdX, floorThresholdY, backAbsZ);
@@ -285,7 +285,7 @@ public class BackWall : VerticalWall
 
 	[ System.Runtime.CompilerServices.MethodImpl (
 	  System.Runtime.CompilerServices.MethodImplOptions.NoInlining ) ]
-	void RenderStandardWallBorder ( SceneGL d,
+	void RenderStandardWallBorder ( SceneGL scene,
 		ref WallsRenderInfo wallsInfo )
 	{
 		if ( !IsVisible2 )
@@ -302,58 +302,58 @@ public class BackWall : VerticalWall
 		float rightW = rightWall.GetEffectiveWidth();
 		float floorW = floorWall.GetEffectiveWidth();
 
-		d.ActivateLineProperties ( LineSettings);
-		d.SetEventSink ( InteractivitySettings, 0 );
+		scene.ActivateLineProperties ( LineSettings);
+		scene.SetEventSink ( InteractivitySettings, 0 );
 
-		GLLineArray a = d.LineArray;
+		GLLineArray lineArray = scene.LineArray;
 
 		// top + left + right
-		wallsInfo.WallLineX2To3Y3Z2.Draw ( a );
+		wallsInfo.WallLineX2To3Y3Z2.Draw ( lineArray );
 
 		// A left wall with width means the border must follow the outer corner at X1 instead of
 		// stopping at the inner edge X2.
 		if ( leftW > 0 )
 		{
 			// top side horizontal (from top to back)
-			wallsInfo.WallLineX1To2Y3Z2.Draw ( a );
+			wallsInfo.WallLineX1To2Y3Z2.Draw ( lineArray );
 
 			// back side vertical (from left to right)
-			wallsInfo.WallLineX1To2Y1Z2.Draw ( a );
+			wallsInfo.WallLineX1To2Y1Z2.Draw ( lineArray );
 
 			// only top diagonal (from top left forward to back)
 			// (left side borders)
-			wallsInfo.WallLineY1To3X1Z2.Draw ( a );
+			wallsInfo.WallLineY1To3X1Z2.Draw ( lineArray );
 		}
 		else
 		{
 			// top left vertical (from top to front)
-			wallsInfo.WallLineY2To3X2Z2.Draw ( a );
+			wallsInfo.WallLineY2To3X2Z2.Draw ( lineArray );
 
 			if ( floorW > 0 )
 				// bottom left vertical (from bottom to front) floor present
-				wallsInfo.WallLineY1To2X2Z2.Draw ( a );
+				wallsInfo.WallLineY1To2X2Z2.Draw ( lineArray );
 		}
 
 		if ( rightW > 0 )
 		{
 			// top side horizontal (from top to back)
-			wallsInfo.WallLineX3To4Y3Z2.Draw ( a );
+			wallsInfo.WallLineX3To4Y3Z2.Draw ( lineArray );
 
 			// back side vertical (from left to right)
-			wallsInfo.WallLineX3To4Y1Z2.Draw ( a );
+			wallsInfo.WallLineX3To4Y1Z2.Draw ( lineArray );
 
 			// only top diagonal (from top right forward to back)
 			// (right side borders)
-			wallsInfo.WallLineY1To3X4Z2.Draw ( a );
+			wallsInfo.WallLineY1To3X4Z2.Draw ( lineArray );
 		}
 		else
 		{
 			// top right vertical (from top to front)
-			wallsInfo.WallLineY2To3X3Z2.Draw ( a );
+			wallsInfo.WallLineY2To3X3Z2.Draw ( lineArray );
 
 			if ( floorW > 0 )
 				// bottom right vertical (from bottom to front) floor present
-				wallsInfo.WallLineY1To2X3Z2.Draw ( a );
+				wallsInfo.WallLineY1To2X3Z2.Draw ( lineArray );
 		}
 
 		// With a floor present, the bottom edge of the wall sits at Y1 rather than Y2.
@@ -361,86 +361,86 @@ public class BackWall : VerticalWall
 		{ 
 			// bottom side horizontal (from bottom to back)
 			// bottom side is visible when floor present
-			wallsInfo.WallLineX2To3Y1Z2.Draw ( a );
+			wallsInfo.WallLineX2To3Y1Z2.Draw ( lineArray );
 		}
 		else
 		{
 			// top border only
-			wallsInfo.WallLineX2To3Y2Z2.Draw ( a );
+			wallsInfo.WallLineX2To3Y2Z2.Draw ( lineArray );
 		}
 
 		// Thickness adds the depth edges along Z and the outline of the front face.
 		if ( Thickness > 0 )
 		{
-			wallsInfo.WallLineZ1To2X1Y1.Draw ( a );
+			wallsInfo.WallLineZ1To2X1Y1.Draw ( lineArray );
 
-			wallsInfo.WallLineZ1To2X1Y3.Draw ( a );
+			wallsInfo.WallLineZ1To2X1Y3.Draw ( lineArray );
 
-			wallsInfo.WallLineZ1To2X4Y1.Draw ( a );
+			wallsInfo.WallLineZ1To2X4Y1.Draw ( lineArray );
 
-			wallsInfo.WallLineZ1To2X4Y3.Draw ( a );
+			wallsInfo.WallLineZ1To2X4Y3.Draw ( lineArray );
 
 			// bottom back (horizontal) ( from left to right )
-			a.AddLine ( wallsInfo.XPos1, wallsInfo.YPos1, wallsInfo.ZPos1,
+			lineArray.AddLine ( wallsInfo.XPos1, wallsInfo.YPos1, wallsInfo.ZPos1,
 						wallsInfo.XPos4, wallsInfo.YPos1, wallsInfo.ZPos1 );
 
-			wallsInfo.WallLineX1To4Y3Z1.Draw ( a );
+			wallsInfo.WallLineX1To4Y3Z1.Draw ( lineArray );
 
 			// side diagonals
-			wallsInfo.WallLineY1To3X1Z1.Draw ( a );  // left
+			wallsInfo.WallLineY1To3X1Z1.Draw ( lineArray );  // left
 
-			wallsInfo.WallLineY1To3X4Z1.Draw ( a );  // right
+			wallsInfo.WallLineY1To3X4Z1.Draw ( lineArray );  // right
 		}
 
 		// All lines are collected first and sent in one call.
-		a.RenderBorder();
+		lineArray.RenderBorder();
 	}
 	
 	[ System.Runtime.CompilerServices.MethodImpl (
 	  System.Runtime.CompilerServices.MethodImplOptions.NoInlining ) ]
-	internal void RenderWall2D ( SceneGDI d )
+	internal void RenderWall2D ( SceneGDI scene )
 	{
-		RectangleF r2d = d.MapNormRectPoints ( OwnerChart.m_wallOffset1X,
+		RectangleF r2d = scene.MapNormRectPoints ( OwnerChart.m_wallOffset1X,
 			OwnerChart.m_wallOffset1Y, OwnerChart.m_wallOffset2X, OwnerChart.m_wallOffset2Y );
 
 		if ( IsVisible2 )
 		{
-			d.SetEventSink ( InteractivitySettings, 0 );
+			scene.SetEventSink ( InteractivitySettings, 0 );
 
-			d.ActivateFillEffect ( FillSettings );
+			scene.ActivateFillEffect ( FillSettings );
 			// The fill pass uses no outline; the border is drawn separately after the grid lines,
 			// so it stays on top of them.
-			d.ActivateLineProperties ( null, 0 );
+			scene.ActivateLineProperties ( null, 0 );
 
-			d.Rectangle.m_Rect = r2d;
+			scene.Rectangle.m_Rect = r2d;
 
-			d.Rectangle.Render();
+			scene.Rectangle.Render();
 
-			RenderHorizontalStripes2D ( d );
-			RenderVerticalStripes2D ( d );
+			RenderHorizontalStripes2D ( scene );
+			RenderVerticalStripes2D ( scene );
 		}
 
 		// Grid lines are drawn even when the wall itself is hidden.
-		RenderVerticalGridLines2D ( d, false );
-		RenderHorizontalGridLines2D ( d, false );
-		RenderVerticalGridLines2D ( d, true );
-		RenderHorizontalGridLines2D ( d, true );
+		RenderVerticalGridLines2D ( scene, false );
+		RenderHorizontalGridLines2D ( scene, false );
+		RenderVerticalGridLines2D ( scene, true );
+		RenderHorizontalGridLines2D ( scene, true );
 
 		if ( IsVisible2 ) 
 		{
 			// Clearing the fill keeps the second rectangle from painting over the grid lines.
-			d.ActivateFillEffect ( null );
-			d.ActivateLineProperties ( LineSettings, 0 );
+			scene.ActivateFillEffect ( null );
+			scene.ActivateLineProperties ( LineSettings, 0 );
 
-			d.Rectangle.m_Rect = r2d;
+			scene.Rectangle.m_Rect = r2d;
 
-			d.Rectangle.Render();
+			scene.Rectangle.Render();
 		}
 	}
 
 	[ System.Runtime.CompilerServices.MethodImpl (
 	  System.Runtime.CompilerServices.MethodImplOptions.NoInlining ) ]
-	internal void RenderShadow2D ( SceneGDI d )
+	internal void RenderShadow2D ( SceneGDI scene )
 	{
 		if ( ShadowSettings.Type == ShadowType.None )
 			return;
@@ -448,15 +448,15 @@ public class BackWall : VerticalWall
 		if ( !IsVisible2 )
 			return;
 
-		d.Rectangle.m_Rect = d.MapNormRectPoints ( OwnerChart.m_wallOffset1X, 
+		scene.Rectangle.m_Rect = scene.MapNormRectPoints ( OwnerChart.m_wallOffset1X, 
 			OwnerChart.m_wallOffset1Y, OwnerChart.m_wallOffset2X, OwnerChart.m_wallOffset2Y );
 
-		d.ActivateShadow ( ShadowSettings );
+		scene.ActivateShadow ( ShadowSettings );
 
-		d.Rectangle.RenderShadow();
+		scene.Rectangle.RenderShadow();
 
 		// Resets the shadow so later drawing isn't shadowed.
-		d.ActivateShadow ( null );
+		scene.ActivateShadow ( null );
 	}
 	#endregion FUNCTIONS
 }

@@ -54,19 +54,19 @@ namespace Xceed.Chart.Core
     /// Builds the wall as a box. The faces x=xl and x=xr run from yb up to yt. When the floor has
     /// thickness, extra faces extend each side down to the floor level y0.
     /// </summary>
-    private void RenderFillEffect(SceneGL b)
+    private void RenderFillEffect(SceneGL scene)
     {
       // Nothing is drawn when the scene cannot render this fill. The fill effect and event sink
       // are not activated either.
-      if (b.CanRenderFE(FillSettings)==false)
+      if (scene.CanRenderFE(FillSettings)==false)
         return;
 
-      b.ActivateFillEffect(FillSettings);
-      b.SetEventSink(InteractivitySettings,0);
+      scene.ActivateFillEffect(FillSettings);
+      scene.SetEventSink(InteractivitySettings,0);
       // The polygon offset keeps the faces behind the border and grid lines drawn later, so the
       // lines are not hidden by depth fighting.
-      b.PolygonOffsetNF(1,2);
-      GLQuad q=b.Quad;
+      scene.PolygonOffsetNF(1,2);
+      GLQuad q=scene.Quad;
 
       ChartWall back_wall=OwnerChart.Wall(ChartWallType.Back);
       ChartWall front_wall=OwnerChart.Wall(ChartWallType.Front);
@@ -83,7 +83,7 @@ namespace Xceed.Chart.Core
       float zb=OwnerChart.m_fViewBack;
       float y0=OwnerChart.m_fFloorY;
 
-      SetLeftRightTextureFace(b);
+      SetLeftRightTextureFace(scene);
 
       q.v1.SetXYZ(xl,yt,zb);
       q.v2.SetXYZ(xl,yt,zf);
@@ -122,7 +122,7 @@ namespace Xceed.Chart.Core
       // The top, bottom, front and back caps exist only for a wall with thickness.
       if (Thickness>0)
       {
-        SetTopBottomTextureFace(b);
+        SetTopBottomTextureFace(scene);
 
         q.v1.SetXYZ(xl,yb,zf);
         q.v2.SetXYZ(xr,yb,zf);
@@ -135,7 +135,7 @@ namespace Xceed.Chart.Core
         q.v4.SetXYZ(xr,y0,zb);
         q.Render();
 
-        SetFrontBackTextureFace(b);
+        SetFrontBackTextureFace(scene);
           
         // The front cap is drawn only where the front wall would not hide it, that is when the
         // front wall is hidden or transparent.
@@ -177,7 +177,7 @@ namespace Xceed.Chart.Core
     /// <summary>
     /// Draws the outline segments in one line array and renders them together with RenderBorder.
     /// </summary>
-    private void RenderLineProperties(SceneGL b,ref WallsRenderInfo w)
+    private void RenderLineProperties(SceneGL scene,ref WallsRenderInfo w)
     {
       if (IsVisible2==false)
         return;
@@ -186,9 +186,9 @@ namespace Xceed.Chart.Core
 
       float floor_thk=OwnerChart.Wall(ChartWallType.Floor).GetEffectiveWidth();
 
-      b.ActivateLineProperties(LineSettings);
-      b.SetEventSink(InteractivitySettings,0);
-      GLLineArray arr=b.LineArray;
+      scene.ActivateLineProperties(LineSettings);
+      scene.SetEventSink(InteractivitySettings,0);
+      GLLineArray arr=scene.LineArray;
 
       w.WallLineZ2To3X3Y3.Draw(arr);
       w.WallLineY2To3X3Z3.Draw(arr);
