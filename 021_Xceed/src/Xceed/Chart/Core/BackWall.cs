@@ -67,7 +67,7 @@ public class BackWall : VerticalWall
 
 		// Pushes the wall's filled faces slightly back in depth so the border and grid lines drawn
 		// later in RenderLines win the depth test and don't flicker against the fill.
-		scene.PolygonOffsetNF ( 1f, 2f );
+		scene.PolygonOffsetNF ( fWallsPOFactor, fWallsPOUnits );
 
 		GLQuad q = scene.Quad;
 

@@ -44,7 +44,7 @@ namespace Xceed.Chart.Core
       scene.ActivateFillEffect( FillSettings );
       // Pushes the fill slightly back in depth, so the borders and grid lines drawn on the same
       // plane later are not hidden by it.
-      scene.PolygonOffsetNF( 1f, 2f );
+      scene.PolygonOffsetNF( fWallsPOFactor, fWallsPOUnits );
       scene.SetEventSink( InteractivitySettings, 0 );
 
       GLQuad quad = scene.Quad;

@@ -58,7 +58,7 @@ protected void RenderWallPlane( SceneGL  scene )
 	scene.ActivateFillEffect( FillSettings );
 	// The polygon offset pushes the filled disc back in depth, so the border and radial lines
 	// drawn in the outline pass at the same depth stay visible.
-	scene.PolygonOffsetNF(1f,2f);
+	scene.PolygonOffsetNF(fWallsPOFactor,fWallsPOUnits);
 
 	scene.Ellipse.Center.SetXYZ( 0f , 0f , 0f );
 	// The ellipse is centred on the origin, so twice the axis centre offsets gives the full width
