@@ -679,7 +679,7 @@ namespace Xceed.Chart.Core
 		/// </summary>
 		[Category("General")]
 		[Description("Defines the custom value assigned to empty data points when the ValueMode is set to CustomValue")]
-		[DefaultValue((double)0.0)]
+		[DefaultValue(0.0)]
 		public double CustomValue
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]

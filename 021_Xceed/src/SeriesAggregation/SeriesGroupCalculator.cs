@@ -144,7 +144,7 @@ namespace SeriesAggregation
 
 				// Stacking to 100 percent fixes the range at 0 to 1.
 				case zvdin0New6MdWS3g63.StackMode.Stacked100: // STACK100
-					minValue = (object)0;
+					minValue = 0;
 					break;
 			}
 			return minValue;
@@ -214,7 +214,7 @@ namespace SeriesAggregation
 					break;
 
 				case zvdin0New6MdWS3g63.StackMode.Stacked100: // STACK100
-					maxValue = (object)1;
+					maxValue = 1;
 					break;
 			}
 			return maxValue;
@@ -236,7 +236,7 @@ namespace SeriesAggregation
 
 				case zvdin0New6MdWS3g63.StackMode.Stacked:
 				case zvdin0New6MdWS3g63.StackMode.Stacked100:
-					toReturn = (object)0;
+					toReturn = 0;
 					break;
 			}
 			return toReturn;
@@ -286,7 +286,7 @@ namespace SeriesAggregation
 					break;
 
 				case zvdin0New6MdWS3g63.StackMode.Stacked100:
-					toReturn = (object)1;
+					toReturn = 1;
 					break;
 			}
 			return toReturn;

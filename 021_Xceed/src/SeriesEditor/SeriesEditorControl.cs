@@ -688,7 +688,7 @@ namespace SeriesEditor
 			{
 				uc= ((IDataUserControl)series).GetUserControl( dataSeriesGrid );
 				uc.Dock = DockStyle.Top;
-				dataTabPage.Controls.Add( (System.Windows.Forms.UserControl)uc );
+				dataTabPage.Controls.Add( uc );
 			}
 			dataSeriesGrid.UpdateFromSeries( series );
 		}

@@ -604,7 +604,7 @@ namespace Xceed.Chart.Core
 		/// <returns>The minimum usable value for an axis mapped to a given dimension.</returns>
 		internal override object GetMinValue( DimensionType DimType, int nAxisId )
 		{
-			object obj = (object)0;
+			object obj = 0;
 
 			switch( DimType )
 			{
@@ -631,7 +631,7 @@ namespace Xceed.Chart.Core
 					}
 					else
 					{
-						obj = (object)GetSeriesIndex();
+						obj = GetSeriesIndex();
 					}
 					break;
 			}
@@ -646,7 +646,7 @@ namespace Xceed.Chart.Core
 		/// <returns>The maximum usable value for an axis mapped to a given dimension.</returns>
 		internal override object GetMaxValue( DimensionType DimType, int nAxisId )
 		{
-			object obj = (object)0;
+			object obj = 0;
 
 			switch( DimType )
 			{
