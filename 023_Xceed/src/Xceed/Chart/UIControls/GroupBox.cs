@@ -136,7 +136,7 @@ namespace Xceed.Chart.UIControls
 			Size s = g.MeasureString( this.Text, this.Font ).ToSize( );
 			// A title wider than the control is narrowed so it fits after the left offset;
 			// StringFormat trimming then cuts the text.
-			if ( (int)s.Width + ( textOffset * 2 ) > this.Width )
+			if ( s.Width + ( textOffset * 2 ) > this.Width )
 				s.Width = this.Width - ( textOffset * 2 ) - 1;
 
 			Rectangle textRectangle = new Rectangle( textOffset, 0, s.Width + 1, s.Height );

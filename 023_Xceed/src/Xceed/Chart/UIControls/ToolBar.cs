@@ -20,7 +20,7 @@ namespace Xceed.Chart.UIControls
 			this.ResizeRedraw = true;
 			// The back colour is computed from two system colours, and OnSystemColorsChanged
 			// recomputes it so it follows theme changes.
-			this.BackColor = DrawHelper.CalculateColor(SystemColors.Control, SystemColors.ControlLightLight, (int)210);
+			this.BackColor = DrawHelper.CalculateColor(SystemColors.Control, SystemColors.ControlLightLight, 210);
 			this.toolTipHelper = new ToolTip();
 			this.toolTipHelper.AutomaticDelay = 500;
 			this.isAutoSize = false;
@@ -59,7 +59,7 @@ namespace Xceed.Chart.UIControls
 		protected override void OnSystemColorsChanged(EventArgs e)
 		{
 			base.OnSystemColorsChanged(e);
-			this.BackColor = DrawHelper.CalculateColor(SystemColors.Control, SystemColors.ControlLightLight, (int) 210);
+			this.BackColor = DrawHelper.CalculateColor(SystemColors.Control, SystemColors.ControlLightLight, 210);
 		}
 		
 
