@@ -20,20 +20,20 @@ namespace Chart.Vectors
 
 		public int Compare(object x, object y)
 		{
-			int num = (int)x;
-			int num2 = (int)y;
-			Vector vector = default(Vector);
-			Vector vector2 = default(Vector);
-			vector.Subtract(ref origin, ref vectors[num]);
-			vector2.Subtract(ref origin, ref vectors[num2]);
-			float lengthSquare = vector.GetLengthSquare();
-			float lengthSquare2 = vector2.GetLengthSquare();
+			int xIndex = (int)x;
+			int yIndex = (int)y;
+			Vector xOffset = default(Vector);
+			Vector yOffset = default(Vector);
+			xOffset.Subtract(ref origin, ref vectors[xIndex]);
+			yOffset.Subtract(ref origin, ref vectors[yIndex]);
+			float xDistanceSquare = xOffset.GetLengthSquare();
+			float yDistanceSquare = yOffset.GetLengthSquare();
 			// Squared lengths keep the same order as distances.
-			if (lengthSquare > lengthSquare2)
+			if (xDistanceSquare > yDistanceSquare)
 			{
 				return -1;
 			}
-			if (lengthSquare < lengthSquare2)
+			if (xDistanceSquare < yDistanceSquare)
 			{
 				return 1;
 			}
