@@ -650,8 +650,7 @@ namespace Xceed.Chart.Core
 		// The clone is produced by reflection-based replication rather than by copying fields by
 		// hand.
 		Xceed.Chart.Utilities.ReflectorReplicator b = new Xceed.Chart.Utilities.ReflectorReplicator();
-		EmptyDataPoints obj = (EmptyDataPoints)b.Replicate(this);
-		return obj;
+		return (EmptyDataPoints)b.Replicate(this);
 		}
 			
 		#endregion ICloneable implementation

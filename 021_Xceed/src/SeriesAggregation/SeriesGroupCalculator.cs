@@ -25,9 +25,7 @@ namespace SeriesAggregation
 		public object Clone()
 		{
 			Xceed.Chart.Utilities.ReflectorReplicator replicator = new Xceed.Chart.Utilities.ReflectorReplicator();
-			SeriesGroupCalculator effectClone = (SeriesGroupCalculator)replicator.Replicate( this );
-
-			return effectClone;
+			return (SeriesGroupCalculator)replicator.Replicate( this );
 		}
 
 

@@ -32,9 +32,7 @@ namespace SeriesStacking
     public object Clone()
     {
       ReflectorReplicator reflectorReplicator = new ReflectorReplicator();
-      AreaSeriesCollector temp = (AreaSeriesCollector)reflectorReplicator.Replicate( this );
-
-      return temp;
+      return (AreaSeriesCollector)reflectorReplicator.Replicate( this );
     }
 
     /// <summary>
