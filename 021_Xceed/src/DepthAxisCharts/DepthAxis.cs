@@ -649,8 +649,8 @@ namespace Xceed.Chart.Core
 		{
 		// The clone is produced by reflection-based replication rather than by copying fields by
 		// hand.
-		Xceed.Chart.Utilities.ReflectorReplicator b = new Xceed.Chart.Utilities.ReflectorReplicator();
-		return (EmptyDataPoints)b.Replicate(this);
+		Xceed.Chart.Utilities.ReflectorReplicator replicator = new Xceed.Chart.Utilities.ReflectorReplicator();
+		return (EmptyDataPoints)replicator.Replicate(this);
 		}
 			
 		#endregion ICloneable implementation
