@@ -654,15 +654,15 @@ namespace Xceed.Chart.Core
 
 		/// <summary>
 		/// Distance from the centre to an ellipse with semi-axes halfWidth (x) and radarHeight (y)
-		/// at angle b, so the radar fills a non-square chart area. For example, with halfWidth 100
-		/// and radarHeight 50 the result is 50 at b = π/2 and 100 at b = 0. A zero halfWidth or
+		/// at the given angle, so the radar fills a non-square chart area. For example, with halfWidth
+		/// 100 and radarHeight 50 the result is 50 at π/2 and 100 at 0. A zero halfWidth or
 		/// radarHeight gives a radius of 0.
 		/// </summary>
-		internal float GetRadiusAtAngle( double b )
+		internal float GetRadiusAtAngle( double angle )
 		{
-			// First getting the ellipse corresponding to the radar angle b.
+			// First getting the ellipse corresponding to the radar angle.
 			// Getting the distance of the point corresponding to the ellipse.
-			float fRadius = (float) Math.Sqrt( 1 / ( Math.Pow( Math.Cos( b ) / halfWidth, 2 ) + Math.Pow( Math.Sin( b ) / radarHeight, 2 ) ) );
+			float fRadius = (float) Math.Sqrt( 1 / ( Math.Pow( Math.Cos( angle ) / halfWidth, 2 ) + Math.Pow( Math.Sin( angle ) / radarHeight, 2 ) ) );
 			return fRadius;
 		}
 
