@@ -381,8 +381,8 @@ namespace TabControls
 			Graphics g = this.CreateGraphics();
 			TabAlign align = ( ( TabControl ) this.Parent.Parent ).t9H3M7PAvB ;
 
-			// t2 keeps the previous tab so that each tab starts where that one ends.
-			TabItemRenderer t, t2  = null;
+			// Each tab starts where previousTab ends.
+			TabItemRenderer t, previousTab  = null;
 			Size size;
 			int x = 0 , y =  0 , w = 0, h  = 0;
 
@@ -394,7 +394,7 @@ namespace TabControls
 				hasImage = t.GetTabImage() != null;
 
 				if( counter > 0 )
-					t2 = this.Tabs.GetItem( counter - 1 );
+					previousTab = this.Tabs.GetItem( counter - 1 );
 
 				size = DrawHelper.MeasureText( g, t.Page.NXN3liKquw, this.Font, this.LabelFormat ) ;
 				t.TextSize = size;
@@ -403,10 +403,10 @@ namespace TabControls
 				{
 					case TabAlign.Top:
 					{
-						if( t2 == null )
+						if( previousTab == null )
 							x = 2 ;
 						else
-							x = t2.Bounds.Right;
+							x = previousTab.Bounds.Right;
 						
 						y = 2;
 						w = size.Width + 10 ;
@@ -419,10 +419,10 @@ namespace TabControls
 					}
 					case TabAlign.Bottom:
 					{
-						if( t2 == null )
+						if( previousTab == null )
 							x = 2 ;
 						else
-							x = t2.Bounds.Right;
+							x = previousTab.Bounds.Right;
 
 						y = 0;
 						w = size.Width + 10 ;
@@ -435,10 +435,10 @@ namespace TabControls
 					}
 					case TabAlign.Left:
 					{
-						if( t2 == null )
+						if( previousTab == null )
 							y = 2 ;
 						else
-							y = t2.Bounds.Bottom;
+							y = previousTab.Bounds.Bottom;
 						
 						x = 2;
 						w =  this.Width - 2 ;
@@ -453,10 +453,10 @@ namespace TabControls
 					}
 					case TabAlign.Right:
 					{
-						if( t2 == null )
+						if( previousTab == null )
 							y = 2 ;
 						else
-							y = t2.Bounds.Bottom;
+							y = previousTab.Bounds.Bottom;
 						
 						x = 0;
 						w =  this.Width - 2 ;
@@ -539,19 +539,19 @@ namespace TabControls
 			// Layout is suspended on the TabControl while pages swap visibility so that it reflows
 			// only once.
 			this.Parent.Parent.SuspendLayout() ;
-			Rectangle r2;
+			Rectangle invalidRect;
 
-			r2 = item.Bounds ;
-			r2.Inflate( 1, 1 );
+			invalidRect = item.Bounds ;
+			invalidRect.Inflate( 1, 1 );
 			
 			if( this.SelectedTab != null )
 			{
 				this.SelectedTab.IsSelected = false ;
-				Rectangle r1 = this.SelectedTab.Bounds ;
-				r1.Inflate( 1 ,1 );
+				Rectangle previousRect = this.SelectedTab.Bounds ;
+				previousRect.Inflate( 1 ,1 );
 				// The invalidated area covers both the old and the new tab, each grown by a pixel
 				// for borders.
-				r2 = Rectangle.Union( r2, r1 );			
+				invalidRect = Rectangle.Union( invalidRect, previousRect );			
 
 				this.SelectedTab.Page.Visible = false ;
 			}
@@ -562,7 +562,7 @@ namespace TabControls
 			// The event is deferred until mouse-up; keyboard selection raises it at once.
 			this.SelectionPending = true ;
 
-			this.Invalidate( r2 );
+			this.Invalidate( invalidRect );
 			( ( TabStripContainer ) this.Parent ).EnsureTabVisible( item );
 
 			this.Parent.Parent.ResumeLayout() ;

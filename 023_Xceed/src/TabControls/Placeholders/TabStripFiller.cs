@@ -101,7 +101,7 @@ namespace TabControls.Placeholders
 			TabStripContainer cont = this.Parent as TabStripContainer;
 			
 			Graphics g = this.CreateGraphics();
-			FormTabItemRenderer t, t2 = null ;
+			FormTabItemRenderer t, previousTab = null ;
 
 			Size size;
 			int x = 0 , y =  0 , w = 0, h  = 0;
@@ -116,15 +116,15 @@ namespace TabControls.Placeholders
 				hasImage = t.GetTabImage() != null;
 
 				if( counter > 0 )
-					t2 = this.Tabs.GetItem( counter-1 ) as FormTabItemRenderer;
+					previousTab = this.Tabs.GetItem( counter-1 ) as FormTabItemRenderer;
 
 				size = DrawHelper.MeasureText( g, t.OwnerForm.Text, this.Font, this.LabelFormat ) ;
 				t.TextSize = size;
 
-				if( t2 == null )
+				if( previousTab == null )
 					x = 2 ;
 				else
-					x = t2.Bounds.Right;
+					x = previousTab.Bounds.Right;
 
 				y = 2;
 				// Padding is 8 pixels here rather than the 10 used in the base layout.
@@ -173,17 +173,17 @@ namespace TabControls.Placeholders
 		/// </summary>
 		internal override void SetSelected( TabItemRenderer item )
 		{
-			Rectangle r2;
+			Rectangle invalidRect;
 
-			r2 = item.Bounds ;
-			r2.Inflate( 1, 1 );
+			invalidRect = item.Bounds ;
+			invalidRect.Inflate( 1, 1 );
 			
 			if( this.SelectedTab != null )
 			{
 				this.SelectedTab.IsSelected = false ;
-				Rectangle r1 = this.SelectedTab.Bounds ;
-				r1.Inflate( 1 ,1 );
-				r2 = Rectangle.Union( r2, r1 );			
+				Rectangle previousRect = this.SelectedTab.Bounds ;
+				previousRect.Inflate( 1 ,1 );
+				invalidRect = Rectangle.Union( invalidRect, previousRect );			
 
 			}
 
@@ -191,7 +191,7 @@ namespace TabControls.Placeholders
 			this.SelectedTab = item;
 			this.SelectionPending = true ;
 
-			this.Invalidate( r2 );
+			this.Invalidate( invalidRect );
 
 			( ( TabStripContainer ) this.Parent ).EnsureTabVisible( item );
 		}
