@@ -31,13 +31,13 @@ namespace Xceed.Chart.Core
 			DataSeriesCollection dsc = GetDataSeries(series);
 			// Names come from the same GetDataSeries call that built the grid, so each grid column
 			// maps back to a series of the same name and order.
-			string[] array = new string[dsc.Count];
+			string[] seriesNames = new string[dsc.Count];
 			for(int i=0; i<dsc.Count; i++)
 			{
 				DataSeries ds = (DataSeries) dsc[i];
-				array[i] = ds.Name;
+				seriesNames[i] = ds.Name;
 			}
-			dsc.FillFromDataView(dv, array);
+			dsc.FillFromDataView(dv, seriesNames);
 			series.SetDataSeries(dsc);
 			return true;
 		}
