@@ -257,16 +257,16 @@ namespace LabelEditor
       }
 
       private void SetLabelCharacteristics(
-         ToolbarStyle pc,  
+         ToolbarStyle style,  
          Xceed.Chart.Standard.ChartLabel label)
       {
-         label.TextProps.Font                   = pc.TextFont;
-         label.TextProps.FillEffect.SetSolidColor(pc.ForeColor);
-         label.TextProps.Backplane.FillEffect.Color  = pc.BackColor;
+         label.TextProps.Font                   = style.TextFont;
+         label.TextProps.FillEffect.SetSolidColor(style.ForeColor);
+         label.TextProps.Backplane.FillEffect.Color  = style.BackColor;
 
          // BackplaneIndex holds the JustifyComboBox index: 0 None, 1 Rectangle, 2 Round, 3 Ellipse, 4
          // DropShadow. Index 1 leaves the backplane style at the chart's default.
-         switch(pc.BackplaneIndex)
+         switch(style.BackplaneIndex)
          {
          case 0:// none
             label.TextProps.Backplane.Visible = false;
@@ -283,7 +283,7 @@ namespace LabelEditor
          }
                   
          // Horizontal Justification
-         switch(pc.HorzJustifyIndex)
+         switch(style.HorzJustifyIndex)
          {
          case 0:
             label.HorizontalMargin = 4;
@@ -301,17 +301,17 @@ namespace LabelEditor
       public void UpdatePageFromChart()
       {
          // initialize labels
-         foreach( ToolbarStyle pc in m_LabelList)
+         foreach( ToolbarStyle style in m_LabelList)
          {
             // Captions are reset to empty, so both labels are dropped from the chart on the next
             // rebuild until text is entered.
-            pc.Caption = "";
+            style.Caption = "";
             // BackplaneIndex 1 selects "Rectangle" and HorzJustifyIndex 0 selects "Left" in the combo boxes.
-            pc.BackplaneIndex = 1;
-            pc.HorzJustifyIndex = 0;
-            pc.TextFont = new Font("Arial", 12);
-            pc.ForeColor = Color.Black;
-            pc.BackColor = Color.White;
+            style.BackplaneIndex = 1;
+            style.HorzJustifyIndex = 0;
+            style.TextFont = new Font("Arial", 12);
+            style.ForeColor = Color.Black;
+            style.BackColor = Color.White;
          }       
 
          // Setting SelectedIndex to 0 raises OnLabelChanged, which m_CallBacks suppresses here;
@@ -339,17 +339,17 @@ namespace LabelEditor
             return;
 
          int indexlabel = LabelsComboBox.SelectedIndex;
-         ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
+         ToolbarStyle style = (ToolbarStyle)m_LabelList[indexlabel];
          
          // set the controls appropriately
          m_CallBacks = true;
          // Each assignment raises a change event; m_CallBacks makes those handlers return early.
-         LabelTextBox.Text = pc.Caption;
-         JustifyComboBox.SelectedIndex = pc.BackplaneIndex;
-         HorzJustifyComboBox.SelectedIndex = pc.HorzJustifyIndex;
+         LabelTextBox.Text = style.Caption;
+         JustifyComboBox.SelectedIndex = style.BackplaneIndex;
+         HorzJustifyComboBox.SelectedIndex = style.HorzJustifyIndex;
 
-         LabelFontDialog.Font = pc.TextFont;
-         LabelFontDialog.Color = pc.ForeColor;
+         LabelFontDialog.Font = style.TextFont;
+         LabelFontDialog.Color = style.ForeColor;
 
          m_CallBacks = false;
 
@@ -362,9 +362,9 @@ namespace LabelEditor
             return;
 
          int indexlabel = LabelsComboBox.SelectedIndex;
-         ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
+         ToolbarStyle style = (ToolbarStyle)m_LabelList[indexlabel];
 
-         pc.Caption = LabelTextBox.Text;
+         style.Caption = LabelTextBox.Text;
          UpdateChartFromPage();
       }
 
@@ -374,9 +374,9 @@ namespace LabelEditor
             return;
 
          int indexlabel = LabelsComboBox.SelectedIndex;
-         ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
+         ToolbarStyle style = (ToolbarStyle)m_LabelList[indexlabel];
 
-         pc.BackplaneIndex = JustifyComboBox.SelectedIndex;
+         style.BackplaneIndex = JustifyComboBox.SelectedIndex;
          UpdateChartFromPage();
       }
 
@@ -386,9 +386,9 @@ namespace LabelEditor
             return;
 
          int indexlabel = LabelsComboBox.SelectedIndex;
-         ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
+         ToolbarStyle style = (ToolbarStyle)m_LabelList[indexlabel];
 
-         pc.HorzJustifyIndex = HorzJustifyComboBox.SelectedIndex;
+         style.HorzJustifyIndex = HorzJustifyComboBox.SelectedIndex;
          UpdateChartFromPage();
       }
 
@@ -399,29 +399,29 @@ namespace LabelEditor
       private void OnPopFontDialog(object sender, System.EventArgs e)
       {
          int indexlabel = LabelsComboBox.SelectedIndex;
-         ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
+         ToolbarStyle style = (ToolbarStyle)m_LabelList[indexlabel];
 
          // ShowColor lets the dialog edit the text color, which is stored as ForeColor.
          LabelFontDialog.ShowColor = true;
          LabelFontDialog.FontMustExist  = true;
          LabelFontDialog.ShowDialog();
 
-         pc.TextFont = LabelFontDialog.Font;
-         pc.ForeColor = LabelFontDialog.Color;
+         style.TextFont = LabelFontDialog.Font;
+         style.ForeColor = LabelFontDialog.Color;
          UpdateChartFromPage();
       }
 
       private void OnPopTextColorDialog(object sender, System.EventArgs e)
       {
          int indexlabel = LabelsComboBox.SelectedIndex;
-         ToolbarStyle pc = (ToolbarStyle)m_LabelList[indexlabel];
+         ToolbarStyle style = (ToolbarStyle)m_LabelList[indexlabel];
 
          // This dialog edits the backplane fill color, kept in BackColor, despite the button
          // caption.
-         TextColorDialog.Color = pc.BackColor;
+         TextColorDialog.Color = style.BackColor;
          TextColorDialog.ShowDialog();
 
-         pc.BackColor = TextColorDialog.Color;
+         style.BackColor = TextColorDialog.Color;
          UpdateChartFromPage();
       }
    }
