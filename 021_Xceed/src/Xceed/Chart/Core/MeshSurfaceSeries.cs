@@ -231,9 +231,9 @@ namespace Xceed.Chart.Core
 			// One pass per cell rather than per point. A 4 by 3 grid gives 3 * 2 = 6 cells. The
 			// cell at columnIndex, rowIndex reads columnIndex + 1 and rowIndex + 1, so the
 			// iterator must stay within GridSizeX - 2 and GridSizeZ - 2.
-			int q = ( SurfaceData.GridSizeX-1 ) * ( SurfaceData.GridSizeZ-1 );
+			int cellCount = ( SurfaceData.GridSizeX-1 ) * ( SurfaceData.GridSizeZ-1 );
 
-			for(int i = 0; (i < q); i++)
+			for(int i = 0; (i < cellCount); i++)
 			{
 				row = (DataRow)SurfaceData.m_Levels[rowIndex];
 				nextRow = (DataRow)SurfaceData.m_Levels[rowIndex + 1];
@@ -349,11 +349,11 @@ namespace Xceed.Chart.Core
 			int columnIndex = iterator.StartColumn;
 			int rowIndex = iterator.StartRow;
 
-			int q = ( SurfaceData.GridSizeX-1 ) * ( SurfaceData.GridSizeZ-1 );
+			int cellCount = ( SurfaceData.GridSizeX-1 ) * ( SurfaceData.GridSizeZ-1 );
 
 			GLSurfacePolygon.BeginTriangles();
 
-			for(int i = 0; (i < q); i++)
+			for(int i = 0; (i < cellCount); i++)
 			{
 				row = (DataRow)SurfaceData.m_Levels[rowIndex];
 				nextRow = (DataRow)SurfaceData.m_Levels[rowIndex + 1];
@@ -471,11 +471,11 @@ namespace Xceed.Chart.Core
 			int columnIndex = iterator.StartColumn;
 			int rowIndex = iterator.StartRow;
 
-			int q = ( SurfaceData.GridSizeX-1 ) * ( SurfaceData.GridSizeZ-1 );
+			int cellCount = ( SurfaceData.GridSizeX-1 ) * ( SurfaceData.GridSizeZ-1 );
 
 			scene.SurfacePolygon.BeginLines();
 
-			for(int i = 0; (i < q); i++)
+			for(int i = 0; (i < cellCount); i++)
 			{
 				row = (DataRow)SurfaceData.m_Levels[rowIndex];
 				nextRow = (DataRow)SurfaceData.m_Levels[rowIndex + 1];
@@ -726,7 +726,7 @@ namespace Xceed.Chart.Core
 
 			// Dots are per grid point, not per cell, so the count is the full GridSizeX *
 			// GridSizeZ. InitPoints, not InitCells, sets the iteration.
-			int q = SurfaceData.GridSizeX * SurfaceData.GridSizeZ;
+			int pointCount = SurfaceData.GridSizeX * SurfaceData.GridSizeZ;
 
 			DataRow row;
 			var point = new Vector();
@@ -736,7 +736,7 @@ namespace Xceed.Chart.Core
 
 			// For each grid point
 			object pointValue, pointX, pointZ;
-			for(int i = 0; i < q; i++) 
+			for(int i = 0; i < pointCount; i++) 
 			{
 				row = (DataRow)SurfaceData.m_Levels[rowIndex];
 				// Create Vertex for data point
