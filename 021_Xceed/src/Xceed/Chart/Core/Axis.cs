@@ -114,10 +114,10 @@ namespace Xceed.Chart.Core
 		public object Clone()
 		{
 			// clone the class using the reflector
-			ReflectorReplicator clone = new ReflectorReplicator(); 
+			ReflectorReplicator replicator = new ReflectorReplicator(); 
 			// The replicator copies the serialized state only. Fields marked NonSerialized,
 			// including ActiveScale and the owner references, have to be restored on the copy.
-			Axis newObject = (Axis) clone.Replicate(this);
+			Axis newObject = (Axis) replicator.Replicate(this);
 
 			// Set the non serialized fields.
 			newObject.UpdateBackpointers(ParentReference);
