@@ -1,7 +1,7 @@
 Imports Bridalio.Shared
 Imports Bridalio.Shared.CALTAVEX
 
-Namespace TektronixHexDetection2
+Namespace TektronixHexDetection
 	Friend Class TektronixHexFormatDetector
 		Implements Bridalio.Shared.CALTAVEX.IHexFileFormatDetectionAlgorithm
 
