@@ -52,7 +52,7 @@ Namespace HexEditor.Segments
         ''' split at 4 gives 4 here and 6 in the new piece.
         ''' </summary>
         Private Sub Split(ByVal position As Long)
-            If CType(position, Long) < CType(0, Long) Then
+            If position < 0 Then
                 Throw New System.ArgumentOutOfRangeException(Strings.GetString(4966))
             End If
             Dim restLength As Long = Length - position
@@ -74,7 +74,7 @@ Namespace HexEditor.Segments
             If buffer Is Nothing Then
                 Throw New System.ArgumentNullException(Strings.GetString(4992))
             End If
-            If position < CType(0, Long) OrElse position > CType(Length, Long) Then
+            If position < 0 OrElse position > Length Then
                 Throw New System.ArgumentOutOfRangeException(Strings.GetString(5008))
             End If
             ' Rejects an empty buffer even when count is 0.
@@ -84,9 +84,9 @@ Namespace HexEditor.Segments
             If count < 0 OrElse offset + count > buffer.Length Then
                 Throw New System.ArgumentOutOfRangeException(Strings.GetString(5050))
             End If
-            If position = CType(0, Long) Then
+            If position = 0 Then
                 InsertBytes(Bridalio.Shared.BxPositionReferencePoint.Before, buffer, offset, count)
-            ElseIf position = CType(Length, Long) Then
+            ElseIf position = Length Then
                 InsertBytes(Bridalio.Shared.BxPositionReferencePoint.After, buffer, offset, count)
             Else
                 ' Cuts the run at position and links the tail after this piece first, so the bytes
@@ -111,10 +111,10 @@ Namespace HexEditor.Segments
         End Function
 
         Public Overrides Function Insert(ByVal position As System.Int64, ByVal value As System.Byte, ByVal count As System.Int64) As System.Int64
-            If position < CType(0, Long) OrElse position > _length Then
+            If position < 0 OrElse position > _length Then
                 Throw New System.ArgumentOutOfRangeException(Strings.GetString(5064))
             End If
-            If count < CType(0, Long) Then
+            If count < 0 Then
                 Throw New System.ArgumentOutOfRangeException(Strings.GetString(5090))
             End If
             ' The same byte anywhere in the run just makes the run longer, so no new piece is
@@ -155,7 +155,7 @@ Namespace HexEditor.Segments
         ''' <returns>the number of bytes actually read.</returns>
         Public Overrides Function Read(ByVal position As System.Int64, ByVal buffer() As System.Byte, ByVal offset As System.Int32, ByVal count As System.Int32) As System.Int32
             If buffer Is Nothing Then Throw New System.ArgumentNullException(Strings.GetString(5104))
-            If position < CType(0, Long) OrElse position > _length Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5120))
+            If position < 0 OrElse position > _length Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5120))
             If offset < 0 OrElse offset > buffer.Length - 1 Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5146))
             If count < 0 OrElse count > buffer.Length - offset Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5162))
             Dim start As Long = position
@@ -223,26 +223,26 @@ Namespace HexEditor.Segments
         ''' <param name="offset">specifies the byte-offset to start reading <paramref name="buffer"/>.</param>
         ''' <param name="count">specifies how many bytes (relative to the given <paramref name="offset"/>) to copy.</param>
         Public Overrides Function Write(ByVal position As System.Int64, ByVal buffer() As System.Byte, ByVal offset As System.Int32, ByVal count As System.Int32) As System.Int32
-            If position < CType(0, Long) OrElse position > _length Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5314))
+            If position < 0 OrElse position > _length Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5314))
             If buffer Is Nothing Then Throw New System.ArgumentNullException(Strings.GetString(5340))
             If offset < 0 OrElse offset >= buffer.Length Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5356))
             If count < 0 OrElse offset + count > buffer.Length Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5372))
             ' The new bytes go in front, so this piece's own positions stay the same. Remove(0,
             ' count) then shortens the run, and any excess is taken from the next piece.
-            If position = CType(0, Long) Then
+            If position = 0 Then
                 InsertBytes(Bridalio.Shared.BxPositionReferencePoint.Before, buffer, offset, count)
                 Remove(position, count)
-            ElseIf position = CType(Length, Long) OrElse position + count >= _length Then
+            ElseIf position = Length OrElse position + count >= _length Then
                 Remove(position, count)
                 InsertBytes(Bridalio.Shared.BxPositionReferencePoint.After, buffer, offset, count)
             Else
                 ' Splits into a head of position bytes, then the new bytes, then whatever fill is
                 ' left after them. For example, length 10, position 2, count 3 gives head 2, 3 new
                 ' bytes and tail 5.
-                Dim restLength As Long = _length - CType(position, Long) - count
+                Dim restLength As Long = _length - position - count
                 _length = position
                 ' When nothing of the run is left after the written range, no tail piece is made.
-                If restLength > CType(0, Long) Then
+                If restLength > 0 Then
                     If IsChained() Then
                         Dim rest As FillSegment = New FillSegment(FillByte(), restLength, True)
                         rest.LinkAfter(Me)
@@ -265,7 +265,7 @@ Namespace HexEditor.Segments
             MyBase.New()
 
             ' A count of 0 is allowed and makes an empty run.
-            If count < CType(0, Long) Then
+            If count < 0 Then
                 Throw New ArgumentOutOfRangeException(Strings.GetString(5386))
             End If
             _fillByte = fillValue
@@ -279,7 +279,7 @@ Namespace HexEditor.Segments
         Friend Sub New(ByVal fillValue As Byte, ByVal count As Long, ByVal chained As Boolean)
             MyBase.New()
 
-            If count < CType(0, Long) Then
+            If count < 0 Then
                 Throw New ArgumentOutOfRangeException(Strings.GetString(5402))
             End If
             _fillByte = fillValue
@@ -298,7 +298,7 @@ Namespace HexEditor.Segments
         ''' <param name="fileName">The file to insert from. It is always interpreted as a foreign file and loaded with <code>Bridalio.Shared.CALTAVEX.BxFileIO.LoadFile</code> with FileFormat "Auto".</param>
         ''' <returns>the number of bytes inserted.</returns>
         Public Overrides Function Insert(ByVal position As System.Int64, ByVal fileName As String) As System.Int64
-            If position < CType(0, Long) Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5450))
+            If position < 0 Then Throw New System.ArgumentOutOfRangeException(Strings.GetString(5450))
             If fileName Is Nothing Then Throw New System.ArgumentNullException(Strings.GetString(5480))
             If Not System.IO.File.Exists(fileName) Then
                 Throw New System.IO.FileNotFoundException(Strings.GetString(5514), Strings.GetString(5598))
@@ -309,7 +309,7 @@ Namespace HexEditor.Segments
             Dim fileSeg As FileSegment = New FileSegment(document, 0, document.Length, True)
             ' At position 0 the file goes in front and the run stays whole; otherwise the run is
             ' split so the file lands between the two halves.
-            If position = CType(0, Long) Then
+            If position = 0 Then
                 fileSeg.LinkBefore(Me)
             Else
                 Split(position)
@@ -328,10 +328,10 @@ Namespace HexEditor.Segments
         ''' <remarks>the caller is responsible for the clone to be disposed.</remarks>
         Public Overrides Function Clone(ByVal position As Long, ByVal count As Long) As Segment
 
-            If position < CType(0, Long) OrElse position > Length Then
+            If position < 0 OrElse position > Length Then
                 Throw New ArgumentOutOfRangeException(Strings.GetString(5632))
             End If
-            If count < CType(0, Long) Then
+            If count < 0 Then
                 Throw New ArgumentOutOfRangeException(Strings.GetString(5658))
             End If
             If position + count > Length Then
