@@ -292,8 +292,7 @@ Namespace Editing.Original
             Dim bytes As Byte()
             ReDim bytes(CInt(aLength) - 1)
             Buffer.BlockCopy(mOriginalDocument, CInt(aDeltaIndex), bytes, 0, bytes.Length)
-            Dim newC As Delta = New OriginalDelta(bytes)
-            Return newC
+            Return New OriginalDelta(bytes)
         End Function
 #End Region
 

@@ -81,8 +81,7 @@ Public Class BxFontUtilities
     ''' floats.
     ''' </summary>
     Public Shared Function IsMonospaced(g As Graphics, f As Font) As Boolean
-        Dim Monospaced As Boolean = g.MeasureString("i", f).Width = g.MeasureString("W", f).Width
-        Return Monospaced
+        Return g.MeasureString("i", f).Width = g.MeasureString("W", f).Width
     End Function
 
     ''' <summary>

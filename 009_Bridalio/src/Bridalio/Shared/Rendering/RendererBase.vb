@@ -35,8 +35,7 @@ Namespace Bridalio.[Shared].Rendering
             Dim red As Byte = Convert.ToByte((red1 + CSng((red2 - red1)) * percentage))
             Dim green As Byte = Convert.ToByte((green1 + CSng((green2 - green1)) * percentage))
             Dim blue As Byte = Convert.ToByte((blue1 + CSng((blue2 - blue1)) * percentage))
-            Dim result As Color = Color.FromArgb(red, green, blue)
-            Return result
+            Return Color.FromArgb(red, green, blue)
         End Function
 
     End Class
