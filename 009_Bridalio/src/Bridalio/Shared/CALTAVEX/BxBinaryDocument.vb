@@ -167,7 +167,7 @@ Public Class BxBinaryDocument
 				' This path uses a 64 MB limit (67,108,864 bytes) for the memory delta. On a
 				' single-delta chain, InsertBefore on the sentinel gives the same chain as
 				' InsertAfter.
-				If FileInformation.Length <= 1024 * 1024 * 64 Then
+				If FileInformation.Length <= 1024 * 1024 * CountOfMegabyteForMemoryEdit Then
 					docDelta = New BxBinaryDocumentOriginalFileDeltaMemory(FileInformation.FullName)
 				Else
 					docDelta = New BxBinaryDocumentOriginalFileDelta(FileInformation.FullName)
