@@ -50,15 +50,15 @@ Namespace Bridalio.Shared
 
                     ' Quote marks toggle the mode and are never kept, so they may open or close in
                     ' the middle of an argument.
-                    Case CInt(Asc(""""c))
+                    Case Asc(""""c)
                         inQuotes = Not inQuotes
                         Exit Select
 
-                    Case CInt(Asc("\"c))
+                    Case Asc("\"c)
                         Dim c As Integer = readHelper.Peek()
                         ' A backslash escapes only a following quote; any other backslash is kept
                         ' as is. A path ending in \" therefore leaves the quote open.
-                        If c = CInt(Asc(""""c)) Then
+                        If c = Asc(""""c) Then
                             readHelper.Read()
                             currentArgument.Append(""""c)
                             Exit Select
@@ -66,7 +66,7 @@ Namespace Bridalio.Shared
 
                         currentArgument.Append(ChrW([next]))
 
-                    Case CInt(Asc(" "c)), CInt(Asc(ControlChars.Tab))
+                    Case Asc(" "c), Asc(ControlChars.Tab)
                         If inQuotes Then
                             currentArgument.Append(ChrW([next]))
                         Else
