@@ -202,7 +202,7 @@ Public Class BxChecksumPackage
 			Return ""
 		End If
 
-		Return CStr(ChipSum & ChipCRC32 & mByteArray.ToString)
+		Return ChipSum & ChipCRC32 & mByteArray.ToString
 	End Function
 
 #End Region

@@ -79,7 +79,7 @@ Public Class EPT1CRC16HashProvider
 	''' <returns>The computed hash code.</returns>
 	Protected Overrides Function HashFinal() As Byte()
 		' High byte first: &HABCD gives {&HAB, &HCD}, i.e. "ABCD".
-		Return New Byte() {CType(CType(_CRC16 >> 8 And &HFF%, Int32), Byte), CType(CType(_CRC16, Int32) And &HFF, Byte)}
+		Return New Byte() {CType(_CRC16 >> 8 And &HFF%, Byte), CType(_CRC16 And &HFF, Byte)}
 	End Function
 
 #End Region
