@@ -9,7 +9,7 @@ Namespace TektronixHexDetection
 		''' Same scheme as the Intel check, but lines must start with '/'. No whitespace is
 		''' accepted. An empty range returns Tektronix, so it passes both checks.
 		''' </summary>
-		Public Function CheckBuffer(ByVal sender As System.IO.FileInfo, ByVal buffer() As Byte, ByVal offset As Integer, ByVal length As Integer) As HexFileFormat Implements CALTAVEX.IHexFileFormatDetectionAlgorithm.CheckBuffer
+		Public Function CheckBuffer(ByVal aFileInfo As System.IO.FileInfo, ByVal buffer() As Byte, ByVal offset As Integer, ByVal length As Integer) As HexFileFormat Implements CALTAVEX.IHexFileFormatDetectionAlgorithm.CheckBuffer
 			If buffer Is Nothing Then Throw New ArgumentNullException("buffer")
 			If offset < 0 OrElse offset > buffer.Length - 1 Then Throw New ArgumentOutOfRangeException("offset")
 			If length < 0 OrElse length > offset + buffer.Length Then Throw New ArgumentOutOfRangeException("length")
