@@ -369,10 +369,10 @@ Public Class BxBinaryDocument
 	End Sub
 
 	Public Sub SaveAsBinaryAsync(path As String)
-		Dim m_PathExists As String = Application.StartupPath
+		Dim applicationPath As String = Application.StartupPath
 		' Paths under the application folder are refused, and completion is raised with a False
 		' result without starting a worker.
-		If path.StartsWith(m_PathExists) Then
+		If path.StartsWith(applicationPath) Then
 			MsgBox("Saving in Application Path not allowed!", MsgBoxStyle.Information, "File Save Error")
 			RaiseEvent SaveBinaryCompleted(Me, New RunWorkerCompletedEventArgs(False, Nothing, False))
 		Else
@@ -1150,16 +1150,16 @@ Public Class BxBinaryDocument
 	End Function
 
 	Private Sub SaveIntelHexBackgroundWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles _saveIntelHexBackgroundWorker.DoWork
-		Dim m_filename As String = CType(e.Argument, String)
-		Dim m_PathExists As String = Application.StartupPath
-		If m_filename.StartsWith(m_PathExists) Then
+		Dim targetFileName As String = CType(e.Argument, String)
+		Dim applicationPath As String = Application.StartupPath
+		If targetFileName.StartsWith(applicationPath) Then
 			MsgBox("Saving in Application Path not allowed!", MsgBoxStyle.Information, "File Save Error")
 			RaiseEvent SaveBinaryCompleted(Me, New RunWorkerCompletedEventArgs(False, Nothing, False))
 		Else
 			' Output goes to a .tmp file first, and the target is replaced only after a complete
 			' run. A cancel jumps past the replace, so the target stays as it was. If the target
 			' already ends in .tmp, the file is written in place.
-			Dim saveFileName As String = System.IO.Path.ChangeExtension(m_filename, ".tmp")
+			Dim saveFileName As String = System.IO.Path.ChangeExtension(targetFileName, ".tmp")
 			Dim sentinel As BxBinaryDocumentSentinelDelta = PointerToSentinel
 
 			'----Convert alle InOutDoc geladenen Daten in BinaryDocumentWrappedDocumentDeltas
@@ -1254,9 +1254,9 @@ Public Class BxBinaryDocument
 				sw.WriteLine(BxInOutIntelHex.CreateIntelHexRecord(lineBuffer, 0, 0, 1, 0))
 			End Using
 
-			If saveFileName <> m_filename Then
-				System.IO.File.Delete(m_filename)
-				System.IO.File.Move(saveFileName, m_filename)
+			If saveFileName <> targetFileName Then
+				System.IO.File.Delete(targetFileName)
+				System.IO.File.Move(saveFileName, targetFileName)
 			End If
 
 			e.Result = True
