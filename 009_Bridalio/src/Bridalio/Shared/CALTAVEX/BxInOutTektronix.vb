@@ -137,9 +137,9 @@ Namespace Bridalio.Shared.CALTAVEX
             Dim linetoWrite As String
             Dim stbuffer As New StringBuilder
 
-            Dim fsM1900 As New FileStream(filename, FileMode.Create, FileAccess.Write)
-            Dim fsmBuffer As New BufferedStream(fsM1900)
-            Dim sWriter As New StreamWriter(fsmBuffer)
+            Dim outputStream As New FileStream(filename, FileMode.Create, FileAccess.Write)
+            Dim bufferedOutput As New BufferedStream(outputStream)
+            Dim sWriter As New StreamWriter(bufferedOutput)
 
             'Make Recods	
             For linePosition As Integer = 0 To databufferByteCount - 1
@@ -200,11 +200,11 @@ Namespace Bridalio.Shared.CALTAVEX
             ' The writer is flushed first so its buffered text reaches the file stream before the
             ' streams are closed.
             sWriter.Flush()
-            fsmBuffer.Flush()
-            fsM1900.Flush()
+            bufferedOutput.Flush()
+            outputStream.Flush()
             sWriter.Close()
-            fsmBuffer.Close()
-            fsM1900.Close()
+            bufferedOutput.Close()
+            outputStream.Close()
         End Sub
 
     End Class
