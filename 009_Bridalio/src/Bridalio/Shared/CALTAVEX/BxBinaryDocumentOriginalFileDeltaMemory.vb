@@ -187,7 +187,7 @@ Friend Class BxBinaryDocumentOriginalFileDeltaMemory
             Throw New ArgumentOutOfRangeException(paramName:="offset")
         End If
 
-        If count < 0 OrElse count > arrLen - CInt(offset) Then
+        If count < 0 OrElse count > arrLen - offset Then
             Throw New ArgumentOutOfRangeException(paramName:="count")
         End If
 
@@ -277,7 +277,7 @@ Friend Class BxBinaryDocumentOriginalFileDeltaMemory
             Throw New ArgumentOutOfRangeException(paramName:="offset")
         End If
 
-        If count < 0 OrElse count > array.Length - CInt(offset) Then
+        If count < 0 OrElse count > array.Length - offset Then
             Throw New ArgumentOutOfRangeException(paramName:="count")
         End If
 
