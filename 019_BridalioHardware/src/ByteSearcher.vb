@@ -273,28 +273,28 @@ Friend Class ByteSearcher
     End Function
 
     Private Function ScrubDocument(start As Long, matchArray() As Byte) As Long
-        Dim ddBegin, ddEnd As Long
-        Dim dddrange As Integer
+        Dim documentLength, windowStart As Long
+        Dim windowLength As Integer
 
         If Not Options.SearchUp Then
-            ddBegin = myDocument.ByteCount
-            ddEnd = start
-            dddrange = scrubBuffer.Length
+            documentLength = myDocument.ByteCount
+            windowStart = start
+            windowLength = scrubBuffer.Length
 
         Else
             ' Near the beginning the first backward window ends at start inclusive: start 100
-            ' gives ddEnd 0 and a range of 101 bytes, covering offsets 0 to 100.
+            ' gives windowStart 0 and a range of 101 bytes, covering offsets 0 to 100.
             Dim currentoffset = start + 1
 
             ' GetDataFrontEnd
-            ddEnd = Math.Max(CLng(start - scrubBuffer.Length + 1), 0)
+            windowStart = Math.Max(CLng(start - scrubBuffer.Length + 1), 0)
 
             ' GetDataRange
-            dddrange = CInt(Math.Min(CLng(scrubBuffer.Length), currentoffset - ddEnd))
+            windowLength = CInt(Math.Min(CLng(scrubBuffer.Length), currentoffset - windowStart))
         End If
 
         Do
-            Dim bytesFromDocument = myDocument.Read(ddEnd, scrubBuffer, dddrange)
+            Dim bytesFromDocument = myDocument.Read(windowStart, scrubBuffer, windowLength)
 
             ' No match can fit when the read yields nothing or fewer bytes than the pattern.
             If bytesFromDocument <= 0 OrElse matchArray.Length > bytesFromDocument Then
@@ -302,47 +302,47 @@ Friend Class ByteSearcher
 
             End If
 
-            Dim resultOffest As Integer
+            Dim resultOffset As Integer
 
             If Options.SearchUp Then
-                resultOffest = CheckBackwardRange(scrubBuffer, 0, bytesFromDocument, matchArray)
+                resultOffset = CheckBackwardRange(scrubBuffer, 0, bytesFromDocument, matchArray)
             Else
-                resultOffest = CheckForwardRange(scrubBuffer, 0, bytesFromDocument, matchArray)
+                resultOffset = CheckForwardRange(scrubBuffer, 0, bytesFromDocument, matchArray)
             End If
 
 
-            If resultOffest >= 0 Then
-                ' The hit index is relative to the buffer; adding ddEnd makes it a document
+            If resultOffset >= 0 Then
+                ' The hit index is relative to the buffer; adding windowStart makes it a document
                 ' offset, which is then moved to the first byte of its word.
-                Return myDocument.Hexeditor.OffsetToFirstOffsetOfWord(ddEnd + resultOffest)
+                Return myDocument.Hexeditor.OffsetToFirstOffsetOfWord(windowStart + resultOffset)
             End If
 
             ' Forward, the next window starts matchArray.Length + 64 bytes before the end of
             ' this one, so a match cut by the chunk border is read whole next time; e.g.
             ' 1,048,576 bytes read with a 4-byte pattern moves the start by 1,048,508. The +1
             ' floor keeps short reads moving.
-            Dim ddOldEnd = ddEnd
+            Dim oldWindowStart = windowStart
 
             If Options.SearchUp Then
-                If ddEnd <= 0 Then
+                If windowStart <= 0 Then
                     Return -1
                 End If
 
                 ' Backward, the new start lies at most one buffer minus the pattern and 64
-                ' bytes below the old one, and at least one byte lower; dddrange then makes
-                ' the read run matchArray.Length + 64 bytes past ddOldEnd, so windows overlap.
-                ddEnd = Math.Max(0L, Math.Min(ddEnd - scrubBuffer.Length + matchArray.Length + 64, ddEnd - 1))
+                ' bytes below the old one, and at least one byte lower; windowLength then makes
+                ' the read run matchArray.Length + 64 bytes past oldWindowStart, so windows overlap.
+                windowStart = Math.Max(0L, Math.Min(windowStart - scrubBuffer.Length + matchArray.Length + 64, windowStart - 1))
 
                 ' CalculNextDD
-                dddrange = CInt(Math.Min(CLng(scrubBuffer.Length), ddOldEnd - ddEnd + matchArray.Length + 64))
+                windowLength = CInt(Math.Min(CLng(scrubBuffer.Length), oldWindowStart - windowStart + matchArray.Length + 64))
 
             Else
                 'ForwardCheck
-                ddEnd = Math.Max(ddEnd + bytesFromDocument - matchArray.Length - 64, ddEnd + 1)
+                windowStart = Math.Max(windowStart + bytesFromDocument - matchArray.Length - 64, windowStart + 1)
 
-                ' ddBegin holds the document byte count here, so forward scanning ends once
+                ' documentLength holds the document byte count here, so forward scanning ends once
                 ' the window starts at or past the end.
-                If ddEnd >= ddBegin Then
+                If windowStart >= documentLength Then
                     Return -1
                 End If
 
@@ -351,7 +351,7 @@ Friend Class ByteSearcher
 
             ' The window start must change every pass; if it ever does not, an exception is
             ' thrown instead of re-reading the same bytes forever.
-            If ddEnd = ddOldEnd Then
+            If windowStart = oldWindowStart Then
                 Throw New NotSupportedException("detected  infinite loop in ScrubDocument() function")
             End If
 
@@ -401,18 +401,18 @@ Friend Class ByteSearcher
             If options.BytesPerWord = 1 AndAlso options.SearchCaseSensitive Then
                 Dim pattern = options.SearchPattern
 
-                Dim HelpLookupDefault As Byte()
+                Dim patternBytes As Byte()
                 If options.FindReplaceMethod = SearchAlgorithm.Binary Then
 
-                    HelpLookupDefault = Formating.GetByteArrayFromHexString(pattern)
-                    If HelpLookupDefault Is Nothing Then
+                    patternBytes = Formating.GetByteArrayFromHexString(pattern)
+                    If patternBytes Is Nothing Then
                         Return BxFindReplaceResult.Successless
                     End If
 
                 Else
                     If options.FindReplaceMethod = SearchAlgorithm.FullText Then
 
-                        HelpLookupDefault = System.Text.Encoding.Default.GetBytes(options.SearchPattern)
+                        patternBytes = System.Text.Encoding.Default.GetBytes(options.SearchPattern)
 
                     Else
                         ' Any other search method is rejected in this path.
@@ -421,30 +421,30 @@ Friend Class ByteSearcher
                 End If
 
 
-                Dim HelpResult As BxFindReplaceResult = Find(offset, HelpLookupDefault)
+                Dim result As BxFindReplaceResult = Find(offset, patternBytes)
 
-                If HelpResult Is Nothing Then
+                If result Is Nothing Then
 
                     ' When nothing is found, a second search starts from the opposite end,
                     ' unless offset already sits there.
                     If options.SearchUp Then
                         If offset < myDocument.ByteCount - 1 Then
-                            HelpResult = Find(ByteCount - 1, HelpLookupDefault)
+                            result = Find(ByteCount - 1, patternBytes)
                         End If
                     Else
                         If offset > 0 Then
-                            HelpResult = Find(0L, HelpLookupDefault)
+                            result = Find(0L, patternBytes)
                         End If
                     End If
 
-                    If HelpResult IsNot Nothing Then
-                        HelpResult.CrossedDocumentBounds = True
-                        Return HelpResult
+                    If result IsNot Nothing Then
+                        result.CrossedDocumentBounds = True
+                        Return result
                     End If
 
                 Else
 
-                    Return HelpResult
+                    Return result
                 End If
             End If
 
@@ -538,34 +538,34 @@ nextPriority:
                         End If
 
                         ' initialize control which object will differ
-                        Dim vAaray_Word_cmp As Integer = 0
-                        Dim vArray_Search_cmp As Integer = 0
+                        Dim wordIndex As Integer = 0
+                        Dim patternIndex As Integer = 0
 
                         ' compare algorithm with Case Insensitive 
-                        Do While vAaray_Word_cmp <= vWord.Length - 1
+                        Do While wordIndex <= vWord.Length - 1
 
                             ' variable for the Equality - intial var 
-                            Dim VEqualy As Boolean = False
+                            Dim bytesEqual As Boolean = False
 
-                            If vWord(vAaray_Word_cmp) <> SearchPatternBytes(vArray_Search_cmp) Then
+                            If vWord(wordIndex) <> SearchPatternBytes(patternIndex) Then
 
                                 If Not options.SearchCaseSensitive Then
-                                    If (SearchPatternBytes(vArray_Search_cmp) >= Asc("A"c)) And (SearchPatternBytes(vArray_Search_cmp) <= Asc("Z"c)) Then
-                                        If vWord(vAaray_Word_cmp) = SearchPatternBytes(vArray_Search_cmp) + 32 Then
-                                            VEqualy = True
+                                    If (SearchPatternBytes(patternIndex) >= Asc("A"c)) And (SearchPatternBytes(patternIndex) <= Asc("Z"c)) Then
+                                        If vWord(wordIndex) = SearchPatternBytes(patternIndex) + 32 Then
+                                            bytesEqual = True
                                         End If
                                     End If
                                 End If
                                 ' if true then skip the inner Scope
-                                If VEqualy = False Then
+                                If bytesEqual = False Then
 
 
                                     ' After a mismatch, the pattern restarts at its first byte
                                     ' if the rest of vWord can still hold it; otherwise the
                                     ' position moves one byte in the search direction and the
                                     ' first-byte search repeats.
-                                    If vWord.Length - vAaray_Word_cmp - 1 >= SearchPatternBytes.Length Then
-                                        vArray_Search_cmp = 0
+                                    If vWord.Length - wordIndex - 1 >= SearchPatternBytes.Length Then
+                                        patternIndex = 0
                                     Else
                                         If Not options.SearchUp Then
                                             SearchResultOffset = SearchResultOffset + 1
@@ -579,14 +579,14 @@ nextPriority:
 
                                 End If
                             Else
-                                VEqualy = True
+                                bytesEqual = True
                             End If
 
-                            If VEqualy Then
+                            If bytesEqual Then
 
-                                If vArray_Search_cmp = SearchPatternBytes.Length - 1 Then
+                                If patternIndex = SearchPatternBytes.Length - 1 Then
 
-                                    Dim newMatchStartOffset = vAaray_Word_cmp - vArray_Search_cmp
+                                    Dim newMatchStartOffset = wordIndex - patternIndex
                                     Dim searchReturnString = System.Text.Encoding.Default.GetString(vWord, newMatchStartOffset, SearchPatternBytes.Length)
 
                                     ' True when this hit is at the first position ever found,
@@ -602,16 +602,16 @@ nextPriority:
                                         mFirstFindPos = SearchResultOffset
                                     End If
 
-                                    Dim newOffset = vWordBegin + vAaray_Word_cmp - vArray_Search_cmp
+                                    Dim newOffset = vWordBegin + wordIndex - patternIndex
                                     mFindReplaceLastResult = New BxFindReplaceResult(newOffset, searchReturnString, InitialFirstFindPosBool)
 
                                     Return mFindReplaceLastResult
                                 Else
-                                    vArray_Search_cmp = vArray_Search_cmp + 1
+                                    patternIndex = patternIndex + 1
                                 End If
                             End If
 
-                            vAaray_Word_cmp += 1
+                            wordIndex += 1
 
 
                         Loop
