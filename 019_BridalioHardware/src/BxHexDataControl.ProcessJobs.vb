@@ -37,12 +37,12 @@ Partial Public Class BxHexDataControl
 
       ' The bytesPerBlock > 0 guard keeps the division below away from zero.
       If ActiveHexEditor IsNot Nothing AndAlso newDoc.bytesPerBlock > 0 Then
-         Dim wordsPerLine As Integer = ActiveHexEditor.WordsPerLine * ActiveHexEditor.BytesPerWord
-         ' The local named wordsPerLine actually holds bytes per line, so dividing by the new
+         Dim bytesPerLine As Integer = ActiveHexEditor.WordsPerLine * ActiveHexEditor.BytesPerWord
+         ' Dividing the bytes per line by the new
          ' block size keeps the same byte width per row. For example, 16 words of 1 byte each with
          ' a new block size of 2 gives 8 words. A byte count that does not divide evenly is
          ' rounded by CInt.
-         newDoc.HexEditor.WordsPerLine = CInt(wordsPerLine / newDoc.bytesPerBlock)
+         newDoc.HexEditor.WordsPerLine = CInt(bytesPerLine / newDoc.bytesPerBlock)
          newDoc.HexEditor.ShowOffsetInsteadOfAddresses = ActiveHexEditor.ShowOffsetInsteadOfAddresses
 
          ' Byte order only matters for multi-byte words, so it is inherited only then. Otherwise
@@ -68,7 +68,7 @@ Partial Public Class BxHexDataControl
       AddHandler newDoc.HexEditor.TopLineChanged, AddressOf EditorToplineChanged
       AddHandler newDoc.HexEditor.UndoRedoManager.UndoRedoStackChanged, AddressOf HexEditor_UndoRedoStackChanged
       AddHandler newDoc.HexEditor.KeyDown, AddressOf HexEditorForm_KeyDown
-      AddHandler newDoc.HexEditor.EditorTypeChanged, AddressOf ahexeditorType_changed
+      AddHandler newDoc.HexEditor.EditorTypeChanged, AddressOf HexEditor_EditorTypeChanged
 
       AddHandler newDoc.UpdateChecksumEvent, AddressOf DocumentUpdateChecksums
 
@@ -160,18 +160,18 @@ Partial Public Class BxHexDataControl
       If LastUsedFiles.GetInstance().GetLastUsedStrings() IsNot Nothing Then
          OpenButton2.DropDownItems.Clear()
          RecentFilesMenuButton.DropDownItems.Clear()
-         Dim lustr3 As String() = LastUsedFiles.GetInstance().GetLastUsedStrings()
-         For i As Integer = 0 To (lustr3.Length - 1)
+         Dim lastUsedFileStrings As String() = LastUsedFiles.GetInstance().GetLastUsedStrings()
+         For i As Integer = 0 To (lastUsedFileStrings.Length - 1)
             Dim t As ToolStripMenuItem = New ToolStripMenuItem()
-            t.Text = lustr3(i)
+            t.Text = lastUsedFileStrings(i)
             t.Image = My.Resources.document_16x16_32
             AddHandler t.Click, AddressOf OpenFileEvent
             OpenButton2.DropDownItems.Add(t)
-            RecentFilesMenuButton.DropDownItems.Add(lustr3(i), My.Resources.document_16x16_32, AddressOf OpenFileEvent)
+            RecentFilesMenuButton.DropDownItems.Add(lastUsedFileStrings(i), My.Resources.document_16x16_32, AddressOf OpenFileEvent)
          Next
-         RecentFilesMenuButton.Enabled = lustr3.Length > 0
+         RecentFilesMenuButton.Enabled = lastUsedFileStrings.Length > 0
 
-         If lustr3.Length > 0 Then
+         If lastUsedFileStrings.Length > 0 Then
 
             Dim c As ToolStripSeparator = New ToolStripSeparator
 
@@ -414,7 +414,7 @@ Partial Public Class BxHexDataControl
                      RemoveHandler oldDocument.HexEditor.TopLineChanged, AddressOf EditorToplineChanged
                      RemoveHandler oldDocument.HexEditor.UndoRedoManager.UndoRedoStackChanged, AddressOf HexEditor_UndoRedoStackChanged
                      RemoveHandler oldDocument.HexEditor.KeyDown, AddressOf HexEditorForm_KeyDown
-                     RemoveHandler oldDocument.HexEditor.EditorTypeChanged, AddressOf ahexeditorType_changed
+                     RemoveHandler oldDocument.HexEditor.EditorTypeChanged, AddressOf HexEditor_EditorTypeChanged
                      RemoveHandler oldDocument.UpdateChecksumEvent, AddressOf DocumentUpdateChecksums
                      oldDocument.Dispose()
                   End If
@@ -485,10 +485,10 @@ Partial Public Class BxHexDataControl
          SelectedProgrammer.JobQueue.StartJobQueue(Me, JobLogView, _chipOptionSettings, _serialNumberSet, runOnce, False, True)
 
          Return True
-      Catch squash As Exception
+      Catch ex As Exception
          StopButton.Enabled = False
          If SelectedProgrammer IsNot Nothing Then SelectedProgrammer.SetChipVariant(-1, "")
-         BxMsgBox.ShowDialog(squash.Message)
+         BxMsgBox.ShowDialog(ex.Message)
          Return False
       End Try
 

@@ -365,7 +365,7 @@ Partial Public Class BxHexDataControl
         UpdateButtonProperties()
     End Sub
 
-    Private Sub ahexeditorType_changed(sender As Object, e As EventArgs)
+    Private Sub HexEditor_EditorTypeChanged(sender As Object, e As EventArgs)
         UpdateEditorTypeButtons()
     End Sub
 
