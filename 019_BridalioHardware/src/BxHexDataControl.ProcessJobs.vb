@@ -374,11 +374,7 @@ Partial Public Class BxHexDataControl
 
          ' A blank check reads into a temporary file instead of an editor.
          If processJobList.Contains(BxProcessJob.CheckChipIsEmpty) Then
-            Dim tempFilePath As String
-            Dim reservedBinaryDocument As BxBinaryDocument
-            tempFilePath = BxTemporaryFileProvider.GetNewTemporaryFile()
-            reservedBinaryDocument = New BxBinaryDocument(tempFilePath)
-            SelectedProgrammer.ChipWorkData.ReadDataBinaryDocument = reservedBinaryDocument
+            SelectedProgrammer.ChipWorkData.ReadDataBinaryDocument = New BxBinaryDocument(BxTemporaryFileProvider.GetNewTemporaryFile())
          End If
 
          ' Program and verify jobs take their data from the active editor's document, so an active
@@ -423,9 +419,7 @@ Partial Public Class BxHexDataControl
                End If
                SelectedProgrammer.ChipWorkData.ReadDataBinaryDocument = _hexEditorLiveReadTarget.Document.BinaryDocument
             Else
-               Dim reservedBinaryDocument As BxBinaryDocument
-               reservedBinaryDocument = New BxBinaryDocument(BxTemporaryFileProvider.GetNewTemporaryFile())
-               SelectedProgrammer.ChipWorkData.ReadDataBinaryDocument = reservedBinaryDocument
+               SelectedProgrammer.ChipWorkData.ReadDataBinaryDocument = New BxBinaryDocument(BxTemporaryFileProvider.GetNewTemporaryFile())
             End If
 
             ' This handler is removed in JobFinished when the read data is finally shown.
