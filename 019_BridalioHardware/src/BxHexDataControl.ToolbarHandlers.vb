@@ -496,10 +496,10 @@ Partial Public Class BxHexDataControl
 
         ' Without a selected programmer, the chip options form is opened as if code snippets are
         ' not supported.
-        Dim chipsupportdevice As Boolean = False
+        Dim usesCodeSnippets As Boolean = False
 
         If SelectedProgrammer IsNot Nothing Then
-            chipsupportdevice = SelectedProgrammer.UsesCodeSnippets
+            usesCodeSnippets = SelectedProgrammer.UsesCodeSnippets
         End If
 
         ' The form returns the settings to keep; the stored settings are replaced by its result.
@@ -508,7 +508,7 @@ Partial Public Class BxHexDataControl
             Me._chipOptionSettings,
             Me.ActiveHexEditor,
             ProcessControlMode.HexEditor,
-            chipsupportdevice)
+            usesCodeSnippets)
 
     End Sub
 
@@ -629,8 +629,8 @@ Partial Public Class BxHexDataControl
 
     Public Sub CloseAllDocuments()
         ' Closes every hex-editor document through its dock page form.
-        For Each documnet In GetAllHexeditorDocuments()
-            CType(documnet.DockPage, System.Windows.Forms.Form).Close()
+        For Each document In GetAllHexeditorDocuments()
+            CType(document.DockPage, System.Windows.Forms.Form).Close()
         Next
     End Sub
     Private Sub CloseAllOtherDocumentsButton_Click(sender As Object, e As EventArgs) Handles CloseAllOtherDocumentsButton.Click, CloseAllOtherDocumentsButton2.Click
@@ -656,27 +656,27 @@ Partial Public Class BxHexDataControl
         Me.ChecksumButton(sender)
     End Sub
 
-    Private Function GetLastCalculatedCheckusm() As String
-        Dim resutl As String = Nothing
+    Private Function GetLastCalculatedChecksum() As String
+        Dim result As String = Nothing
 
         ' The menu text is expected as "<name>: <value>"; for example "CRC32: 1A2B3C4D" yields
         ' "1A2B3C4D". Text without a colon, or a failed substring, yields Nothing.
         If ChecksumMenu.Text.Contains(":") Then
             Try
-                resutl = Trim(ChecksumMenu.Text.Substring(ChecksumMenu.Text.IndexOf(":"c) + 1))
+                result = Trim(ChecksumMenu.Text.Substring(ChecksumMenu.Text.IndexOf(":"c) + 1))
             Catch ex As Exception
-                resutl = Nothing
+                result = Nothing
             End Try
         End If
-        Return resutl
+        Return result
     End Function
 
     Private Sub ChecksumCopyToClipboardButton_Click(sender As Object, e As EventArgs) Handles ChecksumCopyToClipboardButton.Click
-        Clipboard.SetText(GetLastCalculatedCheckusm())
+        Clipboard.SetText(GetLastCalculatedChecksum())
     End Sub
 
     Private Sub ChecksumMenu_DropDownOpening(sender As Object, e As EventArgs) Handles ChecksumMenu.DropDownOpening
-        Dim lastValue = GetLastCalculatedCheckusm()
+        Dim lastValue = GetLastCalculatedChecksum()
         ' Copying is offered only once a checksum value is shown in the menu text.
         ChecksumCopyToClipboardButton.Enabled = Not String.IsNullOrEmpty(lastValue)
     End Sub
@@ -845,7 +845,7 @@ Partial Public Class BxHexDataControl
         ActiveHexEditor().Print(True, ActiveHexDataDocument().Title)
     End Sub
 
-    Private Sub BxToolStripButton1_Click(sender As Object, e As EventArgs) Handles Wordlen24BitButton.Click, WordLen24BitButton2.Click
+    Private Sub Wordlen24BitButton_Click(sender As Object, e As EventArgs) Handles Wordlen24BitButton.Click, WordLen24BitButton2.Click
         ' Three bytes per block gives the 24-bit word length.
         ActiveHexDataDocument().BytesPerBlock = 3
         UpdateButtonProperties()

@@ -323,7 +323,7 @@ Partial Public Class BxHexDataControl
             ' calculate checksum command does larger ones.
             view.Checksum = If(selection.SelectionLengthOffsetBased > 16 * 1024 * 1024, "", If(CalculateSelectionChecksum(), ""))
         Else
-            view.Checksum = If(GetLastCalculatedCheckusm(), "")
+            view.Checksum = If(GetLastCalculatedChecksum(), "")
         End If
     End Sub
 
