@@ -657,9 +657,9 @@ Partial Public Class BxHardwareTestGui
     End Sub
 
     Private Sub B_AccessSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles B_AccessSend.Click
-        Dim buffer1 As Byte
-        Dim buffer2 As Byte
-        Dim damidas As Boolean
+        Dim register As Byte
+        Dim value As Byte
+        Dim converted As Boolean
 
         If C_LiveMode.Checked Then
             Try
@@ -667,10 +667,10 @@ Partial Public Class BxHardwareTestGui
                 ' text must start with the address. Shorter text throws in Substring and ends in
                 ' the message box. CByte throws for results above 255 or below 0, and the same
                 ' Catch reports that.
-                buffer1 = CByte(Formating.ConvertToDecimal(C_AccessAddress.Text.Substring(0, 3), damidas))
-                buffer2 = CByte(Formating.ConvertToDecimal(T_AccessData.Text, damidas))
+                register = CByte(Formating.ConvertToDecimal(C_AccessAddress.Text.Substring(0, 3), converted))
+                value = CByte(Formating.ConvertToDecimal(T_AccessData.Text, converted))
                 ' Register writes happen only in live mode. Otherwise the button does nothing.
-                UC_Programmer.SelectedBxProgrammer.DirectAccess(buffer1, buffer2)
+                UC_Programmer.SelectedBxProgrammer.DirectAccess(register, value)
             Catch ex As Exception
                 BxMsgBox.ShowDialog(ex.Message)
             End Try
@@ -722,7 +722,7 @@ Partial Public Class BxHardwareTestGui
         Dim PinNumber As Integer
         Dim PinValue As String
         Dim internCombo As Windows.Forms.Cells.FastComboboxCell
-        Dim ShowAll As Boolean
+        Dim wordMode As Boolean
 
 
         ' Without a current step the grid is emptied, so no pin row outlives the step it showed.
@@ -739,17 +739,17 @@ Partial Public Class BxHardwareTestGui
             ' programmer model, the hardware version and the mode.
             internCombo.Clear()
             For Each StateValue As BxHardwareTestPinState In [Enum].GetValues(GetType(BxHardwareTestPinState))
-		        ' Mode index 0 asks CheckValidPinState for the restricted set. Any other mode
-		        ' passes ShowAll = True.
+		        ' Mode index 0 is the 8-bit mode. Any other mode is the 16-bit (word) mode and
+		        ' passes wordMode = True.
 		        If cboBX40Mode.SelectedIndex = 0 Then
-			        ShowAll = False
+			        wordMode = False
 		        Else
-			        ShowAll = True
+			        wordMode = True
 		        End If
 
                 ' mTestProgrammer is read without a null check, so pin rows must only be present
                 ' once a programmer is set.
-                If BxHardwareTestUtilities.CheckValidPinState(PinNumber, StateValue, mTestProgrammer.DeviceModel, mTestProgrammer.HardwareVersion, ShowAll) = True Then
+                If BxHardwareTestUtilities.CheckValidPinState(PinNumber, StateValue, mTestProgrammer.DeviceModel, mTestProgrammer.HardwareVersion, wordMode) = True Then
                     internCombo.Add(New BxHardwareTestPinStateItem(StateValue))
                     ' Pin numbers in column 0 start at 1, while PinState and PinVoltage start at
                     ' 0, so pin 12 reads index 11.

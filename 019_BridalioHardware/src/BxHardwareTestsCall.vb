@@ -24,7 +24,7 @@ Partial Public Class BxHardwareTestGui
 
     Private Sub btnTestSave_Activate(sender As Object, e As System.EventArgs) Handles SaveButton.Click
 
-        Dim PinCount As Integer
+        Dim stepNumber As Integer
         ' The dialog appears only while no file name is set. Later saves overwrite that same
         ' file without asking.
         If String.IsNullOrEmpty(mTestFileName) Then
@@ -36,8 +36,8 @@ Partial Public Class BxHardwareTestGui
         ' A programmer type must be selected, because mTestProgrammer is dereferenced here.
         writer.WriteLine("ProgrammerType: " & mTestProgrammer.ToString)
         For Each item As BxHardwareTestStep In lstTestSteps.Items
-            ' PinCount counts steps from 0. OpenFile does not read this number back.
-            writer.WriteLine("Test step: " & PinCount)
+            ' Steps are numbered from 0. OpenFile does not read this number back.
+            writer.WriteLine("Test step: " & stepNumber)
             writer.WriteLine(" Name: " & item.TestName)
             writer.WriteLine(" Vpp: " & Replace(item.VppVoltage.ToString, ",", "."))
             writer.WriteLine(" Vcc: " & Replace(item.VccVoltage.ToString, ",", "."))
@@ -49,7 +49,7 @@ Partial Public Class BxHardwareTestGui
                 ' such as 4,75 cannot split into two fields when OpenFile splits on commas.
                 writer.WriteLine(" Pin: " & PinCounter + 1 & ", " & item.PinState(PinCounter).ToString & ", " & Replace(item.PinVoltage(PinCounter).MinValue.ToString, ",", ".") & ", " & Replace(item.PinVoltage(PinCounter).MaxValue.ToString, ",", ".") & ", " & Replace(item.PinVoltage(PinCounter).MeasuredValue.ToString, ",", "."))
             Next PinCounter
-            PinCount += 1
+            stepNumber += 1
         Next
         writer.Close()
         End Using
