@@ -318,29 +318,29 @@ Public Class BxCsSpecials
         Exit Sub
       Case Keywords.Special.IRQ
         'IRQ [1]
-        Dim i1 As Integer = 0 'Anzahl an parametern und tatsächlich benötigte tokens
+        Dim operandCount As Integer = 0 'Anzahl an parametern und tatsächlich benötigte tokens
         Dim DataType(2) As BxCsOperandType
         Dim DataValue(2) As Long
         Dim DataVariable(2) As BxCodeVariable
-        ' The number of operands comes from the commas. For example, "IRQ 32 , 5 ;" gives i1 = 2.
+        ' The number of operands comes from the commas. For example, "IRQ 32 , 5 ;" gives operandCount = 2.
         If CsDs.Token(2) = "," Then
           If CsDs.Token(4) = "," Then
-            i1 = 3
+            operandCount = 3
           Else
-            i1 = 2
+            operandCount = 2
           End If
         Else
-          i1 = 1
+          operandCount = 1
         End If
 
 
-        ' The operands sit at tokens 1, 3 and 5, so the semicolon is at token i1 * 2.
-        If CsDs.Token(i1 * 2) <> ";" Then
+        ' The operands sit at tokens 1, 3 and 5, so the semicolon is at token operandCount * 2.
+        If CsDs.Token(operandCount * 2) <> ";" Then
           CsDs.SetCompilerError(BxCsCompilerErrors.MissingSemicolon)
           Exit Sub
         End If
 
-        For i = 0 To i1 - 1
+        For i = 0 To operandCount - 1
           DataType(i) = BxCsUtilities.GetOperandType(CsDs, CsDs.Token(1 + i + i))
           Select Case DataType(i)
             Case BxCsOperandType.Number
@@ -358,7 +358,7 @@ Public Class BxCsSpecials
 
         ' The first operand selects the mode and the second is the 8-bit value sent with CTRL, so
         ' both must be numbers. Only the third may be a variable.
-        If (DataType(0) <> BxCsOperandType.Number) Or ((i1 >= 2) And (DataType(1) <> BxCsOperandType.Number)) Then
+        If (DataType(0) <> BxCsOperandType.Number) Or ((operandCount >= 2) And (DataType(1) <> BxCsOperandType.Number)) Then
           CsDs.SetCompilerError(BxCsCompilerErrors.SyntaxError)
           Exit Sub
         End If
@@ -407,7 +407,7 @@ Public Class BxCsSpecials
 
         ' TokenConsumed is the index of the closing semicolon, which is the same position that was
         ' checked above.
-        CsDs.TokenCompiled = True : CsDs.TokenConsumed = Math.Max(1, 2 * i1)
+        CsDs.TokenCompiled = True : CsDs.TokenConsumed = Math.Max(1, 2 * operandCount)
         Exit Sub
       Case Else
         ' An unrecognised keyword returns without setting TokenCompiled or an error, so the
