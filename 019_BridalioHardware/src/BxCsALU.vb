@@ -56,7 +56,7 @@ Public Class BxCsALU
                         ValueB = BxCsUtilities.GetOperandValue(CsDs, CsDs.Token(TokenPosition + 1))
                         ' Values above the unsigned 32-bit maximum are rejected because the data
                         ' field written later holds 32 bits.
-                        If ValueB > 4294967295L Then
+                        If ValueB > UInteger.MaxValue Then
                             CsDs.SetCompilerError(BxCsCompilerErrors.ValueOverflow)
                             Exit Function
                         End If

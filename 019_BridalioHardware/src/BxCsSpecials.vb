@@ -345,8 +345,7 @@ Public Class BxCsSpecials
           Select Case DataType(i)
             Case BxCsOperandType.Number
               DataValue(i) = BxCsUtilities.GetOperandValue(CsDs, CsDs.Token(1 + i + i))
-              ' 4294967295 is the largest unsigned 32-bit value.
-              If DataValue(i) > 4294967295 Then
+              If DataValue(i) > UInteger.MaxValue Then
                 CsDs.SetCompilerError(BxCsCompilerErrors.ValueOverflow)
                 Exit Sub
               End If
