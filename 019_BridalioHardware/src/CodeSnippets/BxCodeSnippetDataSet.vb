@@ -473,8 +473,7 @@ Public Class BxCodesnippetCommand
     End Sub
 
     Public Overrides Function ToString() As String
-        Dim text As String = csAddress & ": " & If(SpecialCommand <> BxCsSpecialCommands.NONE, Command.ToString() & " " & SpecialCommand.ToString(), Command.ToString())
-        Return text
+        Return csAddress & ": " & If(SpecialCommand <> BxCsSpecialCommands.NONE, Command.ToString() & " " & SpecialCommand.ToString(), Command.ToString())
     End Function
 
 End Class
