@@ -522,7 +522,7 @@ Public MustInherit Class BxUsbDeviceBXT48
     Private Function Bx48MainMCFlashProgram(FirmwareFilePath As String, ByVal Progressbar As Windows.Forms.BxPercentProgressBar, PercentStart As Integer, PercentEnd As Integer, Optional Offset As Integer = 0) As Boolean
 
         Dim ByteCount As Integer = Offset + &HF000
-        Dim Command(64) As Byte
+        Dim Response(64) As Byte
         Dim CommandRepeatCount As Byte = 32
         Dim Send_Cmd(0 To 6 + CommandRepeatCount) As Byte
         Dim ReceiveByteCount As Integer                                 'Transfer byte count
@@ -550,11 +550,11 @@ Public MustInherit Class BxUsbDeviceBXT48
             Send_Cmd(4) = CByte(ByteCount And &HFF)
             Send_Cmd(5) = 0
             UsbConnection.usb_send_bulk(BxUsbPipes.MethodDataOut, Send_Cmd, 6)
-            ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Command, Command.Length)
-            If ReceiveByteCount <> 2 OrElse Command(0) <> 1 Then
+            ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Response, Response.Length)
+            If ReceiveByteCount <> 2 OrElse Response(0) <> 1 Then
                 Throw New Exception("Error while erasing main controller flash!" & System.Environment.NewLine &
                                     "Send: " & Bridalio.Shared.Formating.GetStringFromByteArray(Send_Cmd, "{0:X2}, ", 6) & System.Environment.NewLine &
-                                    "Received: " & Bridalio.Shared.Formating.GetStringFromByteArray(Command, "{0:X2}, ", ReceiveByteCount))
+                                    "Received: " & Bridalio.Shared.Formating.GetStringFromByteArray(Response, "{0:X2}, ", ReceiveByteCount))
             End If
             ByteCount = ByteCount - 1024
         Loop Until ByteCount < 1023
@@ -572,11 +572,11 @@ Public MustInherit Class BxUsbDeviceBXT48
             ' The image must reach &HFC00 bytes, or Array.Copy throws ArgumentException.
             Array.Copy(FirmwareByteSourceArray, Offset, Send_Cmd, 7, CommandRepeatCount)
             UsbConnection.usb_send_bulk(BxUsbPipes.MethodDataOut, Send_Cmd, Send_Cmd.Length)    'Send send_cmd array to hardware
-            ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Command, Command.Length)
-            If ReceiveByteCount <> 2 OrElse Command(0) <> 2 Then
+            ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Response, Response.Length)
+            If ReceiveByteCount <> 2 OrElse Response(0) <> 2 Then
                 Throw New Exception("Error while programming main controller flash!" & System.Environment.NewLine &
                                     "Send: " & Bridalio.Shared.Formating.GetStringFromByteArray(Send_Cmd, "{0:X2}, ", 7) & System.Environment.NewLine &
-                                    "Received: " & Bridalio.Shared.Formating.GetStringFromByteArray(Command, "{0:X2}, ", ReceiveByteCount))
+                                    "Received: " & Bridalio.Shared.Formating.GetStringFromByteArray(Response, "{0:X2}, ", ReceiveByteCount))
             End If
             Offset = Offset + CommandRepeatCount
 
@@ -600,8 +600,8 @@ Public MustInherit Class BxUsbDeviceBXT48
         ' Finish command. It must answer with &HF and &H5A.
         Send_Cmd(0) = &HF                                            'finish command
         UsbConnection.usb_send_bulk(BxUsbPipes.MethodDataOut, Send_Cmd, 1)
-        ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Command, Command.Length)
-        If ReceiveByteCount <> 2 OrElse Command(0) <> &HF Or Command(1) <> &H5A Then
+        ReceiveByteCount = UsbConnection.usb_get_bulk(BxUsbPipes.ReadDataIn, Response, Response.Length)
+        If ReceiveByteCount <> 2 OrElse Response(0) <> &HF Or Response(1) <> &H5A Then
 
             Terminate = True
 
@@ -743,7 +743,7 @@ Public MustInherit Class BxUsbDeviceBXT48
     ''' reply throws.
     ''' </summary>
     Public Function Bx48FpgaConfigurationMemoryRead(Optional Offset As Integer = 0, Optional ByteCount As Integer = &H80000) As Byte()
-        Dim str(ByteCount - 1) As Byte
+        Dim data(ByteCount - 1) As Byte
         Dim Response(63) As Byte
         Dim Done As Integer
 
@@ -754,12 +754,12 @@ Public MustInherit Class BxUsbDeviceBXT48
             If UsbConnection.usb_get_bulk(BxUsbPipes.HardwareDataIn, Response, Response.Length) <> Length + 1 OrElse Response(0) <> &HE3 Then
                 Throw New Exception("Error while reading the FPGA configuration memory at " & Address.ToString("X") & "!")
             End If
-            Array.Copy(Response, 1, str, Done, Length)
+            Array.Copy(Response, 1, data, Done, Length)
             Done += Length
         Loop
-        Utitilities.BxArrayUtil.BitReverser(str)
+        Utitilities.BxArrayUtil.BitReverser(data)
 
-        Return str
+        Return data
 
     End Function
 
