@@ -467,8 +467,8 @@ Public Class SnippetDebugLogView
         ' Only a single selected custom note can be edited. Received entries stay read-only.
         If lvLog.SelectedItems.Count = 1 Then
             Dim selectedItem = lvLog.SelectedItems(0)
-            Dim e2 = TryCast(selectedItem.Tag, SnippetDebugLogEventArgs)
-            If e2 IsNot Nothing AndAlso e2.Category = SnippetDebugLogCategory.CustomMessage Then
+            Dim entry = TryCast(selectedItem.Tag, SnippetDebugLogEventArgs)
+            If entry IsNot Nothing AndAlso entry.Category = SnippetDebugLogCategory.CustomMessage Then
                 canEdit = True
             End If
         End If
