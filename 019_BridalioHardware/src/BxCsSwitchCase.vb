@@ -17,7 +17,7 @@ Public Class BxCsSwitchCase
     Dim ReachedTrueCaseDone As Boolean
     Dim CaseTrueFlag As Boolean
 
-    Dim Temp As BxCodesnippetCommand = Nothing
+    Dim LastTableCommand As BxCodesnippetCommand = Nothing
     Dim DataCommands As New Collection(Of BxCodesnippetCommand)
     Dim CaseList As New Collection(Of BxCaseData)
     Dim CaseData As BxCaseData
@@ -150,28 +150,28 @@ Public Class BxCsSwitchCase
 
       ' One CMPJE per case, in source order. With duplicate values, the first entry matches first.
       For Each EntriesOfTheSwitchData As BxCaseData In CaseList
-        Temp = CsDs.GetNewSnippetCommand(BxCsCommands.CMPJE, BxCsSpecialCommands.NONE)
-        Temp.InsertRegister1(SwitchOperand)
-        Temp.InsertJumpTarget(EntriesOfTheSwitchData.CaseStartAddress)
-        Temp.Insert32BitDataValue(EntriesOfTheSwitchData.CaseValue)
+        LastTableCommand = CsDs.GetNewSnippetCommand(BxCsCommands.CMPJE, BxCsSpecialCommands.NONE)
+        LastTableCommand.InsertRegister1(SwitchOperand)
+        LastTableCommand.InsertJumpTarget(EntriesOfTheSwitchData.CaseStartAddress)
+        LastTableCommand.Insert32BitDataValue(EntriesOfTheSwitchData.CaseValue)
       Next
 
       ' check if the switch has a default case
       If DefaultCaseAddress > -1 Then
-        Temp = CsDs.GetNewSnippetCommand(BxCsCommands.JUMP, BxCsSpecialCommands.NONE)
-        Temp.InsertJumpTarget(DefaultCaseAddress)
+        LastTableCommand = CsDs.GetNewSnippetCommand(BxCsCommands.JUMP, BxCsSpecialCommands.NONE)
+        LastTableCommand.InsertJumpTarget(DefaultCaseAddress)
       End If
 
-      ' Temp stays Nothing only when neither a case nor a default emitted a table command.
-      If Temp Is Nothing Then
+      ' LastTableCommand stays Nothing only when neither a case nor a default emitted a table command.
+      If LastTableCommand Is Nothing Then
         CsDs.SetCompilerError(BxCsCompilerErrors.SyntaxError)
         Exit Sub
       End If
 
       ' The end of the case code and every break continue behind the table.
-      JumpBehindCaseTable.InsertJumpTarget(Temp.GetFirstCsAddressBehind)
+      JumpBehindCaseTable.InsertJumpTarget(LastTableCommand.GetFirstCsAddressBehind)
       For Each BreakCmd As BxCodesnippetCommand In BreakContinueData.BreakCollection
-        BreakCmd.InsertJumpTarget(Temp.GetFirstCsAddressBehind)
+        BreakCmd.InsertJumpTarget(LastTableCommand.GetFirstCsAddressBehind)
       Next
     End If 'Not ConditionIsAlwaysTrue Then
     CsDs.LoopBreakAndContinueList.Remove(BreakContinueData)

@@ -7,7 +7,7 @@ Public Class BxCsWhile
 
     Dim BreakContinueData As BxCodeSnippetCommandCollection
     Dim InitCmdCmp As BxCodesnippetCommand
-    Dim Temp As BxCodesnippetCommand
+    Dim BackJump As BxCodesnippetCommand
 
     If CsDs.Token(1) <> "(" Then
       CsDs.SetCompilerError(BxCsCompilerErrors.SyntaxError)
@@ -49,20 +49,20 @@ Public Class BxCsWhile
 
       ' This back-jump returns to the condition at the loop top. It copies the source line and
       ' snippet of the last body command.
-      Temp = CsDs.GetNewSnippetCommand(BxCsCommands.JUMP, BxCsSpecialCommands.NONE)
-      Temp.SourceCodeLineNumber = CsDs.SnippetCommands(CsDs.SnippetCommands.Count - 1).SourceCodeLineNumber
-      Temp.SourceCodeCodeSnippet = CsDs.SnippetCommands(CsDs.SnippetCommands.Count - 1).SourceCodeCodeSnippet
-      Temp.InsertJumpTarget(InitCmdCmp.csAddress)
+      BackJump = CsDs.GetNewSnippetCommand(BxCsCommands.JUMP, BxCsSpecialCommands.NONE)
+      BackJump.SourceCodeLineNumber = CsDs.SnippetCommands(CsDs.SnippetCommands.Count - 1).SourceCodeLineNumber
+      BackJump.SourceCodeCodeSnippet = CsDs.SnippetCommands(CsDs.SnippetCommands.Count - 1).SourceCodeCodeSnippet
+      BackJump.InsertJumpTarget(InitCmdCmp.csAddress)
 
       ' A compare that emitted no command gets no exit target; the loop is then left through break
       ' commands.
       If InitCmdCmp.Command <> BxCsCommands.NONE Then
-        InitCmdCmp.InsertJumpTarget(Temp.GetFirstCsAddressBehind)
+        InitCmdCmp.InsertJumpTarget(BackJump.GetFirstCsAddressBehind)
       End If
 
       ' Breaks go behind the back-jump, and continues go to the condition.
       For Each BreakCmd As BxCodesnippetCommand In BreakContinueData.BreakCollection
-        BreakCmd.InsertJumpTarget(Temp.GetFirstCsAddressBehind)
+        BreakCmd.InsertJumpTarget(BackJump.GetFirstCsAddressBehind)
       Next
 
       For Each ContinueCmd As BxCodesnippetCommand In BreakContinueData.ContinueCollection
