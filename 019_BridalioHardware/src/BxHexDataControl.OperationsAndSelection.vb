@@ -190,12 +190,12 @@ Partial Public Class BxHexDataControl
                     Dim f As DockContent = TryCast(thisForm, DockContent)
                     If f IsNot Nothing AndAlso f.Controls.Count > 0 Then
                         Dim c = TryCast(f.Controls(0), BxHexDataDocument)
-                        Dim hexdoc As BxHexeditor = If(c IsNot Nothing, c.HexEditor, Nothing)
-                        If hexdoc IsNot Nothing AndAlso hexdoc IsNot ActiveHexEditor Then
+                        Dim otherEditor As BxHexeditor = If(c IsNot Nothing, c.HexEditor, Nothing)
+                        If otherEditor IsNot Nothing AndAlso otherEditor IsNot ActiveHexEditor Then
                             ' Every other open hex document gets the active editor's selection and
                             ' top line.
-                            hexdoc.SelectionManager.Select(ActiveHexEditor.SelectionManager.SelectionStart, ActiveHexEditor.SelectionManager.SelectionLength)
-                            hexdoc.TopLine = ActiveHexEditor.TopLine
+                            otherEditor.SelectionManager.Select(ActiveHexEditor.SelectionManager.SelectionStart, ActiveHexEditor.SelectionManager.SelectionLength)
+                            otherEditor.TopLine = ActiveHexEditor.TopLine
                         End If
                     End If
                 Next
