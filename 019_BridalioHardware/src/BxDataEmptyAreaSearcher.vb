@@ -6,17 +6,17 @@ Public Class BxDataEmptyAreaSearcher
 
     Protected Friend Overrides Sub StartAnalyserTool()
         Dim AreaSize As Integer = 0
-        Dim LastAreaSize As Integer = -1
+        Dim LastWordValue As Integer = -1
 
         For i As Integer = 0 To mEngineControlData.GetDataLastAddress
 
             Dim WordValue As Integer = mEngineControlData.GetValue(i)
             AreaSize += 1
             ' A run also closes at the last address, so a trailing run is kept.
-            If WordValue <> LastAreaSize Or i = mEngineControlData.GetDataLastAddress Then
+            If WordValue <> LastWordValue Or i = mEngineControlData.GetDataLastAddress Then
 
                 Dim RunStart As Integer = i - AreaSize
-                If WordValue = LastAreaSize Then AreaSize += 1
+                If WordValue = LastWordValue Then AreaSize += 1
                 If AreaSize >= 128 Then
 
                     Dim EmptyRange As New BxEngineDataRange(RunStart, AreaSize)
@@ -25,7 +25,7 @@ Public Class BxDataEmptyAreaSearcher
                 AreaSize = 0
             End If
 
-            LastAreaSize = WordValue
+            LastWordValue = WordValue
         Next
     End Sub
 

@@ -14,11 +14,11 @@ Friend Class BxEngineOneColSearcher
 
   Protected Friend Overrides Sub StartAnalyserTool()
 
-    Dim loopvalue As Integer
-    Dim actvalue, length, firstvalue As Integer
+    Dim address As Integer
+    Dim actvalue, length, countAddress As Integer
 
-    For loopvalue = 0 To mEngineControlData.GetDataLastAddress
-      actvalue = mEngineControlData.GetValue(loopvalue)
+    For address = 0 To mEngineControlData.GetDataLastAddress
+      actvalue = mEngineControlData.GetValue(address)
       'If Value is or should be in the border
       If actvalue >= MinValue And actvalue <= MaxValue Then
         length += 1
@@ -27,10 +27,10 @@ Friend Class BxEngineOneColSearcher
         If length >= 4 Then
           ' Expects a count word two run-lengths back: a run of 5 at 45..49 ends at 50, so
           ' address 39 must hold 5.
-          firstvalue = loopvalue - length - length - 1
+          countAddress = address - length - length - 1
 
-          If mEngineControlData.GetValue(firstvalue) = length Then
-            Dim pMap As New BxEngineMap(mEngineControlData.ActualMapType, loopvalue - length, 1, length, "OCS")
+          If mEngineControlData.GetValue(countAddress) = length Then
+            Dim pMap As New BxEngineMap(mEngineControlData.ActualMapType, address - length, 1, length, "OCS")
             pMap.Name = "OneRow"
             mEngineControlData.AddEngineMap(pMap)
 

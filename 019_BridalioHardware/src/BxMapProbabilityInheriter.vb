@@ -23,16 +23,16 @@ Public Class BxMapProbabilityInheriter
 
             map = mEngineControlData.GetEngineMap(mapIndex)
 
-            Dim MapIndex1 As Integer = map.LastWordAddress + 1
+            Dim AddressAfterMap As Integer = map.LastWordAddress + 1
 
-            If mEngineControlData.MapStartAddressFirstEngineMapNumber.ContainsKey(MapIndex1) Then
+            If mEngineControlData.MapStartAddressFirstEngineMapNumber.ContainsKey(AddressAfterMap) Then
                 FirstMapNumberAfterMap = mEngineControlData.MapStartAddressFirstEngineMapNumber(map.LastWordAddress + 1)
                 Do
                     mapAfter = mEngineControlData.GetEngineMap(FirstMapNumberAfterMap)
 
                     ' Maps sharing that start address are walked from the first listed index; the
                     ' walk stops at the first map starting later.
-                    If mapAfter.MapStartWordAddress > MapIndex1 Then Exit Do
+                    If mapAfter.MapStartWordAddress > AddressAfterMap Then Exit Do
 
                     ' With several adjacent maps, the last one walked wins.
                     map.ProbabilityInheritedFromMapBeyond = mapAfter.ProbabilitySeparate

@@ -13,23 +13,23 @@ Public Class BxMapSearcherMapNextToValidMap
   Protected Friend Overrides Sub StartAnalyserTool()
 
 
-    Dim loop1 As Integer
+    Dim mapIndex As Integer
     Dim actMap, nextMap As BxEngineMap
 
     Dim manufactureAnalyser As New BxMapManufacturerAnalyser(mEngineControlData)
 
-    loop1 = 0
+    mapIndex = 0
     ' Count is re-read each pass, so maps appended here are themselves probed for a following
     ' map.
-    While loop1 <= mEngineControlData.GetEngineMapCount - 1
-      actMap = mEngineControlData.GetEngineMap(loop1)
+    While mapIndex <= mEngineControlData.GetEngineMapCount - 1
+      actMap = mEngineControlData.GetEngineMap(mapIndex)
       ' Probe the word just past this map's last word.
       nextMap = manufactureAnalyser.CheckMapManufacturer(actMap.LastWordAddress + 1)
 
       If Not nextMap Is Nothing Then
         mEngineControlData.AddEngineMap(nextMap)
       End If
-      loop1 += 1
+      mapIndex += 1
     End While
 
 
