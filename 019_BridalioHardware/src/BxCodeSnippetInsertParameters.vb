@@ -119,15 +119,15 @@ next_rowDT:
             Next vRow
 
             'Der Programmieradapter kennt nur Millivolt
-            Dim csJobLast As BxVerifyVoltages
+            Dim verifyLevel As BxVerifyVoltages
             ' Only a verify job runs at its current verify voltage level; every other job uses
             ' nominal values.
             If csds.ChipWorkData.JobType = BxProgrammerJob.VerifyChip Then
-                csJobLast = csds.ChipWorkData.VerifyRunning
+                verifyLevel = csds.ChipWorkData.VerifyRunning
             Else
-                csJobLast = BxVerifyVoltages.Nominal
+                verifyLevel = BxVerifyVoltages.Nominal
             End If
-            Dim pv As New BxProgrammerVoltages(csds.ChipWorkData, csJobLast, BxPinConnectMode.Standard, csds.ChipWorkData.ProgrammerHardwareVersion, BxDeviceModel.BX48)
+            Dim pv As New BxProgrammerVoltages(csds.ChipWorkData, verifyLevel, BxPinConnectMode.Standard, csds.ChipWorkData.ProgrammerHardwareVersion, BxDeviceModel.BX48)
             ' Volts are scaled to millivolts, and a comma decimal separator from the current
             ' culture becomes a dot. Example: 3.3 V gives "3300". The trailing underscore is part
             ' of the name, so "V1_" does not match inside "V1_X".
