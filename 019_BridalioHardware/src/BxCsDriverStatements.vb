@@ -55,7 +55,7 @@ Public Class BxCsPinDriver
     ''' pin variable and an optional row are tried in that order.
     ''' </summary>
     Friend Shared Sub Compile(ByVal CsDs As BxCodeSnippetDataset)
-        Dim ByteNumber As Byte
+        Dim SemicolonIndex As Byte
         Dim PinStatus As Integer
         Dim Command As BxCodesnippetCommand
 
@@ -93,11 +93,11 @@ Public Class BxCsPinDriver
 
                     'Enable Pin (10)
                     If CsDs.Token(6) = "+" Then
-                        ' ByteNumber is the token index where ";" must appear: 8 for the "a + b"
+                        ' SemicolonIndex is the token index where ";" must appear: 8 for the "a + b"
                         ' form, 6 for a single state.
-                        ByteNumber = 8
+                        SemicolonIndex = 8
                     Else
-                        ByteNumber = 6
+                        SemicolonIndex = 6
                     End If
 
                     Command = CsDs.GetNewSnippetCommand(BxCsCommands.CTRL, BxCsSpecialCommands.BXENA)
@@ -118,16 +118,16 @@ Public Class BxCsPinDriver
                 Command.Insert32BitDataValue(GetPinStatus(CsDs))
 
                 If CsDs.Token(6) = "+" Then
-                    ByteNumber = 8
+                    SemicolonIndex = 8
                 Else
-                    ByteNumber = 6
+                    SemicolonIndex = 6
                 End If
             ElseIf CsDs.VariableExistsInScope(CsDs.Token(5)) Then
                 'Not canned PinDrivers
                 Command = CsDs.GetNewSnippetCommand(BxCsCommands.MOVR, BxCsSpecialCommands.None)
                 Command.InsertRegister1(CsDs.GetVariable(BxCsRegister.ACC.ToString))
                 Command.InsertRegister2(CsDs.GetVariable(CsDs.Token(5)))
-                ByteNumber = 6
+                SemicolonIndex = 6
             Else
                 CsDs.SetCompilerError(BxCsCompilerErrors.UnknownPinDriverState)
                 Exit Sub
@@ -150,21 +150,21 @@ Public Class BxCsPinDriver
         ElseIf CsDs.CodeRowIsOptional Then
             'ignore statement
             If CsDs.Token(6) = "+" Then
-                ByteNumber = 8
+                SemicolonIndex = 8
             Else
-                ByteNumber = 6
+                SemicolonIndex = 6
             End If
         Else
             CsDs.SetCompilerError(BxCsCompilerErrors.UnknownIdentifier)
             Exit Sub
         End If
 
-        If CsDs.Token(ByteNumber) <> ";" Then
+        If CsDs.Token(SemicolonIndex) <> ";" Then
             CsDs.SetCompilerError(BxCsCompilerErrors.MissingSemicolon)
             Exit Sub
         Else
             CsDs.TokenCompiled = True
-            CsDs.TokenConsumed = ByteNumber
+            CsDs.TokenConsumed = SemicolonIndex
         End If
     End Sub
 #End Region

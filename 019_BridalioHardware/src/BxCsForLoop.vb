@@ -2,12 +2,12 @@ Imports Bridalio.Shared
 
 Public Class BxCsForLoop
     Friend Shared Sub Compile(ByVal CsDs As BxCodeSnippetDataset)
-        Dim ForInitBegin As Integer
+        Dim StepBegin As Integer
         Dim pCompileCommand As BxCodesnippetCommand
         Dim j As Integer
-        Dim JpRelAddress As Integer
+        Dim PositionBehindBody As Integer
         Dim JumpBehindCmpToAddr As Integer
-        Dim pCmdNone As BxCodesnippetCommand
+        Dim BackJump As BxCodesnippetCommand
         Dim pBreakContinue As BxCodeSnippetCommandCollection
 
         If CsDs.Token(1) <> "(" Then
@@ -32,13 +32,13 @@ Public Class BxCsForLoop
 
         'compare part
         If CsDs.VariableExistsInScope(CsDs.Token(0)) = True Then
-            Dim pConnectState As String
+            Dim pCompareOperator As String
             ' The compare's jump target is set behind the loop at the end.
             If CsDs.VariableExistsInScope(CsDs.Token(2)) = True Then
-                pConnectState = CsDs.Token(1)
-                If pConnectState = "==" Then
+                pCompareOperator = CsDs.Token(1)
+                If pCompareOperator = "==" Then
                     pCompileCommand = CsDs.GetNewSnippetCommand(BxCsCommands.CmpjnER, BxCsSpecialCommands.None)
-                ElseIf pConnectState = "!=" Then
+                ElseIf pCompareOperator = "!=" Then
                     pCompileCommand = CsDs.GetNewSnippetCommand(BxCsCommands.CmpjER, BxCsSpecialCommands.None)
                 Else
                     CsDs.SetCompilerError(BxCsCompilerErrors.SyntaxError)
@@ -48,10 +48,10 @@ Public Class BxCsForLoop
                 pCompileCommand.InsertRegister1(CsDs.GetVariable(CsDs.Token(0)))
                 pCompileCommand.InsertRegister2(CsDs.GetVariable(CsDs.Token(2)))
             Else
-                pConnectState = CsDs.Token(1)
-                If pConnectState = "==" Then
+                pCompareOperator = CsDs.Token(1)
+                If pCompareOperator = "==" Then
                     pCompileCommand = CsDs.GetNewSnippetCommand(BxCsCommands.CmpjnE, BxCsSpecialCommands.None)
-                ElseIf pConnectState = "!=" Then
+                ElseIf pCompareOperator = "!=" Then
                     pCompileCommand = CsDs.GetNewSnippetCommand(BxCsCommands.CmpjE, BxCsSpecialCommands.None)
                 Else
                     CsDs.SetCompilerError(BxCsCompilerErrors.UnknownOperator)
@@ -102,7 +102,7 @@ Public Class BxCsForLoop
 
         ' Remember where the step part starts. The compare takes 4 tokens (a op b ;), so in for (i
         ' = 0; i != 10; i++) the step begins at i++.
-        ForInitBegin = CsDs.TokenPosition + 4
+        StepBegin = CsDs.TokenPosition + 4
         j = 0
         ' Find the ")" that closes the header. The step tokens are jumped over now and compiled
         ' after the body.
@@ -134,10 +134,10 @@ Public Class BxCsForLoop
             ' The loop is finished below even when no token follows the closing brace.
             CsDs.GotoNextFreshToken()
         End If
-        ' Save the position behind the body, compile the step from ForInitBegin, then return.
+        ' Save the position behind the body, compile the step from StepBegin, then return.
         ' TokenConsumed = 0 keeps the restored position from moving.
-        JpRelAddress = CsDs.TokenPosition
-        CsDs.TokenPosition = ForInitBegin
+        PositionBehindBody = CsDs.TokenPosition
+        CsDs.TokenPosition = StepBegin
 
         ' continue jumps here, to the first address of the step code.
         JumpBehindCmpToAddr = CsDs.SnippetCommands.Item(CsDs.SnippetCommands.Count - 1).GetFirstCsAddressBehind
@@ -150,18 +150,18 @@ Public Class BxCsForLoop
                 BxCsAllocation.Compile(CsDs)
         End Select
 
-        CsDs.TokenPosition = JpRelAddress
+        CsDs.TokenPosition = PositionBehindBody
         CsDs.TokenConsumed = 0
 
         ' The back jump to the compare ends the loop body. A failing compare and a break both land
         ' behind it.
-        pCmdNone = CsDs.GetNewSnippetCommand(BxCsCommands.Jump, BxCsSpecialCommands.None)
-        pCmdNone.InsertJumpTarget(pCompileCommand.csAddress)
+        BackJump = CsDs.GetNewSnippetCommand(BxCsCommands.Jump, BxCsSpecialCommands.None)
+        BackJump.InsertJumpTarget(pCompileCommand.csAddress)
 
-        pCompileCommand.InsertJumpTarget(pCmdNone.GetFirstCsAddressBehind)
+        pCompileCommand.InsertJumpTarget(BackJump.GetFirstCsAddressBehind)
 
         For Each pCommand As BxCodesnippetCommand In pBreakContinue.BreakCollection
-            pCommand.InsertJumpTarget(pCmdNone.GetFirstCsAddressBehind)
+            pCommand.InsertJumpTarget(BackJump.GetFirstCsAddressBehind)
         Next
 
         For Each pCommand As BxCodesnippetCommand In pBreakContinue.ContinueCollection
