@@ -171,8 +171,7 @@ Public Class BxCsIfStatement
         End If
 
         For Each pEndOf As BxCodesnippetCommand In EndOfIfBlockList
-            pCompileCommand = pEndOf
-            pCompileCommand.InsertJumpTarget(CsDs.SnippetCommands.Item(CsDs.SnippetCommands.Count - 1).GetFirstCsAddressBehind)
+            pEndOf.InsertJumpTarget(CsDs.SnippetCommands.Item(CsDs.SnippetCommands.Count - 1).GetFirstCsAddressBehind)
         Next
     End Sub
 

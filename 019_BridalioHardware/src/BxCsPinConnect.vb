@@ -62,7 +62,7 @@ Public Class BxCsPinConnect
             pCmdOrlr.InsertRegister2(CsDs.GetVariable(CsDs.Token(2)))
 
             ' PinConV takes no operand. It comes last, after ACC has been built.
-            Dim pCmdPc As BxCodesnippetCommand = CsDs.GetNewSnippetCommand(BxCsCommands.Ctrl, BxCsSpecialCommands.PinConV)
+            CsDs.GetNewSnippetCommand(BxCsCommands.Ctrl, BxCsSpecialCommands.PinConV)
         Else
             ' An optional row with an unknown identifier emits nothing but still consumes its 6
             ' tokens.
