@@ -16,7 +16,7 @@ Public Class BxCsALU
         Dim BreaktoCompile As Boolean
         Dim ReverseOperand2Value As Boolean
         Dim NegateCommand As Boolean
-        Dim IsCarry As Boolean
+        Dim ComplementApplied As Boolean
         Dim OperandBVariable As BxCodeVariable = Nothing
         Dim Token As String = CsDs.Token(TokenPosition)
 
@@ -279,9 +279,9 @@ Public Class BxCsALU
                         Case Else
                             If ReverseOperand2Value Then
                                 ' Takes the bitwise complement of the 64-bit value, so ~0 becomes
-                                ' -1. IsCarry records that the "~" was applied.
+                                ' -1. ComplementApplied records that the "~" was applied.
                                 ValueB = Not ValueB
-                                IsCarry = True
+                                ComplementApplied = True
                             End If
                             Command.Insert32BitDataValue(ValueB)
                     End Select
@@ -304,7 +304,7 @@ Public Class BxCsALU
         End If
 
         ' A "~" that was never applied, as on a register operand or a shift, is a syntax error.
-        If ReverseOperand2Value And Not IsCarry Then
+        If ReverseOperand2Value And Not ComplementApplied Then
             CsDs.SetCompilerError(BxCsCompilerErrors.SyntaxError)
             Exit Function
         End If
