@@ -19,13 +19,13 @@ Public Class BxMapSearcherAdvanced
 
     ' Largest width tried (12 to 16 words) and start value for the position minima, which any
     ' in-column position undercuts.
-    Dim MinMapWidth As Integer = 16
+    Dim MaxMapWidth As Integer = 16
 
     start = 0
     'Loop through the complete data
     Do
       'Loop through the possible Map Width range
-      For actcol = 12 To MinMapWidth
+      For actcol = 12 To MaxMapWidth
         cols.Clear()
 
         Dim minleft As Integer
@@ -33,9 +33,9 @@ Public Class BxMapSearcherAdvanced
         Dim minright As Integer
         Dim maxright As Integer
 
-        minleft = MinMapWidth
+        minleft = MaxMapWidth
         maxleft = 0
-        minright = MinMapWidth
+        minright = MaxMapWidth
         maxright = 0
         lastcol = New BxMapRow(0)
         Dim found As BxEngineMap = Nothing
