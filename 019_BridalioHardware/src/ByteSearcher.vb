@@ -263,8 +263,7 @@ Friend Class ByteSearcher
         ' Reversing array is not quite good on big files. So we have to go with the right byteorder only.
         If myDocument.Hexeditor.ByteOrder = BxTypes.BxByteOrder.LittleEndian Then
             ' start + length - 1 is the last filled index, where the backward scan begins.
-            Dim search1 = New [Shared].Search.BxBinarySearch()
-            result = search1.FindPreviousMatch(aRange, start + length - 1, length, matchArray)
+            result = New [Shared].Search.BxBinarySearch().FindPreviousMatch(aRange, start + length - 1, length, matchArray)
         Else
             result = -1
         End If
@@ -287,7 +286,7 @@ Friend Class ByteSearcher
             Dim currentoffset = start + 1
 
             ' GetDataFrontEnd
-            windowStart = Math.Max(CLng(start - scrubBuffer.Length + 1), 0)
+            windowStart = Math.Max(start - scrubBuffer.Length + 1, 0)
 
             ' GetDataRange
             windowLength = CInt(Math.Min(CLng(scrubBuffer.Length), currentoffset - windowStart))
