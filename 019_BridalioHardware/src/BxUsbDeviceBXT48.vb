@@ -132,8 +132,7 @@ Public MustInherit Class BxUsbDeviceBXT48
     Friend Function TestIfDeviceIsStillValid() As Boolean
         Select Case DeviceSeries
             Case BxDeviceSeries.BxProgrammerSeries
-                Dim devDesc = New BxUsbDeviceUtilities.DevDesc
-                devDesc = UsbConnection.DEVGetDesc
+                Dim devDesc = UsbConnection.DEVGetDesc
                 ' With this vendor ID, any product ID counts as valid.
                 If devDesc.VendId = &H19B2 Then
                     Return True
