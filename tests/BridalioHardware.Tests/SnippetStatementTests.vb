@@ -4,9 +4,9 @@ Imports System.Windows.Forms
 Imports Bridalio.Windows.Forms
 Imports Xunit
 
-' Snippet statements that compiled wrongly or not at all, and a test bench button that threw.
+' Snippet statements (else-if chains, continue in a loop, what cannot be encoded) and the test bench's Delete button.
 <Collection("Programmer")>
-Public Class SnippetMendTests
+Public Class SnippetStatementTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -2,7 +2,7 @@ Imports Bridalio.Shared
 Imports Xunit
 
 ' The find and replace dialog of a hex editor (ByteSearcher) on text and on words of two bytes.
-Public Class HexDataMendTests
+Public Class HexEditorFindReplaceTests
 
     Private Shared Function Editor(data As Byte(), bytesPerWord As Integer) As BxHexeditor
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "bxfind-" & Guid.NewGuid().ToString("N") & ".bin")
