@@ -283,10 +283,10 @@ Public Class FastMonitor
     End Function
 
     Protected Overridable Sub DrawUpperInfo(ByVal g As Graphics)
-        Dim CurrentLength As String
+        Dim infoText As String
         Dim sf As StringFormat
-        Dim dCurrentLengthMs, dTracer1PositionMs, dTracer2PositionMs, dDistanceMs As Double
-        Dim aMsPerNs As Double
+        Dim dTracer1Time, dTracer2Time, dDistanceTime, dDistanceCycles As Double
+        Dim majorTickTime As Double
         Dim dTracer1CyclesPeekOffset, dTracer2CyclesPeekOffset As Double
         Dim CyclesPeekOffset, CyclesPeekOffset2 As Double
 
@@ -302,7 +302,7 @@ Public Class FastMonitor
             CyclesPeekOffset2 = 0
         End If
 
-        aMsPerNs = GetTimeInMsPerMajorTick() * GetCycleSpendTimeInNanoSeconds()
+        majorTickTime = GetTimeInMsPerMajorTick() * GetCycleSpendTimeInNanoSeconds()
 
         ' Position in cycles is the column index, plus the offset gained while recording, plus the
         ' fraction within the column.
@@ -310,7 +310,7 @@ Public Class FastMonitor
         dTracer2CyclesPeekOffset = Tracer2.PositionInformation.Index + _currentTestOffset + Tracer2.PositionInformation.PrecentualOffset
 
         ' Absolute, so either cursor may be the left one.
-        dDistanceMs = System.Math.Abs(dTracer2CyclesPeekOffset - dTracer1CyclesPeekOffset)
+        dDistanceCycles = System.Math.Abs(dTracer2CyclesPeekOffset - dTracer1CyclesPeekOffset)
 
 
         sf = StringFormat.GenericTypographic.Clone
@@ -321,11 +321,11 @@ Public Class FastMonitor
 
         ' This holds cursor 1's position; the next two hold cursor 2's position and the distance.
         ' All three are divided by _dCyclceTime.
-        dCurrentLengthMs = (dTracer1CyclesPeekOffset / _dCyclceTime)
-        dTracer1PositionMs = (dTracer2CyclesPeekOffset / _dCyclceTime)
-        dTracer2PositionMs = (dDistanceMs / _dCyclceTime)
-        CurrentLength = String.Format("Dk31BO4o0PVeZkyCiZ", formatTimeValue(dCurrentLengthMs), formatTimeValue(dTracer1PositionMs), formatTimeValue(dTracer2PositionMs), formatTimeValue(aMsPerNs))
-        g.DrawString(CurrentLength, Font, Brushes.Black, _upperInfoArea, sf)
+        dTracer1Time = (dTracer1CyclesPeekOffset / _dCyclceTime)
+        dTracer2Time = (dTracer2CyclesPeekOffset / _dCyclceTime)
+        dDistanceTime = (dDistanceCycles / _dCyclceTime)
+        infoText = String.Format("Dk31BO4o0PVeZkyCiZ", formatTimeValue(dTracer1Time), formatTimeValue(dTracer2Time), formatTimeValue(dDistanceTime), formatTimeValue(majorTickTime))
+        g.DrawString(infoText, Font, Brushes.Black, _upperInfoArea, sf)
         sf.Dispose()
 
     End Sub
