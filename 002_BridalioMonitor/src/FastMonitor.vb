@@ -227,7 +227,7 @@ Public Class FastMonitor
         ' draw timescalebar
 
         Dim left_offset As Long = _currentTestOffset + Me._scrollBar.Value
-        Dim tickTime As Double = GetTimeInMsPerMajorTick()
+        Dim cyclesPerTick As Double = GetCyclesPerMajorTick()
         Dim CycleSpendTimeInNs As Double = GetCycleSpendTimeInNanoSeconds()
 
         Dim ts_left, ts_center, ts_right As Long
@@ -235,8 +235,8 @@ Public Class FastMonitor
         ' Example: offset 100, Zoom 0.5 and cycle time 1 give 100, 120 and 140. Storing as Long
         ' rounds to whole numbers.
         ts_left = left_offset * CycleSpendTimeInNs
-        ts_center = (left_offset + tickTime * 10) * CycleSpendTimeInNs
-        ts_right = (left_offset + tickTime * 20) * CycleSpendTimeInNs
+        ts_center = (left_offset + cyclesPerTick * 10) * CycleSpendTimeInNs
+        ts_right = (left_offset + cyclesPerTick * 20) * CycleSpendTimeInNs
 
         ' The three labels share _timescaleArea and differ only by alignment: left edge, center
         ' and right edge.
@@ -272,8 +272,7 @@ Public Class FastMonitor
         Return res
     End Function
 
-    'Return Time in Ns ina Major Tick
-    Private Function GetTimeInMsPerMajorTick() As Double
+    Private Function GetCyclesPerMajorTick() As Double
         ' Reduces to 1/Zoom, the cycles per major column; for example, Zoom 0.5 gives 2.
         Return _gridSpacing / (_gridSpacing * Zoom)
     End Function
@@ -302,7 +301,7 @@ Public Class FastMonitor
             CyclesPeekOffset2 = 0
         End If
 
-        majorTickTime = GetTimeInMsPerMajorTick() * GetCycleSpendTimeInNanoSeconds()
+        majorTickTime = GetCyclesPerMajorTick() * GetCycleSpendTimeInNanoSeconds()
 
         ' Position in cycles is the column index, plus the offset gained while recording, plus the
         ' fraction within the column.
