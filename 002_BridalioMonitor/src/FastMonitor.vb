@@ -113,7 +113,7 @@ Public Class FastMonitor
 
         _isRecording = False
         _currentTestOffset = 0
-        VScrollbarDimesion()
+        UpdateScrollRange()
         _recordingTime = 0
     End Sub
 
@@ -518,7 +518,7 @@ Public Class FastMonitor
             _recordingTime = 0
         End If
 
-        VScrollbarDimesion()
+        UpdateScrollRange()
 
         ' Raised last, so handlers see the updated offset and scroll range.
         RaiseEvent Tick(Me, e)
@@ -529,7 +529,7 @@ Public Class FastMonitor
     End Sub
 
     Protected Overridable Sub OnZoomChanged(ByVal e As EventArgs)
-        VScrollbarDimesion()
+        UpdateScrollRange()
         RaiseEvent ZoomChanged(Me, e)
     End Sub
 
@@ -547,37 +547,37 @@ Public Class FastMonitor
         Return New Point((pt.X * Zoom) + _channelArea.Right, pt.Y)
     End Function
 
-    Private Sub VScrollbarDimesion()
+    Private Sub UpdateScrollRange()
         Dim iVisibleCycles As Integer
-        Dim currentMaxChannel As Integer
-        Dim ShowScroll As Boolean
+        Dim longestChannelCount As Integer
+        Dim followsEnd As Boolean
 
 
         ' Visible cycles = grid width / (spacing * zoom). DrawGrid sets spacing to width/20, so
         ' this is 20/Zoom; for example, Zoom 0.5 gives 40. The minimum of 1 keeps LargeChange
         ' above zero while scrolling is enabled.
         iVisibleCycles = Math.Max(Math.Floor(_gridArea.Width / (_gridSpacing * _dZoom)), 1)
-        currentMaxChannel = 0
+        longestChannelCount = 0
 
 
         For Each chan As Channel In Channel
-            If chan.Count > currentMaxChannel Then currentMaxChannel = chan.Count
+            If chan.Count > longestChannelCount Then longestChannelCount = chan.Count
         Next
 
-        Dim maxOffset As Integer = currentMaxChannel - iVisibleCycles
+        Dim maxOffset As Integer = longestChannelCount - iVisibleCycles
 
         ' Read before Maximum and LargeChange change. It is true while the thumb sits at the end,
         ' so the view keeps following new data.
-        ShowScroll = _scrollBar.Maximum <= _scrollBar.Value + _scrollBar.LargeChange
+        followsEnd = _scrollBar.Maximum <= _scrollBar.Value + _scrollBar.LargeChange
 
 
         If maxOffset > 0 Then
             _scrollBar.Enabled = True
-            _scrollBar.Maximum = currentMaxChannel
+            _scrollBar.Maximum = longestChannelCount
             _scrollBar.LargeChange = iVisibleCycles
 
             ' Math.Max keeps Value at 0 or above.
-            If ShowScroll Then _scrollBar.Value = Math.Max(_scrollBar.Maximum - _scrollBar.LargeChange, 0)
+            If followsEnd Then _scrollBar.Value = Math.Max(_scrollBar.Maximum - _scrollBar.LargeChange, 0)
         Else
             ' All data fits, so the range collapses and the view starts at cycle 0.
             _scrollBar.Maximum = 0
@@ -618,7 +618,7 @@ Public Class FastMonitor
         Me.AutoSize = False
 
         ' Must follow the creation of _scrollBar, because the Resize handler calls
-        ' VScrollbarDimesion, which reads it.
+        ' UpdateScrollRange, which reads it.
         OnResize(EventArgs.Empty)
 
         ChannelDrawMethod = ChannelDrawMethod.Continuous
@@ -655,7 +655,7 @@ Public Class FastMonitor
         _channelArea = New Rectangle(0, _upperInfoArea.Bottom, 80, ClientSize.Height - _scrollBar.Height - _upperInfoArea.Bottom - Font.Height - 8)
         _gridArea = New Rectangle(_channelArea.Right, _channelArea.Top, ClientSize.Width - _channelArea.Right - 1, _channelArea.Height)
         _timescaleArea = New Rectangle(_gridArea.X, _gridArea.Bottom, _gridArea.Width, Font.Height + 8)
-        VScrollbarDimesion()
+        UpdateScrollRange()
     End Sub
 
     Private Sub FastMonitor_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
