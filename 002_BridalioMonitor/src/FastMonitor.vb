@@ -36,10 +36,10 @@ Public Class FastMonitor
     <Category("Behavior")> _
     Public Property CycleFrequency() As Double
         Get
-            Return _dCyclceTime
+            Return _cycleFrequency
         End Get
         Set(ByVal value As Double)
-            _dCyclceTime = value
+            _cycleFrequency = value
         End Set
     End Property
 
@@ -319,10 +319,10 @@ Public Class FastMonitor
         sf.LineAlignment = StringAlignment.Center
 
         ' This holds cursor 1's position; the next two hold cursor 2's position and the distance.
-        ' All three are divided by _dCyclceTime.
-        dTracer1Time = (dTracer1CyclesPeekOffset / _dCyclceTime)
-        dTracer2Time = (dTracer2CyclesPeekOffset / _dCyclceTime)
-        dDistanceTime = (dDistanceCycles / _dCyclceTime)
+        ' All three are divided by _cycleFrequency.
+        dTracer1Time = (dTracer1CyclesPeekOffset / _cycleFrequency)
+        dTracer2Time = (dTracer2CyclesPeekOffset / _cycleFrequency)
+        dDistanceTime = (dDistanceCycles / _cycleFrequency)
         infoText = String.Format("Dk31BO4o0PVeZkyCiZ", formatTimeValue(dTracer1Time), formatTimeValue(dTracer2Time), formatTimeValue(dDistanceTime), formatTimeValue(majorTickTime))
         g.DrawString(infoText, Font, Brushes.Black, _upperInfoArea, sf)
         sf.Dispose()
@@ -387,7 +387,7 @@ Public Class FastMonitor
 
     Private Function PointToTimeScalePosition(ByVal pt As Point) As TracerPositionInformation
         Dim pointRelativeToOrigin As Point
-        Dim cycle As Integer
+        Dim columnStart As Integer
         Dim trailingDistance As Integer
         Dim interpolationOffset As Double
 
@@ -399,8 +399,8 @@ Public Class FastMonitor
         PointToTimeScalePosition.Index = Math.Floor(pointRelativeToOrigin.X / _gridSpacing)
 
 
-        cycle = PointToTimeScalePosition.Index * _gridSpacing
-        trailingDistance = pointRelativeToOrigin.X - cycle
+        columnStart = PointToTimeScalePosition.Index * _gridSpacing
+        trailingDistance = pointRelativeToOrigin.X - columnStart
         interpolationOffset = trailingDistance / _gridSpacing
 
         PointToTimeScalePosition.PrecentualOffset = interpolationOffset
@@ -639,7 +639,7 @@ Public Class FastMonitor
     Private _numberBase As BxNumberBase = BxNumberBase.[Decimal]
     Private _channelDrawMethod As ChannelDrawMethod
 
-    Private _dCyclceTime As Double = 1
+    Private _cycleFrequency As Double = 1
     Private ToolTip1 As System.Windows.Forms.ToolTip
     Private _currentTestOffset As Long
 
