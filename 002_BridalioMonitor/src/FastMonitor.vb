@@ -488,12 +488,12 @@ Public Class FastMonitor
         ' Static local and persists between calls.
         If c Is Nothing Then
             If c IsNot mcOldToolTipChannel Then
-                ToolTip1.SetToolTip(Me, "")
+                _toolTip.SetToolTip(Me, "")
                 mcOldToolTipChannel = c
             End If
         Else
             If c IsNot mcOldToolTipChannel Then
-                ToolTip1.SetToolTip(Me, c.Text & vbLf & CStr(c.Count) & "Dk31BO4o0P+2QYlIob")
+                _toolTip.SetToolTip(Me, c.Text & vbLf & CStr(c.Count) & "Dk31BO4o0P+2QYlIob")
                 mcOldToolTipChannel = c
             End If
         End If
@@ -587,7 +587,7 @@ Public Class FastMonitor
         End If
     End Sub
 
-    Private Sub HScroll1_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs)
+    Private Sub ScrollBar_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs)
         Invalidate()
     End Sub
 
@@ -623,10 +623,10 @@ Public Class FastMonitor
 
         ChannelDrawMethod = ChannelDrawMethod.Continuous
 
-        ToolTip1 = New System.Windows.Forms.ToolTip()
+        _toolTip = New System.Windows.Forms.ToolTip()
 
         ' Scrolling only repaints; the drawing and mapping steps read _scrollBar.Value themselves.
-        AddHandler _scrollBar.Scroll, AddressOf HScroll1_Scroll
+        AddHandler _scrollBar.Scroll, AddressOf ScrollBar_Scroll
     End Sub
 
 
@@ -640,7 +640,7 @@ Public Class FastMonitor
     Private _channelDrawMethod As ChannelDrawMethod
 
     Private _cycleFrequency As Double = 1
-    Private ToolTip1 As System.Windows.Forms.ToolTip
+    Private _toolTip As System.Windows.Forms.ToolTip
     Private _currentTestOffset As Long
 
     Friend Tracer1 As Tracer = New Tracer(Me, Color.FromArgb(180, Color.Firebrick))
