@@ -34,11 +34,11 @@ Public Class SearchDirs
             ' Paths are joined by plain string concatenation, so each suffix must carry its
             ' own separator. GetFolderPath returns an empty string for a missing folder, which
             ' would leave only the suffix.
-            Dim Str As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-            Add(Str & "ÁìÍÏíÆÍÉÙ·ÛÜÛÄ‰‹ªµ¨­¥µ‹³¥¬¦·³µ¥‹³¨¦¥‹¯©¾©«‹­¨©þ¸")
-            ' Str is reused for the documents folder after the desktop entry has been added.
-            Str = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
-            Add(Str & "ÁìÍÏíÆÍÉÙ·ÛÜ·")
+            Dim specialFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+            Add(specialFolder & "ÁìÍÏíÆÍÉÙ·ÛÜÛÄ‰‹ªµ¨­¥µ‹³¥¬¦·³µ¥‹³¨¦¥‹¯©¾©«‹­¨©þ¸")
+            ' specialFolder is reused for the documents folder after the desktop entry has been added.
+            specialFolder = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+            Add(specialFolder & "ÁìÍÏíÆÍÉÙ·ÛÜ·")
             'shared drive
             Add("¯þ¥­§¤­­³µ¼§©³¼¥‹§¨¤‹«¶³‰‹ªµ¨­¥µ‹³¥¬¦·³µ¥‹³¨¦¥‹¯©¾©«‹­¨©þ¸")
             'hard disk (releasedir encrypted databases)
