@@ -23,8 +23,8 @@ Class Token
   ''' <summary>
   ''' The first argument is what GetNumber returns; the type comes second, then the value.
   ''' </summary>
-  Sub New(ByVal MilestoneId As Integer, ByVal Type As Integer, ByVal Value As String)
-    mNumber = MilestoneId
+  Sub New(ByVal Number As Integer, ByVal Type As Integer, ByVal Value As String)
+    mNumber = Number
     mType = Type
     mValue = Value
   End Sub
