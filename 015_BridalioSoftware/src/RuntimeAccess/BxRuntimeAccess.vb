@@ -404,7 +404,7 @@ Public NotInheritable Class BxRuntimeAccess
     ''' <summary>
     ''' For IDs 14 and 15 this gives "14, 15". The trailing ", " is cut off.
     ''' </summary>
-    Private Function getValueList() As String
+    Private Function GetSettingIdList() As String
         Dim sb As New StringBuilder
 
         For Each item As SettingItem In DefaultSettings
@@ -434,7 +434,7 @@ Public NotInheritable Class BxRuntimeAccess
             Dim SB As New StringBuilder
 
             ' Removes stored values whose ID is no longer in DefaultSettings.
-            cmd.CommandText = "DELETE FROM SettingsValue WHERE NOT SettingID IN ( " & getValueList() & " )"
+            cmd.CommandText = "DELETE FROM SettingsValue WHERE NOT SettingID IN ( " & GetSettingIdList() & " )"
             cmd.ExecuteNonQuery()
 
 
