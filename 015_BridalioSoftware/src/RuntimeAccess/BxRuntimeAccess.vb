@@ -230,9 +230,9 @@ Public NotInheritable Class BxRuntimeAccess
         Using cmd As SQLiteCommand = db.CreateCommand
             windowsUsername = windowsUsername.Replace("'", "''")
             cmd.CommandText = "SELECT UserID FROM User WHERE Name == '" & windowsUsername & "'"
-            Dim query As Object = cmd.ExecuteScalar()
-            If Not query Is Nothing Then
-                currentUserID = CInt(query)
+            Dim userIdValue As Object = cmd.ExecuteScalar()
+            If Not userIdValue Is Nothing Then
+                currentUserID = CInt(userIdValue)
                 Return
             Else
                 'Create new User
@@ -240,11 +240,11 @@ Public NotInheritable Class BxRuntimeAccess
                 cmd.ExecuteNonQuery()
 
                 cmd.CommandText = "SELECT UserID FROM User WHERE Name == '" & windowsUsername & "'"
-                query = cmd.ExecuteScalar()
-                If query Is Nothing Then
+                userIdValue = cmd.ExecuteScalar()
+                If userIdValue Is Nothing Then
                     Throw New SecurityException("Es konnte kein neuer Benutzer angelegt werden")
                 End If
-                currentUserID = CInt(query)
+                currentUserID = CInt(userIdValue)
                 ' Only a newly created user gets default rows here.
                 CreateUserData(currentUserID)
             End If
