@@ -24,20 +24,20 @@ Public Class ExcelDataPaste
 
 			' Each piece is one row. With CrLf line ends, the Lf stays at the start of the next
 			' piece and Trim removes it. The last piece is never pasted, hence Length - 1.
-			Dim OtherRows() As String = Clipboard.GetText.Split(ControlChars.Cr)
-			If OtherRows.Length - 1 > RowCount Then
-				MsgBox("The clipboard data (" & CStr(OtherRows.Length - 1) & " rows) doesn't fit into the table starting at the selected row!")
+			Dim ClipboardRows() As String = Clipboard.GetText.Split(ControlChars.Cr)
+			If ClipboardRows.Length - 1 > RowCount Then
+				MsgBox("The clipboard data (" & CStr(ClipboardRows.Length - 1) & " rows) doesn't fit into the table starting at the selected row!")
 				Exit Sub
 			End If
 
-			Dim StringCellCount As Integer
+			Dim CellIndex As Integer
 			Dim RowCounter As Integer
 
 			Dim TextCell As FastTextCell
 			Dim IntCell As FastIntegerCell
 
-			For RowCounter = 0 To OtherRows.Length - 2
-				Dim CellText() As String = CStr(OtherRows(RowCounter)).Trim.Split(ControlChars.Tab)
+			For RowCounter = 0 To ClipboardRows.Length - 2
+				Dim CellText() As String = CStr(ClipboardRows(RowCounter)).Trim.Split(ControlChars.Tab)
 
 				' Checked row by row, so earlier rows are already pasted when this stops.
 				If CellText.Length > CurrentRow.Cells.Count Then
@@ -45,16 +45,16 @@ Public Class ExcelDataPaste
 					Exit For
 				End If
 
-				For StringCellCount = 0 To CellText.Length - 1
-					TextCell = TryCast(CurrentRow.Cells(StringCellCount), FastTextCell)
+				For CellIndex = 0 To CellText.Length - 1
+					TextCell = TryCast(CurrentRow.Cells(CellIndex), FastTextCell)
 					If TextCell IsNot Nothing Then
-						TextCell.Text = CStr(CellText(StringCellCount)).Trim
+						TextCell.Text = CStr(CellText(CellIndex)).Trim
 					End If
 
-					IntCell = TryCast(CurrentRow.Cells(StringCellCount), FastIntegerCell)
+					IntCell = TryCast(CurrentRow.Cells(CellIndex), FastIntegerCell)
 					If IntCell IsNot Nothing Then
 						' Text that isn't a whole number throws here.
-						IntCell.Value = Integer.Parse(CStr(CellText(StringCellCount)).Trim)
+						IntCell.Value = Integer.Parse(CStr(CellText(CellIndex)).Trim)
 					End If
 
 				Next
