@@ -37,7 +37,7 @@ Public Class ExcelDataPaste
 			Dim IntCell As FastIntegerCell
 
 			For RowCounter = 0 To ClipboardRows.Length - 2
-				Dim CellText() As String = CStr(ClipboardRows(RowCounter)).Trim.Split(ControlChars.Tab)
+				Dim CellText() As String = ClipboardRows(RowCounter).Trim.Split(ControlChars.Tab)
 
 				' Checked row by row, so earlier rows are already pasted when this stops.
 				If CellText.Length > CurrentRow.Cells.Count Then
@@ -48,13 +48,13 @@ Public Class ExcelDataPaste
 				For CellIndex = 0 To CellText.Length - 1
 					TextCell = TryCast(CurrentRow.Cells(CellIndex), FastTextCell)
 					If TextCell IsNot Nothing Then
-						TextCell.Text = CStr(CellText(CellIndex)).Trim
+						TextCell.Text = CellText(CellIndex).Trim
 					End If
 
 					IntCell = TryCast(CurrentRow.Cells(CellIndex), FastIntegerCell)
 					If IntCell IsNot Nothing Then
 						' Text that isn't a whole number throws here.
-						IntCell.Value = Integer.Parse(CStr(CellText(CellIndex)).Trim)
+						IntCell.Value = Integer.Parse(CellText(CellIndex).Trim)
 					End If
 
 				Next
