@@ -51,7 +51,7 @@ Friend Class BxHexeditorArrayHelper
         If Not (index <= array.ByteCount AndAlso index >= 0) OrElse Not index <= Integer.MaxValue Then Throw New ArgumentOutOfRangeException("Argumentfehler beim Parameter index.")
         If Not (length >= 0 AndAlso (index + length) <= array.ByteCount) OrElse Not (index + length) <= Integer.MaxValue Then Throw New ArgumentOutOfRangeException("Argumentfehler bei dem Parameter length.")
 
-        Dim byteCount As Integer = 0
+        Dim byteIndex As Integer = 0
 
         ' Wert in Einzelbytes auftrennen: 
         Dim dgval(4) As Byte
@@ -61,10 +61,10 @@ Friend Class BxHexeditorArrayHelper
         dgval(3) = CType(value And &HFFUL, Byte)
 
         For i As Integer = CInt(index) To CInt(index + length) - 1
-            array(i) = dgval(byteCount)
+            array(i) = dgval(byteIndex)
             ' The cycle restarts at index, and a length that is not a multiple of 4 cuts the last
             ' copy short. &H11223344 over 6 bytes gives 11 22 33 44 11 22.
-            byteCount = (byteCount + 1) Mod 4
+            byteIndex = (byteIndex + 1) Mod 4
         Next
     End Sub
 
@@ -74,7 +74,7 @@ Friend Class BxHexeditorArrayHelper
         If Not (index <= array.ByteCount AndAlso index >= 0) OrElse Not index <= Integer.MaxValue Then Throw New ArgumentOutOfRangeException("Argumentfehler beim Parameter index.")
         If Not (length >= 0 AndAlso (index + length) <= array.ByteCount) OrElse Not (index + length) <= Integer.MaxValue Then Throw New ArgumentOutOfRangeException("Argumentfehler bei dem Parameter length.")
 
-        Dim byteCount As Integer = 0
+        Dim byteIndex As Integer = 0
 
         ' Wert in Einzelbytes auftrennen: 
         Dim dgval(8) As Byte
@@ -88,10 +88,10 @@ Friend Class BxHexeditorArrayHelper
         dgval(7) = CType(value And &HFFUL, Byte)
 
         For i As Integer = CInt(index) To CInt(index + length) - 1
-            array(i) = dgval(byteCount)
+            array(i) = dgval(byteIndex)
             ' Same cycle with period 8, high byte first. A length of 3 writes only the top three
             ' bytes of value.
-            byteCount = (byteCount + 1) Mod 8
+            byteIndex = (byteIndex + 1) Mod 8
         Next
     End Sub
 
