@@ -51,17 +51,17 @@ Public Class BxProgExpressDockTheme
 
         Dim svcType As Type = imageService.GetType()
 
-        Dim svcCtorInfo As Object = Nothing
+        Dim newService As Object = Nothing
         Try
             ' The service type must have a constructor that takes the theme. If none fits, the old
             ' service is kept.
-            svcCtorInfo = Activator.CreateInstance(svcType, theme)
+            newService = Activator.CreateInstance(svcType, theme)
         Catch ex As Exception
             Debug.WriteLine("RecreateImageService: failed to create service instance: " & ex.Message)
-            svcCtorInfo = Nothing
+            newService = Nothing
         End Try
 
-        If svcCtorInfo Is Nothing Then
+        If newService Is Nothing Then
             ' Could not find suitable constructor, bail out
             Return
         End If
@@ -79,7 +79,7 @@ Public Class BxProgExpressDockTheme
         End Try
 
         Try
-            SetPropValueByName(theme, "ImageService", svcCtorInfo)
+            SetPropValueByName(theme, "ImageService", newService)
         Catch ex As Exception
             Debug.WriteLine("RecreateImageService: failed to set new ImageService: " & ex.Message)
             ' Ignore assignment errors
