@@ -172,7 +172,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				return 2; // Konstant DeviceNumberNotValidError
+				return IError.Err_DeviceNumber;
 			}
 			// Fehler-Code zurückgeben
 			return Device[DevNum].Error;
@@ -199,13 +199,13 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			// Schnittstelle des betreffenden Devices schließen wenn offen
 			CloseDevice(DevNum);
@@ -216,7 +216,7 @@ namespace USB
 			}
 			else if (DriverName != DrvName)
 			{
-				Device[DevNum].Error |= 0x4; // Konstant DriverNotValidError
+				Device[DevNum].Error |= IError.Err_DriverName;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -228,7 +228,7 @@ namespace USB
 			if (Device[DevNum].DeviceHandle == InvalideDeviceHandle)
 			{
 				CloseDevice(DevNum);
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -246,7 +246,7 @@ namespace USB
 				if ((usbDD.idProduct == 0x8613) || (usbDD.idProduct == 0x2235))
 				{
 					CloseDevice(DevNum);
-					Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+					Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return 0;
@@ -279,17 +279,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (!Device[DevNum].Opened)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -364,7 +364,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return false;
 			}
@@ -383,7 +383,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return false;
 			}
@@ -420,7 +420,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -514,17 +514,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -559,17 +559,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -577,7 +577,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -585,7 +585,7 @@ namespace USB
 
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -593,7 +593,7 @@ namespace USB
 
 			if (EEPROM > 9)
 			{
-				Device[DevNum].Error |= 0x2000; // Konstant EEP_TypeNotValidError
+				Device[DevNum].Error |= IError.Err_EEPType;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -601,7 +601,7 @@ namespace USB
 
 			if ((DeviceID > 0xFFFF) || (DeviceID < 0))
 			{
-				Device[DevNum].Error |= 0x20000; // Konstant VarParamNotValidError
+				Device[DevNum].Error |= IError.Err_SetBootEEP;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -639,7 +639,7 @@ namespace USB
 					EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 					// auf Timeout-Fehler prüfen
-					if ((Device[DevNum].Error & 0x10) == 0x10)
+					if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 					{
 						// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 						// Grund: Fehler kann bei eigener API zu Freeze von Windows führen
@@ -652,17 +652,17 @@ namespace USB
 					// CheckSum-Fehler ?
 					if ((Buffer1[1] & 0x40) == 0x40)
 					{
-						Device[DevNum].Error |= 0x80; // Konstant InternalError 
+						Device[DevNum].Error |= IError.Err_I2CBus;
 					}
 					// Address-NACK ?
 					if ((Buffer1[1] & 0x02) == 0x02)
 					{
-						Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+						Device[DevNum].Error |= IError.Err_AI2CNotAck;
 					}
 					// Data-NACK ?
 					if ((Buffer1[1] & 0x1) == 0x1)
 					{
-						Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+						Device[DevNum].Error |= IError.Err_DI2CNotAck;
 					}
 					if (Device[DevNum].Error != 0)
 					{
@@ -687,7 +687,7 @@ namespace USB
 				EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 				// auf Timeout-Fehler prüfen
-				if ((Device[DevNum].Error & 0x10) == 0x10)
+				if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 				{
 					// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 					// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -700,17 +700,17 @@ namespace USB
 				// CheckSum-Fehler ?
 				if ((Buffer1[1] & 0x40) == 0x40)
 				{
-					Device[DevNum].Error |= 0x80; // Konstant InternalError 
+					Device[DevNum].Error |= IError.Err_I2CBus;
 				}
 				// Address-NACK ?
 				if ((Buffer1[1] & 0x2) == 0x2)
 				{
-					Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+					Device[DevNum].Error |= IError.Err_AI2CNotAck;
 				}
 				// Data-NACK ?
 				if ((Buffer1[1] & 0x1) == 0x1)
 				{
-					Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+					Device[DevNum].Error |= IError.Err_DI2CNotAck;
 				}
 			}
 
@@ -736,7 +736,7 @@ namespace USB
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 			// auf Timeout-Fehler prüfen
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -748,17 +748,17 @@ namespace USB
 			// CheckSum-Fehler ?
 			if ((Buffer1[1] & 0x40) == 0x40)
 			{
-				Device[DevNum].Error |= 0x80; // Konstant InternalError 
+				Device[DevNum].Error |= IError.Err_I2CBus;
 			}
 			// Address-NACK ?
 			if ((Buffer1[1] & 0x2) == 0x2)
 			{
-				Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+				Device[DevNum].Error |= IError.Err_AI2CNotAck;
 			}
 			// Data-NACK ?
 			if ((Buffer1[1] & 0x1) == 0x1)
 			{
-				Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
 			if (Device[DevNum].Error != 0)
@@ -779,7 +779,7 @@ namespace USB
 			} // end of next i
 			if (AddresseFalsch)
 			{
-				Device[DevNum].Error |= 0x20000; // Konstant VarParamNotValidError
+				Device[DevNum].Error |= IError.Err_SetBootEEP;
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
 
@@ -797,17 +797,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -815,7 +815,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -823,7 +823,7 @@ namespace USB
 
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -842,17 +842,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -860,7 +860,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -868,7 +868,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -891,7 +891,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -901,7 +901,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -909,7 +909,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -917,7 +917,7 @@ namespace USB
 
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -946,7 +946,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
@@ -957,7 +957,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -965,7 +965,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -973,7 +973,7 @@ namespace USB
             
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -981,7 +981,7 @@ namespace USB
 
 			if ((RamAddr < 0) | (RamAddr > 0xFFFF))
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -989,7 +989,7 @@ namespace USB
 
 			EZUSB.iRAM_Read(Device[DevNum].DeviceHandle, RamAddr, ref Buffer1, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
@@ -1013,7 +1013,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1023,7 +1023,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1031,7 +1031,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1039,7 +1039,7 @@ namespace USB
 
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1047,7 +1047,7 @@ namespace USB
 
 			if ((RamAddr < 0) | (RamAddr > 0xFFFF))
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1059,7 +1059,7 @@ namespace USB
 			// Accepts 2 to 1024 bytes per call; a single byte uses the other overload.
 			if (Count < 2 || Count > 1024)
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1067,7 +1067,7 @@ namespace USB
 
 			EZUSB.iRAM_Read(Device[DevNum].DeviceHandle, RamAddr, ref bArray, 0, Count, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1086,7 +1086,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1096,7 +1096,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1104,7 +1104,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1112,7 +1112,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1120,14 +1120,14 @@ namespace USB
 
 			if ((RamAddr < 0) | (RamAddr > 0xFFFF))
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
 			}
 
 			EZUSB.iRAM_Write(Device[DevNum].DeviceHandle, RamAddr, Data, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1146,7 +1146,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1156,7 +1156,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1164,7 +1164,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1172,7 +1172,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1180,7 +1180,7 @@ namespace USB
 
 			if ((RamAddr < 0) | (RamAddr > 0xFFFF))
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1192,7 +1192,7 @@ namespace USB
 			// Writes accept up to 8192 bytes per call, eight times the read limit.
 			if ((Count < 2) | (Count > 8192))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1200,7 +1200,7 @@ namespace USB
 
 			EZUSB.iRAM_Write(Device[DevNum].DeviceHandle, RamAddr, bArray, 0, Count, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1221,7 +1221,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
@@ -1231,7 +1231,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -1239,7 +1239,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -1247,14 +1247,14 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
 			}
 
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, PipeNum, ref Buffer1, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) != 0)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) != 0)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
@@ -1275,7 +1275,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1285,7 +1285,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1293,7 +1293,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1301,7 +1301,7 @@ namespace USB
 
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1314,7 +1314,7 @@ namespace USB
 			// methods use.
 			if ((Count < 2) | (Count > 0xFFFF))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1322,7 +1322,7 @@ namespace USB
 			
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, PipeNum, ref bArray, 0, Count, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) != 0)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) != 0)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1338,7 +1338,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1348,7 +1348,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1356,7 +1356,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1364,14 +1364,14 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
 			}
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, PipeNum, Data, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) != 0)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) != 0)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1389,7 +1389,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1399,7 +1399,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1407,7 +1407,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1415,7 +1415,7 @@ namespace USB
 
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1426,7 +1426,7 @@ namespace USB
 
 			if (Count < 2 || Count > 0xFFFF)
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1434,7 +1434,7 @@ namespace USB
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, PipeNum, bArray, 0, Count, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) != 0)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) != 0)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1457,7 +1457,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1467,7 +1467,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1475,7 +1475,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1483,7 +1483,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1495,7 +1495,7 @@ namespace USB
 
 			if (BinFile.Length == 0)
 			{
-				Device[DevNum].Error |= 0x800; // Konstant PathError
+				Device[DevNum].Error |= IError.Err_DownLoadFile;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1513,7 +1513,7 @@ namespace USB
 				// refused only after reading.
 				if (BufSize > 0x2000)
 				{
-					Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+					Device[DevNum].Error |= IError.Err_Array;
 					Timer.Start();
 					DeviceError(DevNum, Device[DevNum].Error);
 					return;
@@ -1521,7 +1521,7 @@ namespace USB
 			}
 			catch
 			{
-				Device[DevNum].Error |= 0x800; // Konstant PathError
+				Device[DevNum].Error |= IError.Err_DownLoadFile;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1532,7 +1532,7 @@ namespace USB
 			EZUSB.iRAM_Write(Device[DevNum].DeviceHandle, 0, Buffer, 0, BufSize, ref Device[DevNum].Error);
 			EZUSB.iProgStart(Device[DevNum].DeviceHandle, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) != 0)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) != 0)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1555,7 +1555,7 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
@@ -1565,7 +1565,7 @@ namespace USB
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1573,7 +1573,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1581,7 +1581,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.Common_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1591,7 +1591,7 @@ namespace USB
 
 			if (HexFile.Length == 0)
 			{
-				Device[DevNum].Error |= 0x800; // Konstant PathError
+				Device[DevNum].Error |= IError.Err_DownLoadFile;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1614,7 +1614,7 @@ namespace USB
 					// accepted because it ends exactly at 0x2000; with 17 bytes it is refused.
 					if ((Adresse + Lange) > 0x2000)
 					{
-						Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+						Device[DevNum].Error |= IError.Err_Array;
 						sr1.Close();
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
@@ -1636,7 +1636,7 @@ namespace USB
 			}
 			catch
 			{
-				Device[DevNum].Error |= 0x800; // Konstant PathError
+				Device[DevNum].Error |= IError.Err_DownLoadFile;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1647,7 +1647,7 @@ namespace USB
 			EZUSB.iRAM_Write(Device[DevNum].DeviceHandle, 0, BigBuffer, 0, 8192, ref Device[DevNum].Error);
 			EZUSB.iProgStart(Device[DevNum].DeviceHandle, ref Device[DevNum].Error);
             
-			if ((Device[DevNum].Error & 0x10) != 0)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) != 0)
 			{
 				DeviceError(DevNum, Device[DevNum].Error);
 			}
@@ -1669,17 +1669,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1687,7 +1687,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1700,7 +1700,7 @@ namespace USB
 				case 5:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -1712,7 +1712,7 @@ namespace USB
 			Buffer1[3] = Data;
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 4, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -1736,17 +1736,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1754,7 +1754,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1766,7 +1766,7 @@ namespace USB
 				case 4:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -1778,7 +1778,7 @@ namespace USB
 			Buffer1[3] = Data;
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 4, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -1800,17 +1800,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1818,7 +1818,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1831,7 +1831,7 @@ namespace USB
 			// single byte has to use the single-byte overload.
 			if ((Count < 2) | (Count > 0xFFFFFF))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1844,7 +1844,7 @@ namespace USB
 				case 5:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -1861,7 +1861,7 @@ namespace USB
 
 			// Code + Anzahl Bytes schreiben
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 7, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -1885,7 +1885,7 @@ namespace USB
 				EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x04, bArray, Pointer, Count, ref Device[DevNum].Error);
 			}
 			// The timeout bit is checked once, after the last piece has been sent.
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -1911,17 +1911,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
             
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1929,7 +1929,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1937,7 +1937,7 @@ namespace USB
 			
 			if (Device[DevNum].MC_Mode != 1)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1948,7 +1948,7 @@ namespace USB
 
 			if ((Count < 2) | (Count > 0xFFFFFF))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -1962,7 +1962,7 @@ namespace USB
 
 			// Code + Anzahl Bytes schreiben
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 7, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -1982,7 +1982,7 @@ namespace USB
 			{
 				EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x04, bArray, Pointer, Count, ref Device[DevNum].Error);
 			}
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -2004,17 +2004,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2022,7 +2022,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2033,7 +2033,7 @@ namespace USB
 
 			if ((Count < 2) | (Count > 0xFFFFFF))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2045,7 +2045,7 @@ namespace USB
 				case 4:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -2059,7 +2059,7 @@ namespace USB
 
 			// Code + Anzahl Bytes schreiben
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 6, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -2079,7 +2079,7 @@ namespace USB
 			{
 				EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x04, bArray, Pointer, Count, ref Device[DevNum].Error);
 			}
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -2104,17 +2104,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2122,7 +2122,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2135,7 +2135,7 @@ namespace USB
 				case 5:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return 0;
@@ -2150,7 +2150,7 @@ namespace USB
 
 			// Daten auslesen
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x03, ref Buffer1[0], ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -2172,24 +2172,24 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
 			}
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2201,7 +2201,7 @@ namespace USB
 				case 4:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return 0;
@@ -2215,7 +2215,7 @@ namespace USB
 
 			// Daten auslesen
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x03, ref Buffer1[0], ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -2243,17 +2243,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
             
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2261,7 +2261,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2272,7 +2272,7 @@ namespace USB
 
 			if ((Count < 2) | (Count > 0xFFFFFF))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2285,7 +2285,7 @@ namespace USB
 				case 5:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -2299,7 +2299,7 @@ namespace USB
 
 			// Code + Anzahl Bytes schreiben
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 7, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -2322,7 +2322,7 @@ namespace USB
 			{
 				EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x03, ref bArray, Pointer, Count, ref Device[DevNum].Error);
 			}
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -2344,17 +2344,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
             
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2362,7 +2362,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2370,7 +2370,7 @@ namespace USB
 			
 			if (Device[DevNum].MC_Mode != 1)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2381,7 +2381,7 @@ namespace USB
 
 			if ((Count < 2) | (Count > 0xFFFFFF))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2395,7 +2395,7 @@ namespace USB
 
 			// Code + Anzahl Bytes schreiben
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 7, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -2416,7 +2416,7 @@ namespace USB
 			{
 				EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x03, ref bArray, Pointer, Count, ref Device[DevNum].Error);
 			}
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -2440,17 +2440,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2461,7 +2461,7 @@ namespace USB
 
 			if ((Count < 2) | (Count > 0xFFFFFF))
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2473,7 +2473,7 @@ namespace USB
 				case 4:
 					break;
 				default:
-					Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+					Device[DevNum].Error |= IError.Err_McMode;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -2485,7 +2485,7 @@ namespace USB
 
 			// Code + Anzahl Bytes schreiben
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 6, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
@@ -2506,7 +2506,7 @@ namespace USB
 			{
 				EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x03, ref bArray, Pointer, Count, ref Device[DevNum].Error);
 			}
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -2531,16 +2531,16 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2548,7 +2548,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2556,7 +2556,7 @@ namespace USB
 
 			if (Device[DevNum].MC_Mode == 0)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2564,7 +2564,7 @@ namespace USB
 
 			if (Delay > 7)
 			{
-				Device[DevNum].Error |= 0x4000; // Konstant ClockDelayError
+				Device[DevNum].Error |= IError.Err_ClockDelay;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2575,7 +2575,7 @@ namespace USB
 			Buffer1[2] = (byte) Delay;
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 3, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei direktem Code zu Freeze von Windows führen
@@ -2601,17 +2601,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2619,7 +2619,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2627,7 +2627,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2645,7 +2645,7 @@ namespace USB
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 			// auf Timeout-Fehler prüfen
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -2658,17 +2658,17 @@ namespace USB
 			// CheckSum-Fehler
 			if ((Buffer1[1] & 0x40) == 0x40)
 			{
-				Device[DevNum].Error |= 0x80; // Konstant InternalError 
+				Device[DevNum].Error |= IError.Err_I2CBus;
 			}
 			// Address-NACK
 			if ((Buffer1[1] & 0x2) == 0x2)
 			{
-				Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+				Device[DevNum].Error |= IError.Err_AI2CNotAck;
 			}
 			// Data-NACK
 			if ((Buffer1[1] & 0x1) == 0x1)
 			{
-				Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
 			Timer.Start();
@@ -2690,17 +2690,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2708,7 +2708,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2716,7 +2716,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2726,7 +2726,7 @@ namespace USB
 
 			if (Count > 0xFFFF | Count < 2)
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2747,7 +2747,7 @@ namespace USB
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 			// auf Timeout-Fehler prüfen
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -2760,17 +2760,17 @@ namespace USB
 			// CheckSum-Fehler
 			if ((Buffer1[1] & 0x40) == 0x40)
 			{
-				Device[DevNum].Error |= 0x80; // Konstant InternalError 
+				Device[DevNum].Error |= IError.Err_I2CBus;
 			}
 			// Address-NACK
 			if ((Buffer1[1] & 0x2) == 0x2)
 			{
-				Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+				Device[DevNum].Error |= IError.Err_AI2CNotAck;
 			}
 			// Data-NACK
 			if ((Buffer1[1] & 0x1) == 0x1)
 			{
-				Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
 			Timer.Start();
@@ -2786,17 +2786,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2804,7 +2804,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2812,7 +2812,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2830,7 +2830,7 @@ namespace USB
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 			// auf Timeout-Fehler prüfen
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -2843,17 +2843,17 @@ namespace USB
 			// CheckSum-Fehler
 			if ((Buffer1[1] & 0x40) == 0x40)
 			{
-				Device[DevNum].Error |= 0x80; // Konstant InternalError 
+				Device[DevNum].Error |= IError.Err_I2CBus;
 			}
 			// Address-NACK
 			if ((Buffer1[1] & 0x2) == 0x2)
 			{
-				Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+				Device[DevNum].Error |= IError.Err_AI2CNotAck;
 			}
 			// Data-NACK
 			if ((Buffer1[1] & 0x1) == 0x1)
 			{
-				Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
 			Timer.Start();
@@ -2874,17 +2874,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2892,7 +2892,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2900,7 +2900,7 @@ namespace USB
 
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2910,7 +2910,7 @@ namespace USB
 
 			if (Count > 0xFFFF | Count < 2)
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -2931,7 +2931,7 @@ namespace USB
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 			// auf Timeout-Fehler prüfen
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -2944,17 +2944,17 @@ namespace USB
 			// CheckSum-Fehler
 			if ((Buffer1[1] & 0x40) == 0x40)
 			{
-				Device[DevNum].Error |= 0x80; // Konstant InternalError 
+				Device[DevNum].Error |= IError.Err_I2CBus;
 			}
 			// Address-NACK
 			if ((Buffer1[1] & 0x2) == 0x2)
 			{
-				Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+				Device[DevNum].Error |= IError.Err_AI2CNotAck;
 			}
 			// Data-NACK
 			if ((Buffer1[1] & 0x1) == 0x1)
 			{
-				Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
 			DeviceError(DevNum, Device[DevNum].Error);
@@ -2973,17 +2973,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2991,7 +2991,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -2999,7 +2999,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -3007,7 +3007,7 @@ namespace USB
 
 			if (EEPROM > 9)
 			{
-				Device[DevNum].Error |= 0x2000; // Konstant EEP_TypeNotValidError
+				Device[DevNum].Error |= IError.Err_EEPType;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -3019,7 +3019,7 @@ namespace USB
 			// EEPPointer must lie in 0..EEPSize-1, which is 0..1023 for type 4.
 			if (EEPPointer < 0 || EEPPointer > EEPSize - 1)
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -3035,7 +3035,7 @@ namespace USB
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 			// auf Timeout-Fehler prüfen
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3048,17 +3048,17 @@ namespace USB
 			// Hold-NACK ?
 			if ((Buffer1[1] & 0x40) == 0x40)
 			{
-				Device[DevNum].Error |= 0x80; // Konstant InternalError 
+				Device[DevNum].Error |= IError.Err_I2CBus;
 			}
 			// Address-NACK ?
 			if ((Buffer1[1] & 0x2) == 0x2)
 			{
-				Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+				Device[DevNum].Error |= IError.Err_AI2CNotAck;
 			}
 			// Data-NACK ?
 			if ((Buffer1[1] & 0x1) == 0x1)
 			{
-				Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
             
 			DeviceError(DevNum, Device[DevNum].Error);
@@ -3079,17 +3079,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3097,7 +3097,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3105,7 +3105,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3113,7 +3113,7 @@ namespace USB
 
 			if (EEPROM > 9)
 			{
-				Device[DevNum].Error |= 0x2000; // Konstant EEP_TypeNotValidError
+				Device[DevNum].Error |= IError.Err_EEPType;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3124,7 +3124,7 @@ namespace USB
 
 			if (EEPPointer < 0 || EEPPointer > EEPSize - 1)
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3135,7 +3135,7 @@ namespace USB
 			// Example: type 2 (256 bytes) with pointer 250 and 8 bytes gives 258 and is refused.
 			if (EEPPointer + Count > EEPSize | Count < 2)
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3166,7 +3166,7 @@ namespace USB
 				EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 				// auf Timeout-Fehler prüfen
-				if ((Device[DevNum].Error & 0x10) == 0x10)
+				if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 				{
 					// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 					// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3179,17 +3179,17 @@ namespace USB
 				// CheckSum-Fehler ?
 				if ((Buffer1[1] & 0x40) == 0x40)
 				{
-					Device[DevNum].Error |= 0x80; // Konstant InternalError 
+					Device[DevNum].Error |= IError.Err_I2CBus;
 				}
 				// Address-NACK ?
 				if ((Buffer1[1] & 0x2) == 0x2)
 				{
-					Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+					Device[DevNum].Error |= IError.Err_AI2CNotAck;
 				}
 				// Data-NACK ?
 				if ((Buffer1[1] & 0x1) == 0x1)
 				{
-					Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+					Device[DevNum].Error |= IError.Err_DI2CNotAck;
 				}
 			}
 			else
@@ -3228,7 +3228,7 @@ namespace USB
 						EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 						// auf Timeout-Fehler prüfen
-						if ((Device[DevNum].Error & 0x10) == 0x10)
+						if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 						{
 							// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 							// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3243,17 +3243,17 @@ namespace USB
 						// Hold-NACK ?
 						if ((Buffer1[1] & 0x40) == 0x40)
 						{
-							Device[DevNum].Error |= 0x80; // Konstant InternalError 
+							Device[DevNum].Error |= IError.Err_I2CBus;
 						}
 						// Address-NACK ?
 						if ((Buffer1[1] & 0x2) == 0x2)
 						{
-							Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+							Device[DevNum].Error |= IError.Err_AI2CNotAck;
 						}
 						// Data-NACK ?
 						if ((Buffer1[1] & 0x1) == 0x1)
 						{
-							Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+							Device[DevNum].Error |= IError.Err_DI2CNotAck;
 						}
 
 						// Any status flag ends the loop. The bytes of earlier chunks are already
@@ -3278,7 +3278,7 @@ namespace USB
 						EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 						// auf Timeout-Fehler prüfen
-						if ((Device[DevNum].Error & 0x10) == 0x10)
+						if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 						{
 							// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 							// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3291,17 +3291,17 @@ namespace USB
 						// CheckSum-Fehler ?
 						if ((Buffer1[1] & 0x40) == 0x40)
 						{
-							Device[DevNum].Error |= 0x80; // Konstant InternalError 
+							Device[DevNum].Error |= IError.Err_I2CBus;
 						}
 						// Address-NACK ?
 						if ((Buffer1[1] & 0x2) == 0x2)
 						{
-							Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+							Device[DevNum].Error |= IError.Err_AI2CNotAck;
 						}
 						// Data-NACK ?
 						if ((Buffer1[1] & 0x1) == 0x1)
 						{
-							Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+							Device[DevNum].Error |= IError.Err_DI2CNotAck;
 						}
 
 						if (Device[DevNum].Error != 0)
@@ -3339,17 +3339,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3357,7 +3357,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3365,7 +3365,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3373,7 +3373,7 @@ namespace USB
 
 			if (EEPROM > 9)
 			{
-				Device[DevNum].Error |= 0x2000; // Konstant EEP_TypeNotValidError
+				Device[DevNum].Error |= IError.Err_EEPType;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3384,7 +3384,7 @@ namespace USB
 
 			if (EEPPointer < 0 || EEPPointer > EEPSize - 1)
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3404,7 +3404,7 @@ namespace USB
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 			// auf Timeout-Fehler prüfen
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3414,17 +3414,17 @@ namespace USB
 			// CheckSum-Fehler
 			if ((Buffer1[1] & 0x40) == 0x40)
 			{
-				Device[DevNum].Error |= 0x80; // Konstant InternalError 
+				Device[DevNum].Error |= IError.Err_I2CBus;
 			}
 			// Address-NACK
 			if ((Buffer1[1] & 0x2) == 0x2)
 			{
-				Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+				Device[DevNum].Error |= IError.Err_AI2CNotAck;
 			}
 			// Data-NACK
 			if ((Buffer1[1] & 0x1) == 0x1)
 			{
-				Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
 			DeviceError(DevNum, Device[DevNum].Error);
@@ -3444,17 +3444,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3462,7 +3462,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3470,7 +3470,7 @@ namespace USB
 			
 			if (Device[DevNum].MethodesFree.I2C_Free == false)
 			{
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3478,7 +3478,7 @@ namespace USB
 
 			if (EEPROM > 9)
 			{
-				Device[DevNum].Error |= 0x2000; // Konstant EEP_TypeNotValidError
+				Device[DevNum].Error |= IError.Err_EEPType;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3489,7 +3489,7 @@ namespace USB
 
 			if (EEPPointer < 0 || EEPPointer > EEPSize - 1)
 			{
-				Device[DevNum].Error |= 0x400; // Konstant WrongAddrError
+				Device[DevNum].Error |= IError.Err_Pointer;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3498,7 +3498,7 @@ namespace USB
 			Count = bArray.GetUpperBound(0) + 1;
 			if (EEPPointer + Count > EEPSize | Count < 2)
 			{
-				Device[DevNum].Error |= 0x100; // Konstant ArrayWrongSizeError
+				Device[DevNum].Error |= IError.Err_Array;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3530,7 +3530,7 @@ namespace USB
 					EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 					// auf Timeout-Fehler prüfen
-					if ((Device[DevNum].Error & 0x10) == 0x10)
+					if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 					{
 						// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 						// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3543,17 +3543,17 @@ namespace USB
 					// CheckSum-Fehler ?
 					if ((Buffer1[1] & 0x40) == 0x40)
 					{
-						Device[DevNum].Error |= 0x80; // Konstant InternalError 
+						Device[DevNum].Error |= IError.Err_I2CBus;
 					}
 					// Address-NACK ?
 					if ((Buffer1[1] & 0x2) == 0x2)
 					{
-						Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+						Device[DevNum].Error |= IError.Err_AI2CNotAck;
 					}
 					// Data-NACK ?
 					if ((Buffer1[1] & 0x1) == 0x1)
 					{
-						Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+						Device[DevNum].Error |= IError.Err_DI2CNotAck;
 					}
 
 					if (Device[DevNum].Error != 0)
@@ -3601,7 +3601,7 @@ namespace USB
 						EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 						// auf Timeout-Fehler prüfen
-						if ((Device[DevNum].Error & 0x10) == 0x10)
+						if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 						{
 							// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 							// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3614,17 +3614,17 @@ namespace USB
 						// CheckSum-Fehler ?
 						if ((Buffer1[1] & 0x40) == 0x40)
 						{
-							Device[DevNum].Error |= 0x80; // Konstant InternalError 
+							Device[DevNum].Error |= IError.Err_I2CBus;
 						}
 						// Address-NACK ?
 						if ((Buffer1[1] & 0x2) == 0x2)
 						{
-							Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+							Device[DevNum].Error |= IError.Err_AI2CNotAck;
 						}
 						// Data-NACK ?
 						if ((Buffer1[1] & 0x1) == 0x1)
 						{
-							Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+							Device[DevNum].Error |= IError.Err_DI2CNotAck;
 						}
 
 						if (Device[DevNum].Error != 0)
@@ -3647,7 +3647,7 @@ namespace USB
 						EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 2, ref Device[DevNum].Error);
 
 						// auf Timeout-Fehler prüfen
-						if ((Device[DevNum].Error & 0x10) == 0x10)
+						if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 						{
 							// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 							// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3660,17 +3660,17 @@ namespace USB
 						// CheckSum-Fehler ?
 						if ((Buffer1[1] & 0x40) == 0x40)
 						{
-							Device[DevNum].Error |= 0x80; // Konstant InternalError 
+							Device[DevNum].Error |= IError.Err_I2CBus;
 						}
 						// Address-NACK ?
 						if ((Buffer1[1] & 0x2) == 0x2)
 						{
-							Device[DevNum].Error |= 0x20; // Konstant I2C_NACKAddrError 
+							Device[DevNum].Error |= IError.Err_AI2CNotAck;
 						}
 						// Data-NACK ?
 						if ((Buffer1[1] & 0x1) == 0x1)
 						{
-							Device[DevNum].Error |= 0x40; // Konstant I2C_NACKDataError
+							Device[DevNum].Error |= IError.Err_DI2CNotAck;
 						}
 
 						// The loop stops at the first flagged chunk; chunks before it are already
@@ -3705,17 +3705,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
 			
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 			
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3723,7 +3723,7 @@ namespace USB
 			
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3737,7 +3737,7 @@ namespace USB
 				case 0:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -3746,7 +3746,7 @@ namespace USB
 				case 1:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -3755,7 +3755,7 @@ namespace USB
 				case 2:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -3801,7 +3801,7 @@ namespace USB
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 8, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3822,17 +3822,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
             
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3840,7 +3840,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -3851,7 +3851,7 @@ namespace USB
 				case 0:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -3860,7 +3860,7 @@ namespace USB
 				case 1:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -3869,7 +3869,7 @@ namespace USB
 				case 2:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -3910,7 +3910,7 @@ namespace USB
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 8, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -3931,17 +3931,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -3949,7 +3949,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -3960,7 +3960,7 @@ namespace USB
 				case 0:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return 0;
@@ -3969,7 +3969,7 @@ namespace USB
 				case 1:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return 0;
@@ -3978,7 +3978,7 @@ namespace USB
 				case 2:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return 0;
@@ -3994,7 +3994,7 @@ namespace USB
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 8, ref Device[DevNum].Error);
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 3, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -4029,24 +4029,24 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
             
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
 			}
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -4057,7 +4057,7 @@ namespace USB
 				case 0:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -4066,7 +4066,7 @@ namespace USB
 				case 1:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -4075,7 +4075,7 @@ namespace USB
 				case 2:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -4097,7 +4097,7 @@ namespace USB
 				case 128:
 					break;
 				default:
-					Device[DevNum].Error |= 0x1000; // Konstant VarParamNotValidError
+					Device[DevNum].Error |= IError.Err_PinNumber;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -4132,7 +4132,7 @@ namespace USB
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 8, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -4153,17 +4153,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
             
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -4171,7 +4171,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -4182,7 +4182,7 @@ namespace USB
 				case 0:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -4191,7 +4191,7 @@ namespace USB
 				case 1:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -4200,7 +4200,7 @@ namespace USB
 				case 2:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return;
@@ -4220,7 +4220,7 @@ namespace USB
 				case 128:
 					break;
 				default:
-					Device[DevNum].Error |= 0x1000; // Konstant VarParamNotValidError
+					Device[DevNum].Error |= IError.Err_PinNumber;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return;
@@ -4252,7 +4252,7 @@ namespace USB
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 8, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -4276,17 +4276,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return 0;
 			}
 
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -4294,7 +4294,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return 0;
@@ -4305,7 +4305,7 @@ namespace USB
 				case 0:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return 0;
@@ -4314,7 +4314,7 @@ namespace USB
 				case 1:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						Timer.Start();
 						DeviceError(DevNum, Device[DevNum].Error);
 						return 0;
@@ -4323,7 +4323,7 @@ namespace USB
 				case 2:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
-						Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+						Device[DevNum].Error |= IError.Err_McMode;
 						DeviceError(DevNum, Device[DevNum].Error);
 						Timer.Start();
 						return 0;
@@ -4343,7 +4343,7 @@ namespace USB
 				case 128:
 					break;
 				default:
-					Device[DevNum].Error |= 0x1000; // Konstant VarParamNotValidError
+					Device[DevNum].Error |= IError.Err_PinNumber;
 					DeviceError(DevNum, Device[DevNum].Error);
 					Timer.Start();
 					return 0;
@@ -4353,7 +4353,7 @@ namespace USB
 			Buffer1[1] = ReadPorts;
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 8, ref Device[DevNum].Error);
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -4362,7 +4362,7 @@ namespace USB
             
 			EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x01, ref Buffer1, 0, 3, ref Device[DevNum].Error);
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -4438,17 +4438,17 @@ namespace USB
 			if (DevNum > 31)
 			{
 				// Parameter "Device Number" unzulässig
-				DeviceError(DevNum, 2); // Konstant DeviceNumberNotValidError
+				DeviceError(DevNum, IError.Err_DeviceNumber);
 				Timer.Start();
 				return;
 			}
             
 			// Evtl. angehängte Fehlerbits löschen
-			Device[DevNum].Error &= 0x10000;
+			Device[DevNum].Error &= IError.Err_InterruptHandling;
 
 			if (Device[DevNum].Opened == false)
 			{
-				Device[DevNum].Error |= 0x1; // Konstant OpenDriverError
+				Device[DevNum].Error |= IError.Err_DeviceNotOpened;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -4456,7 +4456,7 @@ namespace USB
 
 			if (Device[DevNum].Enabled == false)
 			{
-				Device[DevNum].Error |= 0x8; // Konstant ControllerNotEnabledError
+				Device[DevNum].Error |= IError.Err_DeviceNotEnabled;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -4465,7 +4465,7 @@ namespace USB
 			if (Device[DevNum].MethodesFree.PortC_Free == false)
 			{
 				// Portregister C ist bei I2C-Betrieb pflicht
-				Device[DevNum].Error |= 0x200; // Konstant WrongErrorIModeError
+				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -4473,7 +4473,7 @@ namespace USB
 
 			if (IntNum > 1)
 			{
-				Device[DevNum].Error |= 0x8000; // Konstant IntNumberError
+				Device[DevNum].Error |= IError.Err_InterruptNumber;
 				DeviceError(DevNum, Device[DevNum].Error);
 				Timer.Start();
 				return;
@@ -4501,7 +4501,7 @@ namespace USB
 				Device[DevNum].ExtInterrupt1 = true;
 			}
 
-			if ((Device[DevNum].Error & 0x10) == 0x10)
+			if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 			{
 				// vom Slave kam kein Acknoledge (Timeout) -> API-Fehler -> Device deaktivieren
 				// Grund: Fehler kann bei Ausgabe in MsgBox zu Freeze von Windows führen
@@ -4548,7 +4548,7 @@ namespace USB
 			for (byte DevNum = 0; DevNum < 32; DevNum++)
 			{
 				// evtl. angehängte Fehlerbits löschen
-				Device[DevNum].Error &= ~0x10000; // WICHTIG wird sonst nicht gelöscht sondern wächst weiter an !!!
+				Device[DevNum].Error &= ~IError.Err_InterruptHandling; // WICHTIG wird sonst nicht gelöscht sondern wächst weiter an !!!
 
 				// Only enabled slots with at least one line armed by SetInterrupt are polled. A
 				// failed poll disables the slot, which leaves polling until SetDeviceEnabled runs
@@ -4564,9 +4564,9 @@ namespace USB
 						// Daten auslesen
 						EZUSB.iBulk_Read(Device[DevNum].DeviceHandle, 0x1, ref Buffer1[0], ref Device[DevNum].Error);
 
-						if ((Device[DevNum].Error & 0x10) == 0x10)
+						if ((Device[DevNum].Error & IError.Err_DeviceIOCtl) == IError.Err_DeviceIOCtl)
 						{
-							Device[DevNum].Error |= 0x10000; // Konstant IntRoutineError
+							Device[DevNum].Error |= IError.Err_InterruptHandling;
 							iSetDeviceDisabled(DevNum, ref Device[DevNum]);
 							DeviceError(DevNum, Device[DevNum].Error);
 						}
