@@ -1706,7 +1706,7 @@ namespace USB
 					return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = WriteByte;
 			Buffer1[2] = Addr;
 			Buffer1[3] = Data;
@@ -1772,7 +1772,7 @@ namespace USB
 					return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = WriteByte;
 			Buffer1[2] = 0;
 			Buffer1[3] = Data;
@@ -1850,7 +1850,7 @@ namespace USB
 					return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = WriteBlock;
 			Buffer1[2] = Addr;
 			// The header is [PBus, WriteBlock, Addr, count low, count mid, count high, byte 6], 7
@@ -1954,7 +1954,7 @@ namespace USB
 				return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = WriteBlock;
 			Buffer1[2] = Addr;
 			SplitByteCount(3, Count, ref Buffer1);
@@ -2051,7 +2051,7 @@ namespace USB
 					return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = WriteBlock;
 			// Without an address, byte 2 stays 0, the count still sits in bytes 3 to 5, and the
 			// header is only 6 bytes long.
@@ -2141,7 +2141,7 @@ namespace USB
 					return 0;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = ReadByte;
 			Buffer1[2] = Addr;
 
@@ -2207,7 +2207,7 @@ namespace USB
 					return 0;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = ReadByte;
 
 			// Code schreiben
@@ -2291,7 +2291,7 @@ namespace USB
 					return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = ReadBlock;
 			Buffer1[2] = Addr;
 			SplitByteCount(3, Count, ref Buffer1);
@@ -2387,7 +2387,7 @@ namespace USB
 				return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = ReadBlock;
 			Buffer1[2] = Addr;
 			SplitByteCount(3, Count, ref Buffer1);
@@ -2479,7 +2479,7 @@ namespace USB
 					return;
 			}
 
-			Buffer1[0] = 0;
+			Buffer1[0] = PBus;
 			Buffer1[1] = ReadBlock;
 			SplitByteCount(3, Count, ref Buffer1);
 
