@@ -4893,59 +4893,57 @@ namespace USB
 			{
 				string ExceptionMessage = "";
 				var MyException = new Exception();
-				// The case labels are the decimal values of the flags, for example 16 = 0x10, 512
-				// = 0x200 and 131072 = 0x20000.
 				switch (ErrorNumber)
 				{
-					case 1:
+					case IError.Err_DeviceNotOpened:
 						ExceptionMessage = "Das Öffnen des Treibers ist fehlgeschlagen ! / konstant = 0x0001";
 						break;
-					case 2:
+					case IError.Err_DeviceNumber:
 						ExceptionMessage = "Es wurde eine unzulässige Device-Nummer übergeben ! " + "(zulässig 0 .. 31)";
 						break;
-					case 4:
+					case IError.Err_DriverName:
 						ExceptionMessage = "Unzulässiger Treibername ! - Alle Devices müssen über den selben Treiber angesprochen werden " + "(z.B.: 'EZUSB') / konstant = 0x0004";
 						break;
-					case 8:
+					case IError.Err_DeviceNotEnabled:
 						ExceptionMessage = "Aufgerufene Methode bei inaktivem Controller nicht ausführbar ! / konstant = 0x0008";
 						break;
-					case 16:
+					case IError.Err_DeviceIOCtl:
 						ExceptionMessage = "API-Routine 'DeviceIoControl' ist fehlgeschlagen ! / konstant = 0x0010";
 						break;
-					case 32:
+					case IError.Err_AI2CNotAck:
 						ExceptionMessage = "Der I2C-Slave mit der angegebenen " + "Adresse hat kein Acknoledge gesendet ! / konstant = 0x0020";
 						break;
-					case 64:
+					case IError.Err_DI2CNotAck:
 						ExceptionMessage = "Beim Datentransfer wurde vom Slave kein " + "Acknoledge gesendet ! / konstant = 0x0040";
 						break;
-					case 128:
+					case IError.Err_I2CBus:
 						ExceptionMessage = "Fehler auf dem I2C-Bus aufgetreten ! " + "/ konstant = 0x0080";
 						break;
-					case 256:
+					case IError.Err_Array:
 						ExceptionMessage = "Array hat unzulässige Dimension ! (z.B. kleiner 2 Elemente) " + "/ konstant = 0x0100";
 						break;
-					case 512:
+					case IError.Err_McMode:
 						ExceptionMessage = "Die aufgerufene Methode ist im gewählten Controllermodus nicht verfügbar ! / konstant = 0x0200";
 						break;
-					case 1024:
+					case IError.Err_Pointer:
 						ExceptionMessage = "Übergebene RAM- oder EEP-Adresse ist unzulässig ! " + "/ konstant = 0x0400";
 						break;
-					case 2048:
+					case IError.Err_DownLoadFile:
 						ExceptionMessage = "Übergebener Pfad oder Datei existiert nicht / " + "hat falsches Format / lässt sich nicht öffnen / konstant = 0x0800";
 						break;
-					case 8192:
+					case IError.Err_EEPType:
 						ExceptionMessage = "Übergebener Parameter für EEP_Type ist unzulässig ! " + "(Konstanten siehe Klasse EEPType) / konstant = 0x2000";
 						break;
-					case 16384:
+					case IError.Err_ClockDelay:
 						ExceptionMessage = "Parameter für 'ClockDelay' ist grösser 7 ! " + "/ konstant = 0x4000";
 						break;
-					case 32768:
+					case IError.Err_InterruptNumber:
 						ExceptionMessage = "Interruptnummer ist unzulässig" + " / konstant = 0x8000";
 						break;
-					case 65536:
+					case IError.Err_InterruptHandling:
 						ExceptionMessage = "Fehler bei Interrupt-Routine" + " / konstant = 0x16000";
 						break;
-					case 131072:
+					case IError.Err_SetBootEEP:
 						ExceptionMessage = "Übergebene Device-ID unzulässig bzw. gelesenes Array stimmt mit zurück Geschriebenem nicht überein" + " / konstant = 0x020000";
 						break;
 				}
