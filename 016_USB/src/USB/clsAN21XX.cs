@@ -3734,7 +3734,7 @@ namespace USB
 			// port C.
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3743,7 +3743,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 1:
+				case Ports.PortB:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3752,7 +3752,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3767,13 +3767,13 @@ namespace USB
 			// earlier calls.
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					Device[DevNum].ZRegs.ZRegDirA = Pins;
 					break;
-				case 1:
+				case Ports.PortB:
 					Device[DevNum].ZRegs.ZRegDirB = Pins;
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MC_Mode == 5)
 					{
 						// In mode 5 the port C direction keeps only bits 0 to 5 of Pins, bit 6 is
@@ -3848,7 +3848,7 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3857,7 +3857,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 1:
+				case Ports.PortB:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3866,7 +3866,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3879,13 +3879,13 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					Device[DevNum].ZRegs.ZRegOutA = PortValue;
 					break;
-				case 1:
+				case Ports.PortB:
 					Device[DevNum].ZRegs.ZRegOutB = PortValue;
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MC_Mode == 5)
 					{
 						// In mode 5 only bits 0 to 5 of the port C output are kept, so 0xFF is
@@ -3957,7 +3957,7 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3966,7 +3966,7 @@ namespace USB
 						return 0;
 					}
 					break;
-				case 1:
+				case Ports.PortB:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -3975,7 +3975,7 @@ namespace USB
 						return 0;
 					}
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4008,11 +4008,11 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					return Buffer1[0];
-				case 1:
+				case Ports.PortB:
 					return Buffer1[1];
-				case 2:
+				case Ports.PortC:
 					return Buffer1[2];
 			}
 
@@ -4054,7 +4054,7 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4063,7 +4063,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 1:
+				case Ports.PortB:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4072,7 +4072,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4105,13 +4105,13 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					Device[DevNum].ZRegs.ZRegOutA = (byte) (Device[DevNum].ZRegs.ZRegOutA | Pin);
 					break;
-				case 1:
+				case Ports.PortB:
 					Device[DevNum].ZRegs.ZRegOutB = (byte) (Device[DevNum].ZRegs.ZRegOutB | Pin);
 					break;
-				case 2:
+				case Ports.PortC:
 					Device[DevNum].ZRegs.ZRegOutC = (byte) (Device[DevNum].ZRegs.ZRegOutC | Pin);
 					if (Device[DevNum].MC_Mode == 5)
 					{
@@ -4179,7 +4179,7 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4188,7 +4188,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 1:
+				case Ports.PortB:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4197,7 +4197,7 @@ namespace USB
 						return;
 					}
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4228,13 +4228,13 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					Device[DevNum].ZRegs.ZRegOutA = (byte) (Device[DevNum].ZRegs.ZRegOutA & (255 - Pin));
 					break;
-				case 1:
+				case Ports.PortB:
 					Device[DevNum].ZRegs.ZRegOutB = (byte) (Device[DevNum].ZRegs.ZRegOutB & (255 - Pin));
 					break;
-				case 2:
+				case Ports.PortC:
 					// Clearing only removes bits, so port C needs no mode-5 mask here. 255 - Pin
 					// equals the inverted single-bit mask: Pin 8 gives 247 (0xF7).
 					Device[DevNum].ZRegs.ZRegOutC = (byte) (Device[DevNum].ZRegs.ZRegOutC & (255 - Pin));
@@ -4302,7 +4302,7 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					if (Device[DevNum].MethodesFree.PortA_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4311,7 +4311,7 @@ namespace USB
 						return 0;
 					}
 					break;
-				case 1:
+				case Ports.PortB:
 					if (Device[DevNum].MethodesFree.PortB_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4320,7 +4320,7 @@ namespace USB
 						return 0;
 					}
 					break;
-				case 2:
+				case Ports.PortC:
 					if (Device[DevNum].MethodesFree.PortC_Free == false)
 					{
 						Device[DevNum].Error |= IError.Err_McMode;
@@ -4374,19 +4374,19 @@ namespace USB
 
 			switch (PortName)
 			{
-				case 0:
+				case Ports.PortA:
 					if ((Buffer1[0] & Pin) == 0)
 					{
 						RetVal = 0;
 					}
 					break;
-				case 1:
+				case Ports.PortB:
 					if ((Buffer1[1] & Pin) == 0)
 					{
 						RetVal = 0;
 					}
 					break;
-				case 2:
+				case Ports.PortC:
 					if ((Buffer1[2] & Pin) == 0)
 					{
 						RetVal = 0;
