@@ -4087,14 +4087,14 @@ namespace USB
 			// to 7.
 			switch (Pin)
 			{
-				case 1:
-				case 2:
-				case 4:
-				case 8:
-				case 16:
-				case 32:
-				case 64:
-				case 128:
+				case Pins.Pin0:
+				case Pins.Pin1:
+				case Pins.Pin2:
+				case Pins.Pin3:
+				case Pins.Pin4:
+				case Pins.Pin5:
+				case Pins.Pin6:
+				case Pins.Pin7:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_PinNumber;
@@ -4210,14 +4210,14 @@ namespace USB
 
 			switch (Pin)
 			{
-				case 1:
-				case 2:
-				case 4:
-				case 8:
-				case 16:
-				case 32:
-				case 64:
-				case 128:
+				case Pins.Pin0:
+				case Pins.Pin1:
+				case Pins.Pin2:
+				case Pins.Pin3:
+				case Pins.Pin4:
+				case Pins.Pin5:
+				case Pins.Pin6:
+				case Pins.Pin7:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_PinNumber;
@@ -4333,14 +4333,14 @@ namespace USB
 
 			switch (Pin)
 			{
-				case 1:
-				case 2:
-				case 4:
-				case 8:
-				case 16:
-				case 32:
-				case 64:
-				case 128:
+				case Pins.Pin0:
+				case Pins.Pin1:
+				case Pins.Pin2:
+				case Pins.Pin3:
+				case Pins.Pin4:
+				case Pins.Pin5:
+				case Pins.Pin6:
+				case Pins.Pin7:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_PinNumber;
