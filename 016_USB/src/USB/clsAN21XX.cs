@@ -303,29 +303,29 @@ namespace USB
 			int iCounter;
 			switch (MC_Mode)
 			{
-				case 1:
+				case MC_Modi.IMode_1:
 					FillBuffer.ArrayIMode_1(ref Buffer);
 					break;
-				case 2:
+				case MC_Modi.IMode_2:
 					FillBuffer.ArrayIMode_2(ref Buffer);
 					break;
-				case 3:
+				case MC_Modi.IMode_3:
 					FillBuffer.ArrayIMode_3(ref Buffer);
 					break;
-				case 4:
+				case MC_Modi.IMode_4:
 					FillBuffer.ArrayIMode_4(ref Buffer);
 					break;
-				case 5:
+				case MC_Modi.IMode_5:
 					FillBuffer.ArrayIMode_5(ref Buffer);
 					break;
-				case 6:
+				case MC_Modi.SimpleMode:
 					FillBuffer.ArraySimpleMode(ref Buffer);
 					break;
 			}
 
 			// Order matters: the image is written between iProgReset and iProgStart, and the
 			// interface is selected only after iProgStart.
-			if (MC_Mode != 0)
+			if (MC_Mode != MC_Modi.CommonMode)
 			{
 				EZUSB.iProgReset(Device[DevNum].DeviceHandle, ref Device[DevNum].Error);
 				EZUSB.iRAM_Write(Device[DevNum].DeviceHandle, 0, Buffer, 0, 8192, ref Device[DevNum].Error);
@@ -1695,9 +1695,9 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 1:
-				case 3:
-				case 5:
+				case MC_Modi.IMode_1:
+				case MC_Modi.IMode_3:
+				case MC_Modi.IMode_5:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -1762,8 +1762,8 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 2:
-				case 4:
+				case MC_Modi.IMode_2:
+				case MC_Modi.IMode_4:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -1839,9 +1839,9 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 1:
-				case 3:
-				case 5:
+				case MC_Modi.IMode_1:
+				case MC_Modi.IMode_3:
+				case MC_Modi.IMode_5:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -1935,7 +1935,7 @@ namespace USB
 				return;
 			}
 			
-			if (Device[DevNum].MC_Mode != 1)
+			if (Device[DevNum].MC_Mode != MC_Modi.IMode_1)
 			{
 				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
@@ -2041,8 +2041,8 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 2:
-				case 4:
+				case MC_Modi.IMode_2:
+				case MC_Modi.IMode_4:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -2130,9 +2130,9 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 1:
-				case 3:
-				case 5:
+				case MC_Modi.IMode_1:
+				case MC_Modi.IMode_3:
+				case MC_Modi.IMode_5:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -2197,8 +2197,8 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 2:
-				case 4:
+				case MC_Modi.IMode_2:
+				case MC_Modi.IMode_4:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -2280,9 +2280,9 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 1:
-				case 3:
-				case 5:
+				case MC_Modi.IMode_1:
+				case MC_Modi.IMode_3:
+				case MC_Modi.IMode_5:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -2368,7 +2368,7 @@ namespace USB
 				return;
 			}
 			
-			if (Device[DevNum].MC_Mode != 1)
+			if (Device[DevNum].MC_Mode != MC_Modi.IMode_1)
 			{
 				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
@@ -2469,8 +2469,8 @@ namespace USB
 
 			switch (Device[DevNum].MC_Mode)
 			{
-				case 2:
-				case 4:
+				case MC_Modi.IMode_2:
+				case MC_Modi.IMode_4:
 					break;
 				default:
 					Device[DevNum].Error |= IError.Err_McMode;
@@ -2554,7 +2554,7 @@ namespace USB
 				return;
 			}
 
-			if (Device[DevNum].MC_Mode == 0)
+			if (Device[DevNum].MC_Mode == MC_Modi.CommonMode)
 			{
 				Device[DevNum].Error |= IError.Err_McMode;
 				DeviceError(DevNum, Device[DevNum].Error);
@@ -3774,7 +3774,7 @@ namespace USB
 					Device[DevNum].ZRegs.ZRegDirB = Pins;
 					break;
 				case Ports.PortC:
-					if (Device[DevNum].MC_Mode == 5)
+					if (Device[DevNum].MC_Mode == MC_Modi.IMode_5)
 					{
 						// In mode 5 the port C direction keeps only bits 0 to 5 of Pins, bit 6 is
 						// always clear and bit 7 is always set. Pins 0xFF gives 0xBF and Pins 0x00
@@ -3886,7 +3886,7 @@ namespace USB
 					Device[DevNum].ZRegs.ZRegOutB = PortValue;
 					break;
 				case Ports.PortC:
-					if (Device[DevNum].MC_Mode == 5)
+					if (Device[DevNum].MC_Mode == MC_Modi.IMode_5)
 					{
 						// In mode 5 only bits 0 to 5 of the port C output are kept, so 0xFF is
 						// stored as 0x3F.
@@ -4113,7 +4113,7 @@ namespace USB
 					break;
 				case Ports.PortC:
 					Device[DevNum].ZRegs.ZRegOutC = (byte) (Device[DevNum].ZRegs.ZRegOutC | Pin);
-					if (Device[DevNum].MC_Mode == 5)
+					if (Device[DevNum].MC_Mode == MC_Modi.IMode_5)
 					{
 						// Ignore if Mode 5 = OpenCollector - Bit 6+7 must be 0
 						Device[DevNum].ZRegs.ZRegOutC = (byte) (Device[DevNum].ZRegs.ZRegOutC & 0x3F);
@@ -4598,7 +4598,7 @@ namespace USB
 		{
 			switch (Mode)
 			{
-				case 0:
+				case MC_Modi.CommonMode:
 					// Common_Free is true only in mode 0. The pipe, interface, RAM, bulk and
 					// download methods therefore work only after SetDeviceEnabled with mode 0.
 					Device.MethodesFree.Common_Free = true;
@@ -4608,7 +4608,7 @@ namespace USB
 					Device.MethodesFree.PortB_Free = false;
 					Device.MethodesFree.PortC_Free = false;
 					break;
-				case 1:
+				case MC_Modi.IMode_1:
 					Device.MethodesFree.Common_Free = false;
 					Device.MethodesFree.PB_Free = true;
 					Device.MethodesFree.I2C_Free = true;
@@ -4616,7 +4616,7 @@ namespace USB
 					Device.MethodesFree.PortB_Free = false;
 					Device.MethodesFree.PortC_Free = false;
 					break;
-				case 2:
+				case MC_Modi.IMode_2:
 					Device.MethodesFree.Common_Free = false;
 					Device.MethodesFree.PB_Free = true;
 					Device.MethodesFree.I2C_Free = true;
@@ -4624,7 +4624,7 @@ namespace USB
 					Device.MethodesFree.PortB_Free = false;
 					Device.MethodesFree.PortC_Free = true;
 					break;
-				case 3:
+				case MC_Modi.IMode_3:
 					Device.MethodesFree.Common_Free = false;
 					Device.MethodesFree.PB_Free = true;
 					Device.MethodesFree.I2C_Free = true;
@@ -4632,7 +4632,7 @@ namespace USB
 					Device.MethodesFree.PortB_Free = false;
 					Device.MethodesFree.PortC_Free = false;
 					break;
-				case 4:
+				case MC_Modi.IMode_4:
 					Device.MethodesFree.Common_Free = false;
 					Device.MethodesFree.PB_Free = true;
 					Device.MethodesFree.I2C_Free = true;
@@ -4640,7 +4640,7 @@ namespace USB
 					Device.MethodesFree.PortB_Free = false;
 					Device.MethodesFree.PortC_Free = true;
 					break;
-				case 5:
+				case MC_Modi.IMode_5:
 					Device.MethodesFree.Common_Free = false;
 					Device.MethodesFree.PB_Free = true;
 					Device.MethodesFree.I2C_Free = true;
@@ -4648,7 +4648,7 @@ namespace USB
 					Device.MethodesFree.PortB_Free = false;
 					Device.MethodesFree.PortC_Free = true;
 					break;
-				case 6:
+				case MC_Modi.SimpleMode:
 					Device.MethodesFree.Common_Free = false;
 					Device.MethodesFree.PB_Free = false;
 					Device.MethodesFree.I2C_Free = true;
