@@ -4471,7 +4471,7 @@ namespace USB
 				return;
 			}
 
-			if (IntNum > 1)
+			if (IntNum > Interrupt.EX1)
 			{
 				Device[DevNum].Error |= IError.Err_InterruptNumber;
 				DeviceError(DevNum, Device[DevNum].Error);
@@ -4481,7 +4481,7 @@ namespace USB
 
 			Buffer1[0] = MC;
 			Buffer1[1] = SetInt;
-			if (IntNum == 1)
+			if (IntNum == Interrupt.EX1)
 			{
 				Buffer1[2] = 0x2;
 			}
@@ -4492,7 +4492,7 @@ namespace USB
 
 			EZUSB.iBulk_Write(Device[DevNum].DeviceHandle, 0x02, Buffer1, 0, 3, ref Device[DevNum].Error);
 
-			if (IntNum == 0)
+			if (IntNum == Interrupt.EX0)
 			{
 				Device[DevNum].ExtInterrupt0 = true;
 			}
