@@ -100,8 +100,7 @@ Public Class BxInOutIntelHex
                 j = 0
                 ' Index of the last data pair. Example: byteCount 16 gives pairs at 9 to 39;
                 ' byteCount 0 gives 7, so nothing is read.
-                Dim loopTo As Integer = 2 * (byteCount - 1) + 9
-                For i = ofs To loopTo Step 2
+                For i = ofs To 2 * (byteCount - 1) + 9 Step 2
                     dataArray(j) = CByte(HexToUInt32(data.Substring(i, 2)))
 
                     j += 1
@@ -110,8 +109,7 @@ Public Class BxInOutIntelHex
 
                 Select Case typ
                     Case 0
-                        Dim loopTo1 As Integer = byteCount - 1
-                        For i = 0 To loopTo1
+                        For i = 0 To byteCount - 1
                             If databaseOffset <> 0 Then
                                 ' Example: after a type 4 record with data 0001, databaseOffset is
                                 ' &H10000, so offset &H0010 lands at &H10010.
