@@ -79,11 +79,11 @@ Public Class BxUtil
     Public Shared Function DeviceStringToDeviceID(aDeviceIDString As [String]) As BxTuple(Of Integer, Integer)
         ' Example: " 1 : 31 " gives (1, 31). Parts beyond the second are ignored. A string without
         ' ':' has no second part and throws, as does a non-numeric part.
-        Dim Zerlegt As String() = Split(aDeviceIDString, ":")
-        For i As Integer = 0 To Zerlegt.GetUpperBound(0)
-            Zerlegt(i) = Trim(Zerlegt(i))
+        Dim parts As String() = Split(aDeviceIDString, ":")
+        For i As Integer = 0 To parts.GetUpperBound(0)
+            parts(i) = Trim(parts(i))
         Next i
-        Return New BxTuple(Of Integer, Integer)(Int32.Parse(Zerlegt(0)), Int32.Parse(Zerlegt(1)))
+        Return New BxTuple(Of Integer, Integer)(Int32.Parse(parts(0)), Int32.Parse(parts(1)))
     End Function
 
     ''' <summary>
