@@ -142,19 +142,19 @@ Public Class BxUtil
 
 
     ''' <summary>
-    ''' Copies the ASCII bytes of value plus a 0 terminator, tmp.Length + 1 bytes, into data at
+    ''' Copies the ASCII bytes of value plus a 0 terminator, asciiBytes.Length + 1 bytes, into data at
     ''' offset. Example: "AB" at 10 sets bytes 10 to 12 to &amp;H41, &amp;H42 and 0. value has to
     ''' stay under 256 bytes to fit dumpArray, and data needs room for the terminator.
     ''' </summary>
     Public Shared Sub WriteStringIntoByteArray(value As String, data As Byte(), offset As Integer)
-        Dim tmp As Byte() = System.Text.Encoding.ASCII.GetBytes(value)
+        Dim asciiBytes As Byte() = System.Text.Encoding.ASCII.GetBytes(value)
         Dim dumpArray As Byte() = New Byte(255) {}
         For i As Integer = 0 To dumpArray.Length - 1
             dumpArray(i) = &HFF
         Next
-        Array.Copy(tmp, dumpArray, tmp.Length)
-        dumpArray(tmp.Length) = &H0
-        Array.Copy(dumpArray, 0, data, offset, tmp.Length + 1)
+        Array.Copy(asciiBytes, dumpArray, asciiBytes.Length)
+        dumpArray(asciiBytes.Length) = &H0
+        Array.Copy(dumpArray, 0, data, offset, asciiBytes.Length + 1)
     End Sub
 
 
