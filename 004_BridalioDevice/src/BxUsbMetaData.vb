@@ -260,10 +260,10 @@ Public Class BxUsbMetaData
                 MonoUsbApi.SetConfiguration(handle, 1)
                 If UsbClaimInterface(handle, 0) Then
                     Atmel.Dfu.DfuClearStatus(handle)
-                    Dim antw As Atmel.Dfu.DfuGetStatusReceive = Atmel.Dfu.DfuGetStatus(handle)
+                    Dim statusReply As Atmel.Dfu.DfuGetStatusReceive = Atmel.Dfu.DfuGetStatus(handle)
                     ' No version queries go out on this path; an OK status sets these fixed
                     ' values.
-                    If antw.Status = Atmel.DfuStatus.OK Then
+                    If statusReply.Status = Atmel.DfuStatus.OK Then
                         HardwareVersion = "1.0"
                         FirmwareVersion = "1.0"
                         Serial = "DFU"
