@@ -38,7 +38,7 @@ Public Class BxFirmwareTools
     Public Function EncryptFirmware(srcData As Byte(), privateKey32 As Byte()) As Byte()
         'Encrypt Data
         Dim X As Byte = 0
-        Dim Wwert As Byte
+        Dim keyIndex As Byte
         Dim newKey As Byte
         Dim newValue As Byte = 0
         Dim k As Long
@@ -49,8 +49,8 @@ Public Class BxFirmwareTools
 
         'encrypt data chain with live key
         For k = 2 To CLng(srcData.Length - 1)
-            Wwert = CByte((Not X) And 31)
-            newKey = CByte(CLng(k) * privateKey32(Wwert) And 255)
+            keyIndex = CByte((Not X) And 31)
+            newKey = CByte(CLng(k) * privateKey32(keyIndex) And 255)
             result(k) = srcData(k) Xor privateKey32(X) Xor newKey Xor newValue
             If k >= 789 Then
                 'Baserand
@@ -74,7 +74,7 @@ Public Class BxFirmwareTools
         Dim X As Byte = 0
         Dim newValue As Byte = 0
 
-        Dim im1 As Byte
+        Dim keyIndex As Byte
 
         Dim key As Byte
 
@@ -84,8 +84,8 @@ Public Class BxFirmwareTools
 
         'Decrypt Data
         For i = CLng(2) To CLng(srcData.Length - 1)
-            im1 = CByte((Not X) And 31)
-            key = CByte(i * privatekey(im1) And 255)
+            keyIndex = CByte((Not X) And 31)
+            key = CByte(i * privatekey(keyIndex) And 255)
             result(i) = srcData(i) Xor privatekey(X) Xor key Xor newValue
             If i >= 789 Then
                 'Baserand
