@@ -154,23 +154,23 @@ Public Class BxFirmwareTools
             Return result
         End If
 
-        Dim fwOne As Byte() = New Byte() {}
-        Dim fwTwo As Byte() = New Byte() {}
+        Dim cypressFirmware As Byte() = New Byte() {}
+        Dim silabsFirmware As Byte() = New Byte() {}
 
-        BxInOutIntelHex.LoadIntelHexFile(file_A, fwOne, 0, False, 255, 0, 0)
-        Console.WriteLine(String.Format("Cypress Firmware Size: {0:n0} Byte", fwOne.Length))
+        BxInOutIntelHex.LoadIntelHexFile(file_A, cypressFirmware, 0, False, 255, 0, 0)
+        Console.WriteLine(String.Format("Cypress Firmware Size: {0:n0} Byte", cypressFirmware.Length))
 
-        BxInOutIntelHex.LoadIntelHexFile(file_B, fwTwo, 0, False, 255, 0, 0)
-        Console.WriteLine(String.Format("Silabs Firmware Size: {0:n0} Byte", fwTwo.Length))
-        Dim fwThree As Byte() = File.ReadAllBytes(file_C)
-        Console.WriteLine(String.Format("Altera FPGA Firmware Size: {0:n0} Byte", fwThree.Length))
+        BxInOutIntelHex.LoadIntelHexFile(file_B, silabsFirmware, 0, False, 255, 0, 0)
+        Console.WriteLine(String.Format("Silabs Firmware Size: {0:n0} Byte", silabsFirmware.Length))
+        Dim alteraFirmware As Byte() = File.ReadAllBytes(file_C)
+        Console.WriteLine(String.Format("Altera FPGA Firmware Size: {0:n0} Byte", alteraFirmware.Length))
 
         Dim fwComplete As Byte()
         Using ms = New MemoryStream()
             Using gzs = New System.IO.Compression.GZipStream(ms, System.IO.Compression.CompressionMode.Compress)
-                WriteDataRecord(gzs, fwOne)
-                WriteDataRecord(gzs, fwTwo)
-                WriteDataRecord(gzs, fwThree)
+                WriteDataRecord(gzs, cypressFirmware)
+                WriteDataRecord(gzs, silabsFirmware)
+                WriteDataRecord(gzs, alteraFirmware)
             End Using
 
             fwComplete = ms.ToArray()
@@ -1075,10 +1075,10 @@ Public Class BxFirmwareTools
             Environment.Exit(-1)
         End If
 
-        Dim fwTask2 As Byte() = New Byte(firmwareBox.SilabsFirmware.Length - 1) {}
-        Array.Copy(firmwareBox.SilabsFirmware, fwTask2, fwTask2.Length)
+        Dim silabsFirmware As Byte() = New Byte(firmwareBox.SilabsFirmware.Length - 1) {}
+        Array.Copy(firmwareBox.SilabsFirmware, silabsFirmware, silabsFirmware.Length)
 
-        If Not ProgramSilabsC8051F132(handle, fwTask2) Then
+        If Not ProgramSilabsC8051F132(handle, silabsFirmware) Then
             Environment.Exit(-1)
         End If
         BxConsoleUtil.PrintOKMessage("Stopped MCU boot loader.")
