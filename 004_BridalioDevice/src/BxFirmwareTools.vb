@@ -50,7 +50,7 @@ Public Class BxFirmwareTools
         'encrypt data chain with live key
         For k = 2 To CLng(srcData.Length - 1)
             keyIndex = CByte((Not X) And 31)
-            newKey = CByte(CLng(k) * privateKey32(keyIndex) And 255)
+            newKey = CByte(k * privateKey32(keyIndex) And 255)
             result(k) = srcData(k) Xor privateKey32(X) Xor newKey Xor newValue
             If k >= 789 Then
                 'Baserand
