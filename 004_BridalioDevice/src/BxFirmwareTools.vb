@@ -102,9 +102,7 @@ Public Class BxFirmwareTools
 
     Public Function DecryptFirmware(filePath As String, privatekey As Byte()) As Byte()
         Dim enc As Byte() = File.ReadAllBytes(filePath)
-        Dim dec As Byte() = DecryptFirmware(enc, privatekey)
-
-        Return dec
+        Return DecryptFirmware(enc, privatekey)
     End Function
 
 #End Region
