@@ -426,17 +426,17 @@ Partial Public Class MainForm
     ''' file step. No file is written then, even when a path is given.
     ''' </summary>
     Friend Sub AutoIdentifyChip(ByVal SaveChipInfoIntoFile As String)
-      Dim MyChip_ID As Integer
+      Dim chipVariantId As Integer
 
       Select Case ProgExpressMode
         Case ProgExpressModeEnum.ProgramChip
-          MyChip_ID = _ucProgramChip.AutoIdentifyChip()
+          chipVariantId = _ucProgramChip.AutoIdentifyChip()
         Case ProgExpressModeEnum.CopyChip
-          MyChip_ID = _ucCopyChip.AutoIdentifyChip()
+          chipVariantId = _ucCopyChip.AutoIdentifyChip()
         Case ProgExpressModeEnum.ReadChip
-          MyChip_ID = _ucReadChip.AutoIdentifyChip()
+          chipVariantId = _ucReadChip.AutoIdentifyChip()
         Case ProgExpressModeEnum.ProductionMode
-          MyChip_ID = _ucProductionMode.AutoIdentifyChip()
+          chipVariantId = _ucProductionMode.AutoIdentifyChip()
         Case Else
           MsgBox("The auto identify command is not supported in " & ProgExpressMode.ToString & " mode!")
           Exit Sub
@@ -449,9 +449,9 @@ Partial Public Class MainForm
           Using MySw As New System.IO.StreamWriter(SaveChipInfoIntoFile, False)
           ' An ID of -1 or below means the chip was not recognized, and only a single line is
           ' written.
-          If MyChip_ID > -1 Then
-            Dim ChipName As String = DBAccess.GetInstance(DataBaseEnum.ChipDB).GetChipNameListFromChipVariantID(MyChip_ID, True)
-            MySw.WriteLine("ChipVariantID: " & MyChip_ID.ToString)
+          If chipVariantId > -1 Then
+            Dim ChipName As String = DBAccess.GetInstance(DataBaseEnum.ChipDB).GetChipNameListFromChipVariantID(chipVariantId, True)
+            MySw.WriteLine("ChipVariantID: " & chipVariantId.ToString)
             MySw.WriteLine("Name: " & ChipName)
           Else
             MySw.WriteLine("Chip not recognized!")
