@@ -137,10 +137,10 @@ Partial Public Class MainForm
                 If ThisChipMemorySettings.UserSettings.UseSpecificBufferArea Then
                     sw.WriteLine("    Buffer first used byte: " & ThisChipMemorySettings.UserSettings.BufferFirstUsedByteAddress_RoundedUp)
                 End If
-                Dim SectorareListing As String = Number.GetTextListingFromArray(ThisChipMemorySettings.UserSettings.SectorProtection)
+                Dim sectorListing As String = Number.GetTextListingFromArray(ThisChipMemorySettings.UserSettings.SectorProtection)
                 ' An empty or Nothing listing leaves out the sector protection line.
-                If Not String.IsNullOrEmpty(SectorareListing) Then
-                    sw.WriteLine("    Sector protection: " & SectorareListing)
+                If Not String.IsNullOrEmpty(sectorListing) Then
+                    sw.WriteLine("    Sector protection: " & sectorListing)
                 End If
 
                 '------------------------------------------------------------------------
