@@ -229,12 +229,12 @@ Partial Public Class MainForm
                                 SingleFileObject.FilePath = arg
 
                             Case "multifilemode"
-                                Dim mfm As Boolean
+                                Dim isMultiFileMode As Boolean
                                 ' An unparsable value leaves the current setting unchanged and
                                 ' does not abort the load. The same holds for the other TryParse
                                 ' cases below.
-                                If Boolean.TryParse(arg, mfm) Then
-                                    ModeSettings.MultiFileMode = mfm
+                                If Boolean.TryParse(arg, isMultiFileMode) Then
+                                    ModeSettings.MultiFileMode = isMultiFileMode
                                 End If
 
                                 ' file object properties
