@@ -151,12 +151,10 @@ Partial Public Class MainForm
         End If
 
         Dim tstCtl As BxProgrammerTestGUI
-        Dim tstWnd As Form
 
         tstCtl = New BxProgrammerTestGUI()
 
-        tstWnd = tstCtl
-        tstWnd.ShowDialog(Form.ActiveForm)
+        tstCtl.ShowDialog(Form.ActiveForm)
 
     End Sub
 
