@@ -150,11 +150,11 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
-        Dim tstCtl As BxProgrammerTestGUI
+        Dim testForm As BxProgrammerTestGUI
 
-        tstCtl = New BxProgrammerTestGUI()
+        testForm = New BxProgrammerTestGUI()
 
-        tstCtl.ShowDialog(Form.ActiveForm)
+        testForm.ShowDialog(Form.ActiveForm)
 
     End Sub
 
