@@ -109,7 +109,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub BxToolStripButton1_Click(sender As System.Object, e As EventArgs) Handles FirmwareUpdateButton.Click
+    Private Sub FirmwareUpdateButton_Click(sender As System.Object, e As EventArgs) Handles FirmwareUpdateButton.Click
         ' Firmware update is unavailable while operator mode is on.
         If OperatorLock Then
             If BxConstants.ShowWarnings Then BxMsgBox.ShowDialog(StringProvider.Strings.Security.OperatorMode.ErrorOperatorModeIsOn)
@@ -320,7 +320,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub BxWindowsFormsToolbar1_Paint(sender As Object, e As PaintEventArgs) Handles TopToolbar.Paint
+    Private Sub TopToolbar_Paint(sender As Object, e As PaintEventArgs) Handles TopToolbar.Paint
 
         Dim logoImage As Image = My.Resources.ProgExpressLogo
         Dim x As Integer = 4
