@@ -201,7 +201,7 @@ Partial Public Class SettingsGUI
     ''' This only marks the change. The new project password is hashed and stored on the next
     ''' UseSettings call, which typing here does not trigger.
     ''' </summary>
-    Private Sub txtLockPassword_TextChanged(sender As Object, e As EventArgs) Handles ProjectPasswordTextbox.TextChanged
+    Private Sub ProjectPasswordTextbox_TextChanged(sender As Object, e As EventArgs) Handles ProjectPasswordTextbox.TextChanged
         If UpdateingProjectPassword = False Then
             PasswordChanged = True
         End If
@@ -459,7 +459,7 @@ Partial Public Class SettingsGUI
     End Sub
 #End Region
 
-    Private Sub BxGroupBox1_Enter(sender As Object, e As EventArgs) Handles grpAutoRecognition.Enter
+    Private Sub grpAutoRecognition_Enter(sender As Object, e As EventArgs) Handles grpAutoRecognition.Enter
 
     End Sub
 End Class

@@ -261,7 +261,7 @@ Partial Public Class SettingsGUI
         Sound.PlaySound(cboSoundProcessFailedPath.Text)
     End Sub
 
-    Private Sub txtLockPassword_KeyUp(sender As Object, e As KeyEventArgs) Handles ProjectPasswordTextbox.KeyUp
+    Private Sub ProjectPasswordTextbox_KeyUp(sender As Object, e As KeyEventArgs) Handles ProjectPasswordTextbox.KeyUp
         ' Any non-empty text ticks the checkbox, and clearing the text unticks it.
         ProjectSecureOpModeByPasswordCheckbox.Checked = (ProjectPasswordTextbox.Text <> "")
     End Sub
