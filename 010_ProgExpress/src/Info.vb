@@ -30,7 +30,7 @@ Public Class Info
         End Set
     End Property
 
-    Private Sub LL_Link_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblLink.LinkClicked
+    Private Sub llblLink_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblLink.LinkClicked
         Dim theLink As String
 
         ' Any UI culture name containing "de" selects the first page.
@@ -68,11 +68,11 @@ Public Class Info
         Timer_Close.Enabled = False
     End Sub
 
-    Private Sub L_InfoText1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblInfoText1.Click
+    Private Sub lblInfoText1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblInfoText1.Click
         Me.Visible = False
     End Sub
 
-    Private Sub L_InfoText2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblInfoText2.Click
+    Private Sub lblInfoText2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblInfoText2.Click
         Me.Visible = False
     End Sub
 
