@@ -85,7 +85,7 @@ Public Class BXProxySettings
         End Using
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UserRadioButton.CheckedChanged
+    Private Sub UserRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UserRadioButton.CheckedChanged
         ' The designer starts this control hidden. It is shown only in manual mode.
         UserProxyEntryCtrl.Visible = (UserRadioButton.Checked)
     End Sub
