@@ -15,7 +15,7 @@ Public Class BXProxySettings
     ''' The manual fields are visible only while the manual option is checked; the designer hides
     ''' them to match the default "no proxy" choice.
     ''' </summary>
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManualProxyRadioButton.CheckedChanged
+    Private Sub ManualProxyRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManualProxyRadioButton.CheckedChanged
         BxProxyManualEntry1.Visible = ManualProxyRadioButton.Checked
 
     End Sub
