@@ -502,7 +502,7 @@ Public Class BxFirmwareTools
     Private Function CypressWriteEepromByte(handle As MonoUsbDeviceHandle, address As UShort, data As Byte) As Boolean
         Dim buf As Byte() = {data}
 
-        Return MonoUsbApi.ControlTransfer(handle, &H40, &HA3, CShort(address), 0, buf, 1, 5000) = 1
+        Return MonoUsbApi.ControlTransfer(handle, &H40, RW_MEMORY, CShort(address), 0, buf, 1, 5000) = 1
     End Function
 
     ''' <summary>
@@ -755,7 +755,7 @@ Public Class BxFirmwareTools
         Return success
     End Function
 
-    Private Function CypressWriteEepromChunk(handle As MonoUsbDeviceHandle, address As UShort, data As Byte(), offset As Integer, length As Integer, Optional command As Byte = &HA3) As Boolean
+    Private Function CypressWriteEepromChunk(handle As MonoUsbDeviceHandle, address As UShort, data As Byte(), offset As Integer, length As Integer, Optional command As Byte = RW_MEMORY) As Boolean
         Dim buf As Byte() = New Byte(length - 1) {}
         Array.Copy(data, offset, buf, 0, length)
 
