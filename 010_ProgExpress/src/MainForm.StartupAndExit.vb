@@ -557,14 +557,14 @@ Partial Public Class MainForm
         Text = WindowTitle
     End Sub
 
-    Private _iLastProjectOpenedOrSavedThisSession As String = ""
+    Private _lastProjectOpenedOrSavedThisSession As String = ""
     Private Property LastProjectOpenedOrSavedThisSession As String
         Get
-            Return _iLastProjectOpenedOrSavedThisSession
+            Return _lastProjectOpenedOrSavedThisSession
         End Get
         Set(value As String)
             ' Each assignment refreshes the window title.
-            _iLastProjectOpenedOrSavedThisSession = value
+            _lastProjectOpenedOrSavedThisSession = value
             UpdateWindowTitle()
         End Set
     End Property
