@@ -88,7 +88,7 @@ Partial Public Class MainForm
         _ucProductionMode.ChooseDestinationChipControl.SetChipVariant(124, "Winbond W29EE011P-90", True)
         _ucProductionMode.ChooseLoadFileControl.FileName = "Y:\Files\ProgramData1MBit.bin"
 
-        _logControl1.Log.ClearLog()
+        _logControl.Log.ClearLog()
         GlobalProgrammerSettings.MsgWarningFileSize = False
 
         Dim S As New ScreenShotGenerator.SizeExtendParameters(-1, 0, -1, -130)
@@ -256,7 +256,7 @@ Partial Public Class MainForm
 
         Height = 850
 
-        _logControl1.Log.ExpandAll()
+        _logControl.Log.ExpandAll()
         ScreenShotGenerator.GetAndSaveScreenshot(_dockableWindowLog.HostedControl, "Log")
 
         Width = 800

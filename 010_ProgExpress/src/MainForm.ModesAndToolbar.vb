@@ -256,7 +256,7 @@ Partial Public Class MainForm
 
         _engineTunerControl = New BxEngineTunerControl
         _dataEditControl = New BxHexDataEdit()
-        _logControl1 = New BxLogControl
+        _logControl = New BxLogControl
 
         ' Production Mode Control list
         _productionControlList = BxProductionControlList.Singleton
@@ -283,8 +283,8 @@ Partial Public Class MainForm
         ctnPnlLog.TabText = "Log"
         ctnPnlLog.ShowIcon = True
         ctnPnlLog.Icon = BitmapToIcon(My.Resources.note_information_16x16_32)
-        ctnPnlLog.Controls.Add(_logControl1)
-        _logControl1.Dock = DockStyle.Fill
+        ctnPnlLog.Controls.Add(_logControl)
+        _logControl.Dock = DockStyle.Fill
 
         ctnProductionControl.TabText = "Production"
         ctnProductionControl.ShowIcon = True

@@ -58,7 +58,7 @@ Partial Public Class MainForm
     ''' </summary>
     ''' <remarks></remarks>
     Friend Sub RemoteClearLog()
-        _logControl1.Log.ClearLog()
+        _logControl.Log.ClearLog()
     End Sub
 
     ''' <summary>
@@ -67,7 +67,7 @@ Partial Public Class MainForm
     ''' <param name="FileName">The filename that the log should be saved to</param>
     ''' <remarks></remarks>
     Friend Sub RemoteSaveLog(ByVal FileName As String)
-        _logControl1.Log.SaveLogTreeView(FileName)
+        _logControl.Log.SaveLogTreeView(FileName)
     End Sub
 
     ''' <summary>
@@ -211,7 +211,7 @@ Partial Public Class MainForm
         chipData.VideoSetup()
 
         'clear log
-        _logControl1.Log.ClearLog()
+        _logControl.Log.ClearLog()
 
         'change and show default mode
         ChangeMode(ProgExpressModeEnum.ProgramChip, False)
@@ -227,7 +227,7 @@ Partial Public Class MainForm
     Public Sub SetScreenshotSettings(ByVal ScreenshotType As BxScreenshotType)
         ' The log is cleared for every screenshot type, even one with no case below, which
         ' then leaves the size and mode as they were.
-        _logControl1.Log.ClearLog()
+        _logControl.Log.ClearLog()
         Select Case ScreenshotType
             ' The big layouts are 1020 by 650. The small ones are 875 or 785 wide and 625
             ' high.
@@ -332,9 +332,9 @@ Partial Public Class MainForm
                     _dockPanel.Dispose()
                     _dockPanel = Nothing
                 End If
-                If Not _logControl1 Is Nothing Then
-                    _logControl1.Dispose()
-                    _logControl1 = Nothing
+                If Not _logControl Is Nothing Then
+                    _logControl.Dispose()
+                    _logControl = Nothing
                 End If
                 If Not _productionControlList Is Nothing Then
                     _productionControlList.Dispose()

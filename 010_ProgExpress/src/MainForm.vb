@@ -107,7 +107,7 @@ Partial Public Class MainForm
     Private ProgramModeSettings As ProcessControl.ProcessControlSettings = New ProcessControl.ProcessControlSettings
     ''' <summary>
     ''' Creates the program control once and keeps it hidden until its mode is shown. Later calls do
-    ''' nothing, so settings are applied only at first creation. _logControl1 must exist before the
+    ''' nothing, so settings are applied only at first creation. _logControl must exist before the
     ''' first call.
     ''' </summary>
     Private Sub LoadProgramChipMode(ByVal SkipLoadSettings As Boolean)
@@ -117,7 +117,7 @@ Partial Public Class MainForm
             _ucProgramChip.BackColor = Color.Transparent
             _ucProgramChip.Dock = DockStyle.Fill
 
-            _ucProgramChip.JobLogView = _logControl1.Log
+            _ucProgramChip.JobLogView = _logControl.Log
 
             _ucProgramChip.Visible = False
 
@@ -148,7 +148,7 @@ Partial Public Class MainForm
             _ucCopyChip.BackColor = Color.Transparent
             _ucCopyChip.Dock = DockStyle.Fill
 
-            _ucCopyChip.JobLogView = _logControl1.Log
+            _ucCopyChip.JobLogView = _logControl.Log
             _ucCopyChip.Visible = False
 
             AddHandler _ucCopyChip.ProcessFinished, AddressOf RemoteControl.ProcessFinished
@@ -171,7 +171,7 @@ Partial Public Class MainForm
             _ucReadChip.AppeareanceMode = ProcessControlMode.Read
             _ucReadChip.BackColor = Color.Transparent
             _ucReadChip.Dock = DockStyle.Fill
-            _ucReadChip.JobLogView = _logControl1.Log
+            _ucReadChip.JobLogView = _logControl.Log
             _ucReadChip.Visible = False
 
             AddHandler _ucReadChip.ProcessFinished, AddressOf RemoteControl.ProcessFinished
@@ -195,7 +195,7 @@ Partial Public Class MainForm
             _ucProductionMode.BackColor = Color.Transparent
             _ucProductionMode.Dock = DockStyle.Fill
 
-            _ucProductionMode.JobLogView = _logControl1.Log
+            _ucProductionMode.JobLogView = _logControl.Log
 
             _ucProductionMode.Visible = False
 
@@ -220,7 +220,7 @@ Partial Public Class MainForm
             _ucHexEditor = New Bridalio.Hardware.BxHexDataControl(BxSoftwareProduct)
             _ucHexEditor.Dock = DockStyle.Fill
 
-            _ucHexEditor.JobLogView = _logControl1.Log
+            _ucHexEditor.JobLogView = _logControl.Log
 
             _ucHexEditor.Visible = False
 
@@ -340,7 +340,7 @@ Partial Public Class MainForm
 
     Private _dockPanel As WeifenLuo.WinFormsUI.Docking.DockPanel
 
-    Private _logControl1 As BxLogControl
+    Private _logControl As BxLogControl
     Private _engineTunerControl As BxEngineTunerControl
     Private _productionControlList As BxProductionControlList
     Private _dataEditControl As BxHexDataEdit
