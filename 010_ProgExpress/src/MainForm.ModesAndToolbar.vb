@@ -160,8 +160,8 @@ Partial Public Class MainForm
 
     Private Sub AboutProgExpressButton_Click(sender As System.Object, e As EventArgs) Handles AboutProgExpressButton.Click
 
-        Dim BxSpashScreenObj As Splash
-        BxSpashScreenObj = Splash.GetInstance
+        Dim splashScreen As Splash
+        splashScreen = Splash.GetInstance
 
         ' The same button toggles the splash: it opens the splash when hidden and closes it when
         ' shown.
@@ -170,10 +170,10 @@ Partial Public Class MainForm
             Dim Info As String
             Info = StringProvider.Strings.Chip.Common.ChipDatabaseDate + " " + DBAccess.GetInstance.GetDataBaseDateString
 
-            BxSpashScreenObj.Open(100, Info)
-            BxSpashScreenObj.AllowCloseOnClick(True)
+            splashScreen.Open(100, Info)
+            splashScreen.AllowCloseOnClick(True)
         Else
-            BxSpashScreenObj.Close()
+            splashScreen.Close()
         End If
     End Sub
 
