@@ -127,7 +127,7 @@ Public Class MainWindowTests
         Finally
             RemoveHandler Chip("_ucProgramChip").ProcessFinished, onFinished
         End Try
-        Dim log = CType(Part(_form, "_logControl1"), BxLogControl).Log
+        Dim log = CType(Part(_form, "_logControl"), BxLogControl).Log
         Dim lines = log.Nodes.Cast(Of TreeNode).Last().Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()
         Assert.Contains(lines, Function(l) l.StartsWith("ProgramChipDataWithBuffer: OK"))
         Assert.Contains(lines, Function(l) l.StartsWith("VerifyDestinationChipDataWithBuffer: OK"))
