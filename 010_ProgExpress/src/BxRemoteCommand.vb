@@ -11,7 +11,7 @@ Public Class BxRemoteCommand
     Public Command As String
     Public Parameter() As String
 
-    Private Shared Function ReplaceArgumentWithSpaces(m As Match) As String
+    Private Shared Function ReplaceSpacesInArgument(m As Match) As String
         ' Spaces inside quotes become ⁂ so Split keeps the argument whole, and the quotes are
         ' removed. A literal ⁂ in the input also ends up as a space.
         Return m.Value.Replace(" ", "⁂").Trim(""""c)
@@ -54,7 +54,7 @@ Public Class BxRemoteCommand
             If parameterString.Contains("""") Then
                 ' The lazy pattern matches each quoted pair separately; an unpaired quote is left
                 ' unchanged.
-                parameterString = Regex.Replace(parameterString, """[^""]*?""", AddressOf ReplaceArgumentWithSpaces)
+                parameterString = Regex.Replace(parameterString, """[^""]*?""", AddressOf ReplaceSpacesInArgument)
             End If
 
             ' Den Parameterstring in die einzelnen Parameter extrahieren. 
