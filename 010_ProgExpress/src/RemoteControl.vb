@@ -251,12 +251,12 @@ Public Class RemoteControl
             Case "processstep"
                 ' Steps are 1-based in commands and 0-based here: "processstep 2 on" selects index
                 ' 1.
-                Dim Step1 As Integer = CInt(Command.Parameter(0)) - 1
+                Dim stepIndex As Integer = CInt(Command.Parameter(0)) - 1
                 Dim Selected As Boolean
 
                 Selected = Command.Parameter(1) = "on"
 
-                My.Forms.MainForm.SetProcessState(My.Forms.MainForm.ProgExpressMode, Step1, Selected)
+                My.Forms.MainForm.SetProcessState(My.Forms.MainForm.ProgExpressMode, stepIndex, Selected)
 
             Case "autoidentify"
                 If Command.CountParameter = 0 Then
