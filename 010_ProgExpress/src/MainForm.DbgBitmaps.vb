@@ -59,7 +59,7 @@ Partial Public Class MainForm
         LogWindowCollapsed(1) = True
         LogWindowCollapsed(6) = True
 
-        SetScreenshotSize1()
+        SetScreenshotSize956x454()
 
         ' The user gets a single chance to move the pointer. If it is still over the window after
         ' the message closes, the routine stops.
@@ -224,7 +224,7 @@ Partial Public Class MainForm
         ScreenShotGenerator.GetAndSaveScreenshot(SerialNumbersForm, "Serial", S)
         SerialNumbersForm.Close()
 
-        SetScreenshotSize3()
+        SetScreenshotSize800x600()
         ChangeMode(ProgExpressModeEnum.ProgramChip, False)
 
         _ucProgramChip.SetJobPanelVisible(True)
@@ -313,19 +313,19 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub SetScreenshotSize1()
+    Private Sub SetScreenshotSize956x454()
         Me.Location = New Point(50, 50)
         Me.Width = 956
         Me.Height = 454
     End Sub
 
-    Private Sub SetScreenshotSize2()
+    Private Sub SetScreenshotSize800x550()
         Me.Location = New Point(50, 50)
         Me.Width = 800
         Me.Height = 550
     End Sub
 
-    Private Sub SetScreenshotSize3()
+    Private Sub SetScreenshotSize800x600()
         Me.Location = New Point(50, 50)
         Me.Width = 800
         Me.Height = 600
