@@ -229,29 +229,29 @@ Public Class Form1
         File.Copy(Application.ExecutablePath, myShadowCopyExecuteablePath, True)
 
         'Starte myUpdatePath als ShadowCopy und schließe den unsauberen Updater
-        Dim i As New ProcessStartInfo()
-        i.UseShellExecute = True
-        i.WorkingDirectory = Path.GetTempPath
-        i.FileName = myShadowCopyExecuteablePath
-        i.Arguments = String.Empty
+        Dim processStartInfo As New ProcessStartInfo()
+        processStartInfo.UseShellExecute = True
+        processStartInfo.WorkingDirectory = Path.GetTempPath
+        processStartInfo.FileName = myShadowCopyExecuteablePath
+        processStartInfo.Arguments = String.Empty
 
         If mySilentFlag Then
-            i.Arguments &= " /s"
+            processStartInfo.Arguments &= " /s"
         End If
 
         If myProxyCommandLineArgument IsNot Nothing Then
-            i.Arguments &= " " & myProxyCommandLineArgument
+            processStartInfo.Arguments &= " " & myProxyCommandLineArgument
         End If
 
-        i.Arguments &= " lang=" & System.Enum.GetName(GetType(BxUpdaterLanguage), Lang.CurrentLanguage)
+        processStartInfo.Arguments &= " lang=" & System.Enum.GetName(GetType(BxUpdaterLanguage), Lang.CurrentLanguage)
 
         Dim folder As String = IO.Path.GetDirectoryName(myShadowCopyExecuteablePath)
         If Not BXUpdateControl.CurrentUserHasFullTrustForFolder(folder) Then
-            i.Verb = "runas"
+            processStartInfo.Verb = "runas"
         End If
 
         Try
-            Dim p As Process = Process.Start(i)
+            Dim p As Process = Process.Start(processStartInfo)
         Catch ex As Exception
 
         End Try
