@@ -417,10 +417,10 @@ Public Class Form1
     Private Sub CheckAndCompareOnlineApp(ByVal xmlDump As String)
         MultifunctionButtonButton.Tag = Nothing
 
-        Dim OlineAppInfoCollection As OnlineAppInfoCollection = BXUpdateControl.DeserializeOnlieAppCollection(xmlDump)
+        Dim collectionInternet As OnlineAppInfoCollection = BXUpdateControl.DeserializeOnlieAppCollection(xmlDump)
         Dim appInfo As OnlineAppInfo = Nothing
 
-        For Each ct As OnlineAppInfo In OlineAppInfoCollection
+        For Each ct As OnlineAppInfo In collectionInternet
             If (Not Me.ProductNameLabel.Text.Equals(ct.ProductName, StringComparison.OrdinalIgnoreCase)) Then
                 Continue For
             End If
