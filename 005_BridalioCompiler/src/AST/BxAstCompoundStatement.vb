@@ -85,12 +85,12 @@ Namespace AST
         End Sub
 
         Public Overrides Function ToTreeNode() As TreeNode
-            Dim octree As TreeNode = MyBase.ToTreeNode()
-            octree.Text = "Compound"
-            octree.ImageIndex = 16
-            octree.SelectedImageIndex = 16
-            octree.Tag = Me
-            Return octree
+            Dim result As TreeNode = MyBase.ToTreeNode()
+            result.Text = "Compound"
+            result.ImageIndex = 16
+            result.SelectedImageIndex = 16
+            result.Tag = Me
+            Return result
         End Function
 
         ''' <summary>

@@ -94,15 +94,15 @@ Namespace AST
         End Sub
 
         Public Overrides Function ToTreeNode() As System.Windows.Forms.TreeNode
-            Dim octree As System.Windows.Forms.TreeNode = MyBase.ToTreeNode()
-            octree.Text = "Branch"
+            Dim result As System.Windows.Forms.TreeNode = MyBase.ToTreeNode()
+            result.Text = "Branch"
             If Me._testExpression IsNot Nothing Then
                 Dim nTest As New System.Windows.Forms.TreeNode("Condition", 4, 4)
                 nTest.Nodes.Add(Me._testExpression.ToTreeNode())
                 ' Inserted at index 0 so the condition appears above the branch nodes.
-                octree.Nodes.Insert(0, nTest)
+                result.Nodes.Insert(0, nTest)
             End If
-            Return octree
+            Return result
         End Function
 
 

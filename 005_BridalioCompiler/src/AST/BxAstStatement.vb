@@ -40,10 +40,10 @@ Namespace AST
         ''' All statements share the "Statement" image in both normal and selected state.
         ''' </summary>
         Public Overrides Function ToTreeNode() As System.Windows.Forms.TreeNode
-            Dim octree As System.Windows.Forms.TreeNode = MyBase.ToTreeNode()
-            octree.ImageKey = "Statement"
-            octree.SelectedImageKey = octree.ImageKey
-            Return octree
+            Dim result As System.Windows.Forms.TreeNode = MyBase.ToTreeNode()
+            result.ImageKey = "Statement"
+            result.SelectedImageKey = result.ImageKey
+            Return result
         End Function
 
         ''' <summary>
