@@ -26,7 +26,7 @@ Friend Class BxRawDataStream
         <System.Diagnostics.DebuggerStepThrough()> _
         Get
             ' A new position is built on every call from the current counters.
-            Return New Bridalio.[Shared].Text.BxRawExactTextPosition(gBridalio.FilePath, idx_char, idx_line, idx_col)
+            Return New Bridalio.[Shared].Text.BxRawExactTextPosition(rawText.FilePath, idx_char, idx_line, idx_col)
         End Get
     End Property
 
@@ -36,7 +36,7 @@ Friend Class BxRawDataStream
     Public ReadOnly Property Data() As Bridalio.[Shared].Text.BxRawText
         <System.Diagnostics.DebuggerStepThrough()> _
         Get
-            Return gBridalio
+            Return rawText
         End Get
     End Property
 
@@ -47,18 +47,18 @@ Friend Class BxRawDataStream
         ' -1 signals the end of the text.
         Dim cur As Integer = -1
 
-        If idx_char >= gBridalio.Text.Length Then
+        If idx_char >= rawText.Text.Length Then
             Return cur ' end reached
         End If
 
-        cur = AscW(gBridalio.Text.Chars(idx_char))
+        cur = AscW(rawText.Text.Chars(idx_char))
         idx_col += 1
         Dim pos As Integer
         ' A trigraph needs all three characters inside the text. The loaded value is returned
         ' in its place, and the index and column advance by 3 in total, e.g. a trigraph at
         ' index 10 leaves idx_char at 13.
-        If AllowTrigraphs AndAlso cur = AscW("?"c) AndAlso idx_char + 2 < gBridalio.Text.Length Then
-            Dim word As String = gBridalio.Text.Substring(idx_char, 3)
+        If AllowTrigraphs AndAlso cur = AscW("?"c) AndAlso idx_char + 2 < rawText.Text.Length Then
+            Dim word As String = rawText.Text.Substring(idx_char, 3)
             If tridic.ContainsKey(word) = True Then
                 cur = AscW(tridic(word))
                 idx_char += 2
@@ -74,15 +74,15 @@ Friend Class BxRawDataStream
 
         ' A backslash followed only by spaces and then an LF is skipped along with the LF, so
         ' the next call returns the first character of the following line.
-        If idx_char < gBridalio.Text.Length AndAlso gBridalio.Text.Chars(idx_char) = "\"c Then
+        If idx_char < rawText.Text.Length AndAlso rawText.Text.Chars(idx_char) = "\"c Then
             pos = idx_char
             pos += 1
             ' A tab or CR ends the scan, and the LF must not be the last character of the
             ' text; otherwise the backslash is read as a normal character.
-            While pos < gBridalio.Text.Length - 1 AndAlso gBridalio.Text.Chars(pos) = " "c
+            While pos < rawText.Text.Length - 1 AndAlso rawText.Text.Chars(pos) = " "c
                 pos += 1
             End While
-            If pos < gBridalio.Text.Length - 1 AndAlso gBridalio.Text.Chars(pos) = ControlChars.Lf Then
+            If pos < rawText.Text.Length - 1 AndAlso rawText.Text.Chars(pos) = ControlChars.Lf Then
                 pos += 1
                 idx_char = pos
                 idx_col = 0
@@ -106,13 +106,13 @@ Friend Class BxRawDataStream
         ' over as three.
         Dim i As Integer = idx_char - 1
         While found = False AndAlso i >= 0
-            cur = gBridalio.Text.Chars(i)
+            cur = rawText.Text.Chars(i)
             Select Case cur
                 Case ControlChars.Lf
                     found = True
                 Case Else
                     If AllowTrigraphs AndAlso BxTrigraphDictionary.IsTrigraphEndChar(cur) AndAlso i - 2 >= 0 _
-                        AndAlso tridic.ContainsKey(gBridalio.Text.Substring(i - 2, 3)) Then
+                        AndAlso tridic.ContainsKey(rawText.Text.Substring(i - 2, 3)) Then
                         i -= 3
                         result += 3
                     Else
@@ -136,15 +136,15 @@ Friend Class BxRawDataStream
         idx_char -= 1
         idx_col -= 1
         Dim cur As Integer
-        If idx_char < gBridalio.Text.Length Then
-            cur = AscW(gBridalio.Text.Chars(idx_char))
+        If idx_char < rawText.Text.Length Then
+            cur = AscW(rawText.Text.Chars(idx_char))
             ' An LF after a backslash and optional spaces was a continuation that GetChar
             ' skipped, so the spaces and backslash are stepped over as well.
             Dim back As Integer = idx_char - 1
-            While back >= 0 AndAlso gBridalio.Text.Chars(back) = " "c
+            While back >= 0 AndAlso rawText.Text.Chars(back) = " "c
                 back -= 1
             End While
-            If cur = AscW(ControlChars.Lf) AndAlso back >= 0 AndAlso gBridalio.Text.Chars(back) = "\"c Then
+            If cur = AscW(ControlChars.Lf) AndAlso back >= 0 AndAlso rawText.Text.Chars(back) = "\"c Then
                 ' follows a line continuation... skip it
                 idx_line = Math.Max(0, idx_line - 1)
                 idx_char = back - 1
@@ -160,8 +160,8 @@ Friend Class BxRawDataStream
 
         ' A trigraph was consumed as one character, so stepping back lands on its first
         ' character, undoing the extra 2 of index and column.
-        If AllowTrigraphs AndAlso idx_char - 2 >= 0 AndAlso BxTrigraphDictionary.IsTrigraphEndChar(gBridalio.Text.Chars(idx_char)) Then
-            Dim word As String = gBridalio.Text.Substring(idx_char - 2, 3)
+        If AllowTrigraphs AndAlso idx_char - 2 >= 0 AndAlso BxTrigraphDictionary.IsTrigraphEndChar(rawText.Text.Chars(idx_char)) Then
+            Dim word As String = rawText.Text.Substring(idx_char - 2, 3)
             If tridic.ContainsKey(word) Then
                 idx_char -= 2
                 idx_col -= 2
@@ -172,7 +172,7 @@ Friend Class BxRawDataStream
 
 #Region "private member variables"
 
-    Private gBridalio As Bridalio.[Shared].Text.BxRawText
+    Private rawText As Bridalio.[Shared].Text.BxRawText
     Private idx_char, idx_col, idx_line As Integer
     Private idx_total_line As Integer
 
@@ -203,7 +203,7 @@ Friend Class BxRawDataStream
             Throw New ArgumentNullException("inputData.FilePath")
         End If
         Me.AllowTrigraphs = allowTrigraphs
-        gBridalio = inputData
+        rawText = inputData
     End Sub
 
 End Class
