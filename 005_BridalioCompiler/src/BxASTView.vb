@@ -151,8 +151,8 @@ Public Class BxASTView
     ''' Passing True collapses the panel. Node tooltips show only while the panel is hidden, because
     ''' the panel shows the same ToolTipText.
     ''' </summary>
-    Private Sub SetInformationPanelVisibility(ByVal visuble As Boolean)
-        Me.SplitContainer1.Panel2Collapsed = visuble
+    Private Sub SetInformationPanelVisibility(ByVal collapsed As Boolean)
+        Me.SplitContainer1.Panel2Collapsed = collapsed
         Me.ShowInformationPanelButton.Checked = Not Me.SplitContainer1.Panel2Collapsed
         Me.TreeView1.ShowNodeToolTips = Not Me.ShowInformationPanelButton.Checked
     End Sub
