@@ -1080,16 +1080,16 @@ Friend Class BxPPTokenizer
         ''' Store must not be empty, since Chars(0) would throw. State11 always gives it at least
         ''' both quotes. Example: L"ab" becomes ab, and "" becomes empty.
         ''' </summary>
-        Public Sub CleanStringLiteralBracketsAndEscling(ByVal DoubleApostrophary As Char)
+        Public Sub CleanStringLiteralBracketsAndEscling(ByVal quote As Char)
             If Me.store.Chars(0) = "L"c Then
                 Me.store.Remove(0, 1)
             End If
 
-            If Me.store.Chars(0) = DoubleApostrophary Then
+            If Me.store.Chars(0) = quote Then
                 Me.store.Remove(0, 1)
             End If
 
-            If Me.store.Chars((Me.store.Length - 1)) = DoubleApostrophary Then
+            If Me.store.Chars((Me.store.Length - 1)) = quote Then
                 Me.store.Remove((Me.store.Length - 1), 1)
             End If
         End Sub
