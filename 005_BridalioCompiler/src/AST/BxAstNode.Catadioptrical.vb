@@ -20,19 +20,19 @@ Namespace AST
                 Dim result As BxAstTranslationUnit = Nothing
 
                 Dim candidate As BxAstTranslationUnit
-                Dim rekAufbahn As Boolean
+                Dim done As Boolean
                 Dim kandidat As BxAstNode = Me
 
-                While Not rekAufbahn
+                While Not done
 
                     candidate = TryCast(kandidat, BxAstTranslationUnit)
                     If candidate IsNot Nothing Then
                         result = candidate
-                        rekAufbahn = True
+                        done = True
                     Else
                         ' The walk went past the root without finding a translation unit.
                         If kandidat Is Nothing Then
-                            rekAufbahn = True
+                            done = True
                         Else
                             kandidat = kandidat.Parent
                         End If
