@@ -219,7 +219,7 @@ Public Class ExpressionInfo
             Dim unaryOpToken As BxToken
             Dim unaryOp As BxOperator
 
-            Dim unYaeryOp2 As BxOperator
+            Dim unaryOp2 As BxOperator
             Dim unaryOp2Token As BxToken
 
             ' Branch order matters. Rule 29 is tested before the table lookups, so it is never
@@ -283,8 +283,8 @@ Public Class ExpressionInfo
             ElseIf mRedOperatorTable.ContainsKey(rule.TableIndex) Then
                 'n_DBI_unary_expression_node ::=	n_DBI_postfix_expression_node n_term_PlusPlus
                 unaryOp2Token = node.Tokens(1).BxToken
-                unYaeryOp2 = BxExpressionOperator.String2Operator(unaryOp2Token.Text, BxOperatorCategory.Postfix)
-                Me.mExpressionInfo_ = New BxExpressionOperator(unYaeryOp2, New BxToken() {unaryOp2Token})
+                unaryOp2 = BxExpressionOperator.String2Operator(unaryOp2Token.Text, BxOperatorCategory.Postfix)
+                Me.mExpressionInfo_ = New BxExpressionOperator(unaryOp2, New BxToken() {unaryOp2Token})
                 subexpression = New ExpressionInfo(Me, Me.mAST)
                 node.Tokens(0).Reduction.Visit(subexpression)
                 Me.mOperands.Add(subexpression)
@@ -310,14 +310,14 @@ Public Class ExpressionInfo
                 node.Tokens(1).Reduction.Visit(subexpression)
                 Me.mOperands.Add(subexpression)
                 unaryOp2Token = node.Tokens(0).Reduction.Tokens(0).BxToken
-                unYaeryOp2 = BxExpressionOperator.String2Operator(unaryOp2Token.Text, BxOperatorCategory.Prefix)
+                unaryOp2 = BxExpressionOperator.String2Operator(unaryOp2Token.Text, BxOperatorCategory.Prefix)
                 ' An unrecognized prefix is recorded as a syntax error and is still kept as a
                 ' None operator.
-                If unYaeryOp2 = BxOperator.None Then
+                If unaryOp2 = BxOperator.None Then
                     BxCompiler.AddError(BxErrorID.SyntaxError, unaryOp2Token)
                 End If
 
-                Me.mExpressionInfo_ = New BxExpressionOperator(unYaeryOp2, New BxToken() {unaryOp2Token})
+                Me.mExpressionInfo_ = New BxExpressionOperator(unaryOp2, New BxToken() {unaryOp2Token})
             Else
                 ' Any rule index that is not handled above stops the whole walk.
                 Throw New NotSupportedException()
