@@ -33,18 +33,18 @@ Public Class BxAstCreator
   ''' </summary>
   Private Sub Visit(ByVal node As CalleVioReduction) Implements Parser.IBxParseTreeVisitor.Visit
     Select Case node.ReducedRule.TableIndex
-      Case 0 '[0] <translation_unit> ::= <external_reduction_content>
+      Case RuleConstants.Rule_Translation '[0] <translation_unit> ::= <external_reduction_content>
         'external_reduction_content
         Me.m_TranslationUnit = New AST.BxAstTranslationUnit(Me.m_FilePath)
         If node.Tokens.Count > 0 Then
           node.Tokens(0).Reduction.Visit(Me.m_TranslationUnit)
         End If
 
-      Case 1
+      Case RuleConstants.Rule_Translation2
         '[1] <translation_unit>                  ::=
         Me.m_TranslationUnit = New AST.BxAstTranslationUnit(Me.m_FilePath)
 
-      Case 28 '[28]  Fehler
+      Case RuleConstants.Rule_Assignmentexpression '[28]  Fehler
         BxCompiler.AddError(BxErrorID.SyntaxError, Nothing)
 
       Case Else

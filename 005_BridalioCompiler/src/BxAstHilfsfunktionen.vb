@@ -107,16 +107,16 @@ Public NotInheritable Class BxAstHilfsfunktionen
       '[243] <function_definition>            ::= <declaration_specifiers> <declarator> <declaration_list_optional> <function_skope_block>
 
       Select Case node.ReducedRule.TableIndex
-        Case 162 '[162] <type_qualifier> ::= const
+        Case RuleConstants.Rule_Typequalifier_Const '[162] <type_qualifier> ::= const
           Me.TypeDataSafe.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.[const])
 
-        Case 163 '[163] <type_qualifier> ::= restrict
+        Case RuleConstants.Rule_Typequalifier_Restrict '[163] <type_qualifier> ::= restrict
           Me.TypeDataSafe.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.restrict)
 
-        Case 164 '[164] <type_qualifier> ::= volatile
+        Case RuleConstants.Rule_Typequalifier_Volatile '[164] <type_qualifier> ::= volatile
           Me.TypeDataSafe.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.volatile)
 
-        Case 96 '[96] <declaration_specifiers> ::= <storage_class_specifier> <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiers '[96] <declaration_specifiers> ::= <storage_class_specifier> <declaration_specifiers>
           'storage_class_specifier
           'Hier müssen static, extern usw. eingetragen werden.
           Dim storageClassHelper As New StorageClassInfo()
@@ -130,7 +130,7 @@ Public NotInheritable Class BxAstHilfsfunktionen
           Me.TypeDataSafe.AddStorageClass(storageClassHelper)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 97 '[97] <declaration_specifiers> ::= <type_specifier> <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiers2 '[97] <declaration_specifiers> ::= <type_specifier> <declaration_specifiers>
           'type_specifier
           'Konstrukt aus type_specifier testen, ob dies parsebar ist.
           Dim specifier As New TypeSpecifierInfo()
@@ -138,47 +138,47 @@ Public NotInheritable Class BxAstHilfsfunktionen
           Me.TypeDataSafe.AddSpecifier(specifier)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 98 '[98] <inline_function_optional> ::= <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiers3 '[98] <inline_function_optional> ::= <declaration_specifiers>
           node.Tokens(0).Reduction.Visit(Me)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 99 '[99] <inline_function_optional> ::= func_inline <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiers4 '[99] <inline_function_optional> ::= func_inline <declaration_specifiers>
           Dim Specified As BxToken = node.Tokens(0).Reduction.Tokens(0).BxToken
           Me.TypeDataSafe.AddInlineToken(Specified)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 94 '[94] <declaration_specifiers> ::= <type_qualifier> <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiersopt '[94] <declaration_specifiers> ::= <type_qualifier> <declaration_specifiers>
           node.Tokens(0).Reduction.Visit(Me)
 
-        Case 95 '[95] <declaration_specifiers> ::= <type_qualifier>
+        Case RuleConstants.Rule_Declarationspecifiersopt2 '[95] <declaration_specifiers> ::= <type_qualifier>
 
-        Case 91 '[91] <declaration_list_optional> ::= <declaration_list_optional> <primary_declaration>
+        Case RuleConstants.Rule_Declaration_Semi '[91] <declaration_list_optional> ::= <declaration_list_optional> <primary_declaration>
           ' The tokens of the preceding declaration list become the specifier tokens of every
           ' declaration created afterwards.
           GlobalTypeSpecifierTokens = BxAstHilfsfunktionen.GetAllBxToken(node.Tokens(0).Reduction)
           node.Tokens(0).Reduction.Visit(Me)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 101 '[101] <primary_declaration> ::= <function_declaration>
+        Case RuleConstants.Rule_Initdeclaratorlist_Comma '[101] <primary_declaration> ::= <function_declaration>
           'Nicht extern!
           node.Tokens(0).Reduction.Visit(Me)
           CreateDeclaration(node.Tokens(2).Reduction)
 
-        Case 100 '[100] <primary_declaration> ::= <declaration_specifiers> <init_declarator_optional_list>
+        Case RuleConstants.Rule_Initdeclaratorlist '[100] <primary_declaration> ::= <declaration_specifiers> <init_declarator_optional_list>
           'init_declarator_optional_list
           CreateDeclaration(node.Tokens(0).Reduction)
 
-        Case 93 '[93] <primary_declaration> ::= <enumeration_declaration> 'enum
+        Case RuleConstants.Rule_Declaration_Semi3 '[93] <primary_declaration> ::= <enumeration_declaration> 'enum
           ' An enum declaration only adds a type specifier, and no declaration node is created.
           Dim EnumInfo As New EnumerationInfo()
           node.Tokens(0).Reduction.Visit(EnumInfo)
           Me.TypeDataSafe.AddSpecifier(New TypeSpecifierInfo(EnumInfo))
 
-        Case 92
+        Case RuleConstants.Rule_Declaration_Semi2
           '[92] <primary_declaration> ::= <decl_suffix> <init_declarator_optional_list>
           CreateDeclaration(node.Tokens(0).Reduction)
 
-        Case 242
+        Case RuleConstants.Rule_Externaldeclaration2
           '[242] <function_declaration> ::= <declaration_specifiers> <declarator> <declaration_list_optional> SEMICOLON
           node.Tokens(0).Reduction.Visit(Me)
 

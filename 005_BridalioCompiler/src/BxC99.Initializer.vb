@@ -100,9 +100,9 @@ Public Class C99Initializer
     ''' </summary>
     Private Sub VisitInitializerList(ByVal e As CalleVioReduction)
         Select Case e.ReducedRule.TableIndex
-            Case 183
+            Case RuleConstants.Rule_Initializerlist
                 VisitDesignation(e.Tokens(0).Reduction, e.Tokens(1).Reduction)
-            Case 184
+            Case RuleConstants.Rule_Initializerlist_Comma
                 VisitInitializerList(e.Tokens(0).Reduction)
                 VisitDesignation(e.Tokens(2).Reduction, e.Tokens(3).Reduction)
             Case Else
@@ -115,10 +115,10 @@ Public Class C99Initializer
     ''' </summary>
     Friend Sub Visit(ByVal node As CalleVioReduction) Implements IBxParseTreeVisitor.Visit
         Select Case node.ReducedRule.TableIndex
-            Case 176 ' assignment_expression
+            Case RuleConstants.Rule_Initializer ' assignment_expression
                 Me._expends = New ExpressionInfo(Nothing, Me._ast)
                 node.Tokens(0).Reduction.Visit(Me._expends)
-            Case 177 ' | c99_assigner initializer_list BxParseSymbolCloseBrace
+            Case RuleConstants.Rule_Initializer_Lbrace_Rbrace ' | c99_assigner initializer_list BxParseSymbolCloseBrace
                 VisitInitializerList(node.Tokens(1).Reduction)
             Case Else
                 Throw New NotSupportedException()

@@ -19,7 +19,7 @@ Public Class C99Designator
 
     Private Sub Visit(ByVal node As Compiler.Parser.CalleVioReduction) Implements Compiler.Parser.IBxParseTreeVisitor.Visit
         Select Case node.ReducedRule.TableIndex
-            Case 186
+            Case RuleConstants.Rule_Designationopt2
 
             Case Else
                 Throw New NotSupportedException

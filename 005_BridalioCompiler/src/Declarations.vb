@@ -11,43 +11,43 @@ Public Class StorageClassInfo
         ' TableIndex is the index of the reduced grammar rule. Each rule handled here is a
         ' single keyword, so Tokens(0) is that keyword.
         Select Case node.ReducedRule.TableIndex
-            Case 108
+            Case RuleConstants.Rule_Storageclassspecifier_Auto
                 Me._StorageClass = StorageClass.auto
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 106
+            Case RuleConstants.Rule_Storageclassspecifier_Extern
                 Me._StorageClass = StorageClass.extern
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 109
+            Case RuleConstants.Rule_Storageclassspecifier_Register
                 Me._StorageClass = StorageClass.register
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 107
+            Case RuleConstants.Rule_Storageclassspecifier_Static
                 Me._StorageClass = StorageClass.static
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 105
+            Case RuleConstants.Rule_Storageclassspecifier_Typedef
                 Me._StorageClass = StorageClass.typedef
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 113
+            Case RuleConstants.Rule_Storageclassspecifier_Idata
                 Me._StorageClass = StorageClass.idata
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 110
+            Case RuleConstants.Rule_Storageclassspecifier_Bdata
                 Me._StorageClass = StorageClass.bdata
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 111
+            Case RuleConstants.Rule_Storageclassspecifier_Code
                 Me._StorageClass = StorageClass.code
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 112
+            Case RuleConstants.Rule_Storageclassspecifier_Data
                 Me._StorageClass = StorageClass.data
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 114
+            Case RuleConstants.Rule_Storageclassspecifier_Pdata
                 Me._StorageClass = StorageClass.pdata
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 115
+            Case RuleConstants.Rule_Storageclassspecifier_Xdata
                 Me._StorageClass = StorageClass.xdata
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 116
+            Case RuleConstants.Rule_Storageclassspecifier_Sfr
                 Me._StorageClass = StorageClass.sfr
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 117
+            Case RuleConstants.Rule_Storageclassspecifier_Sbit
                 Me._StorageClass = StorageClass.sbit
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
@@ -72,30 +72,30 @@ Public Class EnumerationInfo
         ' through its optional identifier.
         Select Case node.ReducedRule.TableIndex
 
-            Case 151 'G0059: enum <identifier opt> <{> <enumerator list> <}> 
+            Case RuleConstants.Rule_Enumspecifier_Enum_Lbrace_Rbrace 'G0059: enum <identifier opt> <{> <enumerator list> <}> 
                 node.Tokens(1).Reduction.Visit(Me)
                 node.Tokens(3).Reduction.Visit(Me)
 
-            Case 153 'G0061: enum <identifier> 
+            Case RuleConstants.Rule_Enumspecifier_Enum_Identifier 'G0061: enum <identifier> 
                 Me._Name = node.Tokens(1).BxToken.Text
 
-            Case 2 'C: <identifier> 
+            Case RuleConstants.Rule_Identifieropt_Identifier 'C: <identifier> 
                 Me._Name = node.Tokens(0).BxToken.Text
 
-            Case 155 'G0063: <enumerator list> <,> <enumerator> 
+            Case RuleConstants.Rule_Enumeratorlist_Comma 'G0063: <enumerator list> <,> <enumerator> 
                 ' The left list is visited before the new enumerator, so Elements keeps source
                 ' order and the numbering follows it.
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(2).Reduction.Visit(Me)
-            Case 154 'G0062: <enumerator> 
+            Case RuleConstants.Rule_Enumeratorlist 'G0062: <enumerator> 
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 156 'G0064: <enumerator> <identifier> 
+            Case RuleConstants.Rule_Enumerator 'G0064: <enumerator> <identifier> 
                 node.Tokens(0).Reduction.Visit(Me)
-            Case 157 'G0065: <enumerator> <identifier> <=> <constant expression> 
+            Case RuleConstants.Rule_Enumerator_Eq 'G0065: <enumerator> <identifier> <=> <constant expression> 
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 175 'G0134: <enumeration constant> 
+            Case RuleConstants.Rule_Enumerationconstant_Identifier 'G0134: <enumeration constant> 
                 ' Values count up from 0 in the order enumerators are visited. Each one is the
                 ' previous value plus one, so three enumerators get 0, 1 and 2.
                 Dim previous As KeyValuePair(Of BxToken, Integer)
@@ -148,26 +148,26 @@ Public Class StructUnionElementInfo
 
         Select Case node.ReducedRule.TableIndex
 
-            Case 162 'G0072: <type qualifier> <const> 
+            Case RuleConstants.Rule_Typequalifier_Const 'G0072: <type qualifier> <const> 
                 Me._TypeInfo.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.const)
 
-            Case 163 'G0073: <type qualifier> <restrict> 
+            Case RuleConstants.Rule_Typequalifier_Restrict 'G0073: <type qualifier> <restrict> 
                 Me._TypeInfo.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.restrict)
 
-            Case 164 'G0074: <type qualifier> <volatile> 
+            Case RuleConstants.Rule_Typequalifier_Volatile 'G0074: <type qualifier> <volatile> 
                 Me._TypeInfo.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.volatile)
 
-            Case 147 'G0055: <struct declarator> 
+            Case RuleConstants.Rule_Structdeclarator 'G0055: <struct declarator> 
                 ' Each declarator is kept separately; ToNameTypeNodes later builds one name
                 ' and type pair per entry.
                 Me._DeclaratorList.Add(New DeclaratorInfo(node.Tokens(0).Reduction))
 
-            Case 145 'G0053: <struct declaration> 
+            Case RuleConstants.Rule_Structdeclaratorlist 'G0053: <struct declaration> 
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 144 'G0052: <struct declaration list> <struct declaration> 
+            Case RuleConstants.Rule_Specifierqualifierlistopt2 'G0052: <struct declaration list> <struct declaration> 
 
-            Case 141 'G0049: <specifier qualifier list> <type specifier> 
+            Case RuleConstants.Rule_Specifierqualifierlist 'G0049: <specifier qualifier list> <type specifier> 
                 Dim specinfo As New TypeSpecifierInfo
                 ' The specifier is recorded before the rest of the list is visited, so
                 ' specifiers are added in source order.
@@ -175,25 +175,25 @@ Public Class StructUnionElementInfo
                 Me._TypeInfo.AddSpecifier(specinfo)
                 node.Tokens(1).Reduction.Visit(Me)
 
-            Case 139 'G0047: <specifier qualifier list> <type qualifier> 
+            Case RuleConstants.Rule_Structdeclaration_Semi 'G0047: <specifier qualifier list> <type qualifier> 
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(1).Reduction.Visit(Me)
 
-            Case 140 'G0048: <specifier qualifier list> <struct or union specifier> 
+            Case RuleConstants.Rule_Structdeclaration_Semi2 'G0048: <specifier qualifier list> <struct or union specifier> 
                 Dim specinfo As New StructureAndUnionInfo
                 node.Tokens(0).Reduction.Visit(specinfo)
                 ' The struct or union is wrapped as a specifier so it is reported like any
                 ' other type specifier.
                 Me._TypeInfo.AddSpecifier(New TypeSpecifierInfo(specinfo))
 
-            Case 142 'G0050: <specifier qualifier list> <type specifier> 
+            Case RuleConstants.Rule_Specifierqualifierlist2 'G0050: <specifier qualifier list> <type specifier> 
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(1).Reduction.Visit(Me)
 
-            Case 143 'G0051: <struct or union specifier> 
+            Case RuleConstants.Rule_Specifierqualifierlistopt 'G0051: <struct or union specifier> 
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 146 'G0054: <struct declarator list> <,> <struct declarator> 
+            Case RuleConstants.Rule_Structdeclaratorlist_Comma 'G0054: <struct declarator list> <,> <struct declarator> 
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(2).Reduction.Visit(Me)
 
@@ -289,13 +289,13 @@ Public Class StructureAndUnionInfo
 
         Select Case node.ReducedRule.TableIndex
 
-            Case 136 'G0038: union 
+            Case RuleConstants.Rule_Structorunion_Union 'G0038: union 
                 Me._StructType = StructType.Union
-            Case 137 'G0039: <struct declaration list> <struct declaration> 
+            Case RuleConstants.Rule_Structdeclarationlist 'G0039: <struct declaration list> <struct declaration> 
                 element = New StructUnionElementInfo
                 node.Tokens(0).Reduction.Visit(element)
                 Me._Elements.Add(element)
-            Case 138 'G0040: <struct declaration list> <struct declaration> 
+            Case RuleConstants.Rule_Structdeclarationlist2 'G0040: <struct declaration list> <struct declaration> 
                 ' The left list is visited before the new declaration, so Elements stays in
                 ' source order.
                 node.Tokens(0).Reduction.Visit(Me)
@@ -304,19 +304,19 @@ Public Class StructureAndUnionInfo
                 node.Tokens(1).Reduction.Visit(element)
                 Me._Elements.Add(element)
 
-            Case 2 'C: <identifier> 
+            Case RuleConstants.Rule_Identifieropt_Identifier 'C: <identifier> 
                 Me._Name = node.Tokens(0).BxToken.Text
-            Case 3 'C: <constant> 
+            Case RuleConstants.Rule_Identifieropt 'C: <constant> 
                 ' -
-            Case 135 'G0037: <struct or union> 
+            Case RuleConstants.Rule_Structorunion_Struct 'G0037: <struct or union> 
                 Me._StructType = StructType.Structure
-            Case 133 'G0035: <struct or union> <identifier opt> <{> <struct declaration list> <}> 
+            Case RuleConstants.Rule_Structorunionspecifier_Lbrace_Rbrace 'G0035: <struct or union> <identifier opt> <{> <struct declaration list> <}> 
                 ' Visiting the struct-or-union token sets StructType, and visiting the
                 ' optional identifier sets Name through rule 2.
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(1).Reduction.Visit(Me)
                 node.Tokens(3).Reduction.Visit(Me)
-            Case 134 'G0036: <struct or union> <identifier> 
+            Case RuleConstants.Rule_Structorunionspecifier_Identifier 'G0036: <struct or union> <identifier> 
                 node.Tokens(0).Reduction.Visit(Me)
                 ' Here the name is taken straight from the token instead of going through rule
                 ' 2.
@@ -380,55 +380,55 @@ Public Class TypeSpecifierInfo
         ' Rule numbers as in RuleConstants (Rule_Typespecifier_Void = 118 to Rule_Typespecifier_Bit = 129).
         Select Case node.ReducedRule.TableIndex
 
-            Case 118 'G0017: void 
+            Case RuleConstants.Rule_Typespecifier_Void 'G0017: void 
                 Me._Typename = "void"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 119 'G0018: char 
+            Case RuleConstants.Rule_Typespecifier_Char 'G0018: char 
                 Me._Typename = "char"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 120 'G0019: short 
+            Case RuleConstants.Rule_Typespecifier_Short 'G0019: short 
                 Me._Typename = "short"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 121 'G0009: int 
+            Case RuleConstants.Rule_Typespecifier_Int 'G0009: int 
                 Me._Typename = "int"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 126 'G0014: unsigned 
+            Case RuleConstants.Rule_Typespecifier_Unsigned 'G0014: unsigned 
                 Me._Typename = "unsigned"
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
-            Case 125 'G0013: signed 
+            Case RuleConstants.Rule_Typespecifier_Signed 'G0013: signed 
                 Me._Typename = "signed"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 123 'G0011: float 
+            Case RuleConstants.Rule_Typespecifier_Float 'G0011: float 
                 Me._Typename = "float"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 124 'G0012: double 
+            Case RuleConstants.Rule_Typespecifier_Double 'G0012: double 
                 Me._Typename = "double"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 122 'G0010: long 
+            Case RuleConstants.Rule_Typespecifier_Long 'G0010: long 
                 Me._Typename = "long"
                 Me._PhysicalToken = node.Tokens(0).BxToken
-            Case 122 'G0015: long 
+            Case RuleConstants.Rule_Typespecifier_Long 'G0015: long 
                 Me._Typename = "long"
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
-            Case 129 ' <type-specifier> ::= bit
+            Case RuleConstants.Rule_Typespecifier_Bit ' <type-specifier> ::= bit
                 Me._Typename = "bit"
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
-            Case 132 'G0020: <type name> 
+            Case RuleConstants.Rule_Typespecifier_Typedefname 'G0020: <type name> 
                 Me._Typename = node.Tokens(0).BxToken.Text
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
-            Case 126 'G0016: <enum specifier> 
+            Case RuleConstants.Rule_Typespecifier_Unsigned 'G0016: <enum specifier> 
                 Me._Typename = "enum"
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
-            Case 118 'G0008: void 
+            Case RuleConstants.Rule_Typespecifier_Void 'G0008: void 
                 Me._Typename = "void"
                 Me._PhysicalToken = node.Tokens(0).BxToken
 
-            Case 131
+            Case RuleConstants.Rule_Typespecifier2
                 Dim Enumeration As New EnumerationInfo
                 node.Tokens(0).Reduction.Visit(Enumeration)
                 ' For an anonymous enum this is the "undefined" default, not an empty string.
@@ -438,7 +438,7 @@ Public Class TypeSpecifierInfo
                 ' token of this node.
                 Me._PhysicalToken = node.Tokens(0).Reduction.Tokens(0).BxToken
 
-            Case 130 'G0018: <struct or union> 
+            Case RuleConstants.Rule_Typespecifier 'G0018: <struct or union> 
                 Me._StructUnionDefinition = New StructureAndUnionInfo
                 node.Tokens(0).Reduction.Visit(Me._StructUnionDefinition)
                 ' An anonymous struct leaves Typename empty, but Kind still reports

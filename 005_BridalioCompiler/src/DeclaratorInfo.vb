@@ -119,7 +119,7 @@ Public Class DeclaratorInfo
 
             ' Same as 103, but also sets _AT_ on the initializer. The declarator is visited
             ' before the initializer.
-            Case 104
+            Case RuleConstants.Rule_Initdeclarator__at_
                 node.Tokens(0).Reduction.Visit(Me)
                 Me._initializer = New C99Initializer(Nothing, Me._ast)
                 node.Tokens(2).Reduction.Visit(Me._initializer)
@@ -128,7 +128,7 @@ Public Class DeclaratorInfo
                 Me._declarationTokens = BxAstHilfsfunktionen.GetAllBxToken(node.Tokens(0).Reduction)
                 Me._initialisationsTokens = BxAstHilfsfunktionen.GetAllBxToken(node)
 
-            Case 103
+            Case RuleConstants.Rule_Initdeclarator_Eq
                 node.Tokens(0).Reduction.Visit(Me)
                 Me._initializer = New C99Initializer(Nothing, Me._ast)
                 node.Tokens(2).Reduction.Visit(Me._initializer)
@@ -136,41 +136,41 @@ Public Class DeclaratorInfo
                 Me._declarationTokens = BxAstHilfsfunktionen.GetAllBxToken(node.Tokens(0).Reduction)
                 Me._initialisationsTokens = BxAstHilfsfunktionen.GetAllBxToken(node)
 
-            Case 102
+            Case RuleConstants.Rule_Initdeclarator
                 node.Tokens(0).Reduction.Visit(Me)
                 Me._declarationTokens = BxAstHilfsfunktionen.GetAllBxToken(node.Tokens(0).Reduction)
 
-            Case 166
+            Case RuleConstants.Rule_Declarator
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(1).Reduction.Visit(Me)
 
-            Case 181
+            Case RuleConstants.Rule_Pointeropt
                 node.Tokens(0).Reduction.Visit(Me)
 
             ' Each visit of 179 or 180 adds one pointer level. Rule 180 continues into its
             ' third child, which can add more levels.
-            Case 179
+            Case RuleConstants.Rule_Pointer_Times
                 Me._countPointerRank += 1
 
-            Case 180
+            Case RuleConstants.Rule_Pointer_Times2
                 Me._countPointerRank += 1
                 node.Tokens(2).Reduction.Visit(Me)
 
-            Case 167
+            Case RuleConstants.Rule_Directdeclarator_Identifier
                 Me._nameToken = node.Tokens(0).BxToken
                 Me._name = Me._nameToken.Text
 
-            Case 182
+            Case RuleConstants.Rule_Pointeropt2
 
             ' The parenthesised declarator gets its own DeclaratorInfo, so its pointers and
             ' ranks stay separate until GetDerivedTypeTree joins the trees.
-            Case 168
+            Case RuleConstants.Rule_Directdeclarator_Lparan_Rparan
                 'Neuer Statement/Ast-Builder aufrufen
                 Me._declarator = New DeclaratorInfo(node.Tokens(1).Reduction)
 
             ' The left side is visited first, so _tokenList holds ranks in source order. The
             ' same node is then visited again by RankInfo, which handles 169 to 172 itself.
-            Case 169, 170, 171, 172
+            Case RuleConstants.Rule_Directdeclarator_Lbracket_Rbracket, RuleConstants.Rule_Directdeclarator_Lbracket_Static_Rbracket, RuleConstants.Rule_Directdeclarator_Lbracket_Static_Rbracket2, RuleConstants.Rule_Directdeclarator_Lbracket_Times_Rbracket
                 'Normaler aufruf, DirinfoToken reinreichen
                 node.Tokens(0).Reduction.Visit(Me)
                 Dim RD As New RankInfo
@@ -179,33 +179,33 @@ Public Class DeclaratorInfo
 
             ' The parameter list must exist before the children are visited, because rules
             ' 196, 197, 4, 5 and 195 add to it. Children 1 and 3 are the parenthesis tokens.
-            Case 174
+            Case RuleConstants.Rule_Directdeclarator_Lparan_Rparan3
                 Me._parameter = New BxInfoParameterList(node.Tokens(1).BxToken, _
                                                         node.Tokens(3).BxToken, Me._ast)
                 Me._isFunction = True
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(2).Reduction.Visit(Me)
 
-            Case 7
+            Case RuleConstants.Rule_Identifierlistopt2
 
-            Case 173
+            Case RuleConstants.Rule_Directdeclarator_Lparan_Rparan2
                 Me._parameter = New BxInfoParameterList(node.Tokens(1).BxToken, _
                                                         node.Tokens(3).BxToken, Me._ast)
                 Me._isFunction = True
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(2).Reduction.Visit(Me)
 
-            Case 194
+            Case RuleConstants.Rule_Parametertypelist
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 196
+            Case RuleConstants.Rule_Parameterlist
                 Dim SingleParameter As New FunctionParamInfo
                 node.Tokens(0).Reduction.Visit(SingleParameter)
                 Me._parameter.Add(SingleParameter)
 
             ' Earlier parameters are visited first, so commas and parameters are added in
             ' source order.
-            Case 197
+            Case RuleConstants.Rule_Parameterlist_Comma
                 node.Tokens(0).Reduction.Visit(Me)
                 'Komma mit einbeziehen, damit die Ellipse im BxInfoParamterListe nachvoll. raus kommt!
                 Me._parameter.CommaTokenList.Add(node.Tokens(1).BxToken)
@@ -213,26 +213,26 @@ Public Class DeclaratorInfo
                 node.Tokens(2).Reduction.Visit(SingleParameter)
                 Me._parameter.Add(SingleParameter)
 
-            Case 6
+            Case RuleConstants.Rule_Identifierlistopt
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 4
+            Case RuleConstants.Rule_Identifierlist_Identifier
                 Dim identifier As New FunctionParamInfo(node.Tokens(0).BxToken)
                 Me._parameter.Add(identifier)
 
-            Case 5
+            Case RuleConstants.Rule_Identifierlist_Comma_Identifier
                 node.Tokens(0).Reduction.Visit(Me)
                 Me._parameter.CommaTokenList.Add(node.Tokens(1).BxToken)
                 Dim identifier As New FunctionParamInfo(node.Tokens(2).BxToken)
                 Me._parameter.Add(identifier)
 
             ' Records a comma that has no parameter after it in this list.
-            Case 195
+            Case RuleConstants.Rule_Parametertypelist_Comma_Dotdotdot
                 node.Tokens(0).Reduction.Visit(Me)
                 Me._parameter.CommaTokenList.Add(node.Tokens(1).BxToken)
 
             ' Only the tokens of the struct or union are stored on this object.
-            Case 133
+            Case RuleConstants.Rule_Structorunionspecifier_Lbrace_Rbrace
                 Dim sou As New StructureAndUnionInfo
                 node.Visit(sou)
                 Me._declarationTokens = BxAstHilfsfunktionen.GetAllBxToken(node)

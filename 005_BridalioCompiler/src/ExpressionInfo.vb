@@ -332,26 +332,26 @@ Public Class ExpressionInfo
     Private Sub MakeFunctionCallParameters(ByVal paramid As CalleVioReduction)
         Dim subexpInfo As ExpressionInfo
         Select Case paramid.ReducedRule.TableIndex
-            Case 28
+            Case RuleConstants.Rule_Assignmentexpression
                 subexpInfo = New ExpressionInfo(Me, Me.mAST)
                 paramid.Tokens(0).Reduction.Visit(subexpInfo)
                 Me.mOperands.Add(subexpInfo)
                 Exit Select
-            Case 74
+            Case RuleConstants.Rule_Argumentexpressionlist_Comma
                 ' The left part is recursed into before the right part so that argument order
                 ' is preserved.
                 Me.MakeFunctionCallParameters(paramid.Tokens(0).Reduction)
                 Me.MakeFunctionCallParameters(paramid.Tokens(2).Reduction)
                 Exit Select
-            Case 75
+            Case RuleConstants.Rule_Argumentexpressionlist
                 subexpInfo = New ExpressionInfo(Me, Me.mAST)
                 paramid.Tokens(0).Reduction.Visit(subexpInfo)
                 Me.mOperands.Add(subexpInfo)
                 Exit Select
             ' Rule 77 adds no operand, so a call with no arguments keeps only the callee.
-            Case 77
+            Case RuleConstants.Rule_Argumentexpressionlistopt2
 
-            Case 76
+            Case RuleConstants.Rule_Argumentexpressionlistopt
                 Me.MakeFunctionCallParameters(paramid.Tokens(0).Reduction)
                 Exit Select
             Case Else

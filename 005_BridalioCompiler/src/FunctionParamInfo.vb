@@ -27,59 +27,59 @@ Public Class FunctionParamInfo
 #Region "IBxParseTreeVisitor implementation"
   Private Sub Visit(ByVal node As Parser.CalleVioReduction) Implements Parser.IBxParseTreeVisitor.Visit
     Select Case node.ReducedRule.TableIndex
-      Case 162 ' Constant_qualifier(186): <constant_qualifier> ::= "const"     	(1)
+      Case RuleConstants.Rule_Typequalifier_Const ' Constant_qualifier(186): <constant_qualifier> ::= "const"     	(1)
         m_iType.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.const)
-      Case 163 ' Constant_qualifier(189): <constant_qualifier> ::= "restrict"     	(1)
+      Case RuleConstants.Rule_Typequalifier_Restrict ' Constant_qualifier(189): <constant_qualifier> ::= "restrict"     	(1)
         m_iType.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.restrict)
-      Case 164 ' Constant_qualifier(190): <constant_qualifier> ::= "volatile"     	(1)
+      Case RuleConstants.Rule_Typequalifier_Volatile ' Constant_qualifier(190): <constant_qualifier> ::= "volatile"     	(1)
         m_iType.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.volatile)
-      Case 201 ' Unary_operator(296): <unary_operator> ::= "address_of" (Reduce)     	(0)
+      Case RuleConstants.Rule_Abstractdeclaratoropt2 ' Unary_operator(296): <unary_operator> ::= "address_of" (Reduce)     	(0)
         ' NOP
-      Case 199 ' Type_name(285): <type_name> ::= <specifier_and_qualifier_list> <abstract_declarator> 	(2)
+      Case RuleConstants.Rule_Parameterdeclaration2 ' Type_name(285): <type_name> ::= <specifier_and_qualifier_list> <abstract_declarator> 	(2)
         node.Tokens(0).Reduction.Visit(Me)
         node.Tokens(1).Reduction.Visit(Me)
-      Case 198 ' Type_name(287): <type_name> ::= <specifier_and_qualifier_list> (Reduce)     	(1)
+      Case RuleConstants.Rule_Parameterdeclaration ' Type_name(287): <type_name> ::= <specifier_and_qualifier_list> (Reduce)     	(1)
         node.Tokens(0).Reduction.Visit(Me)
         m_mParamDecl = New DeclaratorInfo(node.Tokens(1).Reduction)
-      Case 97 ' Specifier_and_qualifier_list(  99): <specifier_and_qualifier_list> ::= <type_specifier> <specifier_and_qualifier_list> 	(2)
+      Case RuleConstants.Rule_Declarationspecifiers2 ' Specifier_and_qualifier_list(  99): <specifier_and_qualifier_list> ::= <type_specifier> <specifier_and_qualifier_list> 	(2)
         Dim mSpecifier As New TypeSpecifierInfo
         ' Type specifiers are gathered by their own visitor and handed over whole, which keeps
         ' them in source order for GetBaseType.
         node.Tokens(0).Reduction.Visit(mSpecifier)
         m_iType.AddSpecifier(mSpecifier)
         node.Tokens(1).Reduction.Visit(Me)
-      Case 95 ' <declaration-specifiers opt> ::= (empty)
+      Case RuleConstants.Rule_Declarationspecifiersopt2 ' <declaration-specifiers opt> ::= (empty)
         ' NOP
-      Case 98
+      Case RuleConstants.Rule_Declarationspecifiers3
         node.Tokens(0).Reduction.Visit(Me)
         node.Tokens(1).Reduction.Visit(Me)
-      Case 94 ' Specifier_and_qualifier_list( 101): <specifier_and_qualifier_list> ::= <type_specifier> 	(1)
+      Case RuleConstants.Rule_Declarationspecifiersopt ' Specifier_and_qualifier_list( 101): <specifier_and_qualifier_list> ::= <type_specifier> 	(1)
         node.Tokens(0).Reduction.Visit(Me)
-      Case 99 ' Specifier_and_qualifier_list( 104): <specifier_and_qualifier_list> ::= <type_qualifier> error 	(2)
+      Case RuleConstants.Rule_Declarationspecifiers4 ' Specifier_and_qualifier_list( 104): <specifier_and_qualifier_list> ::= <type_qualifier> error 	(2)
         BxCompiler.Singleton.ErrorList.Add(71, node.Tokens(0).Reduction.Tokens(0).BxToken, BxErrorType.Error)
-      Case 96 ' Specifier_and_qualifier_list( 100): <specifier_and_qualifier_list> ::= error 	(1)
+      Case RuleConstants.Rule_Declarationspecifiers ' Specifier_and_qualifier_list( 100): <specifier_and_qualifier_list> ::= error 	(1)
         BxCompiler.Singleton.ErrorList.Add(72, node.Tokens(0).Reduction.Tokens(0).BxToken, BxErrorType.Error)
-      Case 200 ' Type_name(286): <type_name> ::= <specifier_and_qualifier_list> error 	(2)
+      Case RuleConstants.Rule_Abstractdeclaratoropt ' Type_name(286): <type_name> ::= <specifier_and_qualifier_list> error 	(2)
         node.Tokens(0).Reduction.Visit(Me)
-      Case 202 ' Unary_expression(297): <unary_expression> ::= <unary_operator> <cast_expression> 	(2)
+      Case RuleConstants.Rule_Abstractdeclarator ' Unary_expression(297): <unary_expression> ::= <unary_operator> <cast_expression> 	(2)
         node.Tokens(0).Reduction.Visit(Me)
-      Case 203 ' Unary_expression(297): <unary_expression> ::= <unary_operator> <cast_expression> (Reduce)     	(2)
+      Case RuleConstants.Rule_Abstractdeclarator2 ' Unary_expression(297): <unary_expression> ::= <unary_operator> <cast_expression> (Reduce)     	(2)
         node.Tokens(0).Reduction.Visit(Me)
         node.Tokens(1).Reduction.Visit(Me)
-      Case 179 ' Argument_expression_list(263): <argument_expression_list> ::= <argument_expression_list> "," <assignment_expression> 	(3)
+      Case RuleConstants.Rule_Pointer_Times ' Argument_expression_list(263): <argument_expression_list> ::= <argument_expression_list> "," <assignment_expression> 	(3)
         ' Counts each further argument that follows a comma; the first argument is not counted
         ' here.
         m_iCounterIdentifiers += 1
         node.Tokens(1).Reduction.Visit(Me)
-      Case 180 ' Argument_expression_list(264): <argument_expression_list> ::= <argument_expression_list> "," <assignment_expression> <ANONYMOUS_STAR_NOT_PTR> (Reduce)     	(3)
+      Case RuleConstants.Rule_Pointer_Times2 ' Argument_expression_list(264): <argument_expression_list> ::= <argument_expression_list> "," <assignment_expression> <ANONYMOUS_STAR_NOT_PTR> (Reduce)     	(3)
         m_iCounterIdentifiers += 1
         node.Tokens(1).Reduction.Visit(Me)
         node.Tokens(2).Reduction.Visit(Me)
-      Case 181 ' Argument_expression_list(265): <argument_expression_list> ::= <assignment_expression> <ANONYMOUS_STAR_NOT_PTR> (Reduce)     	(2)
+      Case RuleConstants.Rule_Pointeropt ' Argument_expression_list(265): <argument_expression_list> ::= <assignment_expression> <ANONYMOUS_STAR_NOT_PTR> (Reduce)     	(2)
         node.Tokens(0).Reduction.Visit(Me)
-      Case 182 ' Argument_expression_list(266): <argument_expression_list> ::= <assignment_expression> (Reduce)     	(1)
+      Case RuleConstants.Rule_Pointeropt2 ' Argument_expression_list(266): <argument_expression_list> ::= <assignment_expression> (Reduce)     	(1)
         ' NOP
-      Case 161 ' Cast_expression( 96): <cast_expression> ::= <unary_expression> (Reduce)     	(1)
+      Case RuleConstants.Rule_Typequalifierlistopt2 ' Cast_expression( 96): <cast_expression> ::= <unary_expression> (Reduce)     	(1)
         ' NOP
       Case Else
         ' Any reduction not listed here throws, so a grammar rule that can reach this visitor

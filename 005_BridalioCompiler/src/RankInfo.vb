@@ -66,57 +66,57 @@ Public Class RankInfo
     ''' </summary>
     Private Sub Visit(ByVal node As Parser.CalleVioReduction) Implements Parser.IBxParseTreeVisitor.Visit
         Select Case node.ReducedRule.TableIndex
-            Case 162
+            Case RuleConstants.Rule_Typequalifier_Const
                 Me.TypeQualifier.Add(node.Tokens(0).BxToken, Compiler.TypeQualifier.[const])
 
-            Case 163
+            Case RuleConstants.Rule_Typequalifier_Restrict
                 Me.TypeQualifier.Add(node.Tokens(0).BxToken, Compiler.TypeQualifier.restrict)
 
-            Case 164
+            Case RuleConstants.Rule_Typequalifier_Volatile
                 Me.TypeQualifier.Add(node.Tokens(0).BxToken, Compiler.TypeQualifier.volatile)
 
             ' In rules 170 and 171 the size expression is child 4. Rule 170 visits the
             ' qualifiers before setting static, and rule 171 visits them after.
-            Case 170
+            Case RuleConstants.Rule_Directdeclarator_Lbracket_Static_Rbracket
                 Me._IsStatic = True 'Wir sind ein Array-Konstrukt, das mit 'static' deklariert worden ist!
                 node.Tokens(3).Reduction.Visit(Me)
                 Me._ExpressionInfo = New ExpressionInfo(Nothing, Me._ast)
                 node.Tokens(4).Reduction.Visit(Me._ExpressionInfo)
 
-            Case 169
+            Case RuleConstants.Rule_Directdeclarator_Lbracket_Rbracket
                 node.Tokens(2).Reduction.Visit(Me)
                 node.Tokens(3).Reduction.Visit(Me)
 
-            Case 171
+            Case RuleConstants.Rule_Directdeclarator_Lbracket_Static_Rbracket2
                 node.Tokens(2).Reduction.Visit(Me)
                 Me._IsStatic = True 'Wir sind ein Array-Konstrukt, das mit 'static' deklariert worden ist!
                 Me._ExpressionInfo = New ExpressionInfo(Nothing, Me._ast)
                 node.Tokens(4).Reduction.Visit(Me._ExpressionInfo)
 
             ' IsPointer only affects the tree view below.
-            Case 172
+            Case RuleConstants.Rule_Directdeclarator_Lbracket_Times_Rbracket
                 node.Tokens(2).Reduction.Visit(Me)
                 Me._IsPointer = True
 
-            Case 161
+            Case RuleConstants.Rule_Typequalifierlistopt2
 
-            Case 160
+            Case RuleConstants.Rule_Typequalifierlistopt
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 158
+            Case RuleConstants.Rule_Typequalifierlist
                 node.Tokens(0).Reduction.Visit(Me)
 
-            Case 159
+            Case RuleConstants.Rule_Typequalifierlist2
                 node.Tokens(0).Reduction.Visit(Me)
                 node.Tokens(1).Reduction.Visit(Me)
 
             ' Creating a new ExpressionInfo here replaces any size expression recorded earlier
             ' for this rank.
-            Case 26
+            Case RuleConstants.Rule_Assignmentexpressionopt
                 Me._ExpressionInfo = New ExpressionInfo(Nothing, Me._ast)
                 node.Tokens(0).Reduction.Visit(Me._ExpressionInfo)
 
-            Case 27
+            Case RuleConstants.Rule_Assignmentexpressionopt2
 
             Case Else
                 Throw New NotSupportedException

@@ -49,32 +49,32 @@ Namespace AST
         ''' </summary>
         Protected Overrides Sub Visit(ByVal node As CalleVioReduction)
             Select Case node.ReducedRule.TableIndex
-                Case 91
+                Case RuleConstants.Rule_Declaration_Semi
                     Throw New NotImplementedException()
-                Case 225
+                Case RuleConstants.Rule_Blockitem
                     ' Declarations are appended as they are. Process skips them because they are
                     ' not statements.
                     Me.Subnodes.AddRange(BxAstHilfsfunktionen.GetAllDeclarations(node.Tokens(0).Reduction))
-                Case 224 ' | block_item_list statement
+                Case RuleConstants.Rule_Blockitemlist2 ' | block_item_list statement
                     node.Tokens(0).Reduction.Visit(Me)
                     node.Tokens(1).Reduction.Visit(Me)
-                Case 226
+                Case RuleConstants.Rule_Blockitem2
                     Dim stmVisit As New BxParseTreeStatementVisitor(Me)
                     node.Tokens(0).Reduction.Visit(stmVisit)
                     ' A statement the visitor produced nothing for is not added.
                     If stmVisit.ExtractedStatement IsNot Nothing Then
                         Me.Subnodes.Add(stmVisit.ExtractedStatement)
                     End If
-                Case 223
+                Case RuleConstants.Rule_Blockitemlist
                     node.Tokens(0).Reduction.Visit(Me)
-                Case 221 ' | BxParseSymbolOpenBrace block_item_list BxParseSymbolCloseBrace
+                Case RuleConstants.Rule_Compoundstatement_Lbrace_Rbrace ' | BxParseSymbolOpenBrace block_item_list BxParseSymbolCloseBrace
                     ' Both braces go into Signature, which ToString returns as the block's text.
                     Me.Signature.Add(node.Tokens(0).BxToken)
                     Me.Signature.Add(node.Tokens(2).BxToken)
                     Me._openingBracketToken = node.Tokens(0).BxToken
                     Me._closingBracket = node.Tokens(2).BxToken
                     node.Tokens(1).Reduction.Visit(Me)
-                Case 222 ' | BxParseSymbolOpenBrace BxParseSymbolCloseBrace
+                Case RuleConstants.Rule_Compoundstatement_Lbrace_Rbrace2 ' | BxParseSymbolOpenBrace BxParseSymbolCloseBrace
                     Me._openingBracketToken = node.Tokens(0).BxToken
                     Me._closingBracket = node.Tokens(1).BxToken
                     Me.Signature.Add(node.Tokens(0).BxToken)

@@ -18,16 +18,16 @@ Namespace AST
 
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
-        Case 10 '<Statement> ::= <CCFullExpression> <NL>
+        Case RuleConstants.Rule_Expressionopt '<Statement> ::= <CCFullExpression> <NL>
           mExpression = New ExpressionInfo(Nothing, Me)
           node.Tokens(0).Reduction.Visit(mExpression)
-        Case 227 ' <Statement> ::= <ExpressionStatement>
+        Case RuleConstants.Rule_Expressionstatement_Semi ' <Statement> ::= <ExpressionStatement>
           ' Rule 227 wraps an inner statement reduction. Visiting it with Me lets this same Visit
           ' handle the inner rule, such as 10. The whole token span then goes into the signature.
           node.Tokens(0).Reduction.Visit(Me)
           Me.Signature.AddRange(node.GetBxTokens)
         ' An empty line leaves mExpression as Nothing.
-        Case 11 ' <Statement> ::= <NL>
+        Case RuleConstants.Rule_Expressionopt2 ' <Statement> ::= <NL>
         Case Else
           Throw New NotImplementedException
       End Select

@@ -107,26 +107,26 @@ Namespace AST
       ' Rule numbers are indices into the parser's rule table and must match the grammar. Any rule
       ' not listed here throws NotSupportedException.
       Select Case node.ReducedRule.TableIndex
-        Case 162 '[162] <type_qualifier> ::= const
+        Case RuleConstants.Rule_Typequalifier_Const '[162] <type_qualifier> ::= const
           Me.TypeDataSafe.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.[const])
 
-        Case 163 '[163] <type_qualifier> ::= restrict
+        Case RuleConstants.Rule_Typequalifier_Restrict '[163] <type_qualifier> ::= restrict
           Me.TypeDataSafe.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.restrict)
 
-        Case 164 '[164] <type_qualifier> ::= volatile
+        Case RuleConstants.Rule_Typequalifier_Volatile '[164] <type_qualifier> ::= volatile
           Me.TypeDataSafe.AddQualifier(node.Tokens(0).BxToken, TypeQualifier.volatile)
 
-        Case 99 '[99] <inline_function_optional> ::= func_inline <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiers4 '[99] <inline_function_optional> ::= func_inline <declaration_specifiers>
           ' The inline keyword sits inside a nested reduction, so its token is the first token of
           ' that child reduction.
           Me.TypeDataSafe.AddInlineToken(node.Tokens(0).Reduction.Tokens(0).BxToken)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 98 '[98] <inline_function_optional> ::= <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiers3 '[98] <inline_function_optional> ::= <declaration_specifiers>
           node.Tokens(0).Reduction.Visit(Me)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 96 '[96] <declaration_specifiers> ::= <storage_class_specifier> <inline_function_optional>
+        Case RuleConstants.Rule_Declarationspecifiers '[96] <declaration_specifiers> ::= <storage_class_specifier> <inline_function_optional>
           'storage_class_specifier
           'Hier müssen static, extern usw. eingetragen werden.
           Dim storageClassHelper As New StorageClassInfo()
@@ -134,12 +134,12 @@ Namespace AST
           Me.TypeDataSafe.AddStorageClass(storageClassHelper)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 94 '[94] <declaration_specifiers> ::= <type_qualifier> <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiersopt '[94] <declaration_specifiers> ::= <type_qualifier> <declaration_specifiers>
           node.Tokens(0).Reduction.Visit(Me)
 
-        Case 95 '[95] <declaration_specifiers> ::= <type_qualifier>
+        Case RuleConstants.Rule_Declarationspecifiersopt2 '[95] <declaration_specifiers> ::= <type_qualifier>
 
-        Case 97 '[97] <declaration_specifiers> ::= <type_specifier> <declaration_specifiers>
+        Case RuleConstants.Rule_Declarationspecifiers2 '[97] <declaration_specifiers> ::= <type_specifier> <declaration_specifiers>
           'type_specifier
           'Konstrukt aus type_specifier testen, ob dies parsebar ist.
 
@@ -148,7 +148,7 @@ Namespace AST
           Me.TypeDataSafe.AddSpecifier(specifier)
           node.Tokens(1).Reduction.Visit(Me)
 
-        Case 243 '[243] <function_definition> ::= <declaration_specifiers> <declarator> <declaration_list_optional> <function_skope_block>
+        Case RuleConstants.Rule_Functiondefinition '[243] <function_definition> ::= <declaration_specifiers> <declarator> <declaration_list_optional> <function_skope_block>
           '[242] <function_declaration> ::= <declaration_specifiers> <declarator> <declaration_list_optional> SEMICOLON 
           '[7] <cDeclarator> ::= pointer_direct_declarator
           '[8] <cDeclarator> ::= direct_declarator_without_pointer

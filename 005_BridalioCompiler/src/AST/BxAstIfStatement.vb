@@ -65,7 +65,7 @@ Namespace AST
                 ' Rule 230 (with else): token 0 is the if keyword, 2 the condition, 4 the
                 ' then-branch and 6 the else-branch. One visitor is reused for both branches, and
                 ' each result is read right after its visit.
-                Case 230
+                Case RuleConstants.Rule_Ifstatement_If_Lparan_Rparan_Else
                     Me._ifTkn = node.Tokens(0).BxToken
                     Me._testExpression = New ExpressionInfo(Nothing, Me)
                     node.Tokens(2).Reduction.Visit(Me._testExpression)
@@ -79,7 +79,7 @@ Namespace AST
                         Me.Subnodes.Add(stmVisit.ExtractedStatement)
                     End If
                 ' Rule 229 (without else): same layout as rule 230, up to token 4.
-                Case 229
+                Case RuleConstants.Rule_Ifstatement_If_Lparan_Rparan
                     Me._ifTkn = node.Tokens(0).BxToken
                     Me._testExpression = New ExpressionInfo(Nothing, Me)
                     node.Tokens(2).Reduction.Visit(Me._testExpression)

@@ -29,7 +29,7 @@ Namespace AST
 
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
-        Case 231 ' <WhileStatement> ::= while '(' <CCExpression> ')' <MSStatement>
+        Case RuleConstants.Rule_Iterationstatement_While_Lparan_Rparan ' <WhileStatement> ::= while '(' <CCExpression> ')' <MSStatement>
           mWhileKeyword = node.Tokens(0).BxToken
           Me.mTestExpression = New ExpressionInfo(Nothing, Me)
           node.Tokens(2).Reduction.Visit(Me.mTestExpression)
@@ -287,7 +287,7 @@ Namespace AST
 
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
-        Case 232 ' <DoStatement> ::= do <MSStatement> while '(' <CCExpression> ')' <NL> 
+        Case RuleConstants.Rule_Iterationstatement_Do_While_Lparan_Rparan_Semi ' <DoStatement> ::= do <MSStatement> while '(' <CCExpression> ')' <NL> 
           mDo = node.Tokens(0).BxToken
           Me.mTestExpression = New ExpressionInfo(Nothing, Me)
           ' Token 4 is the test and token 1 is the body. The body is also kept in mCode for
@@ -377,7 +377,7 @@ Namespace AST
 
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
-        Case 234 '<ForStatement> ::= for '(' <MCForDeclarationList> ';' <CCExpression> ';' <MSForExpression> ')' <MSStatement>
+        Case RuleConstants.Rule_Iterationstatement_For_Lparan_Semi_Rparan '<ForStatement> ::= for '(' <MCForDeclarationList> ';' <CCExpression> ';' <MSForExpression> ')' <MSStatement>
           Me.mForKeyword = node.Tokens(0).BxToken
           mDeclatarions = New List(Of BxAstDeclaration)(BxAstHilfsfunktionen.GetAllDeclarations(node.Tokens(2).Reduction))
           Subnodes.AddRange(mDeclatarions)
@@ -393,7 +393,7 @@ Namespace AST
 
 
         ' Token indices 2, 4, 6 and 8 follow the rule: init, test, iterate, body.
-        Case 233 ' <ForStatement> ::= for '(' <AssignmentExpression> ';' <CCExpression> ';' <MSForExpression> ')' <MSStatement> 
+        Case RuleConstants.Rule_Iterationstatement_For_Lparan_Semi_Semi_Rparan ' <ForStatement> ::= for '(' <AssignmentExpression> ';' <CCExpression> ';' <MSForExpression> ')' <MSStatement> 
           Me.mForKeyword = node.Tokens(0).BxToken
           mInitializeExpression = New ExpressionInfo(Nothing, Me)
           node.Tokens(2).Reduction.Visit(mInitializeExpression)

@@ -11,7 +11,7 @@ Namespace AST
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
         ' Only the keyword is kept. It is used to locate the error.
-        Case 237 '<BreakStatement> ::= break <NL> 
+        Case RuleConstants.Rule_Jumpstatement_Break_Semi '<BreakStatement> ::= break <NL> 
           mBreak = node.Tokens(0).BxToken
         Case Else
           Throw New System.NotImplementedException
@@ -51,7 +51,7 @@ Namespace AST
 
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
-        Case 236 '<Statement> ::= continue <NL> 
+        Case RuleConstants.Rule_Jumpstatement_Continue_Semi '<Statement> ::= continue <NL> 
           mContinue = node.Tokens(0).BxToken
         Case Else
           Throw New System.NotImplementedException
@@ -99,7 +99,7 @@ Namespace AST
 
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
-        Case 235 ' <GotoStatement> ::= goto id <NL> 
+        Case RuleConstants.Rule_Jumpstatement_Goto_Identifier_Semi ' <GotoStatement> ::= goto id <NL> 
           Me.mGoto = node.Tokens(0).BxToken
           Me.mDest = node.Tokens(1).BxToken
           ' All three rule tokens are added, including the line end, so the signature covers the

@@ -72,7 +72,7 @@ Namespace AST
         ''' </summary>
         Protected Overrides Sub Visit(node As CalleVioReduction)
             Select Case node.ReducedRule.TableIndex
-                Case 220
+                Case RuleConstants.Rule_Labeledstatement_Default_Colon
                     ' default : statement 
                     Me.mCaseDefault = True
 
@@ -89,7 +89,7 @@ Namespace AST
                     Me.Signature.Add(node.Tokens(0).BxToken)
                     Me.Signature.Add(node.Tokens(1).BxToken)
 
-                Case 219
+                Case RuleConstants.Rule_Labeledstatement_Case_Colon
                     'case constantexpression : statement;
 
                     'init
@@ -111,7 +111,7 @@ Namespace AST
                     If parenthelper.ExtractedStatement Is Nothing = False Then
                         Me.Subnodes.Add(parenthelper.ExtractedStatement)
                     End If
-                Case 218
+                Case RuleConstants.Rule_Labeledstatement_Identifier_Colon
                     'identifier : statement
                     Me.mIdentifier = node.Tokens(0).BxToken
 

@@ -48,7 +48,7 @@ Namespace AST
         ''' </summary>
         Protected Overrides Sub Visit(node As CalleVioReduction)
             Select Case node.ReducedRule.TableIndex
-                Case 238 ' return expression;
+                Case RuleConstants.Rule_Jumpstatement_Return_Semi ' return expression;
 
                     'init
                     mReturnExpression = New ExpressionInfo(Nothing, Me)

@@ -34,7 +34,7 @@ Namespace AST
 
     Protected Overrides Sub Visit(ByVal node As Bridalio.Compiler.Parser.CalleVioReduction)
       Select Case node.ReducedRule.TableIndex
-        Case 228 '<SwitchStatement> ::= switch '(' <CCExpression> ')' <MSStatement>
+        Case RuleConstants.Rule_Selectionstatement_Switch_Lparan_Rparan '<SwitchStatement> ::= switch '(' <CCExpression> ')' <MSStatement>
           ' The keyword token is kept so that the error in Process can point at it.
           mSwitchKeyword = node.Tokens(0).BxToken
           Me.mTestExpression = New ExpressionInfo(Nothing, Me)

@@ -167,14 +167,14 @@ Namespace AST
         Private Sub Visit_translation_unit(e As Parser.CalleVioReduction)
 
             Select Case e.ReducedRule.TableIndex
-                Case 242 'Dclr
+                Case RuleConstants.Rule_Externaldeclaration2 'Dclr
                     Dim dclr As Parser.CalleVioReduction
 
                     dclr = e.Tokens(0).Reduction
 
                     Me.Subnodes.AddRange(BxAstHilfsfunktionen.GetAllDeclarations(dclr))
 
-                Case 241 'function definition
+                Case RuleConstants.Rule_Externaldeclaration 'function definition
                     Dim fct As New BxAstFunctionDefinition
                     Dim fctdef As Parser.CalleVioReduction
 
@@ -202,10 +202,10 @@ Namespace AST
 
             Select Case node.ReducedRule.TableIndex
 
-                Case 239 'external_declaration
+                Case RuleConstants.Rule_Translationunit 'external_declaration
                     Visit_translation_unit(node.Tokens(0).Reduction)
 
-                Case 240 'translation_unit
+                Case RuleConstants.Rule_Translationunit2 'translation_unit
                     'translation_unit external_declaration 
                     node.Tokens(0).Reduction.Visit(Me)
                     Visit_translation_unit(node.Tokens(1).Reduction)

@@ -434,7 +434,7 @@ Namespace Parser
                 ' After these rules, typedef names are added to the innermost scope before the
                 ' next token is read.
                 Select Case head.Reduction.ReducedRule.TableIndex
-                    Case 91, 92, 93
+                    Case RuleConstants.Rule_Declaration_Semi, RuleConstants.Rule_Declaration_Semi2, RuleConstants.Rule_Declaration_Semi3
                         Dim astnodes As ReadOnlyCollection(Of BxAstDeclaration)
                         astnodes = BxAstHilfsfunktionen.GetAllDeclarations(head.Reduction)
                         For Each n As BxAstNode In astnodes
