@@ -20,39 +20,39 @@ Public Class ExpressionInfo
         ' Postfix rules are kept apart because their operator token is at position 1 with the
         ' operand at position 0, which is the reverse of prefix rules.
         mRedOperatorTable = New Dictionary(Of Integer, BxOperator)()
-        mRedOperatorTable.Add(84, BxOperator.PostfixDecrement)
-        mRedOperatorTable.Add(83, BxOperator.PostfixIncrement)
+        mRedOperatorTable.Add(RuleConstants.Rule_Postfixexpression_Minusminus, BxOperator.PostfixDecrement)
+        mRedOperatorTable.Add(RuleConstants.Rule_Postfixexpression_Plusplus, BxOperator.PostfixIncrement)
 
         mBinaryOperatorTable = New Dictionary(Of Integer, BxOperator)()
 
-        mBinaryOperatorTable.Add(54, BxOperator.Addition)
-        mBinaryOperatorTable.Add(41, BxOperator.BitwiseAnd)
-        mBinaryOperatorTable.Add(37, BxOperator.BitwiseOr)
-        mBinaryOperatorTable.Add(39, BxOperator.BitwiseXor)
-        mBinaryOperatorTable.Add(58, BxOperator.Division)
-        mBinaryOperatorTable.Add(43, BxOperator.Equal)
-        mBinaryOperatorTable.Add(49, BxOperator.GreaterEqual)
-        mBinaryOperatorTable.Add(47, BxOperator.GreaterThan)
-        mBinaryOperatorTable.Add(48, BxOperator.LessEqual)
-        mBinaryOperatorTable.Add(46, BxOperator.LessThan)
-        mBinaryOperatorTable.Add(35, BxOperator.LogicalAnd)
-        mBinaryOperatorTable.Add(33, BxOperator.LogicalOr)
-        mBinaryOperatorTable.Add(59, BxOperator.Modulo)
-        mBinaryOperatorTable.Add(57, BxOperator.Multiplication)
-        mBinaryOperatorTable.Add(44, BxOperator.NotEqual)
-        mBinaryOperatorTable.Add(51, BxOperator.ShiftLeft)
-        mBinaryOperatorTable.Add(52, BxOperator.ShiftRight)
-        mBinaryOperatorTable.Add(55, BxOperator.Subtraction)
-        mBinaryOperatorTable.Add(13, BxOperator.Comma)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Additiveexpression_Plus, BxOperator.Addition)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Andexpression_Amp, BxOperator.BitwiseAnd)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Inclusiveorexpression_Pipe, BxOperator.BitwiseOr)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Exlcusiveorexpression_Caret, BxOperator.BitwiseXor)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Multiplicativeexpression_Div, BxOperator.Division)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Equalityexpression_Eqeq, BxOperator.Equal)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Relationalexpression_Gteq, BxOperator.GreaterEqual)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Relationalexpression_Gt, BxOperator.GreaterThan)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Relationalexpression_Lteq, BxOperator.LessEqual)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Relationalexpression_Lt, BxOperator.LessThan)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Logicalandexpression_Ampamp, BxOperator.LogicalAnd)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Logicalorexpression_Pipepipe, BxOperator.LogicalOr)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Multiplicativeexpression_Percent, BxOperator.Modulo)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Multiplicativeexpression_Times, BxOperator.Multiplication)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Equalityexpression_Exclameq, BxOperator.NotEqual)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Shiftexpression_Ltlt, BxOperator.ShiftLeft)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Shiftexpression_Gtgt, BxOperator.ShiftRight)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Additiveexpression_Minus, BxOperator.Subtraction)
+        mBinaryOperatorTable.Add(RuleConstants.Rule_Expression_Comma, BxOperator.Comma)
         mUnaryOperatorTable = New Dictionary(Of Integer, BxOperator)()
-        mUnaryOperatorTable.Add(62, BxOperator.AddressOf)
-        mUnaryOperatorTable.Add(63, BxOperator.Dereference)
-        mUnaryOperatorTable.Add(67, BxOperator.LogicalNot)
-        mUnaryOperatorTable.Add(65, BxOperator.UnaryMinus)
-        mUnaryOperatorTable.Add(66, BxOperator.BitwiseNot)
-        mUnaryOperatorTable.Add(64, BxOperator.UnaryPlus)
-        mUnaryOperatorTable.Add(70, BxOperator.PrefixDecrement)
-        mUnaryOperatorTable.Add(69, BxOperator.PrefixIncrement)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryoperator_Amp, BxOperator.AddressOf)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryoperator_Times, BxOperator.Dereference)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryoperator_Exclam, BxOperator.LogicalNot)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryoperator_Minus, BxOperator.UnaryMinus)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryoperator_Tilde, BxOperator.BitwiseNot)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryoperator_Plus, BxOperator.UnaryPlus)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryexpression_Minusminus, BxOperator.PrefixDecrement)
+        mUnaryOperatorTable.Add(RuleConstants.Rule_Unaryexpression_Plusplus, BxOperator.PrefixIncrement)
     End Sub
 
 #End Region
@@ -224,7 +224,7 @@ Public Class ExpressionInfo
 
             ' Branch order matters. Rule 29 is tested before the table lookups, so it is never
             ' handled by the binary-operator branch.
-            If rule.TableIndex = 80 Then
+            If rule.TableIndex = RuleConstants.Rule_Postfixexpression_Lparan_Rparan Then
                 'Function Call Syntax	
                 Me.mExpressionInfo_ = New BxExpressionOperator(BxOperator.FunctionCall, New BxToken() {node.Tokens(1).BxToken, node.Tokens(3).BxToken})
 
@@ -232,16 +232,16 @@ Public Class ExpressionInfo
                 node.Tokens(0).Reduction.Visit(subexpression)
                 Me.mOperands.Add(subexpression)
                 Me.MakeFunctionCallParameters(node.Tokens(2).Reduction)
-            ElseIf rule.TableIndex = 9 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Constantexpression Then
                 'subexpression visit of n_DBI_expression_node based on n_DBI_unary_expression_node
                 node.Tokens(0).Reduction.Visit(Me)
-            ElseIf rule.TableIndex = 90 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Primaryexpression_Lparan_Rparan Then
                 'Cast Syntax	
                 subexpression = New ExpressionInfo(Me, Me.mAST)
                 node.Tokens(1).Reduction.Visit(subexpression)
                 Me.mOperands.Add(subexpression)
                 Me.mExpressionInfo_ = New BxExpressionOperator(BxOperator.Cast, New BxToken() {node.Tokens(0).BxToken, node.Tokens(2).BxToken})
-            ElseIf rule.TableIndex = 29 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Assignmentexpression2 Then
                 'n_DBI_expression_node ::= n_DBI_expression_node n_term_Reserveword n_DBI_expression_node
                 subexpression = New ExpressionInfo(Me, Me.mAST)
                 node.Tokens(0).Reduction.Visit(subexpression)
@@ -288,22 +288,22 @@ Public Class ExpressionInfo
                 subexpression = New ExpressionInfo(Me, Me.mAST)
                 node.Tokens(0).Reduction.Visit(subexpression)
                 Me.mOperands.Add(subexpression)
-            ElseIf rule.TableIndex = 89 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Primaryexpression_String Then
                 mStringToken = node.Tokens(0).BxToken
-            ElseIf rule.TableIndex = 88 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Primaryexpression_Constant Then
                 'n_DBI_primary_expression_node ::=	n_term_Constant
                 mConstantToken = node.Tokens(0).BxToken
-            ElseIf rule.TableIndex = 87 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Primaryexpression_Identifier Then
                 ' The property setter also runs the symbol lookup, so an unknown name is
                 ' reported at this point.
                 IdentifierToken = node.Tokens(0).BxToken
-            ElseIf rule.TableIndex = 10 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Expressionopt Then
                 'unary_expression matches a primary expression
                 'n_DBI_unary_expression_node ::=	n_DBI_postfix_expression_node
                 node.Tokens(0).Reduction.Visit(Me)
-            ElseIf rule.TableIndex = 11 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Expressionopt2 Then
                 'n_DBI_primary_expression_node ::=	term_Integer
-            ElseIf rule.TableIndex = 71 Then
+            ElseIf rule.TableIndex = RuleConstants.Rule_Unaryexpression2 Then
                 'unary operator prefix-++ and --
                 'n_DBI_unary_expression_node ::=	n_DBI_PrefixScopeRes_ node n_DBI_unary_expression_node
                 subexpression = New ExpressionInfo(Me, Me.mAST)
