@@ -37,8 +37,7 @@ Public Class BxPreprocessor
             Return success
         End Function
         Public Function ParseExpression(ByRef node As LinkedListNode(Of BxToken)) As Integer
-            Dim result As Integer = ParseConditional(node)
-            Return result
+            Return ParseConditional(node)
         End Function
         Private Function ParseConditional(ByRef node As LinkedListNode(Of BxToken)) As Integer
             Dim result As Integer = ParseLogicalOr(node)
@@ -236,8 +235,7 @@ Public Class BxPreprocessor
             Return result
         End Function
         Private Function ParseCast(ByRef node As LinkedListNode(Of BxToken)) As Integer
-            Dim result As Integer = ParseUnary(node)
-            Return result
+            Return ParseUnary(node)
         End Function
         Private Function ParseUnary(ByRef node As LinkedListNode(Of BxToken)) As Integer
             Dim result As Integer

@@ -38,8 +38,7 @@ Namespace Parser
         ' Name
         Public Property Name() As String
             Get
-                Dim result As String = m_Name
-                Return result
+                Return m_Name
             End Get
 
             Set(ByVal value As String)
@@ -50,8 +49,7 @@ Namespace Parser
         ' Kind
         Public ReadOnly Property Kind() As CalleVioSymbolType
             Get
-                Dim result As CalleVioSymbolType = m_kind
-                Return result
+                Return m_kind
             End Get
         End Property
 
@@ -62,10 +60,8 @@ Namespace Parser
                 Return False
             End If
 
-            Dim result As Boolean = (Me.m_Name = sym.m_Name) AndAlso _
+            Return (Me.m_Name = sym.m_Name) AndAlso _
                                      (Me.m_kind = sym.m_kind)
-
-            Return result
         End Function
 
         ' gethashcode
@@ -88,8 +84,7 @@ Namespace Parser
                 sb.Append("#").Append(Me.m_Name).Append("#")
             End If
 
-            Dim result As String = sb.ToString()
-            Return result
+            Return sb.ToString()
         End Function
 
         ''' <summary>

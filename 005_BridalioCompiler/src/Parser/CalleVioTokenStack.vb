@@ -20,8 +20,7 @@ Namespace Parser
         ' count
         Public ReadOnly Property Count() As Integer
             Get
-                Dim result As Integer = m_collection.Count
-                Return result
+                Return m_collection.Count
             End Get
         End Property
 

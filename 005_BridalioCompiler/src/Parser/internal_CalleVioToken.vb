@@ -50,8 +50,7 @@ Namespace Parser
 
         Public Property State() As Integer
             Get
-                Dim result As Integer = m_state
-                Return result
+                Return m_state
             End Get
             Set(ByVal value As Integer)
                 m_state = value
@@ -60,8 +59,7 @@ Namespace Parser
 
         Public Property Reduction() As CalleVioReduction
             Get
-                Dim result As CalleVioReduction = m_reduce
-                Return result
+                Return m_reduce
             End Get
             Set(ByVal value As CalleVioReduction)
                 m_reduce = value
