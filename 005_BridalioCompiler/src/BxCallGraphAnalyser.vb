@@ -45,7 +45,7 @@ Friend Class BxCallGraphAnalyser
     Private Shared Function GetCalls(ByVal table As BxCallGraphTable, ByVal row As BxCallGraphTableRow) As Integer()
         Dim result As New List(Of Integer)
         Dim fixup As Omf51Fixup = row.SegmentInfo.GetFixup
-        Dim parentModule As Omf51Module = CType(row.SegmentInfo.DefinitionsRecord, Omf51Node).Modul
+        Dim parentModule As Omf51Module = row.SegmentInfo.DefinitionsRecord.Modul
         If fixup Is Nothing Then Return result.ToArray
         For Each item In fixup
             If item.ReferenceType = Omf51ReferenceType.Absolute Then

@@ -35,7 +35,7 @@ Friend Class BxCallGraphTableRow
             Dim result As Omf51SegmentItem = Nothing
             ' Only the first matching data segment is returned. If there is none, the result
             ' is Nothing.
-            If DATASegmentsOfFunction.Count > 0 Then result = CType(DATASegmentsOfFunction(0), Omf51SegmentItem)
+            If DATASegmentsOfFunction.Count > 0 Then result = DATASegmentsOfFunction(0)
             Return result
         End Get
     End Property

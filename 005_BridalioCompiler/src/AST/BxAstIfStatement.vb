@@ -138,7 +138,7 @@ Namespace AST
         ''' </summary>
         Private Sub PerformIfProcessing(ByVal definition As BxAstDeclarationBase)
             Dim currentOffset As Integer = definition.MCS51Code.Offset
-            Dim testExpResult As ExpressionResult = DirectCast(Nothing, ExpressionResult)
+            Dim testExpResult As ExpressionResult = Nothing
             If testExpResult Is Nothing Then
                 Throw New NotSupportedException()
             End If
@@ -247,7 +247,7 @@ Namespace AST
         ''' </summary>
         Private Sub PerformIfElseProcessing(ByVal definition As BxAstDeclarationBase)
             Dim currentOffset As Integer = definition.MCS51Code.Offset()
-            Dim testExpResult As ExpressionResult = DirectCast(Nothing, ExpressionResult)
+            Dim testExpResult As ExpressionResult = Nothing
             AddLineNumber(definition, currentOffset, testExpResult, Nothing)
             If testExpResult.TypeInfo.IsIntegerConstant() Then
                 Dim value As Integer = Integer.Parse(testExpResult.Value)

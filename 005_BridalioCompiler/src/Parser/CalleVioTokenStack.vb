@@ -81,7 +81,7 @@ Namespace Parser
         End Function
 
         Public Function GetEnumerator() As IEnumerator
-            Return CType(m_collection.GetEnumerator(), IEnumerator)
+            Return m_collection.GetEnumerator()
         End Function
 
     End Class
