@@ -51,22 +51,22 @@ Friend Class BxCallGraphAnalyser
             If item.ReferenceType = Omf51ReferenceType.Absolute Then
                 Select Case item.BlockID
                     Case Omf51BlockID.ExternSymbol
-                        Dim efinition As Omf51ExternSymbolItem = Nothing
+                        Dim externSymbol As Omf51ExternSymbolItem = Nothing
                         Dim idx As Integer = parentModule.ExternSymbols.IndexOfID(item.ID)
-                        If idx >= 0 Then efinition = parentModule.ExternSymbols(idx)
-                        If efinition Is Nothing Then
+                        If idx >= 0 Then externSymbol = parentModule.ExternSymbols(idx)
+                        If externSymbol Is Nothing Then
                             BxLinker.Instance.Errors.Add("unknown extern symbol-ID " & CStr(item.ID), Nothing, BxErrorType.Error)
                         Else
                             ' Extern variables are data references, not calls, so they do not
                             ' form an edge in the graph.
-                            If efinition.IS_VARIABLE Then Continue For
-                            Dim indicies() As Integer = table.GetFunctionIndiciesByName(efinition.Name)
+                            If externSymbol.IS_VARIABLE Then Continue For
+                            Dim indicies() As Integer = table.GetFunctionIndiciesByName(externSymbol.Name)
                             If indicies.Length = 0 Then
-                                BxLinker.AddError("application refers to nonexisting function {0} (calling function is {1})", efinition.Name, parentModule.Name)
+                                BxLinker.AddError("application refers to nonexisting function {0} (calling function is {1})", externSymbol.Name, parentModule.Name)
                             ElseIf indicies.Length = 1 Then
                                 result.Add(indicies(0))
                             Else
-                                BxLinker.AddError("Ambigous call of function {0}", efinition.Name)
+                                BxLinker.AddError("Ambigous call of function {0}", externSymbol.Name)
                             End If
                         End If
                     ' Segment-base fixups do not refer to another function and are ignored.
