@@ -436,7 +436,7 @@ Public Class BxPreprocessor
     Private pp_tokenizer As BxPPTokenizer
     Private file_stack As Stack(Of BxPPTokenizer)
     Friend ActualArgListReplacer As New BxPP_RMIT(Me)
-    Private includePP_TAKN As BxToken
+    Private includeToken As BxToken
     Private expansionTokens As BxTokenList
     Private curFunctionMacro As BxFunctionMacro
     Public invokedMakroStack As New List(Of String)
@@ -1358,7 +1358,7 @@ Public Class BxPreprocessor
 
     Private Sub OnIncludeDirective()
         ' We have detected an include preprocessor directive
-        includePP_TAKN = pp_tokenizer.ReadToken()
+        includeToken = pp_tokenizer.ReadToken()
 
         Dim wasQuoteForm As Boolean
         Dim includeFile As String
@@ -1375,7 +1375,7 @@ Public Class BxPreprocessor
             Dim tokens_before_newline As New BxTokenList()
             success = TryParseIncludeFileName(tokens_before_newline, wasQuoteForm, includeFile)
             If Not success Then
-                BxCompiler.Singleton.ErrorList.Add(BxErrorID.UnableToDetectTheFileNameToImportViaTheGivenMacroOrIncludeDirective, includePP_TAKN, BxErrorType.[Error])
+                BxCompiler.Singleton.ErrorList.Add(BxErrorID.UnableToDetectTheFileNameToImportViaTheGivenMacroOrIncludeDirective, includeToken, BxErrorType.[Error])
             End If
         End If
 
@@ -1425,12 +1425,12 @@ Public Class BxPreprocessor
         End If
 
         If Not System.IO.File.Exists(includeFile) Then
-            BxCompiler.AddError(BxErrorID.UnableToOpenInputFileX, includePP_TAKN, BxErrorType.[Error], includeFile)
+            BxCompiler.AddError(BxErrorID.UnableToOpenInputFileX, includeToken, BxErrorType.[Error], includeFile)
         Else
             Dim sourceFile As New BxRawDataStream(New BxRawText(includeFile, True))
 
             If file_stack.Count >= 255 Then
-                BxCompiler.AddError(BxErrorID.MaximumIncludeNestingDeepReached, includePP_TAKN)
+                BxCompiler.AddError(BxErrorID.MaximumIncludeNestingDeepReached, includeToken)
             ElseIf file_stack.Count > 512 Then
                 file_stack.Clear()
                 MsgBox("INTERNALERR: File stack is overflow, clearing!", MsgBoxStyle.Critical, "Overflow of file stack")
