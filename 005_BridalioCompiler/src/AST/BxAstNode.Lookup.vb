@@ -10,7 +10,7 @@ Imports Bridalio.Compiler.ReaDaT30
 Namespace AST
     Partial Public MustInherit Class BxAstNode
 
-#Region "Troublemakers: Catadioptrical Magical"
+#Region "TranslationUnit lookup"
         ''' <summary>
         ''' Walks up the Parent chain until a translation unit is found. A detached node yields
         ''' Nothing, except while parsing, when the shared dummy is returned instead.
