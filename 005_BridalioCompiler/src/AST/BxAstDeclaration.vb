@@ -6,7 +6,6 @@ Imports Bridalio.Compiler.Omf51.Diagnostics
 Imports System.Diagnostics
 #End If
 Imports System.Reflection
-Imports Bridalio.Compiler.ReaDaT30
 
 Namespace AST
     Public Class BxAstDeclaration

@@ -5,7 +5,6 @@ Imports Bridalio.Compiler.Omf51
 Imports Bridalio.Compiler.Omf51.Diagnostics
 #End If
 Imports System.Reflection
-Imports Bridalio.Compiler.ReaDaT30
 
 Namespace AST
     Partial Public MustInherit Class BxAstNode

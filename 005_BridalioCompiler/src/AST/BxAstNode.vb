@@ -4,7 +4,6 @@ Imports Bridalio.Compiler.Omf51
 #If LOG_CODE_GEN Then
 Imports Bridalio.Compiler.Omf51.Diagnostics
 #End If
-Imports Bridalio.Compiler.ReaDaT30
 
 Namespace AST
     Partial Public MustInherit Class BxAstNode
