@@ -78,7 +78,7 @@ Namespace Parser
         Private mAnalyseStack As CalleVioTokenStack = New CalleVioTokenStack
 
 
-        Private mCurrentToken_thisReally As BxToken
+        Private mCurrentToken As BxToken
 
         ''' <summary>
         ''' One list of typedef names per open block. The bottom list is file scope and is never
@@ -355,7 +355,7 @@ Namespace Parser
                         Catch
 
                             ' Catched exceptions from reductions:
-                            BxCompiler.AddError(BxErrorID.SyntaxError, mCurrentToken_thisReally)
+                            BxCompiler.AddError(BxErrorID.SyntaxError, mCurrentToken)
 
                             ' Any exception from a reduction is reported against the last real
                             ' token read, not rethrown.
@@ -376,7 +376,7 @@ Namespace Parser
                 End Select
 
             Catch ex As KeyNotFoundException
-                BxCompiler.AddError(BxErrorID.SyntaxError, mCurrentToken_thisReally)
+                BxCompiler.AddError(BxErrorID.SyntaxError, mCurrentToken)
                 Return ParseMessage.SyntaxError
             End Try
 
@@ -483,24 +483,24 @@ Namespace Parser
 
         Private Function GetAtomicToken() As CalleVioToken
             Dim res As CalleVioToken = m_TokenizationHelper.GetNextParserToken()
-            ' The end token is returned before scope handling. mCurrentToken_thisReally therefore
+            ' The end token is returned before scope handling. mCurrentToken therefore
             ' keeps the last real token for error positions.
             If res.Kind = CalleVioSymbolType.End Then
                 Return res
             End If
-            mCurrentToken_thisReally = res.BxToken
+            mCurrentToken = res.BxToken
             ' Wenn gerade ein öffnender Block beginnt, eiröffnen wir einen neuen "Scope",
             ' ansonsten müssen wir dort die Typedef vergessende (scoping) typedefs entfernen.
-            If mCurrentToken_thisReally.IsOpeningBlock() Then
+            If mCurrentToken.IsOpeningBlock() Then
                 mScopedIdentifiers.Push(New List(Of String))
-            ElseIf mCurrentToken_thisReally.IsClosingBlock AndAlso _
+            ElseIf mCurrentToken.IsClosingBlock AndAlso _
             mScopedIdentifiers.Count > 1 Then
                 mScopedIdentifiers.Pop()
             End If
 
             ' Only the text is compared, so the check applies to whatever token carries a known
             ' name.
-            If m_IstNichtStandardIdentifier(mCurrentToken_thisReally.Text) Then
+            If m_IstNichtStandardIdentifier(mCurrentToken.Text) Then
                 Dim newToken As New CalleVioToken(92, "Idt", CalleVioSymbolType.Terminal)
                 newToken.SetBxToken(res.BxToken)
                 res = newToken
