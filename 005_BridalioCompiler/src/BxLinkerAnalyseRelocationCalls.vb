@@ -73,16 +73,16 @@ Partial Class BxLinker
     Private Sub ForeignCallGraph()
         If (Not Me.Config.CreateCallGraphLog) Then Exit Sub
 
-        Dim callDeffile As String = Config.CallGraphLogFileInfo.FullName
+        Dim logPath As String = Config.CallGraphLogFileInfo.FullName
 
-        If System.IO.File.Exists(callDeffile) Then System.IO.File.Delete(callDeffile)
+        If System.IO.File.Exists(logPath) Then System.IO.File.Delete(logPath)
 
         Dim text As New System.Text.StringBuilder
         text.AppendLine(BxCallGraphLogger.Create(Me.m_cgTable))
         ' Built by LayoutDataSegments during LinkSegments, which runs earlier.
         text.AppendLine(m_calculatedSourceMapContent)
 
-        System.IO.File.WriteAllText(callDeffile, text.ToString)
+        System.IO.File.WriteAllText(logPath, text.ToString)
     End Sub
 
 #End Region
