@@ -108,12 +108,12 @@ Namespace AST
           '        jz condition | jz 0d 
           '               jmp
           ' repeatend:
-          Dim sgr As Integer = Me.Body.GetAssumedCodeSize
+          Dim bodySize As Integer = Me.Body.GetAssumedCodeSize
           Dim start As Integer
           ' When the estimated body exceeds 127 bytes, a short branch cannot leave the loop. A
           ' 2-byte branch then hops over a 3-byte LJMP that does the exit. start marks the operand
           ' emitted as 0: the LJMP address at +3, or the branch displacement at +1.
-          If sgr > SByte.MaxValue Then
+          If bodySize > SByte.MaxValue Then
             start = definition.MCS51Code.Offset + 3
             If Not condition.NegateRuntimeResult Then
               ' Displacement 3 skips the LJMP while the loop continues. The LJMP is taken on exit.
@@ -153,7 +153,7 @@ Namespace AST
           ' Compares the real body size against the form chosen from the estimate. A long exit
           ' that wasn't needed gives a warning. A short exit that cannot reach is an error.
           Dim diff As Integer = definition.MCS51Code.Offset - start2
-          If sgr > SByte.MaxValue Then
+          If bodySize > SByte.MaxValue Then
             If diff <= SByte.MaxValue Then
               BxCompiler.AddWarning("", Me.mWhileKeyword)
             End If
@@ -186,14 +186,14 @@ Namespace AST
         '    code
         '    sjmp L1
         'L2:
-        Dim sgr As Integer = Me.Body.GetAssumedCodeSize
+        Dim bodySize As Integer = Me.Body.GetAssumedCodeSize
 
         Dim offset1 As Integer 'wo s muss auf code ändern
         Dim offset2 As Integer
 
         ' Long form: the conditional branch is 2 bytes (carry) or 3 bytes (bit). In both cases
         ' displacement 3 skips the LJMP, and offset1 is the LJMP address, 2 bytes before the end.
-        If sgr > SByte.MaxValue Then
+        If bodySize > SByte.MaxValue Then
           If condition.TypeInfo.IsCarryBit Then
             If Not condition.NegateRuntimeResult Then
               definition.MCS51Code.JC(CSByte(3)) ' ljmp 5
@@ -249,7 +249,7 @@ Namespace AST
           definition.MCS51Code.SJMP(CSByte(-CSByte(offset2)))
         End If
 
-        If sgr > SByte.MaxValue Then
+        If bodySize > SByte.MaxValue Then
           ' A long exit was chosen from the estimate, but the real size would have fit a short
           ' branch.
           Dim diff As Integer = definition.MCS51Code.Offset - s
