@@ -188,7 +188,7 @@ Namespace Parser
             While (reader.MoveNext)
                 Dim recordCode As Integer = reader.RetrieveNextInteger
                 Select Case recordCode
-                    Case 80 ' Header
+                    Case CalleVioRecordId.Parameters ' Header
                         mHeaderInfo("Name") = reader.RetrieveNextString
                         mHeaderInfo("Version") = reader.RetrieveNextString
                         mHeaderInfo("Author") = reader.RetrieveNextString
@@ -196,7 +196,7 @@ Namespace Parser
                         ' This value is read only to advance the reader and is discarded.
                         reader.RetrieveNextBoolean()
                         mStartSymbol = reader.RetrieveNextInteger()
-                    Case 84 ' Table counts
+                    Case CalleVioRecordId.TableCounts ' Table counts
                         ' ReDim takes the upper bound, so n - 1 gives exactly n slots. A count of
                         ' 0 gives an empty array.
                         ReDim mSymbols(reader.RetrieveNextInteger() - 1)
@@ -206,21 +206,21 @@ Namespace Parser
                         reader.RetrieveNext()
                         ReDim mLRTables(reader.RetrieveNextInteger() - 1)
                         mTablesLoading = True
-                    Case 73 ' Initial states
+                    Case CalleVioRecordId.Initial ' Initial states
                         reader.RetrieveNextInteger()
                         mInitialLRState = reader.RetrieveNextInteger()
-                    Case 83 ' Symbols
+                    Case CalleVioRecordId.Symbols ' Symbols
                         Dim tableIndex As Short = reader.RetrieveNextShort
                         Dim symbolName As String = reader.RetrieveNextString
                         Dim symbolType As CalleVioSymbolType = CType(reader.RetrieveNextInteger, CalleVioSymbolType)
                         Dim newSymbol As CalleVioSymbol = New CalleVioSymbol(tableIndex, symbolName, symbolType)
                         AddSymbol(newSymbol)
-                    Case 67 ' Character sets
+                    Case CalleVioRecordId.CharSets ' Character sets
                         ' Character sets and DFA states are read and dropped, because tokens come
                         ' from the BxTokenQueue rather than from these tables.
                         reader.RetrieveNextShort()
                         reader.RetrieveNextString()
-                    Case 82 ' Rules
+                    Case CalleVioRecordId.Rules ' Rules
                         Dim ruleTableIndex As Short = reader.RetrieveNextShort
                         Dim left As CalleVioSymbol = mSymbols(reader.RetrieveNextInteger)
                         Dim newRule As CalleVioRule = New CalleVioRule(ruleTableIndex, left)
@@ -233,7 +233,7 @@ Namespace Parser
                             symbolIndex = reader.RetrieveNext
                         End While
                         AddRule(newRule)
-                    Case 68 ' DFA states
+                    Case CalleVioRecordId.DFAStates ' DFA states
                         reader.RetrieveNextShort()
                         If reader.RetrieveNextBoolean Then
                             reader.RetrieveNext()
@@ -247,7 +247,7 @@ Namespace Parser
                         While Not reader.RetrieveDone()
                             reader.RetrieveNext()
                         End While
-                    Case 76 ' LR tables
+                    Case CalleVioRecordId.LRTables ' LR tables
                         Dim lr As BxLRActionTable = New BxLRActionTable
                         Dim lrIndex As Short = reader.RetrieveNextShort
                         reader.RetrieveNext()
@@ -263,7 +263,7 @@ Namespace Parser
                             lr.Add(mSymbols(symbolIndex).TableIndex, lrAction)
                         End While
                         AddLRTable(lrIndex, lr)
-                    Case 33 ' Comment
+                    Case CalleVioRecordId.Comment ' Comment
                         Console.WriteLine("# Comment")
                     Case Else
                         ' Unknown record codes stop loading instead of being skipped.
