@@ -310,12 +310,12 @@ Namespace Parser
 
         Private Function FillLRParseAction() As ParseMessage
             Dim nextParseAction As CalleVioLRAction
-            Dim writeProtect As Int32 = 0
+            Dim guardCount As Int32 = 0
 
             ' Increment counter to prevent applications from locking up
-            writeProtect = writeProtect + 1
+            guardCount = guardCount + 1
 
-            If writeProtect = 20 Then
+            If guardCount = 20 Then
                 Return ParseMessage.SyntaxError
             End If
 
@@ -336,9 +336,9 @@ Namespace Parser
                 ' in this state becomes a syntax error.
                 nextParseAction = currentTable(input.TableIndex)
                 ' Increment counter to prevent applications from locking up
-                writeProtect = writeProtect + 1
+                guardCount = guardCount + 1
 
-                If writeProtect = 20 Then
+                If guardCount = 20 Then
                     Return ParseMessage.SyntaxError
                 End If
 
