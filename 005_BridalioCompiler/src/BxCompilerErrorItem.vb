@@ -116,7 +116,7 @@ Public Class BxCompilerErrorList
       Me.Add(id, String.Empty, -1, -1, String.Empty, typ)
 
     Else
-      Me.Add(id, DirectCast(tok.Position, BxRawTextPosition).FilePath, DirectCast(tok.Position, BxRawTextPosition).LineNumber + 1, DirectCast(tok.Position, BxRawTextPosition).ColumnNumber + 1, String.Empty, typ)
+      Me.Add(id, tok.Position.FilePath, tok.Position.LineNumber + 1, tok.Position.ColumnNumber + 1, String.Empty, typ)
 
     End If
   End Sub
@@ -128,7 +128,7 @@ Public Class BxCompilerErrorList
   End Sub
   Public Overloads Sub Add(ByVal id As Integer, ByVal tok As BxToken, ByVal extra As String, ByVal typ As BxErrorType)
     If tok Is Nothing Then Throw New ArgumentNullException("tok")
-    Me.Add(id, DirectCast(tok.Position, BxRawTextPosition).FilePath, DirectCast(tok.Position, BxRawTextPosition).LineNumber + 1, DirectCast(tok.Position, BxRawTextPosition).ColumnNumber + 1, extra, typ)
+    Me.Add(id, tok.Position.FilePath, tok.Position.LineNumber + 1, tok.Position.ColumnNumber + 1, extra, typ)
   End Sub
 
   <DebuggerStepThrough()> _
@@ -148,14 +148,14 @@ Public Class BxCompilerErrorList
       Me.Add(New BxCompilerErrorItem(errorText, String.Empty, -1, -1, errorTyp))
     Else
       ' Here the token position is stored as is, without the +1 that the id-based overloads add.
-      Me.Add(New BxCompilerErrorItem(errorText, DirectCast(errorToken.Position, BxRawTextPosition).FilePath, DirectCast(errorToken.Position, BxRawTextPosition).LineNumber, DirectCast(errorToken.Position, BxRawTextPosition).ColumnNumber, errorTyp))
+      Me.Add(New BxCompilerErrorItem(errorText, errorToken.Position.FilePath, errorToken.Position.LineNumber, errorToken.Position.ColumnNumber, errorTyp))
     End If
   End Sub
 
   <DebuggerStepThrough()> _
   Public Overloads Sub Add(ByVal id As BxErrorID, ByVal errorToken As BxToken, ByVal typ As BxErrorType, ByVal x As String)
     ' The standard message is used as a format string, with x filling placeholder {0}.
-    Me.Add(New BxCompilerErrorItem(String.Format(_StandardErrorMessages(CInt(id)), x), DirectCast(errorToken.Position, BxRawTextPosition).FilePath, DirectCast(errorToken.Position, BxRawTextPosition).LineNumber, DirectCast(errorToken.Position, BxRawTextPosition).ColumnNumber, typ))
+    Me.Add(New BxCompilerErrorItem(String.Format(_StandardErrorMessages(CInt(id)), x), errorToken.Position.FilePath, errorToken.Position.LineNumber, errorToken.Position.ColumnNumber, typ))
 
   End Sub
 End Class

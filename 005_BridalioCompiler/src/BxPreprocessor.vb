@@ -507,7 +507,7 @@ Public Class BxPreprocessor
         Dim t As BxToken = Nothing
         If dfa_tokenoutput.Count > 0 Then
             t = dfa_tokenoutput.Dequeue()
-            aktmcrofile = CType(t.Position, BxRawTextPosition).FilePath
+            aktmcrofile = t.Position.FilePath
         End If
 
         Do Until t Is Nothing
@@ -524,7 +524,7 @@ Public Class BxPreprocessor
 
             If dfa_tokenoutput.Count > 0 Then
                 t = dfa_tokenoutput.Dequeue()
-                aktmcrofile = CType(t.Position, BxRawTextPosition).FilePath
+                aktmcrofile = t.Position.FilePath
             Else
                 t = Nothing
             End If
