@@ -487,22 +487,22 @@ Public Class BxPreprocessor
     End Property
 
     Public Function DumpDebugInformations() As String
-        Dim ex As New System.Text.StringBuilder()
-        ex.AppendLine(New String("-"c, 112))
-        ex.AppendLine("        BRIDALIO 51 C-COMPILER preprocessor debug file")
-        ex.AppendLine(New String("-"c, 112))
-        ex.AppendLine(String.Format("        Version           : {0}", My.Application.Info.Version.ToString(3)))
-        ex.AppendLine(String.Format("        Date              : {0}", Date.Now.ToShortDateString()))
-        ex.AppendLine(String.Format("        Time              : {0}", Now.ToLongTimeString()))
-        ex.AppendLine(New String("-"c, 112))
-        ex.AppendLine()
-        ex.Append(DefinedMacros.Dump())
+        Dim sb As New System.Text.StringBuilder()
+        sb.AppendLine(New String("-"c, 112))
+        sb.AppendLine("        BRIDALIO 51 C-COMPILER preprocessor debug file")
+        sb.AppendLine(New String("-"c, 112))
+        sb.AppendLine(String.Format("        Version           : {0}", My.Application.Info.Version.ToString(3)))
+        sb.AppendLine(String.Format("        Date              : {0}", Date.Now.ToShortDateString()))
+        sb.AppendLine(String.Format("        Time              : {0}", Now.ToLongTimeString()))
+        sb.AppendLine(New String("-"c, 112))
+        sb.AppendLine()
+        sb.Append(DefinedMacros.Dump())
         Dim aktmcrofile As String = ""
         Dim lastfile As String = ""
         Dim zeile As Integer = 0
-        ex.AppendLine()
-        ex.AppendLine("        Preprocessor output")
-        ex.AppendLine(New String("-"c, 112))
+        sb.AppendLine()
+        sb.AppendLine("        Preprocessor output")
+        sb.AppendLine(New String("-"c, 112))
         Dim ov As New Queue(Of BxToken)
         Dim t As BxToken = Nothing
         If dfa_tokenoutput.Count > 0 Then
@@ -513,13 +513,13 @@ Public Class BxPreprocessor
         Do Until t Is Nothing
 
             If aktmcrofile <> lastfile Then
-                ex.AppendLine("Tokens For File """ & aktmcrofile & """ :")
+                sb.AppendLine("Tokens For File """ & aktmcrofile & """ :")
                 lastfile = aktmcrofile
             End If
 
             ov.Enqueue(t)
 
-            ex.AppendLine("Line:" & zeile.ToString("D5") & " " & t.ToString())
+            sb.AppendLine("Line:" & zeile.ToString("D5") & " " & t.ToString())
             zeile += 1
 
             If dfa_tokenoutput.Count > 0 Then
@@ -537,13 +537,13 @@ Public Class BxPreprocessor
             If ov.Count > 0 Then t = ov.Dequeue() Else t = Nothing
         Loop
 
-        ex.AppendLine()
-        ex.AppendLine("        Text preprocessor output")
-        ex.AppendLine(New String("-"c, 112))
+        sb.AppendLine()
+        sb.AppendLine("        Text preprocessor output")
+        sb.AppendLine(New String("-"c, 112))
 
-        ex.AppendLine(LastTextOutput)
+        sb.AppendLine(LastTextOutput)
 
-        Return ex.ToString()
+        Return sb.ToString()
     End Function
 
 
@@ -1161,14 +1161,14 @@ Public Class BxPreprocessor
 
     Private Sub OnErrorDirective()
         Dim t As BxToken = pp_tokenizer.ReadToken()
-        Dim ex As New System.Text.StringBuilder()
+        Dim message As New System.Text.StringBuilder()
         Dim tmp As BxToken
         Do
             tmp = pp_tokenizer.ReadToken()
-            ex.Append(tmp.Text)
+            message.Append(tmp.Text)
         Loop While tmp.ID <> BxTokenID.Newline AndAlso tmp IsNot BxToken.EofToken
 
-        BxCompiler.AddError(RTrim(ex.ToString()), t)
+        BxCompiler.AddError(RTrim(message.ToString()), t)
 
         state = PreprocessorState.LineStart
     End Sub
