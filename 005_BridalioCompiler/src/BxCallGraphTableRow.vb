@@ -48,10 +48,10 @@ Friend Class BxCallGraphTableRow
         End Get
     End Property
 
-    Private Shared Function IndexToString(ByVal values As Integer) As String
+    Private Shared Function IndexToString(ByVal index As Integer) As String
         ' Negative entries, such as the -1 parent of main, are shown as "---". So is an empty
         ' set.
-        Return If(values >= 0, CStr(values), CStr("---"))
+        Return If(index >= 0, CStr(index), CStr("---"))
     End Function
     Friend Shared Function ListToString(ByVal list As BxIntegerSet) As String
         Dim result As String = String.Empty
