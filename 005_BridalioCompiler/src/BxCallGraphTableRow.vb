@@ -51,7 +51,7 @@ Friend Class BxCallGraphTableRow
     Private Shared Function IndexToString(ByVal index As Integer) As String
         ' Negative entries, such as the -1 parent of main, are shown as "---". So is an empty
         ' set.
-        Return If(index >= 0, CStr(index), CStr("---"))
+        Return If(index >= 0, CStr(index), "---")
     End Function
     Friend Shared Function ListToString(ByVal list As BxIntegerSet) As String
         Dim result As String = String.Empty
