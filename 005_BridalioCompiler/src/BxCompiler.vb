@@ -573,12 +573,12 @@ Public NotInheritable Class BxCompiler
     ''' Aktualisiert die Eingabedaten durch
     ''' den PP_DUMP (Preprozessordebugging).
     ''' </summary>
-    ''' <param name="e">Der Text asl Eingabe enthält.</param>
+    ''' <param name="input">Der Text asl Eingabe enthält.</param>
     ''' <remarks></remarks>
-    Private Sub Preprocess(ByVal e As String)
+    Private Sub Preprocess(ByVal input As String)
         Dim startTime As DateTime = Now
 
-        m_tokenQueue = m_preprocessor.ProcessInput(m_filePath, e)
+        m_tokenQueue = m_preprocessor.ProcessInput(m_filePath, input)
         m_lastPreprocessorTime = Now.Subtract(startTime)
         ' The time is taken right after ProcessInput, so writing the optional dumps below is
         ' not included.
