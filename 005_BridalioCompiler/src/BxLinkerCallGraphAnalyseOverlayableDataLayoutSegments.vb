@@ -73,7 +73,7 @@ Partial Public Class BxLinker
 
         ' Merges neighbouring blocks whose function sets overlap, so shared space is not reserved
         ' twice.
-        Me.SkipConstGraphSegments()
+        Me.MergeOverlappingDataBlocks()
     End Sub
 
     ''' <summary>
@@ -82,7 +82,7 @@ Partial Public Class BxLinker
     ''' Previous 4 and current 10 become a shared 4 followed by a 6-byte rest. Equal lengths merge
     ''' into one block.
     ''' </summary>
-    Private Sub SkipConstGraphSegments()
+    Private Sub MergeOverlappingDataBlocks()
         Dim currentEmptyElementStep2 As LinkedListNode(Of BxCallGraphMemoryElement) = Me.m_EmptyDataLayareSegments.Last
         Dim emptyElementStep2 As BxCallGraphMemoryElement
 
