@@ -70,7 +70,7 @@ Partial Class BxLinker
 
 #Region "Create Call Graph "
 
-    Private Sub ForeignCallGraph()
+    Private Sub WriteCallGraphLog()
         If (Not Me.Config.CreateCallGraphLog) Then Exit Sub
 
         Dim logPath As String = Config.CallGraphLogFileInfo.FullName

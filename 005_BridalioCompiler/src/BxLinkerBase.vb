@@ -20,7 +20,7 @@ Partial Public Class BxLinker
     ''' <summary>
     ''' Steps are registered in run order, and each one reads state set earlier. AnalyseCallGraph
     ''' fills m_cgTable, and the data layout steps place blocks by it. DissolvePackage writes
-    ''' m_modul after the fixups are patched, and ForeignCallGraph prints the map that LinkSegments
+    ''' m_modul after the fixups are patched, and WriteCallGraphLog prints the map that LinkSegments
     ''' built.
     ''' </summary>
     Private Sub New()
@@ -33,7 +33,7 @@ Partial Public Class BxLinker
         m_lnkActions.Add(AddressOf LayoutOverlayableFunction)
         m_lnkActions.Add(AddressOf LinkSegments)
         m_lnkActions.Add(AddressOf DissolvePackage)
-        m_lnkActions.Add(AddressOf ForeignCallGraph)
+        m_lnkActions.Add(AddressOf WriteCallGraphLog)
     End Sub
 
     <DebuggerStepThrough()>
