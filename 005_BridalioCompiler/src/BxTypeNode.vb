@@ -285,56 +285,56 @@ Public Class BxTypeNode
 
 #Region "ToTreeNode"
 
-  Protected Sub AppendMetaNodes(ByVal Retval As TreeNode)
+  Protected Sub AppendMetaNodes(ByVal node As TreeNode)
 
 #Region "Standard-Modifier"
     If (Flags And BxTypeNodeID.Const) = BxTypeNodeID.Const Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("constKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("constKeyword"), 4, 4))
     End If
     If (Flags And BxTypeNodeID.Volatile) = BxTypeNodeID.Volatile Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("volatileKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("volatileKeyword"), 4, 4))
     End If
     If (Flags And BxTypeNodeID.Restrict) = BxTypeNodeID.Restrict Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("restrictKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("restrictKeyword"), 4, 4))
     End If
 #End Region
 #Region "C-Storage"
     If (Flags And BxTypeNodeID.Auto) = BxTypeNodeID.Auto Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("autoKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("autoKeyword"), 4, 4))
     End If
     If (Flags And BxTypeNodeID.Extern) = BxTypeNodeID.Extern Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("externKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("externKeyword"), 4, 4))
     End If
     If (Flags And BxTypeNodeID.Register) = BxTypeNodeID.Register Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("registerKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("registerKeyword"), 4, 4))
     End If
     If (Flags And BxTypeNodeID.Static) = BxTypeNodeID.Static Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("staticKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("staticKeyword"), 4, 4))
     End If
     If (Flags And BxTypeNodeID.Typedef) = BxTypeNodeID.Typedef Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("typedefKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("typedefKeyword"), 4, 4))
     End If
 #End Region
 #Region "MemorySpace"
     ' Each memory space is tested as a bit mask. A value containing several of these bits adds one
     ' child node per space.
     If (MemorySpace And BxOmf51MemorySpace.bdata) = BxOmf51MemorySpace.bdata Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("bdataKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("bdataKeyword"), 4, 4))
     End If
     If (MemorySpace And BxOmf51MemorySpace.code) = BxOmf51MemorySpace.code Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("codeKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("codeKeyword"), 4, 4))
     End If
     If (MemorySpace And BxOmf51MemorySpace.data) = BxOmf51MemorySpace.data Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("dataKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("dataKeyword"), 4, 4))
     End If
     If (MemorySpace And BxOmf51MemorySpace.idata) = BxOmf51MemorySpace.idata Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("idataKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("idataKeyword"), 4, 4))
     End If
     If (MemorySpace And BxOmf51MemorySpace.pdata) = BxOmf51MemorySpace.pdata Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("pdataKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("pdataKeyword"), 4, 4))
     End If
     If (MemorySpace And BxOmf51MemorySpace.xdata) = BxOmf51MemorySpace.xdata Then
-      Retval.Nodes.Add(New TreeNode(L10n.Str("xdataKeyword"), 4, 4))
+      node.Nodes.Add(New TreeNode(L10n.Str("xdataKeyword"), 4, 4))
     End If
 #End Region
 
