@@ -1162,11 +1162,11 @@ Public Class BxPreprocessor
     Private Sub OnErrorDirective()
         Dim t As BxToken = pp_tokenizer.ReadToken()
         Dim message As New System.Text.StringBuilder()
-        Dim tmp As BxToken
+        Dim token As BxToken
         Do
-            tmp = pp_tokenizer.ReadToken()
-            message.Append(tmp.Text)
-        Loop While tmp.ID <> BxTokenID.Newline AndAlso tmp IsNot BxToken.EofToken
+            token = pp_tokenizer.ReadToken()
+            message.Append(token.Text)
+        Loop While token.ID <> BxTokenID.Newline AndAlso token IsNot BxToken.EofToken
 
         BxCompiler.AddError(RTrim(message.ToString()), t)
 
@@ -1292,7 +1292,7 @@ Public Class BxPreprocessor
         ' return true
         ' else return false
 
-        Dim tmp As New Stack(Of BxPPTokenizer)()
+        Dim popped As New Stack(Of BxPPTokenizer)()
         Dim found As Boolean = False
 
         If file_stack.Count > 0 Then
@@ -1301,11 +1301,11 @@ Public Class BxPreprocessor
                 If tokenizer.GetFilePath().Equals(filePath, StringComparison.InvariantCultureIgnoreCase) Then
                     found = True
                     If file_stack.Count > 0 Then
-                        tmp.Push(tokenizer)
+                        popped.Push(tokenizer)
                         tokenizer = file_stack.Pop()
                     End If
                 End If
-                tmp.Push(tokenizer)
+                popped.Push(tokenizer)
                 If file_stack.Count > 0 Then
                     tokenizer = file_stack.Pop()
                 Else
@@ -1313,12 +1313,12 @@ Public Class BxPreprocessor
                 End If
             Loop
             If tokenizer IsNot Nothing Then
-                tmp.Push(tokenizer)
+                popped.Push(tokenizer)
                 tokenizer = Nothing
             End If
             Do
-                If tmp.Count > 0 Then
-                    tokenizer = tmp.Pop()
+                If popped.Count > 0 Then
+                    tokenizer = popped.Pop()
                 Else
                     tokenizer = Nothing
                 End If
@@ -1394,10 +1394,10 @@ Public Class BxPreprocessor
                     Dim cF As String = pp_tokenizer.GetFilePath()
                     Dim cDir As String = System.IO.Path.GetDirectoryName(cF)
                     If System.IO.Directory.Exists(cDir) = True Then
-                        Dim tmp As String = System.IO.Path.Combine(cDir, includeFile)
-                        tmp = System.IO.Path.GetFullPath(tmp)
-                        If System.IO.File.Exists(tmp) Then
-                            includeFile = tmp
+                        Dim candidate As String = System.IO.Path.Combine(cDir, includeFile)
+                        candidate = System.IO.Path.GetFullPath(candidate)
+                        If System.IO.File.Exists(candidate) Then
+                            includeFile = candidate
                         Else
                             Dim c_search As Boolean = False
                             Dim c As Integer = 0
@@ -1406,10 +1406,10 @@ Public Class BxPreprocessor
                                 Dim d As String = .AdditionalIncludeDirectories(c)
                                 If System.IO.Directory.Exists(d) = True Then
 
-                                    tmp = System.IO.Path.Combine(d, includeFile)
-                                    tmp = tmp.Replace(System.IO.Path.DirectorySeparatorChar & "." & System.IO.Path.DirectorySeparatorChar, System.IO.Path.DirectorySeparatorChar)
-                                    If System.IO.File.Exists(tmp) = True Then
-                                        includeFile = tmp
+                                    candidate = System.IO.Path.Combine(d, includeFile)
+                                    candidate = candidate.Replace(System.IO.Path.DirectorySeparatorChar & "." & System.IO.Path.DirectorySeparatorChar, System.IO.Path.DirectorySeparatorChar)
+                                    If System.IO.File.Exists(candidate) = True Then
+                                        includeFile = candidate
                                         c_search = True
                                     End If
                                 End If
