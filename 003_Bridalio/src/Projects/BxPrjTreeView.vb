@@ -105,7 +105,7 @@ Namespace Bridalio.Progstudio
             End If
             _labelBeforeEdit = e.Node.Text
             _textBeforeEdit = node.PreParseText()
-            DirectCast(node, TreeNode).Text = _textBeforeEdit
+            node.Text = _textBeforeEdit
             MyBase.OnBeforeLabelEdit(e)
         End Sub
 
@@ -116,7 +116,7 @@ Namespace Bridalio.Progstudio
             e.CancelEdit = True
             If node Is Nothing Then Return
             If e.Label Is Nothing OrElse Not TryEditLabel(node, e.Label, _textBeforeEdit) Then
-                If _labelBeforeEdit IsNot Nothing Then DirectCast(node, TreeNode).Text = _labelBeforeEdit
+                If _labelBeforeEdit IsNot Nothing Then node.Text = _labelBeforeEdit
                 node.RefreshProjectLabel()
             End If
         End Sub

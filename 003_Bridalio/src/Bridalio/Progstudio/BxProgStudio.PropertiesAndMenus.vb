@@ -518,7 +518,7 @@ Partial Public Class BxProgStudio
     '* CLOSE DOCUMENT
     '*****************
     Private Sub CloseActiveDocument()
-        Dim doc As TabbedDocument = TryCast(SandDockManager1.ActiveTabbedDocument, TabbedDocument)
+        Dim doc As TabbedDocument = SandDockManager1.ActiveTabbedDocument
         ' A tab is closed only while an editor is active. Other active tabs stay open.
         If Not doc Is Nothing AndAlso Not Me.EditorInfo.ActiveEditor Is Nothing Then
             doc.Close()

@@ -32,8 +32,8 @@ Namespace Bridalio.Progstudio
 
             If fi.Exists Then
                 ' N0 uses the current culture, e.g. 12345 shows as "12,345" in en-US.
-                Me.ToolTipText &= vbNewLine & Localizer.StringProvider.Strings.Files.FileSize & ": " & CStr(fi.Length.ToString("N0")) & " " & Localizer.StringProvider.Strings.Common.Bytes
-                Me.ToolTipText &= vbNewLine & Localizer.StringProvider.Strings.Files.DateModified & ": " & CStr(fi.LastWriteTime.ToString)
+                Me.ToolTipText &= vbNewLine & Localizer.StringProvider.Strings.Files.FileSize & ": " & fi.Length.ToString("N0") & " " & Localizer.StringProvider.Strings.Common.Bytes
+                Me.ToolTipText &= vbNewLine & Localizer.StringProvider.Strings.Files.DateModified & ": " & fi.LastWriteTime.ToString
             End If
         End Sub
 
