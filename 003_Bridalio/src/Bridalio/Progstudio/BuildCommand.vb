@@ -178,8 +178,7 @@ Public Class BuildCommand
         cMemLen = System.Config.MemorySize \ 8
         If cMemLen > 2048 Then cMemLen = 2048
         Dim start As Integer = System.Config.MemorySize - cMemLen 'This is the start in range of the first segment
-        Dim RamDataRange As BxTypes.BxIntegerSpan = New BxTypes.BxIntegerSpan(start, Math.Min(System.Config.MemorySize, &H10000))
-        Return RamDataRange
+        Return New BxTypes.BxIntegerSpan(start, Math.Min(System.Config.MemorySize, &H10000))
     End Function
 
     ''' <summary>

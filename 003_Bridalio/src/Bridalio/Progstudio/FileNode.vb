@@ -84,8 +84,7 @@ Namespace Bridalio.Progstudio
 
         Public ReadOnly Property NextFile() As FileNode
             Get
-                Dim fn As FileNode = TryCast(Me.NextNode, FileNode)
-                Return fn
+                Return TryCast(Me.NextNode, FileNode)
             End Get
         End Property
 

@@ -199,8 +199,7 @@ Namespace Bridalio.Progstudio
         Public ReadOnly Property NextFolder() As Foldernode
             Get
                 ' Nothing when the next sibling is not a Foldernode or there is none.
-                Dim f As Foldernode = TryCast(Me.NextNode, Foldernode)
-                Return f
+                Return TryCast(Me.NextNode, Foldernode)
             End Get
         End Property
 
