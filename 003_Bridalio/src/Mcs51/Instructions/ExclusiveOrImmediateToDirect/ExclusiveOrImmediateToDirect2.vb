@@ -12,13 +12,13 @@ Friend Class ExclusiveOrImmediateToDirect2
 
 
     Public Overrides Sub Perform()
-        Dim paramDirect0x21 As Integer
+        Dim paramDirect As Integer
         Dim paramImmediate As Integer
         Dim dstByte As Integer
         Dim gemerkterAccu As Integer
 
-        paramDirect0x21 = Me._simulator.Memory.ProgramSegment(Me._simulator.Memory.ProgramSegment.Programcounter + 1)
-        dstByte = Me._simulator.Memory(paramDirect0x21)
+        paramDirect = Me._simulator.Memory.ProgramSegment(Me._simulator.Memory.ProgramSegment.Programcounter + 1)
+        dstByte = Me._simulator.Memory(paramDirect)
         ' Both operands must be fetched before the program counter moves by three.
         paramImmediate = Me._simulator.Memory.ProgramSegment(Me._simulator.Memory.ProgramSegment.Programcounter + 2)
 
@@ -27,7 +27,7 @@ Friend Class ExclusiveOrImmediateToDirect2
 
         gemerkterAccu = dstByte
         ' The accumulator is not involved; e.g. &HAA Xor &HFF stores &H55.
-        Me._simulator.Memory(paramDirect0x21) = CByte((gemerkterAccu Xor paramImmediate) And &HFF)
+        Me._simulator.Memory(paramDirect) = CByte((gemerkterAccu Xor paramImmediate) And &HFF)
 
     End Sub
 End Class

@@ -13,16 +13,16 @@ Friend Class ExclusiveOrImmediateWithAccumulator2
 
     Public Overrides Sub Perform()
         Dim gemerkterAcc As Integer
-        Dim paramDirect As Integer
+        Dim paramImmediate As Integer
 
         gemerkterAcc = Me._simulator.Memory.SFRSegment(IDATARegister.eAcc)
 
         ' Fetched before the advance below, which would move PC+1 past the operand.
-        paramDirect = Me._simulator.Memory.ProgramSegment(Me._simulator.Memory.ProgramSegment.Programcounter + 1)
+        paramImmediate = Me._simulator.Memory.ProgramSegment(Me._simulator.Memory.ProgramSegment.Programcounter + 1)
 
         Me._simulator.Memory.ProgramSegment.Programcounter += 2
         ' E.g. A=&H5A, data=&HFF gives &HA5.
-        Me._simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte((gemerkterAcc Xor paramDirect) And &HFF)
+        Me._simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte((gemerkterAcc Xor paramImmediate) And &HFF)
 
 
     End Sub
