@@ -15,7 +15,6 @@ Friend Class ExclusiveOrImmediateToDirect2
         Dim paramDirect As Integer
         Dim paramImmediate As Integer
         Dim dstByte As Integer
-        Dim gemerkterAccu As Integer
 
         paramDirect = Me._simulator.Memory.ProgramSegment(Me._simulator.Memory.ProgramSegment.Programcounter + 1)
         dstByte = Me._simulator.Memory(paramDirect)
@@ -25,9 +24,8 @@ Friend Class ExclusiveOrImmediateToDirect2
         'increase programcounter
         Me._simulator.Memory.ProgramSegment.Programcounter += 3
 
-        gemerkterAccu = dstByte
         ' The accumulator is not involved; e.g. &HAA Xor &HFF stores &H55.
-        Me._simulator.Memory(paramDirect) = CByte((gemerkterAccu Xor paramImmediate) And &HFF)
+        Me._simulator.Memory(paramDirect) = CByte((dstByte Xor paramImmediate) And &HFF)
 
     End Sub
 End Class

@@ -14,7 +14,6 @@ Friend Class SubtractRegisterWithBorrow2
     Public Overrides Sub Perform()
         Dim rn As Integer
         Dim accunumulatorDst As Integer
-        Dim dstByte As Integer
         Dim register As Integer
 
 
@@ -24,10 +23,9 @@ Friend Class SubtractRegisterWithBorrow2
         accunumulatorDst = Me._simulator.Memory.SFRSegment(IDATARegister.eAcc)
 
         register = Me._simulator.Memory.Rn(rn)
-        dstByte = register
 
         ' The register's own value is the operand.
-        SubtractWithBorrow(accunumulatorDst, dstByte)
+        SubtractWithBorrow(accunumulatorDst, register)
 
         'increase programcounter
         Me._simulator.Memory.ProgramSegment.Programcounter += 1
