@@ -19,7 +19,7 @@ Friend Class CjneAccumulatorDirect : Inherits App.Mcs51.CompareJumps.CompareJump
 		lowbyte = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
 		disp = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 2)
 		' 224 is the accumulator location that CLR A, INC A and DEC A also write.
-		ACCU = _simulator.Memory.SFRSegment(224)
+		ACCU = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
 
 		' A is passed first and the immediate byte second; the program counter is not moved in
 		' this method.
@@ -48,7 +48,7 @@ Friend Class CjneAccumulatorIndirectRam : Inherits App.Mcs51.CompareJumps.Compar
 		' immediate value.
 		lowbyte = _simulator.Memory(_simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1))
 		disp = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 2)
-		hibyte = _simulator.Memory.SFRSegment(224)
+		hibyte = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
 
 		CompareAndBranch(hibyte, lowbyte, disp)
 	End Sub
@@ -159,7 +159,7 @@ Friend Class ClearCarry : Inherits Mcs51Instruction
 	Public Overrides Sub Perform()
 
 		' Bit 215 is the carry flag that DIV AB clears and DA A sets.
-		_simulator.Memory.BitSegment(215) = False
+		_simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = False
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub
@@ -181,7 +181,7 @@ Friend Class ClearAccumulator : Inherits Mcs51Instruction
 
 	Public Overrides Sub Perform()
 
-		_simulator.Memory.SFRSegment(224) = CByte(0)
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte(0)
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub
@@ -228,7 +228,7 @@ Friend Class ComplementCarry : Inherits Mcs51Instruction
 
 	Public Overrides Sub Perform()
 
-		_simulator.Memory.BitSegment(215) = Not (_simulator.Memory.BitSegment(215))
+		_simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = Not (_simulator.Memory.BitSegment(IDATABits.ePSW.eCy))
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub
@@ -250,7 +250,7 @@ Friend Class ComplementAccumulator : Inherits Mcs51Instruction
 
 	Public Overrides Sub Perform()
 
-		_simulator.Memory.SFRSegment(224) = CByte(Not _simulator.Memory.SFRSegment(224))
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte(Not _simulator.Memory.SFRSegment(IDATARegister.eAcc))
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub
@@ -273,16 +273,16 @@ Friend Class DecimalAdjustAccumulator : Inherits Mcs51Instruction
 	Public Overrides Sub Perform()
 		Dim low, tmp, value As Integer
 
-		value = _simulator.Memory.SFRSegment(224)
+		value = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
 		low = value And 15
 		' A low nibble above 9 or a set auxiliary carry (bit 214) adds 6; for example, 155 (0x9B)
 		' becomes 161 (0xA1).
-		If (low > 9) Or _simulator.Memory.BitSegment(214) = True Then value = value + 6
+		If (low > 9) Or _simulator.Memory.BitSegment(IDATABits.ePSW.eAc) = True Then value = value + 6
 
 		' This instruction can only set carry and never clears it, so a carry left by an earlier
 		' addition survives and forces the +96 correction.
 		If value > 255 Then
-			_simulator.Memory.BitSegment(215) = True
+			_simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = True
 		End If
 
 		' The high part is taken after the first adjustment and includes bit 8 when that step
@@ -290,16 +290,16 @@ Friend Class DecimalAdjustAccumulator : Inherits Mcs51Instruction
 		' value becomes 257.
 		tmp = value >> 4
 
-		If (tmp > 9 Or _simulator.Memory.BitSegment(215)) = True Then
+		If (tmp > 9 Or _simulator.Memory.BitSegment(IDATABits.ePSW.eCy)) = True Then
 			value = value + 96
 		End If
 
 		If value > 255 Then
-			_simulator.Memory.BitSegment(215) = True
+			_simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = True
 		End If
 
 		' Only the low byte is stored, so 257 leaves A at 1 with carry set.
-		_simulator.Memory.SFRSegment(224) = CByte(value And 255)
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte(value And 255)
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub
@@ -323,7 +323,7 @@ Friend Class DecrementAccumulator : Inherits Mcs51Instruction
 
 		' The subtraction yields an Integer, so 0 - 1 gives -1; the mask turns that into 255,
 		' where CByte alone would throw OverflowException.
-		_simulator.Memory.SFRSegment(224) = CByte((_simulator.Memory.SFRSegment(224) - 1) And 255)
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte((_simulator.Memory.SFRSegment(IDATARegister.eAcc) - 1) And 255)
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub
@@ -427,20 +427,20 @@ Friend Class DivideAccumulatorByB : Inherits Mcs51Instruction
 	Public Overrides Sub Perform()
 		Dim ACC, REG, quo, remainder As Integer
 
-		ACC = _simulator.Memory.SFRSegment(224)
+		ACC = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
 		REG = _simulator.Memory.SFRSegment(240)
 		' With B = 0, A and B are left unchanged and only the flags change; A = 251 with B = 18
 		' gives A = 13 and B = 17.
 		If REG <> 0 Then
 			quo = Math.Abs(ACC \ REG)
 			remainder = Math.Abs(ACC Mod REG)
-			_simulator.Memory.SFRSegment(224) = CByte(quo And 255)
+			_simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte(quo And 255)
 			_simulator.Memory.SFRSegment(240) = CByte(remainder And 255)
 		End If
 
 		' Bit 210 marks division by zero, and carry (215) is cleared in every case.
-		_simulator.Memory.BitSegment(210) = (REG = 0)
-		_simulator.Memory.BitSegment(215) = False
+		_simulator.Memory.BitSegment(IDATABits.ePSW.eOv) = (REG = 0)
+		_simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = False
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub
@@ -529,7 +529,7 @@ Friend Class IncrementAccumulator : Inherits Mcs51Instruction
 	Public Overrides Sub Perform()
 
 		' 255 + 1 gives 256, which the mask turns into 0 so CByte does not overflow.
-		_simulator.Memory.SFRSegment(224) = CByte((_simulator.Memory.SFRSegment(224) + 1) And 255)
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte((_simulator.Memory.SFRSegment(IDATARegister.eAcc) + 1) And 255)
 
 		_simulator.Memory.ProgramSegment.Programcounter = _simulator.Memory.ProgramSegment.Programcounter + 1
 	End Sub

@@ -31,7 +31,7 @@ Friend Class JumpIfCarrySet
 		_simulator.Memory.ProgramSegment.Programcounter += 2
 
 		' Check Flag.
-		If _simulator.Memory.BitSegment(&HD7) = True Then
+		If _simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = True Then
 			' Reached only when carry (bit address 0xD7, PSW.7) is set; e.g. PC 0x0100 with offset
 			' 0x10 ends at 0x0112.
 			_simulator.Memory.ProgramSegment.Programcounter += ToSignedOffset(CByte(RelAddress))

@@ -27,7 +27,7 @@ Friend Class JumpIndirectAccDptr
 		DPH = _simulator.Memory.SFRSegment(&H83)
 		' Target is DPTR plus the unsigned accumulator; e.g. DPH 0x12, DPL 0x00 and A 0x34 give
 		' 0x1234.
-		ACCU = _simulator.Memory.SFRSegment(&HE0)
+		ACCU = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
 
 		' Set new Programcounter.
 		_simulator.Memory.ProgramSegment.Programcounter = ((DPH << 8) Or DPL) + ACCU

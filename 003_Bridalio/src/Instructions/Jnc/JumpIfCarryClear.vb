@@ -30,7 +30,7 @@ Friend Class JumpIfCarryClear
 		_simulator.Memory.ProgramSegment.Programcounter += 2
 
 		' Check Flag.
-		If _simulator.Memory.BitSegment(&HD7) = False Then
+		If _simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = False Then
 			_simulator.Memory.ProgramSegment.Programcounter += ToSignedOffset(CByte(Offset))
 		End If
 

@@ -24,7 +24,7 @@ Friend Class JumpIfAccNotZero
 		Dim Offset As Integer
 
 		' Read Parameters.
-		ACCU = _simulator.Memory.SFRSegment(&HE0)
+		ACCU = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
 		Offset = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
 
 		_simulator.Memory.ProgramSegment.Programcounter += 2

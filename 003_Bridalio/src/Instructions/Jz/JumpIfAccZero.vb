@@ -26,7 +26,7 @@ Friend Class JumpIfAccZero
 
         '////////////////////// Read Parameter /////////////////////////
 
-        ACCU = _simulator.Memory.SFRSegment(&HE0)
+        ACCU = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
         Offset = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
 
 		' Step past the opcode and offset first, since the 8051 offset is relative to the

@@ -29,7 +29,7 @@ Friend Class LoadAccImmediate
 		Result = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
 		_simulator.Memory.ProgramSegment.Programcounter += 2
 		' Move to ACCU.
-		_simulator.Memory.SFRSegment(&HE0) = Result
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = Result
 
 	End Sub
 

@@ -29,7 +29,7 @@ Friend Class LoadAccFromDirect
 		_simulator.Memory.ProgramSegment.Programcounter += 2
 		' The source address is read relative to the old PC, so that read must precede the
 		' increment; e.g. operand 0x30 copies the byte at direct address 0x30.
-		_simulator.Memory.SFRSegment(&HE0) = _simulator.Memory(SourceAddress)
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = _simulator.Memory(SourceAddress)
 
    End Sub
 

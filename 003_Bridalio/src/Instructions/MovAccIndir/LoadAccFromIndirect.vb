@@ -28,7 +28,7 @@ Friend Class LoadAccFromIndirect
 		_simulator.Memory.ProgramSegment.Programcounter += 1
 
       ' Move to ACC.
-		_simulator.Memory.SFRSegment(&HE0) = _simulator.Memory.IDATASegment(Register)
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = _simulator.Memory.IDATASegment(Register)
 
    End Sub
 

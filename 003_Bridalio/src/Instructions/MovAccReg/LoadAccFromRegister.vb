@@ -33,7 +33,7 @@ Friend Class LoadAccFromRegister
 		' Move to ACC.
 		' ------------
 		_simulator.Memory.ProgramSegment.Programcounter += 1
-		_simulator.Memory.SFRSegment(&HE0) = _simulator.Memory.Rn(RegisterNumber)
+		_simulator.Memory.SFRSegment(IDATARegister.eAcc) = _simulator.Memory.Rn(RegisterNumber)
 
 	End Sub
 

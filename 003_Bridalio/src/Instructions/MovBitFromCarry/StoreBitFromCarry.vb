@@ -28,7 +28,7 @@ Friend Class StoreBitFromCarry
 
 		_simulator.Memory.ProgramSegment.Programcounter += 2
 		' If the operand is 0xD7 itself, carry is copied onto itself and nothing changes.
-		_simulator.Memory.BitSegment(BitAddress) = _simulator.Memory.BitSegment(&HD7)
+		_simulator.Memory.BitSegment(BitAddress) = _simulator.Memory.BitSegment(IDATABits.ePSW.eCy)
 
 	End Sub
 

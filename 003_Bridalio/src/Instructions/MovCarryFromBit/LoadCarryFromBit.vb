@@ -29,7 +29,7 @@ Friend Class LoadCarryFromBit
 
 		_simulator.Memory.ProgramSegment.Programcounter += 2
 
-		_simulator.Memory.BitSegment(&HD7) = _simulator.Memory.BitSegment(BitAddress)
+		_simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = _simulator.Memory.BitSegment(BitAddress)
 
 	End Sub
 

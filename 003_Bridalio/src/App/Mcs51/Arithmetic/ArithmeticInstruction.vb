@@ -32,11 +32,11 @@ Protected Function AddWithFlags(ByRef accumulator As Integer, ByVal operand As I
     operand = operand And &HFFS
     overflow = (overflow Or carry) And (Not overflow Or Not carry)
     With _simulator.Memory
-        .BitSegment(210) = overflow
+        .BitSegment(IDATABits.ePSW.eOv) = overflow
         ' Low Tetrade overflow (3)
-        .BitSegment(214) = auxCarry
+        .BitSegment(IDATABits.ePSW.eAc) = auxCarry
         ' High Tetrade overflow(7)
-        .BitSegment(215) = carry
+        .BitSegment(IDATABits.ePSW.eCy) = carry
     End With
 
     Return operand

@@ -16,7 +16,7 @@ Friend Class MovDirectFromA2 : Inherits Mcs51Instruction
         ' Read the target address at PC+1 before the counter moves past this two-byte instruction.
         Dim addr As Integer = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
         _simulator.Memory.ProgramSegment.Programcounter += 2
-        _simulator.Memory(addr) = _simulator.Memory.SFRSegment(224)
+        _simulator.Memory(addr) = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
     End Sub
 End Class
 End Namespace

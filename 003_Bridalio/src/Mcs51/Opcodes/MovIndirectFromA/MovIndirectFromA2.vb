@@ -14,7 +14,7 @@ Friend Class MovIndirectFromA2 : Inherits Mcs51Instruction
         ' register's value indexes IDATA.
         Dim ix As Integer = _simulator.Memory.Rn(_simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - 246)
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.IDATASegment(ix) = _simulator.Memory.SFRSegment(224)
+        _simulator.Memory.IDATASegment(ix) = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
     End Sub
 End Class
 End Namespace

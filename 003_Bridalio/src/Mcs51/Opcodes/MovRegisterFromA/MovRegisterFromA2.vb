@@ -14,7 +14,7 @@ Friend Class MovRegisterFromA2 : Inherits Mcs51Instruction
         ' the accumulator is copied there.
         Dim ix As Integer = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - 248
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.Rn(ix) = _simulator.Memory.SFRSegment(224)
+        _simulator.Memory.Rn(ix) = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
     End Sub
 End Class
 End Namespace

@@ -11,7 +11,7 @@ Friend Class MovcAFromAPlusDptr2 : Inherits Mcs51Instruction
     <MethodImpl(MethodImplOptions.NoInlining)> _
     Public Overrides Sub Perform()
         Dim add As Integer
-        Dim a As Integer = _simulator.Memory.SFRSegment(224)
+        Dim a As Integer = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
         Dim ih As Integer = _simulator.Memory.SFRSegment(131)
         Dim il As Integer = _simulator.Memory.SFRSegment(130)
         ' SFR 131 is the high byte and 130 the low: 1 and 16 give 272. Adding accumulator 200
@@ -19,7 +19,7 @@ Friend Class MovcAFromAPlusDptr2 : Inherits Mcs51Instruction
         Dim i As Integer = ih << 8 Or il
         add = (a + i) And 65535
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.SFRSegment(224) = _simulator.Memory.ProgramSegment(add)
+        _simulator.Memory.SFRSegment(IDATARegister.eAcc) = _simulator.Memory.ProgramSegment(add)
     End Sub
 End Class
 End Namespace

@@ -16,7 +16,7 @@ Friend Class MovxAFromDptr2 : Inherits Mcs51Instruction
         ' byte 517 into the accumulator.
         Dim v As Integer = (h << 8 Or l) And 65535
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.SFRSegment(224) = _simulator.Memory.ExternalSegment(v)
+        _simulator.Memory.SFRSegment(IDATARegister.eAcc) = _simulator.Memory.ExternalSegment(v)
     End Sub
 End Class
 End Namespace

@@ -19,7 +19,7 @@ Friend Class MovxAFromRi2 : Inherits Mcs51Instruction
         Dim h As Integer = _simulator.Memory.SFRSegment(160)
         Dim v As Integer = (h << 8 Or l) And 65535
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.SFRSegment(224) = _simulator.Memory.ExternalSegment(v)
+        _simulator.Memory.SFRSegment(IDATARegister.eAcc) = _simulator.Memory.ExternalSegment(v)
     End Sub
 End Class
 End Namespace

@@ -16,7 +16,7 @@ Friend Class MovxDptrFromA2 : Inherits Mcs51Instruction
         ' The accumulator is written to external memory there.
         Dim v As Integer = (h << 8 Or l) And 65535
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.ExternalSegment(v) = _simulator.Memory.SFRSegment(224)
+        _simulator.Memory.ExternalSegment(v) = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
     End Sub
 End Class
 End Namespace

@@ -11,14 +11,14 @@ Friend Class MulAb2 : Inherits Mcs51Instruction
     <MethodImpl(MethodImplOptions.NoInlining)> _
     Public Overrides Sub Perform()
         Dim x, y, z As Integer
-        x = _simulator.Memory.SFRSegment(224)
+        x = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
         y = _simulator.Memory.SFRSegment(240)
         z = x * y
         ' Bit 210 is set only when the product needs a second byte; 20 times 30 is 600. Bit 215 is
         ' always cleared.
-        If z > 255 Then _simulator.Memory.BitSegment(210) = True Else _simulator.Memory.BitSegment(210) = False
-        _simulator.Memory.BitSegment(215) = False
-        _simulator.Memory.SFRSegment(224) = CByte(z And 255)
+        If z > 255 Then _simulator.Memory.BitSegment(IDATABits.ePSW.eOv) = True Else _simulator.Memory.BitSegment(IDATABits.ePSW.eOv) = False
+        _simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = False
+        _simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte(z And 255)
         ' The high byte goes to SFR 240: 600 leaves 88 in the accumulator and 2 there.
         _simulator.Memory.SFRSegment(240) = CByte((z >> 8) And 255)
         _simulator.Memory.ProgramSegment.Programcounter += 1

@@ -10,12 +10,12 @@ Friend Class OrlAImmediate2 : Inherits Mcs51Instruction
     End Sub
     <MethodImpl(MethodImplOptions.NoInlining)> _
     Public Overrides Sub Perform()
-        Dim a As Integer = _simulator.Memory.SFRSegment(224)
+        Dim a As Integer = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
         ' The immediate mask follows the opcode; accumulator 5 Or 10 gives 15, and the counter
         ' skips both bytes.
         Dim m As Integer = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
         _simulator.Memory.ProgramSegment.Programcounter += 2
-        _simulator.Memory.SFRSegment(224) = CByte((a Or m) And 255)
+        _simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte((a Or m) And 255)
     End Sub
 End Class
 End Namespace

@@ -14,10 +14,10 @@ Friend Class OrlAIndirect2 : Inherits Mcs51Instruction
         ' IDATA, and that byte is ORed into the accumulator.
         Dim i As Integer = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - 70
         Dim m As Integer = _simulator.Memory.Rn(i)
-        Dim a As Integer = _simulator.Memory.SFRSegment(224)
+        Dim a As Integer = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
         Dim d As Integer = _simulator.Memory.IDATASegment(m)
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.SFRSegment(224) = CByte((a Or d) And 255)
+        _simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte((a Or d) And 255)
     End Sub
 End Class
 End Namespace

@@ -10,13 +10,13 @@ Friend Class OrlARegister2 : Inherits Mcs51Instruction
     End Sub
     <MethodImpl(MethodImplOptions.NoInlining)> _
     Public Overrides Sub Perform()
-        Dim a As Integer = _simulator.Memory.SFRSegment(224)
+        Dim a As Integer = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
         ' Opcode minus 72 maps opcodes 72 to 79 onto R0 through R7, and that register's value is
         ' ORed into the accumulator.
         Dim i As Integer = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - 72
         Dim r As Integer = _simulator.Memory.Rn(i)
         _simulator.Memory.ProgramSegment.Programcounter += 1
-        _simulator.Memory.SFRSegment(224) = CByte((a Or r) And 255)
+        _simulator.Memory.SFRSegment(IDATARegister.eAcc) = CByte((a Or r) And 255)
     End Sub
 End Class
 End Namespace

@@ -13,10 +13,10 @@ Friend Class OrlCBit2 : Inherits Mcs51Instruction
         ' The operand byte is a bit address. Bit 215 becomes true if it was already set or if the
         ' addressed bit is set.
         Dim bit As Integer = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
-        Dim carry As Boolean = _simulator.Memory.BitSegment(215)
+        Dim carry As Boolean = _simulator.Memory.BitSegment(IDATABits.ePSW.eCy)
         Dim value As Boolean = _simulator.Memory.BitSegment(bit)
         _simulator.Memory.ProgramSegment.Programcounter += 2
-        _simulator.Memory.BitSegment(215) = carry Or value
+        _simulator.Memory.BitSegment(IDATABits.ePSW.eCy) = carry Or value
     End Sub
 End Class
 End Namespace

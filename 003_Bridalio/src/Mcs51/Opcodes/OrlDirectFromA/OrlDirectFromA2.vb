@@ -11,7 +11,7 @@ Friend Class OrlDirectFromA2 : Inherits Mcs51Instruction
     <MethodImpl(MethodImplOptions.NoInlining)> _
     Public Overrides Sub Perform()
         Dim addr As Integer = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
-        Dim a As Integer = _simulator.Memory.SFRSegment(224)
+        Dim a As Integer = _simulator.Memory.SFRSegment(IDATARegister.eAcc)
         ' The old byte is read through the same direct address it is written back to, so it is
         ' updated in place: 240 Or 15 gives 255.
         Dim m As Integer = _simulator.Memory(addr)
