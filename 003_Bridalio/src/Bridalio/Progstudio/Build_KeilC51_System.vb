@@ -86,7 +86,7 @@ Public Class Build_KeilC51_System
       'Line, File, Message
       Dim Line As Integer = Integer.Parse(m.Groups(2).Value)
       Dim Message As String = m.Groups(3).Value & String.Format(My.Resources.FehlerID, m.Groups(2).Value)
-      ProgStudio.WindowErrors.List.AddItem(Level, Message, "", "", "", DirectCast(activeProject, TreeNode).Name)
+      ProgStudio.WindowErrors.List.AddItem(Level, Message, "", "", "", activeProject.Name)
     End If
   End Sub
 
@@ -118,7 +118,7 @@ Public Class Build_KeilC51_System
       File = m.Groups(4).Value
       Message = m.Groups(5).Value
 
-      ProgStudio.WindowErrors.List.AddItem(Level, Message, File, Line, 0, DirectCast(activeProject, TreeNode).Name)
+      ProgStudio.WindowErrors.List.AddItem(Level, Message, File, Line, 0, activeProject.Name)
     End If
   End Sub
 

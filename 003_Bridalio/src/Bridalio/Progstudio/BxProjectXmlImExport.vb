@@ -43,7 +43,7 @@ Namespace Bridalio.Progstudio
             If ActiveSystem IsNot Nothing Then
                 ' Index among sibling tree nodes. Import uses it as the position in the project's
                 ' systems.
-                iActiveSystemIndex = CType(ActiveSystem, TreeNode).Index
+                iActiveSystemIndex = ActiveSystem.Index
             End If
 
             ' The folder of the project's own path is created, since the writer fails on a missing
@@ -62,9 +62,9 @@ Namespace Bridalio.Progstudio
                 ' XmlWriter allows attributes only before any child content, so all three
                 ' attributes must come before the list and system writers. Written after them,
                 ' they throw InvalidOperationException.
-                WriteAttribut(xmlWriter, "Name", CType(manager.Project, TreeNode).Name)
+                WriteAttribut(xmlWriter, "Name", manager.Project.Name)
                 ' CStr of a Boolean gives "True" or "False", which Boolean.Parse reads back.
-                WriteAttribut(xmlWriter, "Expanded", CStr(CType(manager.Project, TreeNode).IsExpanded))
+                WriteAttribut(xmlWriter, "Expanded", CStr(manager.Project.IsExpanded))
                 WriteAttribut(xmlWriter, "ActiveSystemIndex", CStr(iActiveSystemIndex))
 
                 WriteListOfOpenFiles(ListOfOpenFiles, xmlWriter, strFullProjectPath)
@@ -96,7 +96,7 @@ Namespace Bridalio.Progstudio
             Dim iActiveSystemIndex As Int32 = -1
             Dim ActiveSystem As Systemnode = project.GetActiveSystem()
             If ActiveSystem IsNot Nothing Then
-                iActiveSystemIndex = CType(ActiveSystem, TreeNode).Index
+                iActiveSystemIndex = ActiveSystem.Index
             End If
 
             Dim strFullProjectPath As String = Path.GetDirectoryName(project.FileSystemPath)
@@ -110,7 +110,7 @@ Namespace Bridalio.Progstudio
                 xmlWriter.WriteStartElement("Project")
 
                 WriteAttribut(xmlWriter, "Name", project.Text)
-                WriteAttribut(xmlWriter, "Expanded", CStr(CType(project, TreeNode).IsExpanded))
+                WriteAttribut(xmlWriter, "Expanded", CStr(project.IsExpanded))
                 WriteAttribut(xmlWriter, "ActiveSystemIndex", CStr(iActiveSystemIndex))
 
                 BxSystemXmlImExport.WriteSystems(project, xmlWriter)
@@ -275,7 +275,7 @@ Namespace Bridalio.Progstudio
                     mainprj(mainprj.SystemCount - 1).Active = True
                 End If
 
-                If manager.TryToLoadMainAsmIfNoFilesAreOpen AndAlso CType(mainprj, TreeNode).Nodes.Count > 0 Then
+                If manager.TryToLoadMainAsmIfNoFilesAreOpen AndAlso mainprj.Nodes.Count > 0 Then
                     Dim actSystem As Systemnode = mainprj.GetActiveSystem()
 
                     If actSystem IsNot Nothing Then
@@ -436,7 +436,7 @@ Namespace Bridalio.Progstudio
                             mydlgOpenFileDialog.Filter = fileName & "|" & fileName
                             If mydlgOpenFileDialog.ShowDialog() = DialogResult.OK Then
                                 'knoten im Baum eintragen
-                                CType(node, TreeNode).Nodes.Add(BxSystemXmlImExport.ImportSystemFromXml(manager, mydlgOpenFileDialog.FileName))
+                                node.Nodes.Add(BxSystemXmlImExport.ImportSystemFromXml(manager, mydlgOpenFileDialog.FileName))
                             Else
                                 MsgBox(String.Format(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Commands.RemoveItemFromProject, fileName), MsgBoxStyle.Information, My.Application.Info.ProductName)
                             End If
@@ -477,7 +477,7 @@ Namespace Bridalio.Progstudio
                     Loop While dontRepeat
 
                     If subsystem IsNot Nothing Then
-                        CType(node, TreeNode).Nodes.Add(subsystem)
+                        node.Nodes.Add(subsystem)
                     End If
                 End If
             Finally

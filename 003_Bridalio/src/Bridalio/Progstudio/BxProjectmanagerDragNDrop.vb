@@ -214,7 +214,7 @@ Namespace Bridalio.Progstudio
             nfn = tfolder.AddFileNode(tpath, _owner.GetImageIndex(tpath))
 
             If Not sFile.Parent Is Nothing Then
-                CType(sFile.Parent, TreeNode).Nodes.Remove(sFile)
+                sFile.Parent.Nodes.Remove(sFile)
             End If
             nfn.EnsureVisible()
             _owner.Tree.SelectedNode = nfn

@@ -412,7 +412,7 @@ Namespace Bridalio.Progstudio
                 progstudioInstance.WindowErrors.List.ClearAllEntrys()
                 If progstudioInstance IsNot Nothing AndAlso progstudioInstance.Projectmanager1.ActiveSystem IsNot Nothing Then
                     For Each item As Compiler.BxCompilerErrorItem In instance.ErrorList
-                        progstudioInstance.WindowErrors.List.AddItem(item, CType(progstudioInstance.Projectmanager1.ActiveSystem, System.Windows.Forms.TreeNode).Name)
+                        progstudioInstance.WindowErrors.List.AddItem(item, progstudioInstance.Projectmanager1.ActiveSystem.Name)
                     Next
                     ' The error window is opened only when errors were listed; it is never closed
                     ' here.

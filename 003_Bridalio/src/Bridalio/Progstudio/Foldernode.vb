@@ -581,7 +581,7 @@ Namespace Bridalio.Progstudio
                     MsgBox("Ordner " & FileSystemPath & " konnte nicht gefunden werden.", MsgBoxStyle.Critical, "Fehler")
                     ' remove yourself from parents children
                     If Parent IsNot Nothing Then
-                        DirectCast(Parent, TreeNode).Nodes.Remove(Me)
+                        Parent.Nodes.Remove(Me)
                     End If
                     Return
                 End If
