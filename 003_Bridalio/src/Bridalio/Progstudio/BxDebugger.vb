@@ -512,7 +512,7 @@ Public Class BxDebugger
 			If ProgStudio.OverallTimeLabel.Text.Length = ("Time between Reset and Halt = XX:XX:XX.").Length Then
 				ProgStudio.OverallTimeLabel.Text &= "000000"
 			ElseIf ProgStudio.OverallTimeLabel.Text.Length < ("Time between Reset and Halt = XX:XX:XX.XXXXXX").Length Then
-				ProgStudio.OverallTimeLabel.Text &= New String(CChar("0"), CInt(("Time between Reset and Halt = XX:XX:XX.XXXXXX").Length - ProgStudio.OverallTimeLabel.Text.Length))
+				ProgStudio.OverallTimeLabel.Text &= New String(CChar("0"), ("Time between Reset and Halt = XX:XX:XX.XXXXXX").Length - ProgStudio.OverallTimeLabel.Text.Length)
 			End If
 		End If
 	End Sub

@@ -107,7 +107,7 @@ Namespace Bridalio.Progstudio
                 Dim high, low As Integer
                 high = Memory(&H83)
                 low = Memory(&H82)
-                result = CInt(high)
+                result = high
                 result = result << 8
                 result = result Or low
                 Return result
