@@ -103,7 +103,7 @@ Namespace Bridalio.Progstudio
             If Settings.ProgStudio.Surface.ShowStartpage Then
                 mStartpage.Open()
             Else
-                DirectCast(mStartpage, DockControl).Close()
+                mStartpage.Close()
             End If
 
             RecentFiles = New RecentFiles(BtnRecentFiles, BtnRecentProjects, Projectmanager1, mStartpage.StartPageControl.ListView1)

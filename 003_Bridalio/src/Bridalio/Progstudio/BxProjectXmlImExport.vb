@@ -466,7 +466,7 @@ Namespace Bridalio.Progstudio
                         Catch ex As Exception
                             Using bugdialog As New BxBugReportDialog()
                                 bugdialog.TheException = ex
-                                If CType(bugdialog, Form).ShowDialog() = DialogResult.OK Then
+                                If bugdialog.ShowDialog() = DialogResult.OK Then
                                 End If
                             End Using
                             ' Retry repeats the import. Cancel leaves subsystem Nothing, so

@@ -482,7 +482,7 @@ Namespace Bridalio.Progstudio
                                     ' tag, so ReadFolder would read past it into the following
                                     ' siblings.
                                     If Not reader.IsEmptyElement Then
-                                        ReadFolder(manager, reader, DirectCast(systemNode.Out, Foldernode))
+                                        ReadFolder(manager, reader, systemNode.Out)
                                     End If
 
                                 ElseIf reader.NodeType = XmlNodeType.Element AndAlso reader.Name = ELEMENT_DOC_FILE_NODE Then
@@ -498,7 +498,7 @@ Namespace Bridalio.Progstudio
                                     reader.MoveToElement()
 
                                     If Not reader.IsEmptyElement Then
-                                        ReadFolder(manager, reader, DirectCast(systemNode.Doc, Foldernode))
+                                        ReadFolder(manager, reader, systemNode.Doc)
                                     End If
 
                                 ElseIf reader.NodeType = XmlNodeType.Element AndAlso reader.Name = ELEMENT_SRC_FILE_NODE Then
@@ -514,7 +514,7 @@ Namespace Bridalio.Progstudio
                                     reader.MoveToElement()
 
                                     If Not reader.IsEmptyElement Then
-                                        ReadFolder(manager, reader, DirectCast(systemNode.Src, Foldernode))
+                                        ReadFolder(manager, reader, systemNode.Src)
                                     End If
 
                                 End If
