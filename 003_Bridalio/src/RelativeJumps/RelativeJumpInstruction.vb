@@ -15,11 +15,7 @@ End Sub
 ''' &amp;HFE becomes -2.
 ''' </summary>
 Protected Shared Function ToSignedOffset(ByVal value As Byte) As Integer
-    Dim result As Integer
-
-    result = CType(IIf((value > &H7F), value - &H100, value), Integer)
-
-    Return result
+    Return CType(IIf((value > &H7F), value - &H100, value), Integer)
 
 End Function
 

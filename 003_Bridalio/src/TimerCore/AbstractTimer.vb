@@ -23,11 +23,9 @@ Namespace TimerCore
 
         End Sub
         Public Function IsMode3() As Boolean
-            Dim result As Boolean
             ' Reads timer 0's mode bits even when called on timer 1. The mode 0, 1 and 2 counters
             ' use this to leave the overflow flag alone while timer 0 is in mode 3.
-            result = (_sfr(137) And 3) = 3
-            Return result
+            Return (_sfr(137) And 3) = 3
         End Function
 
         ''' <summary>

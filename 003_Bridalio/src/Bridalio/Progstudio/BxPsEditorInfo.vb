@@ -12,7 +12,6 @@ Public Class BxPsEditorInfo
 
     Public ReadOnly Property ActiveEditor As IEditor
         <DebuggerStepThrough()> Get
-            Dim editor As IEditor
             Dim dockControl As DockControl = Me.ownerStudio.SandDockManager1.ActiveTabbedDocument
             ' With no active tabbed document, or one without child controls, the property exits
             ' without assigning and returns Nothing.
@@ -20,9 +19,7 @@ Public Class BxPsEditorInfo
 
             ' Only the first child control is checked; if it is not an IEditor, the result is
             ' Nothing.
-            editor = TryCast(dockControl.Controls(0), IEditor)
-
-            Return editor
+            Return TryCast(dockControl.Controls(0), IEditor)
         End Get
     End Property
 

@@ -9,11 +9,7 @@ Public Class Projectnode
 
     ReadOnly Property ProjectFolderPath() As String
         Get
-            Dim myvar As String = ""
-            myvar = Path.GetDirectoryName(Me.FileSystemPath)
-
-
-            Return myvar
+            Return Path.GetDirectoryName(Me.FileSystemPath)
         End Get
     End Property
 
