@@ -108,7 +108,7 @@ Partial Public Class Generator
         PollTimer.GroupHeader.Text = StringProvider.Strings.Microcontroller.Timer.TimerCounter1
     End Sub
 
-    Private Sub LanguageChangedPage5()
+    Private Sub ApplyInterruptTexts()
         LcdTab.Text = StringProvider.Strings.Microcontroller.Interrupts.Interrupts
         GroupIRQExt0.Text = StringProvider.Strings.Microcontroller.Interrupts.ExternalInterrupt0
         GroupIRQExt1.Text = StringProvider.Strings.Microcontroller.Interrupts.ExternalInterrupt1
@@ -139,7 +139,7 @@ Partial Public Class Generator
 
     End Sub
 
-    Private Sub LanguageChangedPage6()
+    Private Sub ApplyDelayTexts()
         DelayTab.Text = StringProvider.Strings.ProjectManager.Generator.Delays.Delays
         BtnAddDelay.Text = StringProvider.Strings.ProjectManager.Generator.Delays.AddDelay
         BtnDeleteDelay.Text = StringProvider.Strings.ProjectManager.Generator.Delays.DeleteDelay
@@ -195,8 +195,8 @@ Partial Public Class Generator
         CheckboxISPBoard.Text = StringProvider.Strings.ProjectManager.Generator.GenerateCodeForBridalioISPBoard
 
         ApplyTimerTexts()
-        LanguageChangedPage5()
-        LanguageChangedPage6()
+        ApplyInterruptTexts()
+        ApplyDelayTexts()
         ApplyLcdTexts()
     End Sub
 
