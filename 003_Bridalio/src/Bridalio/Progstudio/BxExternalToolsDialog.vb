@@ -318,7 +318,7 @@ Public Class BxExternalToolsDialog : Inherits BxForm
     ''' <summary>
     ''' Saves the list like OK but leaves the dialog open and its result unchanged.
     ''' </summary>
-    Private Sub OK_Button_Click1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
+    Private Sub ApplyButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
         Dim items As New List(Of String)
         If ListBox1.Items.Count > 0 Then
             For Each o As Object In ListBox1.Items

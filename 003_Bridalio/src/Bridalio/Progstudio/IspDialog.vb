@@ -10,7 +10,7 @@ Public Class IspDialog
         Close()
     End Sub
 
-    Private Sub SetResult2(ByVal sender As Object, ByVal e As EventArgs) Handles Cancel_Button.Click
+    Private Sub SetNoResult(ByVal sender As Object, ByVal e As EventArgs) Handles Cancel_Button.Click
         ' The designer gives this button Cancel, but the click handler reports No.
         DialogResult = System.Windows.Forms.DialogResult.No
         Close()
