@@ -603,20 +603,20 @@ Public Class BxDebugger
 			Dim lastUpdate As DateTime
 			Dim t As New System.TimeSpan(0, 0, 0, 0, Simulator.UpdateIntervall)
 			Dim emu As MCS51ExtendedSimulator = input.Simulator
-			Dim dbgObj2 As DebuggerContext
+			Dim stateContext As DebuggerContext
 			' Starts one interval in the past so the first loop pass usually posts a refresh at
 			' once.
 			lastUpdate = Now.Subtract(t)
-			Dim dbgObj1 As New DebuggerContext(emu)
-			dbgObj1._emulatorState = ProgressKind.DebuggerAction.GotoPC
-			dbgObj2 = New DebuggerContext(emu)
-			dbgObj2._emulatorState = ProgressKind.DebuggerAction.SwitchState
-			dbgObj2._debuggerMode = BxDebuggerMode.Run
-			myDebuggerBackgroundWorker.ReportProgress(0, dbgObj2)
-			Dim dbgObj3 As New DebuggerContext(emu)
+			Dim refreshContext As New DebuggerContext(emu)
+			refreshContext._emulatorState = ProgressKind.DebuggerAction.GotoPC
+			stateContext = New DebuggerContext(emu)
+			stateContext._emulatorState = ProgressKind.DebuggerAction.SwitchState
+			stateContext._debuggerMode = BxDebuggerMode.Run
+			myDebuggerBackgroundWorker.ReportProgress(0, stateContext)
+			Dim breakRefreshContext As New DebuggerContext(emu)
 			Dim stepped As Boolean
-			dbgObj3._emulatorState = ProgressKind.DebuggerAction.GotoPC
-			dbgObj3._isEnabled = True
+			breakRefreshContext._emulatorState = ProgressKind.DebuggerAction.GotoPC
+			breakRefreshContext._isEnabled = True
 
 			While Not w.CancellationPending
 				' A step requested before the first instruction turns into a break, so the program
@@ -645,10 +645,10 @@ Public Class BxDebugger
 				' clears _breakInstructionPending.
 				If _breakInstructionPending Then
 
-					dbgObj2._emulatorState = ProgressKind.DebuggerAction.SwitchState
-					dbgObj2._debuggerMode = BxDebuggerMode.Break
-					myDebuggerBackgroundWorker.ReportProgress(0, dbgObj2)
-					w.ReportProgress(0, dbgObj3)
+					stateContext._emulatorState = ProgressKind.DebuggerAction.SwitchState
+					stateContext._debuggerMode = BxDebuggerMode.Break
+					myDebuggerBackgroundWorker.ReportProgress(0, stateContext)
+					w.ReportProgress(0, breakRefreshContext)
 					Thread.Sleep(100)
 					While _breakInstructionPending
 						Sleep(100)
@@ -657,17 +657,17 @@ Public Class BxDebugger
 						' and clears it, so one step can cover several instructions.
 						If _SingleStepPending Then
 							emu.DoSingleStep()
-							w.ReportProgress(0, dbgObj3)
+							w.ReportProgress(0, breakRefreshContext)
 						End If
 					End While
-					dbgObj2._emulatorState = ProgressKind.DebuggerAction.SwitchState
-					dbgObj2._debuggerMode = BxDebuggerMode.Run
-					myDebuggerBackgroundWorker.ReportProgress(0, dbgObj2)
+					stateContext._emulatorState = ProgressKind.DebuggerAction.SwitchState
+					stateContext._debuggerMode = BxDebuggerMode.Run
+					myDebuggerBackgroundWorker.ReportProgress(0, stateContext)
 				End If
 				' Limits posted refreshes to one per UpdateIntervall milliseconds.
 				Dim diff As TimeSpan = Now.Subtract(lastUpdate)
 				If diff.TotalMilliseconds > Simulator.UpdateIntervall Then
-					myDebuggerBackgroundWorker.ReportProgress(0, dbgObj1)
+					myDebuggerBackgroundWorker.ReportProgress(0, refreshContext)
 					Thread.Sleep(100)
 					lastUpdate = Now
 				End If
