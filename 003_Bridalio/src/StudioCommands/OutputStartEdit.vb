@@ -43,8 +43,6 @@ Friend Class PromptSaveCommand
     Inherits StudioCommandBase
     Protected Overrides Function Run(ByVal args As BxProgStudio) As Boolean
 
-        Dim Result As Boolean
-
         ' Only modified editors ask. Cancel returns False at once, so later editors are not asked,
         ' and files already saved stay saved.
         For Each currentEditor As IEditor In args.EditorInfo.Editors
@@ -56,8 +54,7 @@ Friend Class PromptSaveCommand
                     Case MsgBoxResult.No
                         'Do Nothing
                     Case MsgBoxResult.Cancel
-                        Result = False
-                        Return Result
+                        Return False
                 End Select
             End If
         Next
