@@ -259,9 +259,9 @@ Public Partial Class Watchlist
                 End If
             End If
         End If
-        Dim dummy As New FolderRow(name)
-        WatchGridControl.Rows.Add(dummy)
-        Return dummy
+        Dim newFolder As New FolderRow(name)
+        WatchGridControl.Rows.Add(newFolder)
+        Return newFolder
     End Function
     ''' <summary>
     ''' Clears the watch list.
