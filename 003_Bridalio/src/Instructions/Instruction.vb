@@ -75,8 +75,8 @@ Friend Class CjneIndirectRegisterImmediate : Inherits App.Mcs51.CompareJumps.Com
 		' Opcodes 182 and 183 select R0 and R1, whose content is then used as the internal RAM
 		' address of the compared byte.
 		R = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - 182
-		Ri = CByte(_simulator.Memory.Rn(R))
-		hibyte = CByte(_simulator.Memory.IDATASegment(Ri))
+		Ri = _simulator.Memory.Rn(R)
+		hibyte = _simulator.Memory.IDATASegment(Ri)
 		lowbyte = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 1)
 		disp = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter + 2)
 
@@ -376,7 +376,7 @@ Friend Class DecrementIndirect : Inherits Mcs51Instruction
 		' Opcode 22 or 23 selects R0 or R1, and the byte it points to in internal RAM is
 		' decremented, not the register.
 		R = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - 22
-		Rn = CByte(_simulator.Memory.Rn(R))
+		Rn = _simulator.Memory.Rn(R)
 
 		_simulator.Memory.IDATASegment(Rn) = CByte((_simulator.Memory.IDATASegment(Rn) - 1) And 255)
 
@@ -580,7 +580,7 @@ Friend Class IncrementIndirect : Inherits Mcs51Instruction
 
 		' Opcode 6 or 7 selects R0 or R1 as the pointer into internal RAM.
 		R = _simulator.Memory.ProgramSegment(_simulator.Memory.ProgramSegment.Programcounter) - 6
-		Rn = CByte(_simulator.Memory.Rn(R))
+		Rn = _simulator.Memory.Rn(R)
 
 		_simulator.Memory.IDATASegment(Rn) = CByte((_simulator.Memory.IDATASegment(Rn) + 1) And 255)
 
