@@ -286,8 +286,8 @@ Namespace Bridalio.Progstudio
             ' Non-project files always use image 0. Otherwise the manager picks the icon by path,
             ' and without a manager the icon stays as it is.
             If Me.IsNonProjectFile Then
-                Me.ImageIndex = 0
-                Me.SelectedImageIndex = 0
+                Me.ImageIndex = NodeImageIndex.Unknown
+                Me.SelectedImageIndex = NodeImageIndex.Unknown
             Else
                 Dim _projmgr As BxProjectmanager = Me.GetProjectmanager()
                 If _projmgr IsNot Nothing Then

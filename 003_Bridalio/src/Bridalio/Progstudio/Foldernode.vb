@@ -601,7 +601,7 @@ Namespace Bridalio.Progstudio
 
                     ' if file is not in sceme, add it to sceme.
                     If Not found Then
-                        Dim nn As FileNode = AddFileNode(fi, 0)
+                        Dim nn As FileNode = AddFileNode(fi, NodeImageIndex.Unknown)
                         nn.IsNonProjectFile = True ' mark it as nonprojectfile
 
                     End If

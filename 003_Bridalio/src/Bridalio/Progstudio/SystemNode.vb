@@ -140,8 +140,8 @@ Public Class Systemnode
         ' IOException skips the remaining headers, and GeneratedData is then left set.
         If Not String.IsNullOrEmpty(Generator.GeneratedData.ConstantsDefinitionCode) Then
             Dim cfile = New FileNode(Path.Combine(srcfolderpath, "Constants.h"))
-            cfile.ImageIndex = 11
-            cfile.SelectedImageIndex = 11
+            cfile.ImageIndex = NodeImageIndex.Header
+            cfile.SelectedImageIndex = NodeImageIndex.Header
             If Not BxProjectmanagerFilemanagment.CreateFile(cfile.FileSystemPath) Then Throw New IOException()
             If Generator.GeneratedData IsNot Nothing Then
                 Try
@@ -159,8 +159,8 @@ Public Class Systemnode
 
         If Not String.IsNullOrEmpty(Generator.GeneratedData.FunctionDefinitionCode) Then
             Dim cfile = New FileNode(Path.Combine(srcfolderpath, "Functions.h"))
-            cfile.ImageIndex = 11
-            cfile.SelectedImageIndex = 11
+            cfile.ImageIndex = NodeImageIndex.Header
+            cfile.SelectedImageIndex = NodeImageIndex.Header
             If Not BxProjectmanagerFilemanagment.CreateFile(cfile.FileSystemPath) Then Throw New IOException()
             If Generator.GeneratedData IsNot Nothing Then
                 Try
@@ -177,8 +177,8 @@ Public Class Systemnode
 
         If Not String.IsNullOrEmpty(Generator.GeneratedData.InterruptServiceRoutines) Then
             Dim cfile = New FileNode(Path.Combine(srcfolderpath, "Interrupts.h"))
-            cfile.ImageIndex = 11
-            cfile.SelectedImageIndex = 11
+            cfile.ImageIndex = NodeImageIndex.Header
+            cfile.SelectedImageIndex = NodeImageIndex.Header
             If Not BxProjectmanagerFilemanagment.CreateFile(cfile.FileSystemPath) Then Throw New IOException()
             If Generator.GeneratedData IsNot Nothing AndAlso Not String.IsNullOrEmpty(Generator.GeneratedData.InterruptServiceRoutines) Then
                 Try
@@ -196,8 +196,8 @@ Public Class Systemnode
 
         If Generator.GeneratedData IsNot Nothing AndAlso Not String.IsNullOrEmpty(Generator.GeneratedData.LcdUserChars) Then
             Dim cfile = New FileNode(Path.Combine(srcfolderpath, "LCD_USER_CHARS.h"))
-            cfile.ImageIndex = 11
-            cfile.SelectedImageIndex = 11
+            cfile.ImageIndex = NodeImageIndex.Header
+            cfile.SelectedImageIndex = NodeImageIndex.Header
             If Not BxProjectmanagerFilemanagment.CreateFile(cfile.FileSystemPath) Then Throw New IOException()
             If Generator.GeneratedData IsNot Nothing AndAlso Not String.IsNullOrEmpty(Generator.GeneratedData.LcdUserChars) Then
                 Try
@@ -241,7 +241,7 @@ Public Class Systemnode
             If isCSystem Then
                 Dim file = New FileNode(System.IO.Path.Combine(srcfolderpath, "Main.c"))
                 file.SelectedImageIndex = file.ImageIndex
-                file.ImageIndex = 24
+                file.ImageIndex = NodeImageIndex.CSource
                 file.SelectedImageIndex = file.ImageIndex
                 If Not BxProjectmanagerFilemanagment.CreateFile(file.FileSystemPath) Then Throw New IOException()
                 Src.Nodes.Add(file)
@@ -249,7 +249,7 @@ Public Class Systemnode
                 System.IO.File.Create(file.FileSystemPath).Close()
             Else
                 Dim file = New FileNode(System.IO.Path.Combine(srcfolderpath, "MAIN.ASM"))
-                file.ImageIndex = 21
+                file.ImageIndex = NodeImageIndex.Assembler
                 file.SelectedImageIndex = file.ImageIndex
                 If Not BxProjectmanagerFilemanagment.CreateFile(file.FileSystemPath) Then Throw New IOException()
                 Src.Nodes.Add(file)
