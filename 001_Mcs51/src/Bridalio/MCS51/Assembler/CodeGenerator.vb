@@ -355,7 +355,7 @@ Public Class CodeGenerator
 
     Private Sub InitializeRuleHandler()
 
-        myRuleHandlers(0) = New Global.Mcs51.Rules.AbsoluteCall.NonterminalRule84Handler(Me)
+        myRuleHandlers(0) = New Global.Mcs51.Rules.AbsoluteCall.AbsoluteCallRule(Me)
         myRuleHandlers(1) = New Global.Mcs51.Rules.PageCallOperand.PageCallOperandRule(Me)
         myRuleHandlers(2) = New Global.Mcs51.Rules.AddAccumulator.AddAccumulatorRule(Me)
         myRuleHandlers(3) = New Global.Mcs51.Rules.AddWithCarry.AddWithCarryRule(Me)
@@ -396,7 +396,7 @@ Public Class CodeGenerator
         myRuleHandlers(38) = New Global.Mcs51.Encoding.RotateRightCarry.RotateRightCarryInstruction(Me)
         myRuleHandlers(39) = New Global.Mcs51.Encoding.SetBit.SetBitInstruction(Me)
         myRuleHandlers(40) = New Global.Mcs51.Encoding.ShortJump.ShortJumpInstruction(Me)
-        myRuleHandlers(41) = New Global.Mcs51.Encoding.SubtractWithBorrow.NonterminalRule47Handler(Me)
+        myRuleHandlers(41) = New Global.Mcs51.Encoding.SubtractWithBorrow.SubtractWithBorrowInstruction(Me)
         myRuleHandlers(42) = New Global.Mcs51.Encoding.SwapNibbles.SwapNibblesInstruction(Me)
         myRuleHandlers(43) = New Global.Mcs51.Encoding.Exchange.ExchangeInstruction(Me)
         myRuleHandlers(44) = New App.Assembler.IndirectEncoding.IndirectRegisterMoveEncoder(Me)

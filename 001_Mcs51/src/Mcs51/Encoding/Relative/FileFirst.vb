@@ -289,7 +289,7 @@ Friend Class ShortJumpInstruction
 End Class
 End Namespace
 Namespace Mcs51.Encoding.SubtractWithBorrow
-Friend Class NonterminalRule47Handler
+Friend Class SubtractWithBorrowInstruction
   Inherits CodeRules.AssemblerRuleBase
   '    * Constructor
   Public Sub New(ByVal codeGen As CodeGenerator)

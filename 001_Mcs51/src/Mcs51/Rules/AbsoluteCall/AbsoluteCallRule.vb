@@ -10,7 +10,7 @@ Namespace Mcs51.Rules.AbsoluteCall '' ACALL addr11
     ''' Encodes ACALL with one address operand as two bytes: an opcode byte with low bits 0x11, then
     ''' the low address byte.
     ''' </summary>
-    Friend Class NonterminalRule84Handler : Inherits AssemblerRuleBase
+    Friend Class AbsoluteCallRule : Inherits AssemblerRuleBase
 
         Public Sub New(cg As CodeGenerator)
             MyBase.New()
