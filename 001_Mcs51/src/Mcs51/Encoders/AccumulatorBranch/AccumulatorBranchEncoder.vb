@@ -30,7 +30,7 @@ Namespace Mcs51.Encoders.AccumulatorBranch
                 ' Because SETB C adds one to the subtrahend, carry is set exactly when left <= the
                 ' byte at that address. POP ACC leaves carry intact.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typIndex), &H95, CByte(valueIndex),
+                                   typIndex, &H95, valueIndex,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -41,7 +41,7 @@ Namespace Mcs51.Encoders.AccumulatorBranch
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typIndex), &H95, CByte(valueIndex),
+                                   typIndex, &H95, valueIndex,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

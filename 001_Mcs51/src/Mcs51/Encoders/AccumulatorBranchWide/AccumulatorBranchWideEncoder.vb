@@ -31,7 +31,7 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
                 ' SETB C makes carry end set exactly when left <= that byte, unsigned. PUSH and
                 ' POP ACC keep A and leave carry for the branch.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typIndex), &H95, CByte(valueIndex),
+                                   typIndex, &H95, valueIndex,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -42,7 +42,7 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typIndex), &H95, CByte(valueIndex),
+                                   typIndex, &H95, valueIndex,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

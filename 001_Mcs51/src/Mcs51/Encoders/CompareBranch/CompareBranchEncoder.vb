@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.CompareBranch
                 ' SETB C makes SUBB subtract one extra, so carry ends set exactly when left <=
                 ' right, unsigned. POP ACC restores A and keeps carry for the jump.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                    CByte(typ1Index), CByte(typ2Index),
+                    typ1Index, typ2Index,
                     &HD0, &HE0,
                     &H50,
                     &H3,
@@ -40,7 +40,7 @@ Namespace Mcs51.Encoders.CompareBranch
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                    CByte(typ1Index), CByte(typ2Index),
+                    typ1Index, typ2Index,
                     &HD0, &HE0,
                     &H40,
                     &H0}

@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.CompareBranchAlt
                 ' SETB C comes first, so carry ends set exactly when left <= right, unsigned. For
                 ' example, 3 - 3 - 1 borrows and 4 - 3 - 1 does not. POP ACC keeps carry.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typ1Index), CByte(typ2Index),
+                                   typ1Index, typ2Index,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -41,7 +41,7 @@ Namespace Mcs51.Encoders.CompareBranchAlt
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typ1Index), CByte(typ2Index),
+                                   typ1Index, typ2Index,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

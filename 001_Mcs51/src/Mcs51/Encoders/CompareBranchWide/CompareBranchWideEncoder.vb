@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.CompareBranchWide
                 ' SETB C before SUBB leaves carry set exactly when left <= right, unsigned. POP
                 ' ACC restores A without touching carry, so the jump still sees the result.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typ1Index), CByte(typ2Index),
+                                   typ1Index, typ2Index,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -41,7 +41,7 @@ Namespace Mcs51.Encoders.CompareBranchWide
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   CByte(typ1Index), CByte(typ2Index),
+                                   typ1Index, typ2Index,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

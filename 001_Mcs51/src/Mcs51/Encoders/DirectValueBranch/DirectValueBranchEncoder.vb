@@ -28,7 +28,7 @@ Namespace Mcs51.Encoders.DirectValueBranch
             If e.IsNegated() Then
                 ' With SETB C first, carry ends set exactly when the byte at that address <= the
                 ' immediate. POP ACC keeps carry.
-                code = New Byte() {&HC0, &HE0, &HD3, &HE5, CByte(value1Index), &H94, CByte(value2Index),
+                code = New Byte() {&HC0, &HE0, &HD3, &HE5, value1Index, &H94, value2Index,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -39,7 +39,7 @@ Namespace Mcs51.Encoders.DirectValueBranch
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 12,
                                              e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HD3, &HE5, CByte(value1Index), &H94, CByte(value2Index),
+                code = New Byte() {&HC0, &HE0, &HD3, &HE5, value1Index, &H94, value2Index,
                                    &HD0, &HE0,
                                    &H40, &H0}
 

@@ -27,7 +27,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
             If e.IsNegated() Then
                 ' Carry set here means A <= right, so this form jumps when carry is clear. JC +3
                 ' skips the LJMP, and the other branch uses JNC.
-                code = New Byte() {&HC0, &HE0, &HD3, CByte(typIndex),
+                code = New Byte() {&HC0, &HE0, &HD3, typIndex,
                                    &HD0, &HE0,
                                    &H40,
                                    &H3,
@@ -37,7 +37,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 9,
                                              e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HD3, CByte(typIndex),
+                code = New Byte() {&HC0, &HE0, &HD3, typIndex,
                                    &HD0, &HE0,
                                    &H50,
                                    &H0}

@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.SwappedOperand
                 ' SETB C makes carry end set exactly when left <= right, unsigned. For example, 7
                 ' - 7 - 1 borrows. PUSH and POP ACC leave A unchanged.
                 code = New Byte() {&HC0, &HE0, &HD3, &HE5,
-                                   CByte(value1Index), &H95, CByte(value2Index),
+                                   value1Index, &H95, value2Index,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -40,7 +40,7 @@ Namespace Mcs51.Encoders.SwappedOperand
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3, &HE5,
-                                   CByte(value1Index), &H95, CByte(value2Index),
+                                   value1Index, &H95, value2Index,
                                    &HD0, &HE0,
                                    &H40, &H0}
 

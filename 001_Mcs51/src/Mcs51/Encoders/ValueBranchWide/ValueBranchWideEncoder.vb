@@ -27,7 +27,7 @@ Namespace Mcs51.Encoders.ValueBranchWide
             If e.IsNegated() Then
                 ' Equality falls into the LJMP. Otherwise CJNE +3 reaches JC -5, which returns to
                 ' the LJMP when left < value. The target is reached when left <= value.
-                code = New Byte() {CByte(typIndex), CByte(valueIndex),
+                code = New Byte() {typIndex, valueIndex,
                                    &H3,
                                    &H2, &H0, &H0, &H40, &HFB}
 
@@ -36,7 +36,7 @@ Namespace Mcs51.Encoders.ValueBranchWide
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 4,
                                              e.GetPosition())
             Else
-                code = New Byte() {CByte(typIndex), CByte(valueIndex),
+                code = New Byte() {typIndex, valueIndex,
                                     &H2, &H80, &H0, &H40, &HFC}
 
                 expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 4,
