@@ -13,8 +13,8 @@ Partial Friend Class MacroCallProcessor
             Return False
         End If
 
-        Dim label As String = CType(m, Text.RegularExpressions.Match).Groups("MacroLabel").Value
-        Dim sParams As String = CType(m, Text.RegularExpressions.Match).Groups("Parameters").Value
+        Dim label As String = m.Groups("MacroLabel").Value
+        Dim sParams As String = m.Groups("Parameters").Value
         ' Removes every whitespace character, including any inside a parameter.
         sParams = Text.RegularExpressions.Regex.Replace(sParams, "\s*", "")
         Dim params() As String

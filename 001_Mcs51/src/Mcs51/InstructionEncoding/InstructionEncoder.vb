@@ -163,7 +163,7 @@ Partial Friend NotInheritable Class InstructionEncoder
     If m Is Nothing Then Throw New ArgumentNullException("m")
 
     ' Assumes the first operand is R0..R7, giving 0..7, e.g. R3 makes MOV R3,A 0FBh.
-    Dim bR As Integer = CInt(m.FirstOperand().Typ - ExpressionType.R0)
+    Dim bR As Integer = m.FirstOperand().Typ - ExpressionType.R0
 
     With m.SecondOperand()
 
@@ -181,7 +181,7 @@ Partial Friend NotInheritable Class InstructionEncoder
           Dim exchangeIndirect As Byte = CByte(&HC6 + (.Typ - ExpressionType.AtR0))
           ' XCH A,@Ri, MOV Rn,A, XCH A,@Ri copies the byte into Rn and restores both A and the
           ' memory cell.
-          If bR = CInt(.Typ - ExpressionType.AtR0) Then
+          If bR = .Typ - ExpressionType.AtR0 Then
             ' The pointer register is also the destination, so A is saved on the stack instead.
             e.LoadContent(&HC0, &HE0, CByte(&HE6 + bR), CByte(&HF8 + bR), &HD0, &HE0)
           Else

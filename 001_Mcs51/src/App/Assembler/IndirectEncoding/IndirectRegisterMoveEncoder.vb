@@ -44,7 +44,7 @@ Friend Class IndirectRegisterMoveEncoder
         ' ExpressionType. @R0 gives D6H and @R1 gives D7H.
         codeGen = Nothing
         'XCHD A, @RI     1101 011i
-        Me.EmitNonterminal(rule, {CByte(&HD6 + CInt(source.Typ - ExpressionType.AtR0))})
+        Me.EmitNonterminal(rule, {CByte(&HD6 + (source.Typ - ExpressionType.AtR0))})
     End Sub
 
 #End Region
