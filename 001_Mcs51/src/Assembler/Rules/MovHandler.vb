@@ -279,7 +279,7 @@ Friend Class MovHandler
                      ExpressionType.R7
                     ' The result is added to the Rn opcode bases, so it must be 0 to 7 for R0 to
                     ' R7.
-                    Dim regValue = CInt(DirectCast(nodeRule.Tokens(1).UserObject, ExpressionValue).Typ) - 4
+                    Dim regValue = CInt(DirectCast(nodeRule.Tokens(1).UserObject, ExpressionValue).Typ) - ExpressionType.R0
 
                     Select Case count
                         Case > 1

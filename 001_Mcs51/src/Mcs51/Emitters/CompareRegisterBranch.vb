@@ -15,7 +15,7 @@ Namespace Mcs51.Emitters
             If e Is Nothing Then Throw New ArgumentNullException
 
             ' Typ 20 gives 0xB6, CJNE @R0,#data, and Typ 21 gives 0xB7.
-            Dim br As Byte = CByte(182 + (e.GetLeft().Typ - 20))
+            Dim br As Byte = CByte(182 + (e.GetLeft().Typ - Bridalio.MCS51.Assembler.ExpressionType.AtR0))
             Dim operand As Byte = CByte(e.GetRight().Value And &HFF)
             Dim code As Byte()
             Dim fixup As BranchFixup

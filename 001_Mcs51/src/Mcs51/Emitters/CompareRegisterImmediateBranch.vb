@@ -17,7 +17,7 @@ Namespace Mcs51.Emitters
         Public Function Resolve(e As Conditions.CompareCondition) As BranchFixup Implements IResolver.Resolve
             If e Is Nothing Then Throw New ArgumentNullException
             ' Typ 4 to 11 map to 0xB8..0xBF, CJNE R0..R7,#data. The constant is the byte after it.
-            Dim br As Byte = CByte(184 + (e.GetLeft().Typ - 4))
+            Dim br As Byte = CByte(184 + (e.GetLeft().Typ - Bridalio.MCS51.Assembler.ExpressionType.R0))
             Dim operand As Byte = CByte(e.GetRight().Value And &HFF)
             Dim code As Byte()
             Dim fixup As BranchFixup

@@ -18,7 +18,7 @@ Namespace Mcs51.Emitters
         Public Function Resolve(e As Conditions.CompareCondition) As BranchFixup Implements IResolver.Resolve
             If e Is Nothing Then Throw New ArgumentNullException
             ' Typ 4 gives 0x98, SUBB A,R0. Only Typ 4 to 11 stay within SUBB A,R0..R7.
-            Dim r2 As Byte = CByte(&H98 + (e.GetRight().Typ - 4))
+            Dim r2 As Byte = CByte(&H98 + (e.GetRight().Typ - Bridalio.MCS51.Assembler.ExpressionType.R0))
             Dim code As Byte()
             Dim fixup As BranchFixup
 

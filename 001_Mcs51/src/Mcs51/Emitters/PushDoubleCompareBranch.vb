@@ -14,8 +14,8 @@ Namespace Mcs51.Emitters
         Public Function Resolve(e As Conditions.CompareCondition) As BranchFixup Implements IResolver.Resolve
             If e Is Nothing Then Throw New ArgumentNullException
             ' Typ 20 and 21 give 0xE6/0xE7 (MOV A,@R0/@R1) and 0x96/0x97 (SUBB A,@R0/@R1).
-            Dim leftOpcode As Byte = CByte(230 + (e.GetLeft().Typ - 20))
-            Dim rightOpcode As Byte = CByte(150 + (e.GetRight().Typ - 20))
+            Dim leftOpcode As Byte = CByte(230 + (e.GetLeft().Typ - Bridalio.MCS51.Assembler.ExpressionType.AtR0))
+            Dim rightOpcode As Byte = CByte(150 + (e.GetRight().Typ - Bridalio.MCS51.Assembler.ExpressionType.AtR0))
             Dim code As Byte()
             Dim fixup As BranchFixup
 

@@ -14,7 +14,7 @@ Namespace Mcs51.Emitters
         Public Function Resolve(e As Conditions.CompareCondition) As BranchFixup Implements IResolver.Resolve
             If e Is Nothing Then Throw New ArgumentNullException
 
-            Dim br As Byte = CByte(230 + (e.GetLeft().Typ - 20))
+            Dim br As Byte = CByte(230 + (e.GetLeft().Typ - Bridalio.MCS51.Assembler.ExpressionType.AtR0))
             Dim operand As Byte = CByte(e.GetRight().Value And &HFF)
             Dim code As Byte()
             Dim fixup As BranchFixup

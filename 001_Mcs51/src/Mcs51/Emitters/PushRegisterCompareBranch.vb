@@ -15,8 +15,8 @@ Namespace Mcs51.Emitters
             If e Is Nothing Then Throw New ArgumentNullException
             ' Typ 4..11 select MOV A,R0..R7 (0xE8..0xEF), and the right Typ 20/21 select SUBB
             ' A,@R0/@R1 (0x96/0x97).
-            Dim leftOpcode As Byte = CByte(232 + (e.GetLeft().Typ - 4))
-            Dim rightOpcode As Byte = CByte(150 + (e.GetRight().Typ - 20))
+            Dim leftOpcode As Byte = CByte(232 + (e.GetLeft().Typ - Bridalio.MCS51.Assembler.ExpressionType.R0))
+            Dim rightOpcode As Byte = CByte(150 + (e.GetRight().Typ - Bridalio.MCS51.Assembler.ExpressionType.AtR0))
             Dim code As Byte()
             Dim fixup As BranchFixup
 

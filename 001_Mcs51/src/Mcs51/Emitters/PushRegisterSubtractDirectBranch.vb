@@ -17,7 +17,7 @@ Namespace Mcs51.Emitters
 
         Public Function Resolve(e As Conditions.CompareCondition) As BranchFixup Implements IResolver.Resolve
             If e Is Nothing Then Throw New ArgumentNullException
-            Dim registerOpcode As Byte = CByte(232 + (e.GetLeft().Typ - 4))
+            Dim registerOpcode As Byte = CByte(232 + (e.GetLeft().Typ - Bridalio.MCS51.Assembler.ExpressionType.R0))
             Dim address As Byte = CByte(e.GetRight().Value And &HFF)
             Dim code As Byte()
             Dim fixup As BranchFixup

@@ -17,10 +17,10 @@ Namespace Mcs51.Emitters
 
         Public Function Resolve(e As Conditions.CompareCondition) As BranchFixup Implements IResolver.Resolve
             If e Is Nothing Then Throw New ArgumentNullException
-            Dim leftOpcode As Byte = CByte(232 + (e.GetLeft().Typ - 4))
+            Dim leftOpcode As Byte = CByte(232 + (e.GetLeft().Typ - Bridalio.MCS51.Assembler.ExpressionType.R0))
             ' Typ 4 gives 0xE8 (MOV A,R0) and 0x98 (SUBB A,R0), so left and right use the same Typ
             ' numbering.
-            Dim rightOpcode As Byte = CByte(152 + (e.GetRight().Typ - 4))
+            Dim rightOpcode As Byte = CByte(152 + (e.GetRight().Typ - Bridalio.MCS51.Assembler.ExpressionType.R0))
             Dim code As Byte()
             Dim fixup As BranchFixup
 

@@ -19,7 +19,7 @@ Friend Class DirectLoadBranchGenerator
         ' The right operand's Value is used as a direct address, low byte only.
         Dim num As Byte = CByte(e.GetRight().Value And &HFF)
         ' Typ 20 gives 0x66 (XRL A,@R0).
-        Dim num2 As Byte = CByte(102 + (CInt(e.GetLeft().Typ) - 20))
+        Dim num2 As Byte = CByte(102 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
         Dim code As Byte()
         Dim fixup As BranchFixup
         If e.IsNegated() Then

@@ -17,8 +17,8 @@ Friend Class DoubleIndexBranchGenerator
     Public Function Resolve(e As CompareCondition) As BranchFixup Implements IResolver.Resolve
         If e Is Nothing Then Throw New ArgumentNullException("conditiondata")
         ' Typ 20 gives 0xE6 (MOV A,@R0). The second opcode follows the XRL A,@Ri rule.
-        Dim opcode As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - 20))
-        Dim opcode2 As Byte = CByte(102 + (CInt(e.GetRight().Typ) - 20))
+        Dim opcode As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
+        Dim opcode2 As Byte = CByte(102 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
         Dim code As Byte()
         Dim fixup As BranchFixup
         If e.IsNegated() Then

@@ -17,7 +17,7 @@ Friend Class IncrementBranchGenerator
     Public Function Resolve(e As CompareCondition) As BranchFixup Implements IResolver.Resolve
         If e Is Nothing Then Throw New ArgumentNullException("conditiondata")
         ' Typ 20 gives 0x66 (XRL A,@R0), and each higher Typ adds one to the opcode.
-        Dim opcode As Byte = CByte(102 + (CInt(e.GetRight().Typ) - 20))
+        Dim opcode As Byte = CByte(102 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
         Dim code As Byte()
         Dim fixup As BranchFixup
         ' Both forms jump when the XOR leaves A non-zero. IsNegated only chooses a 16-bit LJMP

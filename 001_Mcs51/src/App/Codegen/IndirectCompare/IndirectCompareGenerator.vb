@@ -17,7 +17,7 @@ Friend Class IndirectCompareGenerator
     Public Function Resolve(e As CompareCondition) As BranchFixup Implements IResolver.Resolve
         If e Is Nothing Then Throw New ArgumentNullException("conditiondata")
         ' Typ 20 gives 0xB6 (CJNE @R0,#data), and 21 gives 0xB7.
-        Dim num As Byte = CByte(182 + (CInt(e.GetLeft().Typ) - 20))
+        Dim num As Byte = CByte(182 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
         Dim b As Byte = CByte(e.GetRight().Value And &HFF)
         Dim code As Byte()
         Dim fixup As BranchFixup

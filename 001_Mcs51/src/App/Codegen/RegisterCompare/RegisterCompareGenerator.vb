@@ -21,7 +21,7 @@ Friend Class RegisterCompareGenerator
     Public Function Resolve(e As CompareCondition) As BranchFixup Implements IResolver.Resolve
         If e Is Nothing Then Throw New ArgumentNullException("conditiondata")
         ' Typ 4 gives 0x68 (XRL A,R0), and each higher Typ adds one, up to R7.
-        Dim opcode As Byte = CByte(104 + (CInt(e.GetRight().Typ) - 4))
+        Dim opcode As Byte = CByte(104 + (CInt(e.GetRight().Typ) - ExpressionType.R0))
         Dim code As Byte()
         Dim fixup As BranchFixup
         ' IsNegated only picks LJMP over SJMP. JNZ goes to the POP before the jump, and equality

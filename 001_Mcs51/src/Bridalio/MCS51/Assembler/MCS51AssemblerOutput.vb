@@ -100,7 +100,7 @@ Namespace Bridalio.MCS51.Assembler
 							' The register number comes from the enum offset. This only holds
 							' while each ExpressionType R member is exactly 4 above the matching
 							' Register member.
-							lRegister = CType(lExpressionValue.Typ - 4, Register)
+							lRegister = CType(lExpressionValue.Typ - ExpressionType.R0, Register)
 							DebugSymbols.Add(CStr(lEntry.Key), New RegisterSymbol(CStr(lEntry.Key), lRegister))
 						End If
 					End If

@@ -20,7 +20,7 @@ Namespace Mcs51.Emitters.CompareRegister
             If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
 
 			' Typ 4 gives 184 (&HB8, CJNE R0,#data,rel).
-			Dim Opcode As Byte = CByte(184 + (CInt(aInstruction.GetLeft().Typ) - 4))
+			Dim Opcode As Byte = CByte(184 + (CInt(aInstruction.GetLeft().Typ) - ExpressionType.R0))
 			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()

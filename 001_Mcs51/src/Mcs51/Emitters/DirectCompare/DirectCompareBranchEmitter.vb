@@ -21,7 +21,7 @@ Namespace Mcs51.Emitters.DirectCompare
             Dim bytes() As Byte
 
             ' Typ is rebased by 4: a Typ of 6 gives &HEA. Sums above 255 make CByte throw.
-            Dim first As Byte = CByte(&HE8US + condition.GetLeft().Typ - 4)
+            Dim first As Byte = CByte(&HE8US + condition.GetLeft().Typ - ExpressionType.R0)
             ' Only the low 8 bits of Value are emitted.
             Dim second As Byte = CByte(condition.GetRight().Value And &HFFUS)
 

@@ -22,8 +22,8 @@ Namespace Mcs51.Emitters.DualOffset
 
             ' Both operands are Typ values rebased by 20: a Typ of 20 leaves the bases &HE6 and
             ' &H96 unchanged.
-            Dim low As Byte = CByte(&HE6US + condition.GetLeft().Typ - 20)
-            Dim high As Byte = CByte(&H96US + condition.GetRight().Typ - 20)
+            Dim low As Byte = CByte(&HE6US + condition.GetLeft().Typ - ExpressionType.AtR0)
+            Dim high As Byte = CByte(&H96US + condition.GetRight().Typ - ExpressionType.AtR0)
 
             Dim ret As BranchFixup
 

@@ -21,7 +21,7 @@ Namespace Mcs51.Emitters.ImmediateCompare
             Dim bytes() As Byte
 
             ' Right Typ is rebased by 20: a Typ of 21 gives &H97. Sums above 255 make CByte throw.
-            Dim first As Byte = CByte(&H96US + condition.GetRight().Typ - 20)
+            Dim first As Byte = CByte(&H96US + condition.GetRight().Typ - ExpressionType.AtR0)
 
             Dim ret As BranchFixup
 

@@ -24,8 +24,8 @@ Namespace Mcs51.Emitters.IndirectCompare
             Dim bytes() As Byte
 
             ' Both bytes rebase Typ by 4: a Typ of 4 leaves the bases &HE8 and &H68 unchanged.
-            Dim first As Byte = CByte(&HE8US + condition.GetLeft().Typ - 4)
-            Dim second As Byte = CByte(&H68US + condition.GetRight().Typ - 4)
+            Dim first As Byte = CByte(&HE8US + condition.GetLeft().Typ - ExpressionType.R0)
+            Dim second As Byte = CByte(&H68US + condition.GetRight().Typ - ExpressionType.R0)
 
             Dim ret As BranchFixup
 

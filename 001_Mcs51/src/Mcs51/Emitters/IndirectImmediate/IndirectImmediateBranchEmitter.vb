@@ -24,7 +24,7 @@ Namespace Mcs51.Emitters.IndirectImmediate
             Dim bytes() As Byte
 
             ' Left Typ is rebased by 20: a Typ of 21 gives &HB7. Sums above 255 make CByte throw.
-            Dim first As Byte = CByte(&HB6US + condition.GetLeft().Typ - 20)
+            Dim first As Byte = CByte(&HB6US + condition.GetLeft().Typ - ExpressionType.AtR0)
             Dim second As Byte = CByte(condition.GetRight().Value And &HFFUS)
 
             Dim ret As BranchFixup

@@ -24,7 +24,7 @@ Namespace Mcs51.Emitters.OffsetImmediate
             Dim bytes() As Byte
 
             ' Right Typ is rebased by 4: a Typ of 7 gives &H9B. Sums above 255 make CByte throw.
-            Dim low As Byte = CByte(&H98US + condition.GetRight().Typ - 4)
+            Dim low As Byte = CByte(&H98US + condition.GetRight().Typ - ExpressionType.R0)
 
             Dim ret As BranchFixup
 

@@ -21,8 +21,8 @@ Namespace Mcs51.Emitters.OffsetPair
             Dim bytes() As Byte
 
             ' Typ is rebased by 20: a Typ of 21 gives &HE7. A sum above 255 makes CByte throw.
-            Dim low As Byte = CByte(&HE6US + condition.GetRight().Typ - 20)
-            Dim high As Byte = CByte(&H68US + condition.GetLeft().Typ - 4)
+            Dim low As Byte = CByte(&HE6US + condition.GetRight().Typ - ExpressionType.AtR0)
+            Dim high As Byte = CByte(&H68US + condition.GetLeft().Typ - ExpressionType.R0)
 
             Dim ret As BranchFixup
 

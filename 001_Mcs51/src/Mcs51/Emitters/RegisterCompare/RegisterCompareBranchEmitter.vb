@@ -21,7 +21,7 @@ Namespace Mcs51.Emitters.RegisterCompare
             Dim bytes() As Byte
 
             ' Typ is rebased by 4: a Typ of 5 gives &HB9. A sum above 255 makes CByte throw.
-            Dim first As Byte = CByte(&HB8US + condition.GetLeft().Typ - 4)
+            Dim first As Byte = CByte(&HB8US + condition.GetLeft().Typ - ExpressionType.R0)
             Dim second As Byte = CByte(condition.GetRight().Value And &HFFUS)
 
             Dim ret As BranchFixup

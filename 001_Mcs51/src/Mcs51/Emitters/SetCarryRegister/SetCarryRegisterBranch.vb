@@ -20,7 +20,7 @@ Namespace Mcs51.Emitters.SetCarryRegister
             If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
 
 			' Typ 4 gives 152 (&H98, SUBB A,R0).
-			Dim Opcode2 As Byte = CByte(152 + (CInt(aInstruction.GetRight().Typ) - 4))
+			Dim Opcode2 As Byte = CByte(152 + (CInt(aInstruction.GetRight().Typ) - ExpressionType.R0))
 
 			Dim Result As Byte()
 			Dim Range As BranchFixup

@@ -20,7 +20,7 @@ Namespace Mcs51.Emitters.SetCarrySubtract
             If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
 
 			' Typ 20 gives 150 (&H96, SUBB A,@R0).
-			Dim Opcode2 As Byte = CByte(150 + (CInt(aInstruction.GetRight().Typ) - 20))
+			Dim Opcode2 As Byte = CByte(150 + (CInt(aInstruction.GetRight().Typ) - ExpressionType.AtR0))
 
 			Dim Result As Byte()
 			Dim Range As BranchFixup

@@ -20,7 +20,7 @@ Namespace Mcs51.Emitters.SubtractDirect
             If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
 
 			' Typ 20 gives 230 (&HE6, MOV A,@R0).
-			Dim Opcode As Byte = CByte(230 + (CInt(aInstruction.GetLeft().Typ) - 20))
+			Dim Opcode As Byte = CByte(230 + (CInt(aInstruction.GetLeft().Typ) - ExpressionType.AtR0))
 			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()

@@ -20,9 +20,9 @@ Namespace Mcs51.Emitters.SubtractIndirect
             If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
 
 			' Typ 4 gives 232 (&HE8, MOV A,R0). A sum above 255 makes CByte throw.
-			Dim Opcode As Byte = CByte(232 + (CInt(aInstruction.GetLeft().Typ) - 4))
+			Dim Opcode As Byte = CByte(232 + (CInt(aInstruction.GetLeft().Typ) - ExpressionType.R0))
 			' Typ 20 gives 150 (&H96, SUBB A,@R0).
-			Dim Opcode2 As Byte = CByte(150 + (CInt(aInstruction.GetRight().Typ) - 20))
+			Dim Opcode2 As Byte = CByte(150 + (CInt(aInstruction.GetRight().Typ) - ExpressionType.AtR0))
 
 			Dim Result As Byte()
 			Dim Range As BranchFixup

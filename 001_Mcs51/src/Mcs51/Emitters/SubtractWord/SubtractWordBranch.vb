@@ -19,9 +19,9 @@ Namespace Mcs51.Emitters.SubtractWord
 		Public Function Resolve(ByVal aInstruction As CompareCondition) As BranchFixup Implements IResolver.Resolve
             If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
 
-			Dim Opcode As Byte = CByte(232 + (CInt(aInstruction.GetLeft().Typ) - 4))
+			Dim Opcode As Byte = CByte(232 + (CInt(aInstruction.GetLeft().Typ) - ExpressionType.R0))
 			' Typ 4 gives 152 (&H98, SUBB A,R0).
-			Dim Opcode2 As Byte = CByte(152 + (CInt(aInstruction.GetRight().Typ) - 4))
+			Dim Opcode2 As Byte = CByte(152 + (CInt(aInstruction.GetRight().Typ) - ExpressionType.R0))
 
 			Dim Result As Byte()
 			Dim Range As BranchFixup

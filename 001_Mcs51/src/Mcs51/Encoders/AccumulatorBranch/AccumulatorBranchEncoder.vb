@@ -19,7 +19,7 @@ Namespace Mcs51.Encoders.AccumulatorBranch
 
             ' Typ 20 gives 230 (0xE6). CByte throws OverflowException if the sum falls outside 0
             ' to 255.
-            Dim typIndex As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - 20))
+            Dim typIndex As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' The low byte is the direct address that SUBB (0x95) reads, so 0x1234 becomes 0x34.
             Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
 

@@ -19,7 +19,7 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
 
             ' Typ 4 gives 232 (0xE8). CByte throws OverflowException if the sum falls outside 0 to
             ' 255.
-            Dim typIndex As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - 4))
+            Dim typIndex As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
             ' Only the low byte is kept, and it is the direct address for SUBB (0x95), so 0x1234
             ' becomes 0x34.
             Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)

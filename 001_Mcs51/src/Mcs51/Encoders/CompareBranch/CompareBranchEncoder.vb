@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.CompareBranch
 
             ' Typ 20 gives 230 (0xE6) and Typ 21 gives 231. CByte throws OverflowException instead
             ' of wrapping if the sum falls outside 0 to 255.
-            Dim typ1Index As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - 20))
-            Dim typ2Index As Byte = CByte(150 + (CInt(e.GetRight().Typ) - 20))
+            Dim typ1Index As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
+            Dim typ2Index As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
             Dim expression As BranchFixup

@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.CompareBranchAlt
 
             ' Both operands count from Typ 4: Typ 4 gives 232 (0xE8) for MOV A and 152 (0x98) for
             ' SUBB.
-            Dim typ1Index As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - 4))
-            Dim typ2Index As Byte = CByte(152 + (CInt(e.GetRight().Typ) - 4))
+            Dim typ1Index As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim typ2Index As Byte = CByte(152 + (CInt(e.GetRight().Typ) - ExpressionType.R0))
 
             Dim code As Byte()
             Dim expression As BranchFixup

@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.CompareBranchWide
 
             ' Typ 4 gives 232 (0xE8) and Typ 11 gives 239. The right operand counts from Typ 20
             ' instead. CByte throws OverflowException outside 0 to 255.
-            Dim typ1Index As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - 4))
-            Dim typ2Index As Byte = CByte(150 + (CInt(e.GetRight().Typ) - 20))
+            Dim typ1Index As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim typ2Index As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
             Dim expression As BranchFixup

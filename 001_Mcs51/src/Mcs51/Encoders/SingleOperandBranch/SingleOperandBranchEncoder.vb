@@ -19,7 +19,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
 
             ' Only the right operand is read. SUBB takes the accumulator's current value as the
             ' left side, and PUSH ACC does not change it. Typ 20 gives 150 (0x96).
-            Dim typIndex As Byte = CByte(150 + (CInt(e.GetRight().Typ) - 20))
+            Dim typIndex As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
             Dim expression As BranchFixup

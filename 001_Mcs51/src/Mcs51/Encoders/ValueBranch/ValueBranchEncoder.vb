@@ -18,7 +18,7 @@ Namespace Mcs51.Encoders.ValueBranch
             If e Is Nothing Then Throw New ArgumentNullException("eOpCodeArg1")
 
             ' Typ 20 gives the CJNE opcode 0xB6, and Typ 21 gives 0xB7.
-            Dim typIndex As Byte = CByte(&HB6 + (CInt(e.GetLeft().Typ) - 20))
+            Dim typIndex As Byte = CByte(&HB6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' Only the low byte is kept, so 0x1234 is encoded as 0x34.
             Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
 

@@ -18,7 +18,7 @@ Namespace Mcs51.Encoders.ValueBranchWide
             If e Is Nothing Then Throw New ArgumentNullException("eOpCodeArg1")
 
             ' Typ 4 gives the CJNE opcode 184 (0xB8), and Typ 11 gives 191.
-            Dim typIndex As Byte = CByte(184 + (CInt(e.GetLeft().Typ) - 4))
+            Dim typIndex As Byte = CByte(184 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
             Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()

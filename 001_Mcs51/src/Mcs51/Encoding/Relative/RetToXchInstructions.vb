@@ -326,10 +326,10 @@ Friend Class SubtractWithBorrowInstruction
         Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
           ' This assumes R0..R7 are consecutive enum values starting at 4, giving 0x98..0x9F. For
           ' example, R3 (7) gives 0x98 + 3 = 0x9B.
-          rVal = New Byte() {CByte((&H98 + (CInt(exp.Typ) - 4)) And &HFF)}
+          rVal = New Byte() {CByte((&H98 + (CInt(exp.Typ) - ExpressionType.R0)) And &HFF)}
         Case ExpressionType.AtR0, ExpressionType.AtR1
           ' This assumes AtR0 and AtR1 are the enum values 20 and 21, giving 0x96 and 0x97.
-          rVal = New Byte() {CByte((&H96 + (CInt(exp.Typ) - 20)) And &HFF)}
+          rVal = New Byte() {CByte((&H96 + (CInt(exp.Typ) - ExpressionType.AtR0)) And &HFF)}
         Case ExpressionType.ConstantData
           ' The 0x94 form takes the low byte of the immediate value.
           rVal = New Byte() {&H94, CByte(exp.Value And &HFF)}
@@ -420,7 +420,7 @@ Friend Class ExchangeInstruction
         Case ExpressionType.R0, ExpressionType.R1, ExpressionType.R2, ExpressionType.R3, ExpressionType.R4, ExpressionType.R5, ExpressionType.R6, ExpressionType.R7
           ' The same register numbering as SUBB applies here: R0 (4) gives 0xC8 and R7 (11) gives
           ' 0xCF.
-          rVal = New Byte() {CByte(&HC8 + (CInt(exp.Typ) - 4))}
+          rVal = New Byte() {CByte(&HC8 + (CInt(exp.Typ) - ExpressionType.R0))}
         Case ExpressionType.Constant, ExpressionType.Accu, ExpressionType.aR0, ExpressionType.aR1, ExpressionType.aR2, ExpressionType.aR3, ExpressionType.aR4, ExpressionType.aR5, ExpressionType.aR6, ExpressionType.aR7, ExpressionType.Bool, ExpressionType.DATA
           rVal = New Byte() {&HC5, CByte(exp.Value And &HFF)}
           If Not exp.PostExpression Is Nothing Then
@@ -428,7 +428,7 @@ Friend Class ExchangeInstruction
           End If
         Case ExpressionType.AtR0, ExpressionType.AtR1
           ' AtR0 (20) gives 0xC6 and AtR1 (21) gives 0xC7.
-          rVal = New Byte() {CByte(&HC6 + (CInt(exp.Typ) - 20))}
+          rVal = New Byte() {CByte(&HC6 + (CInt(exp.Typ) - ExpressionType.AtR0))}
         Case ExpressionType.StrLiteral
           If exp.StringLiteral.Length = 1 Then
             rVal = New Byte() {&HC5, CByte(Asc(exp.StringLiteral(0)) And &HFF)}

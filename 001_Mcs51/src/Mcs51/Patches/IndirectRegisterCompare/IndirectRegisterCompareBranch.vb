@@ -20,7 +20,7 @@ Namespace Mcs51.Patches.IndirectRegisterCompare
             Dim code() As Byte
 
             ' Typ 20 gives 0xB6, which is CJNE @R0,#imm, and 21 gives 0xB7.
-            Dim offset As Byte = CByte(&HB6 + (CInt(e.GetLeft().Typ) - 20))
+            Dim offset As Byte = CByte(&HB6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             Dim value As Byte = CByte(e.GetRight().Value And &HFF)
             Dim relocation As BranchFixup
 

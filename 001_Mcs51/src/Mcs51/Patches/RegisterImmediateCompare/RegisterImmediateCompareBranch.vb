@@ -25,7 +25,7 @@ Namespace Mcs51.Patches.RegisterImmediateCompare
             Dim relocation As BranchFixup
 
             ' Typ 4 gives 0xB8, which is CJNE R0,#imm. Each step up selects the next register.
-            Dim offset As Byte = CByte(&HB8 + (CInt(e.GetLeft().Typ) - 4))
+            Dim offset As Byte = CByte(&HB8 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
             Dim value As Byte = CByte(e.GetRight().Value And &HFF)
 
             If e.IsNegated() Then ' Extended'

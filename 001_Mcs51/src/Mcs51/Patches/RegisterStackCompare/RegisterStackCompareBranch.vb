@@ -22,9 +22,9 @@ Namespace Mcs51.Patches.RegisterStackCompare
             Dim relocation As BranchFixup
 
             ' Typ 4 gives 0xE8, which is MOV A,R0.
-            Dim offset1 As Byte = CByte(&HE8 + (CInt(e.GetLeft().Typ) - 4))
+            Dim offset1 As Byte = CByte(&HE8 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
             ' Typ 20 gives 0x96, which is SUBB A,@R0.
-            Dim offset2 As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - 20))
+            Dim offset2 As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             If e.IsNegated() Then ' Extended'
                 code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, _

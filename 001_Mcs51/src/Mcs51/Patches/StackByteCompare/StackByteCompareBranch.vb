@@ -22,7 +22,7 @@ Namespace Mcs51.Patches.StackByteCompare
             Dim relocation As BranchFixup
 
             ' Typ 20 gives 0x96, which is SUBB A,@R0, and 21 gives 0x97.
-            Dim offset As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - 20))
+            Dim offset As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             If e.IsNegated() Then ' Extended'
                 code = New Byte() {&HC0, &HE0, &HC3, offset, _

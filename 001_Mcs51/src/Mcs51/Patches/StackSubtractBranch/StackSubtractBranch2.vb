@@ -22,7 +22,7 @@ Namespace Mcs51.Patches.StackSubtractBranch
             Dim relocation As BranchFixup
 
             ' Typ 20 gives 0xE6, which is MOV A,@R0.
-            Dim offset As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - 20))
+            Dim offset As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' Here value is a direct address, because 0x95 is SUBB A,direct.
             Dim value As Byte = CByte(e.GetRight().Value And &HFF)
 

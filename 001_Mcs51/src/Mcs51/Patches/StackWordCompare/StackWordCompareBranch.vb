@@ -26,7 +26,7 @@ Namespace Mcs51.Patches.StackWordCompare
             Dim relocation As BranchFixup
 
             ' Typ 4 gives 0x98, which is SUBB A,R0. Each step up selects the next register.
-            Dim offset As Byte = CByte(&H98 + (CInt(e.GetRight().Typ) - 4))
+            Dim offset As Byte = CByte(&H98 + (CInt(e.GetRight().Typ) - ExpressionType.R0))
 
             If e.IsNegated() Then ' Extended'
                 code = New Byte() {&HC0, &HE0, &HC3, offset, _

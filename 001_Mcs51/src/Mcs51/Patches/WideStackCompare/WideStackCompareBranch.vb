@@ -22,9 +22,9 @@ Namespace Mcs51.Patches.WideStackCompare
             Dim relocation As BranchFixup
 
             ' Typ 20 gives 0xE6, which is MOV A,@R0.
-            Dim offset1 As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - 20))
+            Dim offset1 As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' Typ 20 gives 0x96, which is SUBB A,@R0.
-            Dim offset2 As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - 20))
+            Dim offset2 As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             If e.IsNegated() Then ' Extended'
                 code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, &HE0, &H40, _

@@ -20,7 +20,7 @@ Namespace Mcs51.Relocation.Bit
             If code Is Nothing Then Throw New ArgumentNullException("code")
 
             ' Typ 4 gives 184 and Typ 5 gives 185.
-            Dim REG_LEFT As Byte = 184 + (code.GetLeft().Typ - 4)
+            Dim REG_LEFT As Byte = 184 + (code.GetLeft().Typ - ExpressionType.R0)
             ' Only the low byte is kept, so 300 becomes 44 and &H1234 becomes &H34.
             Dim defVal As Byte = code.GetRight().Value And &HFF
 

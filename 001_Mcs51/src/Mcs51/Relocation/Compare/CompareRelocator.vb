@@ -20,7 +20,7 @@ Namespace Mcs51.Relocation.Compare
             If code Is Nothing Then Throw New ArgumentNullException("code")
 
             ' Typ 4 gives 232 and Typ 5 gives 233.
-            Dim REG_LEFT As Byte = 232 + (code.GetLeft().Typ - 4)
+            Dim REG_LEFT As Byte = 232 + (code.GetLeft().Typ - ExpressionType.R0)
             Dim defVal As Byte = code.GetRight().Value And &HFF
 
             Dim operand() As Byte

@@ -23,9 +23,9 @@ Namespace Mcs51.Relocation.Direct
 
             ' Typ 20 gives 230 and Typ 21 gives 231. Only Typ 20 to 45 keeps the result within a
             ' byte.
-            Dim REG_RIGHT As Byte = 230 + (code.GetRight().Typ - 20)
+            Dim REG_RIGHT As Byte = 230 + (code.GetRight().Typ - ExpressionType.AtR0)
             ' Typ 4 gives 104 and Typ 5 gives 105.
-            Dim REG_LEFT As Byte = 104 + (code.GetLeft().Typ - 4)
+            Dim REG_LEFT As Byte = 104 + (code.GetLeft().Typ - ExpressionType.R0)
 
             Dim operand() As Byte
 

@@ -24,9 +24,9 @@ Namespace Mcs51.Relocation.Indirect
             If code Is Nothing Then Throw New ArgumentNullException("code")
 
             ' Typ 4 gives 232 and Typ 5 gives 233.
-            Dim REG_LEFT As Byte = 232 + (code.GetLeft().Typ - 4)
+            Dim REG_LEFT As Byte = 232 + (code.GetLeft().Typ - ExpressionType.R0)
             ' Typ 4 gives 104 and Typ 5 gives 105.
-            Dim REG_RIGHT As Byte = 104 + (code.GetRight().Typ - 4)
+            Dim REG_RIGHT As Byte = 104 + (code.GetRight().Typ - ExpressionType.R0)
 
             Dim operand() As Byte
 
