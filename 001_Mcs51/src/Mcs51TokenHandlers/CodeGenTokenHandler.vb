@@ -32,7 +32,7 @@ Namespace Mcs51TokenHandlers
 			Dim ntoken = TryCast(e, NonterminalToken)
 			If ntoken IsNot Nothing Then
 				' Only rules 145 and 142 count as a block end here.
-				If ntoken.Rule.Id = 145 OrElse ntoken.Rule.Id = 142 Then
+				If ntoken.Rule.Id = RuleConstants.Rule_Ifblocks_Else OrElse ntoken.Rule.Id = RuleConstants.Rule_Ifblocks_Elseif_Then Then
 					Return True
 				End If
 			End If
@@ -72,7 +72,7 @@ Namespace Mcs51TokenHandlers
 			Dim pos = tToken.Location.ToExactRawPosition()
 
 			Select Case e.Rule.Id
-				Case 133, 134, 135, 142
+				Case RuleConstants.Rule_Ifstm_If_Then_End_If, RuleConstants.Rule_Ifstm_If_Then, RuleConstants.Rule_Ifstm_If_Then_Else, RuleConstants.Rule_Ifblocks_Elseif_Then
 
 					Return New CompareCondition(DirectCast(e.Tokens(1).UserObject, ExpressionValue),
 								   DirectCast(e.Tokens(3).UserObject, ExpressionValue),
@@ -81,7 +81,7 @@ Namespace Mcs51TokenHandlers
 								   pos)
 
 				' A set bit is compared with the Bool value -1.
-				Case 136, 137, 138, 143
+				Case RuleConstants.Rule_Ifstm_If_Bit_Then_End_If, RuleConstants.Rule_Ifstm_If_Bit_Then, RuleConstants.Rule_Ifstm_If_Bit_Then_Else, RuleConstants.Rule_Ifblocks_Elseif_Bit_Then
 					Dim expValue = DirectCast(e.Tokens(2).UserObject, ExpressionValue)
 					Dim leftVal = New ExpressionValue(ExpressionType.BIT, expValue.Value, "", e)
 					Return New CompareCondition(leftVal,
@@ -92,7 +92,7 @@ Namespace Mcs51TokenHandlers
 
 				' A cleared bit is compared with the Bool value 0, and the bit operand is at
 				' Tokens(3) instead of Tokens(2).
-				Case 139, 140, 141, 144
+				Case RuleConstants.Rule_Ifstm_If_Not_Bit_Then_End_If, RuleConstants.Rule_Ifstm_If_Not_Bit_Then, RuleConstants.Rule_Ifstm_If_Not_Bit_Then_Else, RuleConstants.Rule_Ifblocks_Elseif_Not_Bit_Then
 					Dim expValue = DirectCast(e.Tokens(3).UserObject, ExpressionValue)
 					Dim leftVal = New ExpressionValue(ExpressionType.BIT, expValue.Value, "", e)
 					Return New CompareCondition(leftVal,
@@ -125,7 +125,7 @@ Namespace Mcs51TokenHandlers
 			origFilePath = tokenLoc.OriginalFilePath
 
 			For i = 1 To e.Tokens.Length - 1
-				If TypeOf e.Tokens(i) Is TerminalToken AndAlso DirectCast(DirectCast(e.Tokens(i), TerminalToken).Symbol, Symbol).Id = 133 Then
+				If TypeOf e.Tokens(i) Is TerminalToken AndAlso DirectCast(DirectCast(e.Tokens(i), TerminalToken).Symbol, Symbol).Id = SymbolConstants.Symbol_Then Then
 					elseToken = DirectCast(e.Tokens(i), TerminalToken)
 					Exit For
 				End If
@@ -331,17 +331,17 @@ Namespace Mcs51TokenHandlers
 		''' </summary>
 		Private Function EncodeSingleStatement(ByVal e As NonterminalToken, ByVal StartLabel As BranchFixup) As Boolean
 			Select Case e.Rule.Id
-				Case 134
+				Case RuleConstants.Rule_Ifstm_If_Then
 					EncodeCompareThen(e, StartLabel)
-				Case 135
+				Case RuleConstants.Rule_Ifstm_If_Then_Else
 					EncodeCompareThenElse(e, StartLabel)
-				Case 137
+				Case RuleConstants.Rule_Ifstm_If_Bit_Then
 					EncodeBitThen(e, StartLabel)
-				Case 138
+				Case RuleConstants.Rule_Ifstm_If_Bit_Then_Else
 					EncodeBitThenElse(e, StartLabel)
-				Case 140
+				Case RuleConstants.Rule_Ifstm_If_Not_Bit_Then
 					EncodeNotBitThen(e, StartLabel)
-				Case 141
+				Case RuleConstants.Rule_Ifstm_If_Not_Bit_Then_Else
 					EncodeNotBitThenElse(e, StartLabel)
 				Case Else
 					Return False
@@ -369,7 +369,7 @@ Namespace Mcs51TokenHandlers
 
 					nttok = DirectCast(e.Tokens(i), NonterminalToken)
 					Select Case nttok.Rule.Id
-						Case 142, 143, 144, 145
+						Case RuleConstants.Rule_Ifblocks_Elseif_Then, RuleConstants.Rule_Ifblocks_Elseif_Bit_Then, RuleConstants.Rule_Ifblocks_Elseif_Not_Bit_Then, RuleConstants.Rule_Ifblocks_Else
 							' end-of-block
 							Dim tTok As TerminalToken = TryCast(e.Tokens(0), TerminalToken)
 							Dim tLoc As Location = tTok.Location
@@ -416,14 +416,14 @@ Namespace Mcs51TokenHandlers
 								Dim length As Integer
 								Dim isStmtBegin As Boolean = False
 								Select Case e.Rule.Id
-									Case 145
+									Case RuleConstants.Rule_Ifblocks_Else
 										length = CInt(e.Tokens(1).UserObject - column)
 
-									Case 143
+									Case RuleConstants.Rule_Ifblocks_Elseif_Bit_Then
 										length = CInt(e.Tokens(4).UserObject - column)
 										isStmtBegin = True
 
-									Case 142, 144
+									Case RuleConstants.Rule_Ifblocks_Elseif_Then, RuleConstants.Rule_Ifblocks_Elseif_Not_Bit_Then
 										length = CInt(e.Tokens(5).UserObject - column)
 										isStmtBegin = True
 
@@ -439,7 +439,7 @@ Namespace Mcs51TokenHandlers
 							End If
 
 							Select Case e.Rule.Id
-								Case 142, 143, 144
+								Case RuleConstants.Rule_Ifblocks_Elseif_Then, RuleConstants.Rule_Ifblocks_Elseif_Bit_Then, RuleConstants.Rule_Ifblocks_Elseif_Not_Bit_Then
 									' Boolean ausdrucksvariable besorgen für die reset bedingung (muss von compare_nt komen)
 									cond = GetCondition(e)
 									Try
@@ -454,7 +454,7 @@ Namespace Mcs51TokenHandlers
 
 							End Select
 
-						Case 133, 134, 135, 136, 137, 138, 139, 140, 141
+						Case RuleConstants.Rule_Ifstm_If_Then_End_If, RuleConstants.Rule_Ifstm_If_Then, RuleConstants.Rule_Ifstm_If_Then_Else, RuleConstants.Rule_Ifstm_If_Bit_Then_End_If, RuleConstants.Rule_Ifstm_If_Bit_Then, RuleConstants.Rule_Ifstm_If_Bit_Then_Else, RuleConstants.Rule_Ifstm_If_Not_Bit_Then_End_If, RuleConstants.Rule_Ifstm_If_Not_Bit_Then, RuleConstants.Rule_Ifstm_If_Not_Bit_Then_Else
 							' Nested conditionals inside a block are encoded recursively, each
 							' with its own fixups.
 							EncodeConditional(nttok, True)
@@ -533,11 +533,11 @@ Namespace Mcs51TokenHandlers
 				' The index is the position of the closing keyword in each block rule;
 				' single-statement rules add no entry.
 				Select Case whileStmt.Rule.Id
-					Case 133, 139
+					Case RuleConstants.Rule_Ifstm_If_Then_End_If, RuleConstants.Rule_Ifstm_If_Not_Bit_Then_End_If
 						index = 8
-					Case 136
+					Case RuleConstants.Rule_Ifstm_If_Bit_Then_End_If
 						index = 7
-					Case 134, 135, 137, 138
+					Case RuleConstants.Rule_Ifstm_If_Then, RuleConstants.Rule_Ifstm_If_Then_Else, RuleConstants.Rule_Ifstm_If_Bit_Then, RuleConstants.Rule_Ifstm_If_Bit_Then_Else
 						' no debug info
 						Return
 					Case Else

@@ -32,11 +32,11 @@ Namespace Assembler.Branches
             End If
 
             Select Case (nonterminal.Rule.Id)
-                Case 125
+                Case RuleConstants.Rule_Loopstm_Do_Loop
                     HandleRule_125(nonterminal)
-                Case 126
+                Case RuleConstants.Rule_Loopstm_Do_Loop2
                     HandleRule_126(nonterminal)
-                Case 127
+                Case RuleConstants.Rule_Loopstm_While_End_While
                     HandleRule_127(nonterminal)
             End Select
 
@@ -60,7 +60,7 @@ Namespace Assembler.Branches
             startFile = keyword.Location.OriginalFilePath
 
             For i As Integer = 1 To e.Tokens.Length - 1
-                If TypeOf e.Tokens(i) Is NonterminalToken AndAlso CType(e.Tokens(i), NonterminalToken).Rule.Id = 13 Then
+                If TypeOf e.Tokens(i) Is NonterminalToken AndAlso CType(e.Tokens(i), NonterminalToken).Rule.Id = RuleConstants.Rule_Nl_Newline Then
                     length = CInt(CType(e.Tokens(i), NonterminalToken).UserObject - startColumn)
                     Exit For
                 End If
@@ -101,7 +101,7 @@ Namespace Assembler.Branches
             Dim op As NonterminalToken = CType(e.Tokens(1), NonterminalToken)
             ' Any operator rule other than 128 stores the negated comparison. For example,
             ' GreaterEqual becomes LessThan.
-            isEqualCompare = (op.Rule.Id = 128)
+            isEqualCompare = (op.Rule.Id = RuleConstants.Rule_Testtype_While)
             compOperator = CType(e.Tokens(3).UserObject, CompOperator)
             If isEqualCompare = False Then compOperator = InvertCompOperator(compOperator)
 
@@ -194,7 +194,7 @@ Namespace Assembler.Branches
 
             'is == or !=, not <
             Dim operatorToken As NonterminalToken = CType(e.Tokens(4), NonterminalToken)
-            isEqualCompare = (operatorToken.Rule.Id = 128)
+            isEqualCompare = (operatorToken.Rule.Id = RuleConstants.Rule_Testtype_While)
 
             compOperator = CType(e.Tokens(6).UserObject, CompOperator)
             If isEqualCompare = False Then compOperator = InvertCompOperator(compOperator)
@@ -218,7 +218,7 @@ Namespace Assembler.Branches
                 ' The search starts at the operator token because the condition keyword is token
                 ' 3, not token 0.
                 For i As Integer = 4 To e.Tokens.Length - 1
-                    If TypeOf e.Tokens(i) Is NonterminalToken AndAlso CType(e.Tokens(i), NonterminalToken).Rule.Id = 13 Then
+                    If TypeOf e.Tokens(i) Is NonterminalToken AndAlso CType(e.Tokens(i), NonterminalToken).Rule.Id = RuleConstants.Rule_Nl_Newline Then
                         length = CInt(CType(e.Tokens(i), NonterminalToken).UserObject - startColumn)
                         Exit For
                     End If

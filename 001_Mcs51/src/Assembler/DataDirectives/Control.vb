@@ -55,7 +55,7 @@ Namespace Assembler.DataDirectives
             ' Id 152 is the list tail: 0 tokens ends it, 2 is a last element, 3 is an element
             ' followed by more, handled by recursion. Any other id adds nothing.
             Select Case ibnt.Symbol.Id
-                Case 152
+                Case SymbolConstants.Symbol_Dbcont
                     Select Case ibnt.Tokens.Length
                         Case 0
                         Case 2
@@ -144,7 +144,7 @@ Namespace Assembler.DataDirectives
             ibnt = TryCast(e.Tokens(2), NonterminalToken)
             ' Same tail handling as in AddMoreBytes.
             Select Case ibnt.Symbol.Id
-                Case 152
+                Case SymbolConstants.Symbol_Dbcont
                     Select Case ibnt.Tokens.Length
                         Case 0
                         Case 2

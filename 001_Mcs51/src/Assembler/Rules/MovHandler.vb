@@ -60,7 +60,7 @@ Friend Class MovHandler
 
         For i = 1 To rule.Tokens.Length - 1
             If TypeOf rule.Tokens(i) Is NonterminalToken Then
-                If (DirectCast(rule.Tokens(i), NonterminalToken).Rule.Id = 13) Then
+                If (DirectCast(rule.Tokens(i), NonterminalToken).Rule.Id = RuleConstants.Rule_Nl_Newline) Then
                     OpCodeStartColumnNumber = CInt(rule.Tokens(i).UserObject - absoluteColumnNumber)
                     Exit For
                 End If
@@ -123,7 +123,7 @@ Friend Class MovHandler
         Dim count = 1
         Dim numExpr As ExpressionValue
         If (TypeOf nodeRule.Tokens(6) Is NonterminalToken) Then
-            If DirectCast(nodeRule.Tokens(6), NonterminalToken).Rule.Id = 131 Then
+            If DirectCast(nodeRule.Tokens(6), NonterminalToken).Rule.Id = RuleConstants.Rule_Stepopt_Step Then
                 Dim expPart = DirectCast(nodeRule.Tokens(6), NonterminalToken)
 
                 numExpr = (DirectCast(expPart.Tokens(1).UserObject, ExpressionValue))

@@ -181,61 +181,61 @@ Namespace Bridalio.MCS51.Assembler
         Private Function e_Reduce(nonterminal As NonterminalToken) As Object
             ' step 1: fetch the right handler
             Select Case nonterminal.Rule.Id
-                Case 1
+                Case RuleConstants.Rule_Definition_Identifier_Equ
                     _labelDefinitionAction.Execute(nonterminal)
                     Return Nothing
-                Case 2
+                Case RuleConstants.Rule_Definition_Identifier_Bit
                     _bitDefinitionAction.Execute(nonterminal)
                     Return Nothing
-                Case 3
+                Case RuleConstants.Rule_Definition_Identifier_Data
                     _dataDefinitionAction.Execute(nonterminal)
                     Return Nothing
-                Case 4
+                Case RuleConstants.Rule_Definition_Identifier_Xdata
                     _xdataDefinitionAction.Execute(nonterminal)
                     Return Nothing
-                Case 5
+                Case RuleConstants.Rule_Definition_Identifier_Idata
                     _idataDefinitionAction.Execute(nonterminal)
                     Return Nothing
 
-                Case 6
+                Case RuleConstants.Rule_Definition_Identifier_Set
                     Return Nothing
 
-                Case 7
+                Case RuleConstants.Rule_Program
                     ' The statement nonterminal under this rule is collected in reduction order
                     ' for the ParserOutput.
                     _graphicTokens.Add(DirectCast(nonterminal.Tokens(0), NonterminalToken))      ' stmts bubble up
                     Return Nothing
-                Case 8
+                Case RuleConstants.Rule_Program2
                     _graphicTokens.Add(DirectCast(nonterminal.Tokens(0), NonterminalToken))      ' stmts bubble up
                     Return Nothing
-                Case 10
+                Case RuleConstants.Rule_Program3
                     Return Nothing
 
-                Case 13
+                Case RuleConstants.Rule_Nl_Newline
                     Return DirectCast(nonterminal.Tokens(0), TerminalToken).Location.ColumnNr
-                Case 14
+                Case RuleConstants.Rule_Compareop_Eq
                     Return CompOperator.Equal
-                Case 15
+                Case RuleConstants.Rule_Compareop_Ltgt
                     Return CompOperator.NotEqual
-                Case 16
+                Case RuleConstants.Rule_Compareop_Lt
                     Return CompOperator.LessThan
-                Case 17
+                Case RuleConstants.Rule_Compareop_Gt
                     Return CompOperator.GreaterThan
-                Case 18
+                Case RuleConstants.Rule_Compareop_Gteq
                     Return CompOperator.GreaterEqual
-                Case 19
+                Case RuleConstants.Rule_Compareop_Lteq
                     Return CompOperator.LessEqual
-                Case 20, 21
+                Case RuleConstants.Rule_Label_Labeldef, RuleConstants.Rule_Label_Lparan_Rparancolon
                     Return Nothing
 
-                Case 22, 23, 24, 25
+                Case RuleConstants.Rule_Number_Intnumber, RuleConstants.Rule_Number_Hexnumber, RuleConstants.Rule_Number_Octnumber, RuleConstants.Rule_Number_Binnumber
                     Dim loc As Location = nonterminal.GetFirstLocation()
                     ' Tokens(0) holds the Integer produced in e_TokenRead for a hex, decimal,
                     ' binary or octal literal. If that value is Nothing, CInt yields 0.
                     Dim i As Integer = CInt(nonterminal.Tokens(0).UserObject)
                     Return New ExpressionValue(ExpressionType.Constant, i, [String].Empty, nonterminal)
 
-                Case 26
+                Case RuleConstants.Rule_Identifier_Identifier
                     Dim c As String = CStr(nonterminal.Tokens(0).UserObject)
                     Dim t As TerminalToken = TryCast(nonterminal.Tokens(0), TerminalToken)
                     If t IsNot Nothing Then
@@ -263,22 +263,22 @@ Namespace Bridalio.MCS51.Assembler
                     Dim index As Integer = nonterminal.Rule.Id - 35
                     Return New ExpressionValue(CType([Enum].Parse(GetType(ExpressionType), DirectCast(nonterminal.Tokens(0), TerminalToken).Symbol.Name), ExpressionType), 0, "SFR" + CStr(index), nonterminal)
 
-                Case 43
+                Case RuleConstants.Rule_Indirect_Atr0
                     Return New ExpressionValue(ExpressionType.AtR0, 0, "@R0", nonterminal)
-                Case 44
+                Case RuleConstants.Rule_Indirect_Atr1
                     Return New ExpressionValue(ExpressionType.AtR1, 0, "@R1", nonterminal)
 
                     ' Ignore all other nonterminals/rules
                 Case 45 To 85, 87 To 93, 95 To 101, 103
                     Return Nothing
 
-                Case 104
+                Case RuleConstants.Rule_Dwcont
                     Return New Byte() {}
 
                 Case 105 To 109
                     Return Nothing
 
-                Case 111
+                Case RuleConstants.Rule_Pseudoinstruction___cycle_time_Eq
                     ' overwrite cycle times
                     Dim start As ExpressionValue = TryCast(nonterminal.Tokens(1).UserObject, ExpressionValue)
                     Dim count As ExpressionValue = TryCast(nonterminal.Tokens(3).UserObject, ExpressionValue)
@@ -307,14 +307,14 @@ Namespace Bridalio.MCS51.Assembler
                 Case 113 To 118, 120, 122, 123, 125 To 135, 142, 145, 146
                     Return Nothing
 
-                Case 149
+                Case RuleConstants.Rule_Expression
                     Dim bitValue As ExpressionValue = TryCast(nonterminal.Tokens(0).UserObject, ExpressionValue)
                     If bitValue IsNot Nothing Then
                         String.IsNullOrEmpty(bitValue.PostExpression)
                     End If
                     Return nonterminal.Tokens(0).UserObject
 
-                Case 147
+                Case RuleConstants.Rule_Expression_Dot
                     Dim column As Integer
                     Dim file As String
                     Dim line As Integer
@@ -339,46 +339,46 @@ Namespace Bridalio.MCS51.Assembler
                         Return New ExpressionValue(ExpressionType.BIT, 0, ResourceStrings.StringTable.GetString(15570), nonterminal)
                     End Try
 
-                Case 150
+                Case RuleConstants.Rule_Bitexp_Or
                     Return Expression.EvaluateOrExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
-                Case 151
+                Case RuleConstants.Rule_Bitexp_Orelse
                     Return Expression.EvaluateOrExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
 
-                Case 152
+                Case RuleConstants.Rule_Bitexp_Xor
                     Return Expression.EvaluateXorExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
 
-                Case 153
+                Case RuleConstants.Rule_Bitexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 154
+                Case RuleConstants.Rule_Andexp_And
                     Return Expression.EvaluateAndExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
-                Case 155
+                Case RuleConstants.Rule_Andexp_Andalso
                     Return Expression.EvaluateAndExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
 
-                Case 156
+                Case RuleConstants.Rule_Andexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 157
+                Case RuleConstants.Rule_Notexp_Not
                     Return Expression.EvaluateNotExpression(DirectCast(nonterminal.Tokens(1).UserObject, ExpressionValue))
 
-                Case 158
+                Case RuleConstants.Rule_Notexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 159
+                Case RuleConstants.Rule_Shiftexp_Ltlt
                     Return Expression.EvaluateLShiftExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
-                Case 160
+                Case RuleConstants.Rule_Shiftexp_Gtgt
                     Return Expression.EvaluateRShiftExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
 
-                Case 161
+                Case RuleConstants.Rule_Shiftexp
                     Return nonterminal.Tokens(0).UserObject
 
-                Case 162
+                Case RuleConstants.Rule_Concatexp_Amp
                     Return Expression.EvaluateConcatExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
 
                     ' Plus/Minus/Mod round up containing nonterminals... bubble up
-                Case 163
+                Case RuleConstants.Rule_Concatexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 164
+                Case RuleConstants.Rule_Addexp
                     ' Tokens(1) is the operator nonterminal. Rule 166 selects addition, and any
                     ' other rule selects subtraction.
-                    Dim isPlus As Boolean = DirectCast(nonterminal.Tokens(1), NonterminalToken).Rule.Id = 166
+                    Dim isPlus As Boolean = DirectCast(nonterminal.Tokens(1), NonterminalToken).Rule.Id = RuleConstants.Rule_Addop_Plus
                     If isPlus Then
                         Try
                             Dim l As Location = nonterminal.GetFirstLocation()
@@ -404,15 +404,15 @@ Namespace Bridalio.MCS51.Assembler
                             Return New ExpressionValue(ExpressionType.Constant, 1, "-Parser error", nonterminal)
                         End Try
                     End If
-                Case 165
+                Case RuleConstants.Rule_Addexp2
                     Return nonterminal.Tokens(0).UserObject
-                Case 168
+                Case RuleConstants.Rule_Modulusexp_Mod
                     Return Expression.EvaluateModExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
-                Case 169
+                Case RuleConstants.Rule_Modulusexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 170
+                Case RuleConstants.Rule_Multexp_Times
                     Return Expression.EvaluateMultExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
-                Case 171
+                Case RuleConstants.Rule_Multexp_Div
                     Try
                         Return Expression.EvaluateDivExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
                     Catch ex As ArithmeticException
@@ -424,30 +424,30 @@ Namespace Bridalio.MCS51.Assembler
                         Me.ErrorList.Add(File, Line, Col, Errortext)
                         Return New ExpressionValue(ExpressionType.Constant, 1, "Dividebyzero error", nonterminal)
                     End Try
-                Case 172
+                Case RuleConstants.Rule_Multexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 173
+                Case RuleConstants.Rule_Lowhighexp_Low
                     Return Expression.EvaluateUnaryLowExpression(DirectCast(nonterminal.Tokens(1).UserObject, ExpressionValue))
-                Case 174
+                Case RuleConstants.Rule_Lowhighexp_High
                     Return Expression.EvaluateUnaryHighExpression(DirectCast(nonterminal.Tokens(1).UserObject, ExpressionValue))
 
-                Case 175
+                Case RuleConstants.Rule_Lowhighexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 176
+                Case RuleConstants.Rule_Negateexp_Minus
                     Return Expression.EvaluateNegateExpression(DirectCast(nonterminal.Tokens(1).UserObject, ExpressionValue))
 
-                Case 177
+                Case RuleConstants.Rule_Negateexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 178
+                Case RuleConstants.Rule_Powerexp_Caret
                     Return Expression.EvaluatePowerExpression(DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue), DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue))
-                Case 179
+                Case RuleConstants.Rule_Powerexp
                     Return nonterminal.Tokens(0).UserObject
-                Case 180
+                Case RuleConstants.Rule_Value_Lparan_Rparan
                     Return Expression.EvaluateParenthesizedExpression(DirectCast(nonterminal.Tokens(1).UserObject, ExpressionValue))
-                Case 181
+                Case RuleConstants.Rule_Value
                     Return nonterminal.Tokens(0).UserObject
 
-                Case 182
+                Case RuleConstants.Rule_Value_True
                     Dim column As Integer
                     Dim file As String
                     Dim line As Integer
@@ -458,7 +458,7 @@ Namespace Bridalio.MCS51.Assembler
                     ' True is -1 (all bits set) and false is 0.
                     Return New ExpressionValue(ExpressionType.Bool, -1, t.Text, nonterminal)
 
-                Case 183
+                Case RuleConstants.Rule_Value_False
                     Dim column As Integer
                     Dim file As String
                     Dim line As Integer
@@ -468,7 +468,7 @@ Namespace Bridalio.MCS51.Assembler
                     column = t.Location.ColumnNr
                     Return New ExpressionValue(ExpressionType.Bool, 0, t.Text, nonterminal)
 
-                Case 184
+                Case RuleConstants.Rule_Value_A
                     Dim column As Integer
                     Dim file As String
                     Dim line As Integer
@@ -478,18 +478,18 @@ Namespace Bridalio.MCS51.Assembler
                     column = t.Location.ColumnNr
                     Return New ExpressionValue(ExpressionType.Accu, &HE0, t.Text, nonterminal)
 
-                Case 186
+                Case RuleConstants.Rule_Value2
                     Return nonterminal.Tokens(0).UserObject
-                Case 187
+                Case RuleConstants.Rule_Value3
                     Return nonterminal.Tokens(0).UserObject
-                Case 188
+                Case RuleConstants.Rule_Value4
                     Return nonterminal.Tokens(0).UserObject
-                Case 185
+                Case RuleConstants.Rule_Value_C
                     Return nonterminal.Tokens(0).UserObject
-                Case 191
+                Case RuleConstants.Rule_Value_Dollar
                     Return New ExpressionValue(ExpressionType.CURRENT_ADR, 0, "$", nonterminal)
 
-                Case 189
+                Case RuleConstants.Rule_Value_Stringliteral
                     Dim value As Integer
                     Dim evRes As ExpressionValue
                     Dim str As String = CStr(nonterminal.Tokens(0).UserObject)
@@ -504,7 +504,7 @@ Namespace Bridalio.MCS51.Assembler
                     evRes.StringLiteral = str
                     Return evRes
 
-                Case 148
+                Case RuleConstants.Rule_Expression_Num
 
                     Dim column As Integer
                     Dim ev As ExpressionValue = DirectCast(nonterminal.Tokens(1).UserObject, ExpressionValue)
@@ -595,7 +595,7 @@ Namespace Bridalio.MCS51.Assembler
                     finalValue.PostExpression = ev.PostExpression
                     Return finalValue
 
-                Case 190
+                Case RuleConstants.Rule_Value5
 
                     ' Names are upper-cased before lookup. The token text from symbol 157 is
                     ' already upper case.
@@ -616,7 +616,7 @@ Namespace Bridalio.MCS51.Assembler
                     unknownEv.StringLiteral = name
                     Return unknownEv
 
-                Case 112
+                Case RuleConstants.Rule_Pseudoinstruction_Dollarline_Stringliteral
                     Dim loc As Location
                     ' Source-line directive: Tokens(2) is the line number and Tokens(3) the file
                     ' name. If either is missing, NotSupportedException aborts the parse.
@@ -665,16 +665,16 @@ Namespace Bridalio.MCS51.Assembler
         Private Function e_TokenRead(ByVal terminal As TerminalToken) As Object
             Dim errText As String
             Select Case terminal.Symbol.Id
-                Case 17
+                Case SymbolConstants.Symbol_Atdptr
                     Return New ExpressionValue(ExpressionType.AtDPTR, 0, ResourceStrings.StringTable.GetString(15668), terminal)
 
-                Case 49
+                Case SymbolConstants.Symbol_Binnumber
                     Return ParseBinary(terminal.Text)
 
-                Case 51
+                Case SymbolConstants.Symbol_C
                     Return New ExpressionValue(ExpressionType.Carry, &HD7, terminal.Text, terminal)
 
-                Case 73
+                Case SymbolConstants.Symbol_Hexnumber
                     Dim num As Integer
                     ' The last character (the radix suffix) is dropped before parsing. For
                     ' example, "0FFh" becomes "0FF", which is 255. AllowHexSpecifier accepts no
@@ -688,10 +688,10 @@ Namespace Bridalio.MCS51.Assembler
                     End If
                     Return num
 
-                Case 76
+                Case SymbolConstants.Symbol_Identifier
                     Return terminal.Text
 
-                Case 79
+                Case SymbolConstants.Symbol_Intnumber
                     Dim num As Integer
                     Dim str As String = terminal.Text
                     Dim line As Integer
@@ -709,20 +709,20 @@ Namespace Bridalio.MCS51.Assembler
                     End If
                     Return num
 
-                Case 88
+                Case SymbolConstants.Symbol_Labeldef
                     ' The result is the token text without its final character.
                     Return terminal.Text.Substring(0, terminal.Text.Length - 1)
 
-                Case 103
+                Case SymbolConstants.Symbol_Octnumber
                     Return ParseOctal(terminal.Text)
 
-                Case 130
+                Case SymbolConstants.Symbol_Stringliteral
                     Return UnescapeStringLiteral(terminal.Text)
 
-                Case 133
+                Case SymbolConstants.Symbol_Then
                     Return terminal.Location.ColumnNr
 
-                Case 157
+                Case SymbolConstants.Symbol_Identifier2
                     ' Identifiers are upper-cased here so that symbol-table keys and lookups
                     ' agree.
                     Return terminal.Text.ToUpper()

@@ -172,125 +172,125 @@ Public Class CodeGenerator
         ' its rules are renumbered, every case must be updated to match. Some ids share a handler:
         ' 66 and 67 both go to rule handler 25, and 21 and 108 both go to token handler 4.
         Select Case e.Rule.Id
-            Case 84
+            Case RuleConstants.Rule_Asminstruction_Acall
                 myRuleHandlers(0).Receive(e)
-            Case 83
+            Case RuleConstants.Rule_Asminstruction_Acall_Comma
                 myRuleHandlers(1).Receive(e)
-            Case 45
+            Case RuleConstants.Rule_Asminstruction_Add_Comma
                 myRuleHandlers(2).Receive(e)
-            Case 46
+            Case RuleConstants.Rule_Asminstruction_Addc_Comma
                 myRuleHandlers(3).Receive(e)
-            Case 90
+            Case RuleConstants.Rule_Asminstruction_Ajmp
                 myRuleHandlers(4).Receive(e)
-            Case 89
+            Case RuleConstants.Rule_Asminstruction_Ajmp_Comma
                 myRuleHandlers(5).Receive(e)
-            Case 54, 55
+            Case RuleConstants.Rule_Asminstruction_Anl_Comma, RuleConstants.Rule_Asminstruction_Anl_Comma_Div
                 myRuleHandlers(6).Receive(e)
-            Case 97
+            Case RuleConstants.Rule_Asminstruction_Cjne_Comma_Comma
                 myRuleHandlers(7).Receive(e)
-            Case 59
+            Case RuleConstants.Rule_Asminstruction_Clr
                 myRuleHandlers(8).Receive(e)
-            Case 60
+            Case RuleConstants.Rule_Asminstruction_Cpl
                 myRuleHandlers(9).Receive(e)
-            Case 53
+            Case RuleConstants.Rule_Asminstruction_Da
                 myRuleHandlers(10).Receive(e)
-            Case 50
+            Case RuleConstants.Rule_Asminstruction_Dec
                 myRuleHandlers(11).Receive(e)
-            Case 52
+            Case RuleConstants.Rule_Asminstruction_Div_Ab
                 myRuleHandlers(12).Receive(e)
-            Case 98
+            Case RuleConstants.Rule_Asminstruction_Djnz_Comma
                 myRuleHandlers(13).Receive(e)
-            Case 48, 49
+            Case RuleConstants.Rule_Asminstruction_Inc, RuleConstants.Rule_Asminstruction_Inc_Dptr
                 myRuleHandlers(14).Receive(e)
-            Case 80
+            Case RuleConstants.Rule_Asminstruction_Jb_Comma
                 myRuleHandlers(15).Receive(e)
-            Case 82
+            Case RuleConstants.Rule_Asminstruction_Jbc_Comma
                 myRuleHandlers(16).Receive(e)
-            Case 78
+            Case RuleConstants.Rule_Asminstruction_Jc
                 myRuleHandlers(17).Receive(e)
-            Case 93
+            Case RuleConstants.Rule_Asminstruction_Jmp_Ata_Plus_Dptr
                 myRuleHandlers(18).Receive(e)
-            Case 81
+            Case RuleConstants.Rule_Asminstruction_Jnb_Comma
                 myRuleHandlers(19).Receive(e)
-            Case 79
+            Case RuleConstants.Rule_Asminstruction_Jnc
                 myRuleHandlers(20).Receive(e)
-            Case 96
+            Case RuleConstants.Rule_Asminstruction_Jnz
                 myRuleHandlers(21).Receive(e)
-            Case 95
+            Case RuleConstants.Rule_Asminstruction_Jz
                 myRuleHandlers(22).Receive(e)
-            Case 85, 86
+            Case RuleConstants.Rule_Asminstruction_Lcall, RuleConstants.Rule_Asminstruction_Call
                 myRuleHandlers(23).Receive(e)
-            Case 91, 94
+            Case RuleConstants.Rule_Asminstruction_Ljmp, RuleConstants.Rule_Asminstruction_Jmp
                 myRuleHandlers(24).Receive(e)
-            Case 66
+            Case RuleConstants.Rule_Asminstruction_Mov_Comma
                 myRuleHandlers(25).Receive(e)
-            Case 67
+            Case RuleConstants.Rule_Asminstruction_Mov_Dptr_Comma
                 myRuleHandlers(25).Receive(e)
-            Case 68, 69
+            Case RuleConstants.Rule_Asminstruction_Movc_Comma_Ata_Plus_Dptr, RuleConstants.Rule_Asminstruction_Movc_Comma_Ata_Plus_Pc
                 myRuleHandlers(26).Receive(e)
-            Case 70, 71, 72
+            Case RuleConstants.Rule_Asminstruction_Movx_Comma_Atdptr, RuleConstants.Rule_Asminstruction_Movx_Comma, RuleConstants.Rule_Asminstruction_Movx_Atdptr_Comma
                 myRuleHandlers(27).Receive(e)
-            Case 51
+            Case RuleConstants.Rule_Asminstruction_Mul_Ab
                 myRuleHandlers(28).Receive(e)
-            Case 99
+            Case RuleConstants.Rule_Asminstruction_Nop
                 myRuleHandlers(29).Receive(e)
-            Case 56, 57
+            Case RuleConstants.Rule_Asminstruction_Orl_Comma, RuleConstants.Rule_Asminstruction_Orl_Comma_Div
                 myRuleHandlers(30).Receive(e)
-            Case 74
+            Case RuleConstants.Rule_Asminstruction_Pop
                 myRuleHandlers(31).Receive(e)
-            Case 73
+            Case RuleConstants.Rule_Asminstruction_Push
                 myRuleHandlers(32).Receive(e)
-            Case 87
+            Case RuleConstants.Rule_Asminstruction_Ret
                 myRuleHandlers(33).Receive(e)
-            Case 88
+            Case RuleConstants.Rule_Asminstruction_Reti
                 myRuleHandlers(34).Receive(e)
-            Case 61
+            Case RuleConstants.Rule_Asminstruction_Rl
                 myRuleHandlers(35).Receive(e)
-            Case 62
+            Case RuleConstants.Rule_Asminstruction_Rlc
                 myRuleHandlers(36).Receive(e)
-            Case 63
+            Case RuleConstants.Rule_Asminstruction_Rr
                 myRuleHandlers(37).Receive(e)
-            Case 64
+            Case RuleConstants.Rule_Asminstruction_Rrc
                 myRuleHandlers(38).Receive(e)
-            Case 77
+            Case RuleConstants.Rule_Asminstruction_Setb
                 myRuleHandlers(39).Receive(e)
-            Case 92
+            Case RuleConstants.Rule_Asminstruction_Sjmp
                 myRuleHandlers(40).Receive(e)
-            Case 47
+            Case RuleConstants.Rule_Asminstruction_Subb_Comma
                 myRuleHandlers(41).Receive(e)
-            Case 65
+            Case RuleConstants.Rule_Asminstruction_Swap
                 myRuleHandlers(42).Receive(e)
-            Case 75
+            Case RuleConstants.Rule_Asminstruction_Xch_Comma
                 myRuleHandlers(43).Receive(e)
-            Case 76
+            Case RuleConstants.Rule_Asminstruction_Xchd_Comma
                 myRuleHandlers(44).Receive(e)
-            Case 58
+            Case RuleConstants.Rule_Asminstruction_Xrl_Comma
                 myRuleHandlers(45).Receive(e)
-            Case 105
+            Case RuleConstants.Rule_Pseudoinstruction_Db
                 myTokenHandlers(0).Receive(e)
-            Case 107
+            Case RuleConstants.Rule_Pseudoinstruction_Ds
                 myTokenHandlers(1).Receive(e)
-            Case 106
+            Case RuleConstants.Rule_Pseudoinstruction_Dw
                 myTokenHandlers(2).Receive(e)
-            Case 20
+            Case RuleConstants.Rule_Label_Labeldef
                 myTokenHandlers(3).Receive(e)
-            Case 124
+            Case RuleConstants.Rule_Nonblockstm_Macrocall
                 myTokenHandlers(6).Receive(e)
-            Case 21
+            Case RuleConstants.Rule_Label_Lparan_Rparancolon
                 myTokenHandlers(4).Receive(e)
-            Case 108
+            Case RuleConstants.Rule_Pseudoinstruction_Org
                 myTokenHandlers(4).Receive(e)
             Case 133 To 141
                 _exprClassifyTokenStrategy.HandleToken(e)
-            Case 130
+            Case RuleConstants.Rule_Forstm_For_Eq_To_Next
                 _exprEvaluatorTokenStrategy.HandleToken(e)
             Case 125 To 127
                 titanClassOneTwoTokenBuilder.HandleToken(e)
             ' Rule 112 is dropped together with its whole subtree, and none of its child tokens is
             ' visited.
-            Case 112
+            Case RuleConstants.Rule_Pseudoinstruction_Dollarline_Stringliteral
                 ' nix machen
-            Case 110
+            Case RuleConstants.Rule_Pseudoinstruction_Stop
                 myTokenHandlers(5).Receive(e)
             ' Only unmapped rules are walked into here. A mapped handler receives the whole
             ' subtree, and its children are not visited by this method.

@@ -39,7 +39,7 @@ Public Class MemoryUsageCalculator
 		' The cases are grammar rule ids and must stay in step with the grammar tables.
 		Select Case e.Rule.Id
 
-			Case 122
+			Case RuleConstants.Rule_Nonblockstm
 				' The first child must be a nonterminal, or CType throws. Its children are counted
 				' but not walked further down.
 				Dim numbers As NonterminalToken = CType(e.Tokens(0), NonterminalToken)
@@ -53,7 +53,7 @@ Public Class MemoryUsageCalculator
 				Next
 
 
-			Case 146
+			Case RuleConstants.Rule_Ifblocks
 				CalcMemoryUsageOfNonterminal += 10
 				For i As Integer = 0 To e.Tokens.Length - 1
 					CalcMemoryUsageOfNonterminal += CalcMemoryUsageOfNode(e.Tokens(i))
