@@ -248,19 +248,19 @@ Namespace Bridalio.MCS51.Assembler
                     End If
                     Return nonterminal.Tokens(0).UserObject
 
-                Case 27 To 34
+                Case RuleConstants.Rule_Register_R0 To RuleConstants.Rule_Register_R7
                     Dim index As Integer
                     Dim t As TerminalToken = nonterminal.GetFirstTerminalToken()
                     ' The register name comes from the rule id. For example, rule 30 gives 30 - 27
                     ' = 3, so "R3".
-                    index = nonterminal.Rule.Id - 27
+                    index = nonterminal.Rule.Id - RuleConstants.Rule_Register_R0
                     ' The terminal's symbol name must match an ExpressionType member name exactly.
                     ' Otherwise Enum.Parse throws an ArgumentException.
                     Return New ExpressionValue(CType([Enum].Parse(GetType(ExpressionType), DirectCast(nonterminal.Tokens(0), TerminalToken).Symbol.Name), ExpressionType), 0, "R" + CStr(index), nonterminal)
 
-                Case 35 To 42
+                Case RuleConstants.Rule_Aregister_Ar0 To RuleConstants.Rule_Aregister_Ar7
                     ' Works the same way as the register rules. For example, rule 37 gives "SFR2".
-                    Dim index As Integer = nonterminal.Rule.Id - 35
+                    Dim index As Integer = nonterminal.Rule.Id - RuleConstants.Rule_Aregister_Ar0
                     Return New ExpressionValue(CType([Enum].Parse(GetType(ExpressionType), DirectCast(nonterminal.Tokens(0), TerminalToken).Symbol.Name), ExpressionType), 0, "SFR" + CStr(index), nonterminal)
 
                 Case RuleConstants.Rule_Indirect_Atr0
