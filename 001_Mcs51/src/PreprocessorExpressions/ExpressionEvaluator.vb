@@ -41,9 +41,7 @@ Namespace PreprocessorExpressions
       Dim srchstrS As Regex = New Regex("([a-zA-Z_]{1})(\w)*", RegexOptions.IgnoreCase)
       ' Every run that starts with a letter or underscore and continues with word characters is
       ' passed to EvaluateSymbol and replaced by what it returns.
-      Dim resultstrS As String = srchstrS.Replace(line, New MatchEvaluator(AddressOf EvaluateSymbol))
-
-      Return resultstrS
+      Return srchstrS.Replace(line, New MatchEvaluator(AddressOf EvaluateSymbol))
 
 
     End Function

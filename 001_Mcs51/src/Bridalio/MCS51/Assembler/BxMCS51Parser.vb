@@ -385,9 +385,7 @@ Namespace Bridalio.MCS51.Assembler
 
                             Dim v1 As ExpressionValue = DirectCast(nonterminal.Tokens(0).UserObject, ExpressionValue)
                             Dim v2 As ExpressionValue = DirectCast(nonterminal.Tokens(2).UserObject, ExpressionValue)
-                            Dim x As ExpressionValue = Expression.EvaluatePlusExpression(v1, v2)
-
-                            Return x
+                            Return Expression.EvaluatePlusExpression(v1, v2)
                         Catch ex As DetailedException
                             Dim Errortext As String = Localizer.StringProvider.Strings.Assembler.ErrorsWarningsMessages.AsmError001
                             Dim t1 As TerminalToken = DirectCast(nonterminal.Tokens(1), NonterminalToken).GetFirstTerminalToken()

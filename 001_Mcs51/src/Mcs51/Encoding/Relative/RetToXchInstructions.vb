@@ -17,12 +17,11 @@ Friend MustInherit Class RelativeInstructionBase
   ''' instruction's bytes are emitted.
   ''' </summary>
   Protected Function ComputeRelativeOffset(ByVal targetAddress As Integer) As Integer
-    Dim nbCurrentPc As Integer, nbNewAdr As Integer
+    Dim nbCurrentPc As Integer
     nbCurrentPc = Me.GetCodeGenerator().Segment.CursorPosition()
     ' The result is the signed distance from the current segment address to the target, with no
     ' range check. Callers add any instruction-length adjustment and narrow it to a byte.
-    nbNewAdr = targetAddress - nbCurrentPc
-    Return nbNewAdr
+    Return targetAddress - nbCurrentPc
   End Function
 
   '    * Constructor
