@@ -19,9 +19,9 @@ Namespace Mcs51.Encoders.AccumulatorBranch
 
             ' Typ 20 gives 230 (0xE6). CByte throws OverflowException if the sum falls outside 0
             ' to 255.
-            Dim typIndex As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
+            Dim opcode As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' The low byte is the direct address that SUBB (0x95) reads, so 0x1234 becomes 0x34.
-            Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
+            Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -30,7 +30,7 @@ Namespace Mcs51.Encoders.AccumulatorBranch
                 ' Because SETB C adds one to the subtrahend, carry is set exactly when left <= the
                 ' byte at that address. POP ACC leaves carry intact.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typIndex, &H95, valueIndex,
+                                   opcode, &H95, valueByte,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -41,7 +41,7 @@ Namespace Mcs51.Encoders.AccumulatorBranch
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typIndex, &H95, valueIndex,
+                                   opcode, &H95, valueByte,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

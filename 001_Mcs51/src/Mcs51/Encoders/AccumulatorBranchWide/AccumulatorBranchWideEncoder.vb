@@ -19,10 +19,10 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
 
             ' Typ 4 gives 232 (0xE8). CByte throws OverflowException if the sum falls outside 0 to
             ' 255.
-            Dim typIndex As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim opcode As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
             ' Only the low byte is kept, and it is the direct address for SUBB (0x95), so 0x1234
             ' becomes 0x34.
-            Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
+            Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -31,7 +31,7 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
                 ' SETB C makes carry end set exactly when left <= that byte, unsigned. PUSH and
                 ' POP ACC keep A and leave carry for the branch.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typIndex, &H95, valueIndex,
+                                   opcode, &H95, valueByte,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -42,7 +42,7 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typIndex, &H95, valueIndex,
+                                   opcode, &H95, valueByte,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

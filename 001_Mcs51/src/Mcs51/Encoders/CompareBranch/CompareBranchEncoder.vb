@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.CompareBranch
 
             ' Typ 20 gives 230 (0xE6) and Typ 21 gives 231. CByte throws OverflowException instead
             ' of wrapping if the sum falls outside 0 to 255.
-            Dim typ1Index As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
-            Dim typ2Index As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
+            Dim leftOpcode As Byte = CByte(230 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
+            Dim rightOpcode As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.CompareBranch
                 ' SETB C makes SUBB subtract one extra, so carry ends set exactly when left <=
                 ' right, unsigned. POP ACC restores A and keeps carry for the jump.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                    typ1Index, typ2Index,
+                    leftOpcode, rightOpcode,
                     &HD0, &HE0,
                     &H50,
                     &H3,
@@ -40,7 +40,7 @@ Namespace Mcs51.Encoders.CompareBranch
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                    typ1Index, typ2Index,
+                    leftOpcode, rightOpcode,
                     &HD0, &HE0,
                     &H40,
                     &H0}

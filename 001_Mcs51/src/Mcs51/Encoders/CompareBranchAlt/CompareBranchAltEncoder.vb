@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.CompareBranchAlt
 
             ' Both operands count from Typ 4: Typ 4 gives 232 (0xE8) for MOV A and 152 (0x98) for
             ' SUBB.
-            Dim typ1Index As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
-            Dim typ2Index As Byte = CByte(152 + (CInt(e.GetRight().Typ) - ExpressionType.R0))
+            Dim leftOpcode As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim rightOpcode As Byte = CByte(152 + (CInt(e.GetRight().Typ) - ExpressionType.R0))
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.CompareBranchAlt
                 ' SETB C comes first, so carry ends set exactly when left <= right, unsigned. For
                 ' example, 3 - 3 - 1 borrows and 4 - 3 - 1 does not. POP ACC keeps carry.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typ1Index, typ2Index,
+                                   leftOpcode, rightOpcode,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -41,7 +41,7 @@ Namespace Mcs51.Encoders.CompareBranchAlt
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typ1Index, typ2Index,
+                                   leftOpcode, rightOpcode,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.CompareBranchWide
 
             ' Typ 4 gives 232 (0xE8) and Typ 11 gives 239. The right operand counts from Typ 20
             ' instead. CByte throws OverflowException outside 0 to 255.
-            Dim typ1Index As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
-            Dim typ2Index As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
+            Dim leftOpcode As Byte = CByte(232 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim rightOpcode As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.CompareBranchWide
                 ' SETB C before SUBB leaves carry set exactly when left <= right, unsigned. POP
                 ' ACC restores A without touching carry, so the jump still sees the result.
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typ1Index, typ2Index,
+                                   leftOpcode, rightOpcode,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -41,7 +41,7 @@ Namespace Mcs51.Encoders.CompareBranchWide
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
-                                   typ1Index, typ2Index,
+                                   leftOpcode, rightOpcode,
                                    &HD0, &HE0,
                                    &H40,
                                    &H0}

@@ -17,7 +17,7 @@ Namespace Mcs51.Encoders.ConditionalBranch
         Public Function Resolve(e As CompareCondition) As BranchFixup Implements IResolver.Resolve
             If e Is Nothing Then Throw New ArgumentNullException("eOpCodeArg1")
 
-            Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
+            Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -26,7 +26,7 @@ Namespace Mcs51.Encoders.ConditionalBranch
                 ' CJNE A (0xB4) compares A with the immediate. On equality, SJMP +5 goes past the
                 ' end. When A < value, JC +3 also skips the LJMP, so the LJMP runs only when A >
                 ' value.
-                code = New Byte() {&HB4, valueIndex,
+                code = New Byte() {&HB4, valueByte,
                                    &H2, &H80, &H5, &H40, &H3, &H2, &H0, &H0}
 
                 ' Offset 8 is the LJMP address. The other branch patches the JNC displacement at
@@ -34,7 +34,7 @@ Namespace Mcs51.Encoders.ConditionalBranch
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 8,
                                              e.GetPosition())
             Else
-                code = New Byte() {&HB4, valueIndex,
+                code = New Byte() {&HB4, valueByte,
                                    &H2, &H80, &H2, &H50, &H0}
 
                 expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 6,

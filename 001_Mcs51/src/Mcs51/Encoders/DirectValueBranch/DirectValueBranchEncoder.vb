@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.DirectValueBranch
 
             ' MOV A (0xE5) loads from the left byte as a direct address. The right byte is the
             ' SUBB immediate (0x94). Only the low 8 bits of each are kept.
-            Dim value1Index As Byte = CByte(e.GetLeft().Value And &HFF)
-            Dim value2Index As Byte = CByte(e.GetRight().Value And &HFF)
+            Dim leftValueByte As Byte = CByte(e.GetLeft().Value And &HFF)
+            Dim rightValueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -28,7 +28,7 @@ Namespace Mcs51.Encoders.DirectValueBranch
             If e.IsNegated() Then
                 ' With SETB C first, carry ends set exactly when the byte at that address <= the
                 ' immediate. POP ACC keeps carry.
-                code = New Byte() {&HC0, &HE0, &HD3, &HE5, value1Index, &H94, value2Index,
+                code = New Byte() {&HC0, &HE0, &HD3, &HE5, leftValueByte, &H94, rightValueByte,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -39,7 +39,7 @@ Namespace Mcs51.Encoders.DirectValueBranch
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 12,
                                              e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HD3, &HE5, value1Index, &H94, value2Index,
+                code = New Byte() {&HC0, &HE0, &HD3, &HE5, leftValueByte, &H94, rightValueByte,
                                    &HD0, &HE0,
                                    &H40, &H0}
 

@@ -19,7 +19,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
 
             ' Only the right operand is read. SUBB takes the accumulator's current value as the
             ' left side, and PUSH ACC does not change it. Typ 20 gives 150 (0x96).
-            Dim typIndex As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
+            Dim opcode As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -27,7 +27,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
             If e.IsNegated() Then
                 ' Carry set here means A <= right, so this form jumps when carry is clear. JC +3
                 ' skips the LJMP, and the other branch uses JNC.
-                code = New Byte() {&HC0, &HE0, &HD3, typIndex,
+                code = New Byte() {&HC0, &HE0, &HD3, opcode,
                                    &HD0, &HE0,
                                    &H40,
                                    &H3,
@@ -37,7 +37,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 9,
                                              e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HD3, typIndex,
+                code = New Byte() {&HC0, &HE0, &HD3, opcode,
                                    &HD0, &HE0,
                                    &H50,
                                    &H0}

@@ -19,8 +19,8 @@ Namespace Mcs51.Encoders.SwappedOperand
 
             ' Both low bytes are direct addresses: MOV A (0xE5) reads the left one, and SUBB
             ' (0x95) subtracts the right one.
-            Dim value1Index As Byte = CByte(e.GetLeft().Value And &HFF)
-            Dim value2Index As Byte = CByte(e.GetRight().Value And &HFF)
+            Dim leftValueByte As Byte = CByte(e.GetLeft().Value And &HFF)
+            Dim rightValueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -29,7 +29,7 @@ Namespace Mcs51.Encoders.SwappedOperand
                 ' SETB C makes carry end set exactly when left <= right, unsigned. For example, 7
                 ' - 7 - 1 borrows. PUSH and POP ACC leave A unchanged.
                 code = New Byte() {&HC0, &HE0, &HD3, &HE5,
-                                   value1Index, &H95, value2Index,
+                                   leftValueByte, &H95, rightValueByte,
                                    &HD0, &HE0,
                                    &H50,
                                    &H3,
@@ -40,7 +40,7 @@ Namespace Mcs51.Encoders.SwappedOperand
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3, &HE5,
-                                   value1Index, &H95, value2Index,
+                                   leftValueByte, &H95, rightValueByte,
                                    &HD0, &HE0,
                                    &H40, &H0}
 

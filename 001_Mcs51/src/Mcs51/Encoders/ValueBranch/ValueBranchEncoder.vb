@@ -18,9 +18,9 @@ Namespace Mcs51.Encoders.ValueBranch
             If e Is Nothing Then Throw New ArgumentNullException("eOpCodeArg1")
 
             ' Typ 20 gives the CJNE opcode 0xB6, and Typ 21 gives 0xB7.
-            Dim typIndex As Byte = CByte(&HB6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
+            Dim opcode As Byte = CByte(&HB6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' Only the low byte is kept, so 0x1234 is encoded as 0x34.
-            Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
+            Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -28,7 +28,7 @@ Namespace Mcs51.Encoders.ValueBranch
             If e.IsNegated() Then
                 ' Equality falls into the LJMP. Otherwise CJNE +3 lands on JC -5, which goes back
                 ' to the LJMP when left < value. The target is reached when left <= value.
-                code = New Byte() {typIndex, valueIndex,
+                code = New Byte() {opcode, valueByte,
                                    &H3,
                                    &H2, &H0, &H0, &H40, &HFB}
 
@@ -36,7 +36,7 @@ Namespace Mcs51.Encoders.ValueBranch
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 4,
                                              e.GetPosition())
             Else
-                code = New Byte() {typIndex, valueIndex,
+                code = New Byte() {opcode, valueByte,
                                    &H2, &H80, &H0, &H40, &HFC}
 
                 expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 4,

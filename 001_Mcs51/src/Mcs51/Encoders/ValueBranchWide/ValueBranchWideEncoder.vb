@@ -18,8 +18,8 @@ Namespace Mcs51.Encoders.ValueBranchWide
             If e Is Nothing Then Throw New ArgumentNullException("eOpCodeArg1")
 
             ' Typ 4 gives the CJNE opcode 184 (0xB8), and Typ 11 gives 191.
-            Dim typIndex As Byte = CByte(184 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
-            Dim valueIndex As Byte = CByte(e.GetRight().Value And &HFF)
+            Dim opcode As Byte = CByte(184 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
             Dim expression As BranchFixup
@@ -27,7 +27,7 @@ Namespace Mcs51.Encoders.ValueBranchWide
             If e.IsNegated() Then
                 ' Equality falls into the LJMP. Otherwise CJNE +3 reaches JC -5, which returns to
                 ' the LJMP when left < value. The target is reached when left <= value.
-                code = New Byte() {typIndex, valueIndex,
+                code = New Byte() {opcode, valueByte,
                                    &H3,
                                    &H2, &H0, &H0, &H40, &HFB}
 
@@ -36,7 +36,7 @@ Namespace Mcs51.Encoders.ValueBranchWide
                 expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 4,
                                              e.GetPosition())
             Else
-                code = New Byte() {typIndex, valueIndex,
+                code = New Byte() {opcode, valueByte,
                                     &H2, &H80, &H0, &H40, &HFC}
 
                 expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 4,
