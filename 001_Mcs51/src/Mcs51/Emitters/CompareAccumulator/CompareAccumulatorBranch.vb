@@ -28,7 +28,7 @@ Namespace Mcs51.Emitters.CompareAccumulator
 			Dim Opcode2 As Byte = CByte(aNode.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 
 			If aNode.IsNegated() Then
 
@@ -37,18 +37,18 @@ Namespace Mcs51.Emitters.CompareAccumulator
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 12 is the LJMP address. JNC 3 lets the far jump run only when carry is
 				' set.
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 12, aNode.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 12, aNode.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 10, aNode.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 10, aNode.GetPosition())
 
 			End If
 
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 
 	End Class

@@ -23,27 +23,27 @@ Namespace Mcs51.Emitters.CompareDirect
 			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' CJNE A,direct sets carry when the byte at Opcode1 is below the byte at Opcode2.
 				' POP ACC restores A and keeps that carry.
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB5, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 12, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 12, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB5, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
 				' Offset 10 is the JC displacement byte. Any change to Result must move this
 				' offset with it.
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
 
 			End If
 
 			' The offsets count from the cursor as it stood before these bytes were loaded.
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 	End Class
 End Namespace

@@ -22,27 +22,27 @@ Namespace Mcs51.Emitters.CompareImmediate
 			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' When unequal, CJNE jumps 3 to JC. On equality it falls into the LJMP, and JC -5
 				' jumps back to that LJMP, so the branch is taken when A <= Opcode2.
 				Result = New Byte() {&HB4, Opcode2, 3, 2, &H0, &H0, &H40, &HFB}
 				' Offset 4 is where the LJMP address bytes sit.
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			Else
 
 				' Same shape with SJMP, where JC -4 reuses the SJMP. Inserting bytes would break
 				' these backward displacements.
 				Result = New Byte() {&HB4, Opcode2, 2, &H80, &H0, &H40, &HFC}
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			End If
 
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 	End Class
 End Namespace

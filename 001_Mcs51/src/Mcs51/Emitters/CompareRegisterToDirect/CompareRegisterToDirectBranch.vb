@@ -24,25 +24,25 @@ Namespace Mcs51.Emitters.CompareRegisterToDirect
 			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' A is pushed because MOV A,reg overwrites it. CJNE A,direct with displacement 0
 				' only sets carry, and POP ACC leaves carry as it is.
 				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 11 is the LJMP address. JNC 3 skips the LJMP unless carry is set.
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			End If
 
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 
 	End Class

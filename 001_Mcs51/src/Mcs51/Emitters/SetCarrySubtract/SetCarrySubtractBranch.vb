@@ -23,26 +23,26 @@ Namespace Mcs51.Emitters.SetCarrySubtract
 			Dim Opcode2 As Byte = CByte(150 + (CInt(aInstruction.GetRight().Typ) - ExpressionType.AtR0))
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' SETB C turns SUBB into A - value - 1, so carry is set when A <= value. Equal
 				' values borrow 1.
 				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HD3, Opcode2, &HD0, &HE0, &H40, &H0}
 				' Offset 7 is the JC displacement, counted from the cursor as it stood before
 				' LoadContent.
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 7, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 7, aInstruction.GetPosition())
 
 			End If
 
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 
 	End Class

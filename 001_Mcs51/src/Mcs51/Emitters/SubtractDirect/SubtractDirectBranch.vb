@@ -24,26 +24,26 @@ Namespace Mcs51.Emitters.SubtractDirect
 			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' The sequence is CLR C, load A, then SUBB A,direct, so carry means the loaded
 				' byte is below the byte at Opcode2. A is pushed because SUBB overwrites it, and
 				' POP keeps the carry.
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, &H95, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, &H95, Opcode2, &HD0, &HE0, &H40, 0}
 				' Offset 9 is the JC displacement byte.
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			End If
 
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 	End Class
 End Namespace

@@ -25,25 +25,25 @@ Namespace Mcs51.Emitters.SubtractIndirect
 			Dim Opcode2 As Byte = CByte(150 + (CInt(aInstruction.GetRight().Typ) - ExpressionType.AtR0))
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' CLR C stops a stale carry from being subtracted, and POP ACC leaves the borrow
 				' in carry. JNC 3 hops over the LJMP unless carry is set.
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 10 is where the LJMP address bytes sit in Result.
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, Opcode2, &HD0, &HE0, &H40, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
 
 			End If
 
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 	End Class
 End Namespace

@@ -24,25 +24,25 @@ Namespace Mcs51.Emitters.SubtractWord
 			Dim Opcode2 As Byte = CByte(152 + (CInt(aInstruction.GetRight().Typ) - ExpressionType.R0))
 
 			Dim Result As Byte()
-			Dim Range As BranchFixup
+			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' CLR C comes first, or a stale carry would also be subtracted. The branch fires
 				' when SUBB borrows, that is, when the first value is below the second.
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, Opcode2, &HD0, &HE0, &H50, 3, 2, 0, 0}
-				Range = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 10, aInstruction.GetPosition())
 
 			Else
 
 				Result = New Byte() {&HC0, &HE0, &HC3, Opcode, Opcode2, &HD0, &HE0, &H40, 0}
 				' Offset 8 is the JC displacement byte.
-				Range = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
+				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
 
 			End If
 
 			mCodeSegment.LoadContent(Result)
 
-			Return Range
+			Return fixup
 		End Function
 
 	End Class

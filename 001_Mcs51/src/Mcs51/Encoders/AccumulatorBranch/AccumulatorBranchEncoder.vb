@@ -24,7 +24,7 @@ Namespace Mcs51.Encoders.AccumulatorBranch
             Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' Because SETB C adds one to the subtrahend, carry is set exactly when left <= the
@@ -37,7 +37,7 @@ Namespace Mcs51.Encoders.AccumulatorBranch
                                    &H2, &H0, &H0}
 
                 ' Offset 11 is the LJMP address. JNC +3 skips the LJMP when carry is clear.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 11,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 11,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
@@ -46,12 +46,12 @@ Namespace Mcs51.Encoders.AccumulatorBranch
                                    &H40,
                                    &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 9,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 9,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

@@ -25,7 +25,7 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
             Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' SETB C makes carry end set exactly when left <= that byte, unsigned. PUSH and
@@ -38,7 +38,7 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
                                    &H2, &H0, &H0}
 
                 ' Offset 11 is the LJMP address. JNC +3 skips the LJMP when carry is clear.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 11,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 11,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
@@ -47,12 +47,12 @@ Namespace Mcs51.Encoders.AccumulatorBranchWide
                                    &H40,
                                    &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 9,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 9,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

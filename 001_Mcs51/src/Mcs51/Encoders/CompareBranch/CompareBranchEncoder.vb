@@ -23,7 +23,7 @@ Namespace Mcs51.Encoders.CompareBranch
             Dim rightOpcode As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' SETB C makes SUBB subtract one extra, so carry ends set exactly when left <=
@@ -36,7 +36,7 @@ Namespace Mcs51.Encoders.CompareBranch
                     &H2, &H0, &H0}
 
                 ' Offset 10 is the LJMP address. JNC +3 skips the LJMP when carry is clear.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 10,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 10,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
@@ -45,12 +45,12 @@ Namespace Mcs51.Encoders.CompareBranch
                     &H40,
                     &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 8,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 8,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

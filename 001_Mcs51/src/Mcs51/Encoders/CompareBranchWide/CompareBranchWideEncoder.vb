@@ -23,7 +23,7 @@ Namespace Mcs51.Encoders.CompareBranchWide
             Dim rightOpcode As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' SETB C before SUBB leaves carry set exactly when left <= right, unsigned. POP
@@ -37,7 +37,7 @@ Namespace Mcs51.Encoders.CompareBranchWide
 
                 ' Offset 10 is the LJMP address. The other branch patches the JC displacement at
                 ' offset 8.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 10,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 10,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3,
@@ -46,12 +46,12 @@ Namespace Mcs51.Encoders.CompareBranchWide
                                    &H40,
                                    &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 8,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 8,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

@@ -20,7 +20,7 @@ Namespace Mcs51.Encoders.ConditionalBranch
             Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' CJNE A (0xB4) compares A with the immediate. On equality, SJMP +5 goes past the
@@ -31,18 +31,18 @@ Namespace Mcs51.Encoders.ConditionalBranch
 
                 ' Offset 8 is the LJMP address. The other branch patches the JNC displacement at
                 ' offset 6, with SJMP +2 skipping it on equality.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 8,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 8,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HB4, valueByte,
                                    &H2, &H80, &H2, &H50, &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 6,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 6,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

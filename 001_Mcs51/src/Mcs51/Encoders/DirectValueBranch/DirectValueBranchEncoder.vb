@@ -23,7 +23,7 @@ Namespace Mcs51.Encoders.DirectValueBranch
             Dim rightValueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' With SETB C first, carry ends set exactly when the byte at that address <= the
@@ -36,19 +36,19 @@ Namespace Mcs51.Encoders.DirectValueBranch
 
                 ' Offset 12 is the LJMP address. In the other branch, offset 10 is the JC
                 ' displacement.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 12,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 12,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3, &HE5, leftValueByte, &H94, rightValueByte,
                                    &HD0, &HE0,
                                    &H40, &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 10,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 10,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

@@ -22,7 +22,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
             Dim opcode As Byte = CByte(150 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' Carry set here means A <= right, so this form jumps when carry is clear. JC +3
@@ -34,7 +34,7 @@ Namespace Mcs51.Encoders.SingleOperandBranch
                                    &H2, &H0, &H0}
 
                 ' Offset 9 is the LJMP address.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 9,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 9,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3, opcode,
@@ -42,12 +42,12 @@ Namespace Mcs51.Encoders.SingleOperandBranch
                                    &H50,
                                    &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 7,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 7,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

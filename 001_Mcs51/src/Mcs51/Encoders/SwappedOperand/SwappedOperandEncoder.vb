@@ -23,7 +23,7 @@ Namespace Mcs51.Encoders.SwappedOperand
             Dim rightValueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' SETB C makes carry end set exactly when left <= right, unsigned. For example, 7
@@ -36,7 +36,7 @@ Namespace Mcs51.Encoders.SwappedOperand
                                    &H2, &H0, &H0}
 
                 ' Offset 12 is the LJMP address. JNC +3 skips the LJMP when carry is clear.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 12,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 12,
                                              e.GetPosition())
             Else
                 code = New Byte() {&HC0, &HE0, &HD3, &HE5,
@@ -44,12 +44,12 @@ Namespace Mcs51.Encoders.SwappedOperand
                                    &HD0, &HE0,
                                    &H40, &H0}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 10,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 10,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

@@ -23,7 +23,7 @@ Namespace Mcs51.Encoders.ValueBranch
             Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' Equality falls into the LJMP. Otherwise CJNE +3 lands on JC -5, which goes back
@@ -33,18 +33,18 @@ Namespace Mcs51.Encoders.ValueBranch
                                    &H2, &H0, &H0, &H40, &HFB}
 
                 ' Offset 4 is the LJMP address.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 4,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 4,
                                              e.GetPosition())
             Else
                 code = New Byte() {opcode, valueByte,
                                    &H2, &H80, &H0, &H40, &HFC}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 4,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 4,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace

@@ -22,7 +22,7 @@ Namespace Mcs51.Encoders.ValueBranchWide
             Dim valueByte As Byte = CByte(e.GetRight().Value And &HFF)
 
             Dim code As Byte()
-            Dim expression As BranchFixup
+            Dim fixup As BranchFixup
 
             If e.IsNegated() Then
                 ' Equality falls into the LJMP. Otherwise CJNE +3 reaches JC -5, which returns to
@@ -33,18 +33,18 @@ Namespace Mcs51.Encoders.ValueBranchWide
 
                 ' Offset 4 is the LJMP address. In the other branch, offset 4 is the SJMP
                 ' displacement, reached the same way.
-                expression = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 4,
+                fixup = New BranchFixup(BranchKind.BranchKind.Absolute, m_segment.CursorPosition() + 4,
                                              e.GetPosition())
             Else
                 code = New Byte() {opcode, valueByte,
                                     &H2, &H80, &H0, &H40, &HFC}
 
-                expression = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 4,
+                fixup = New BranchFixup(BranchKind.BranchKind.Relative, m_segment.CursorPosition() + 4,
                                              e.GetPosition())
             End If
 
             m_segment.LoadContent(code)
-            Return expression
+            Return fixup
         End Function
     End Class
 End Namespace
