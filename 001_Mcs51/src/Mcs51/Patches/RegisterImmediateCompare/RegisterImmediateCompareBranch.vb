@@ -25,17 +25,17 @@ Namespace Mcs51.Patches.RegisterImmediateCompare
             Dim relocation As BranchFixup
 
             ' Typ 4 gives 0xB8, which is CJNE R0,#imm. Each step up selects the next register.
-            Dim offset As Byte = CByte(&HB8 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim opcode As Byte = CByte(&HB8 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
             Dim value As Byte = CByte(e.GetRight().Value And &HFF)
 
             If e.IsNegated() Then ' Extended'
                 ' CJNE displacement 0 falls through either way. Index 6 is the LJMP address.
-                code = New Byte() {offset, value, 0, &H40, 3, 2, 0, 0 _
+                code = New Byte() {opcode, value, 0, &H40, 3, 2, 0, 0 _
                                     }
                 relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 6, e.GetPosition())
             Else
                 ' Index 4 is the JNC displacement.
-                code = New Byte() {offset, value, 0, &H50, 0 _
+                code = New Byte() {opcode, value, 0, &H50, 0 _
                                     }
                 relocation = New BranchFixup(BranchKind.BranchKind.Relative, parent.CursorPosition() + 4, e.GetPosition())
             End If

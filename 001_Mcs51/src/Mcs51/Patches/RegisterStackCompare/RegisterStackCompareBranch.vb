@@ -22,18 +22,18 @@ Namespace Mcs51.Patches.RegisterStackCompare
             Dim relocation As BranchFixup
 
             ' Typ 4 gives 0xE8, which is MOV A,R0.
-            Dim offset1 As Byte = CByte(&HE8 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
+            Dim leftOpcode As Byte = CByte(&HE8 + (CInt(e.GetLeft().Typ) - ExpressionType.R0))
             ' Typ 20 gives 0x96, which is SUBB A,@R0.
-            Dim offset2 As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
+            Dim rightOpcode As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             If e.IsNegated() Then ' Extended'
-                code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, _
+                code = New Byte() {&HC0, &HE0, &HC3, leftOpcode, rightOpcode, &HD0, _
                                    &HE0, &H40, &H3, &H2, 0, 0 _
                                     }
                 ' Index 10 is the LJMP address.
                 relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 10, e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, _
+                code = New Byte() {&HC0, &HE0, &HC3, leftOpcode, rightOpcode, &HD0, _
                                    &HE0, &H50, 0 _
                                     }
                 ' Index 8 is the JNC displacement.

@@ -22,16 +22,16 @@ Namespace Mcs51.Patches.StackByteCompare
             Dim relocation As BranchFixup
 
             ' Typ 20 gives 0x96, which is SUBB A,@R0, and 21 gives 0x97.
-            Dim offset As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
+            Dim opcode As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             If e.IsNegated() Then ' Extended'
-                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                code = New Byte() {&HC0, &HE0, &HC3, opcode, _
                                    &HD0, &HE0, &H40, &H3, &H2, 0, 0 _
                                     }
                 ' Index 9 is the LJMP address. JC +3 skips the LJMP when the subtraction borrows.
                 relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 9, e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                code = New Byte() {&HC0, &HE0, &HC3, opcode, _
                                    &HD0, &HE0, &H50, 0 _
                                     }
                 ' Index 7 is the JNC displacement.

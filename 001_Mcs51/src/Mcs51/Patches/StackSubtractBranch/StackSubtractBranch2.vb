@@ -22,19 +22,19 @@ Namespace Mcs51.Patches.StackSubtractBranch
             Dim relocation As BranchFixup
 
             ' Typ 20 gives 0xE6, which is MOV A,@R0.
-            Dim offset As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
+            Dim opcode As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' Here value is a direct address, because 0x95 is SUBB A,direct.
             Dim value As Byte = CByte(e.GetRight().Value And &HFF)
 
             If e.IsNegated() Then ' Extended'
-                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                code = New Byte() {&HC0, &HE0, &HC3, opcode, _
                                    &H95, value, &HD0, &HE0, _
                                     &H40, &H3, &H2, 0, 0 _
                                     }
                 ' Index 11 is the LJMP address, after the two-byte SUBB.
                 relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 11, e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                code = New Byte() {&HC0, &HE0, &HC3, opcode, _
                                    &H95, value, &HD0, &HE0, _
                                    &H50, 0 _
                                     }

@@ -26,16 +26,16 @@ Namespace Mcs51.Patches.StackWordCompare
             Dim relocation As BranchFixup
 
             ' Typ 4 gives 0x98, which is SUBB A,R0. Each step up selects the next register.
-            Dim offset As Byte = CByte(&H98 + (CInt(e.GetRight().Typ) - ExpressionType.R0))
+            Dim opcode As Byte = CByte(&H98 + (CInt(e.GetRight().Typ) - ExpressionType.R0))
 
             If e.IsNegated() Then ' Extended'
-                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                code = New Byte() {&HC0, &HE0, &HC3, opcode, _
                                    &HD0, &HE0, &H40, &H3, &H2, 0, 0 _
                                     }
                 ' Index 9 is the LJMP address. JC +3 skips the LJMP on borrow.
                 relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 9, e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HC3, offset, _
+                code = New Byte() {&HC0, &HE0, &HC3, opcode, _
                                    &HD0, &HE0, &H50, 0 _
                                     }
                 ' Index 7 is the JNC displacement.

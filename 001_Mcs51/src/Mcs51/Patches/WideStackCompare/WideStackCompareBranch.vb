@@ -22,18 +22,18 @@ Namespace Mcs51.Patches.WideStackCompare
             Dim relocation As BranchFixup
 
             ' Typ 20 gives 0xE6, which is MOV A,@R0.
-            Dim offset1 As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
+            Dim leftOpcode As Byte = CByte(&HE6 + (CInt(e.GetLeft().Typ) - ExpressionType.AtR0))
             ' Typ 20 gives 0x96, which is SUBB A,@R0.
-            Dim offset2 As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
+            Dim rightOpcode As Byte = CByte(&H96 + (CInt(e.GetRight().Typ) - ExpressionType.AtR0))
 
             If e.IsNegated() Then ' Extended'
-                code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, &HE0, &H40, _
+                code = New Byte() {&HC0, &HE0, &HC3, leftOpcode, rightOpcode, &HD0, &HE0, &H40, _
                                     &H3, &H2, 0, 0 _
                                     }
                 ' The extra MOV shifts the LJMP address to index 10.
                 relocation = New BranchFixup(BranchKind.BranchKind.Absolute, parent.CursorPosition() + 10, e.GetPosition())
             Else
-                code = New Byte() {&HC0, &HE0, &HC3, offset1, offset2, &HD0, &HE0, &H50, 0 _
+                code = New Byte() {&HC0, &HE0, &HC3, leftOpcode, rightOpcode, &HD0, &HE0, &H50, 0 _
                                     }
                 ' Index 8 is the JNC displacement.
                 relocation = New BranchFixup(BranchKind.BranchKind.Relative, parent.CursorPosition() + 8, e.GetPosition())
