@@ -24,18 +24,18 @@ Namespace Mcs51.Emitters.DirectPair
             Dim bytes() As Byte
 
             ' Masking keeps CByte in range: a Value of &H1234 becomes &H34.
-            Dim low As Byte = CByte(condition.GetLeft().Value And &HFFUS)
-            Dim high As Byte = CByte(condition.GetRight().Value And &HFFUS)
+            Dim leftAddress As Byte = CByte(condition.GetLeft().Value And &HFFUS)
+            Dim rightAddress As Byte = CByte(condition.GetRight().Value And &HFFUS)
 
             Dim ret As BranchFixup
 
             If condition.IsNegated() Then
-                bytes = New Byte() {&HC0, &HE0, &HE5, low, &HB5, high, &H4, &HD0, &HE0, &H80, &H5, &HD0, &HE0, &H2, &H0, &H0}
+                bytes = New Byte() {&HC0, &HE0, &HE5, leftAddress, &HB5, rightAddress, &H4, &HD0, &HE0, &H80, &H5, &HD0, &HE0, &H2, &H0, &H0}
                 ' Offset 14 is the two trailing zero bytes of this 16-byte array, so the array
                 ' length and offset must change together.
                 ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 14, condition.GetPosition())
             Else
-                bytes = New Byte() {&HC0, &HE0, &HE5, low, &HB5, high, &H4, &HD0, &HE0, &H80, &H4, &HD0, &HE0, &H80, &H0}
+                bytes = New Byte() {&HC0, &HE0, &HE5, leftAddress, &HB5, rightAddress, &H4, &HD0, &HE0, &H80, &H4, &HD0, &HE0, &H80, &H0}
                 ' Here only the last byte, offset 14 of 15, is a placeholder.
                 ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 14, condition.GetPosition())
             End If

@@ -22,17 +22,17 @@ Namespace Mcs51.Emitters.DualOffset
 
             ' Both operands are Typ values rebased by 20: a Typ of 20 leaves the bases &HE6 and
             ' &H96 unchanged.
-            Dim low As Byte = CByte(&HE6US + condition.GetLeft().Typ - ExpressionType.AtR0)
-            Dim high As Byte = CByte(&H96US + condition.GetRight().Typ - ExpressionType.AtR0)
+            Dim leftOpcode As Byte = CByte(&HE6US + condition.GetLeft().Typ - ExpressionType.AtR0)
+            Dim rightOpcode As Byte = CByte(&H96US + condition.GetRight().Typ - ExpressionType.AtR0)
 
             Dim ret As BranchFixup
 
             If condition.IsNegated() Then
-                bytes = New Byte() {&HC0, &HE0, &HC3, low, high, &HD0, &HE0, &H50, &H3, &H2, &H0, &H0}
+                bytes = New Byte() {&HC0, &HE0, &HC3, leftOpcode, rightOpcode, &HD0, &HE0, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 10 is the two trailing zero bytes of this 12-byte array.
                 ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 10, condition.GetPosition())
             Else
-                bytes = New Byte() {&HC0, &HE0, &HC3, low, high, &HD0, &HE0, &H40, &H0}
+                bytes = New Byte() {&HC0, &HE0, &HC3, leftOpcode, rightOpcode, &HD0, &HE0, &H40, &H0}
                 ' The 9-byte form has one placeholder at offset 8. Keep each offset in step with
                 ' its array length.
                 ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 8, condition.GetPosition())

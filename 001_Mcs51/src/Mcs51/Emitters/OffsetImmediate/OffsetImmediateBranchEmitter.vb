@@ -24,16 +24,16 @@ Namespace Mcs51.Emitters.OffsetImmediate
             Dim bytes() As Byte
 
             ' Right Typ is rebased by 4: a Typ of 7 gives &H9B. Sums above 255 make CByte throw.
-            Dim low As Byte = CByte(&H98US + condition.GetRight().Typ - ExpressionType.R0)
+            Dim opcode As Byte = CByte(&H98US + condition.GetRight().Typ - ExpressionType.R0)
 
             Dim ret As BranchFixup
 
             If condition.IsNegated() Then
-                bytes = New Byte() {&HC0, &HE0, &HC3, low, &HD0, &HE0, &H50, &H3, &H2, &H0, &H0}
+                bytes = New Byte() {&HC0, &HE0, &HC3, opcode, &HD0, &HE0, &H50, &H3, &H2, &H0, &H0}
                 ' Offset 9 is the two trailing zero bytes of this 11-byte array.
                 ret = New BranchFixup(BranchKind.BranchKind.Absolute, _segment.CursorPosition() + 9, condition.GetPosition())
             Else
-                bytes = New Byte() {&HC0, &HE0, &HC3, low, &HD0, &HE0, &H40, &H0}
+                bytes = New Byte() {&HC0, &HE0, &HC3, opcode, &HD0, &HE0, &H40, &H0}
                 ' The 8-byte form has one placeholder at offset 7.
                 ret = New BranchFixup(BranchKind.BranchKind.Relative, _segment.CursorPosition() + 7, condition.GetPosition())
             End If
