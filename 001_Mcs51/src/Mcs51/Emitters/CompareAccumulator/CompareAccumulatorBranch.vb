@@ -23,25 +23,25 @@ Namespace Mcs51.Emitters.CompareAccumulator
 
 			'POP	 ACC
 
-			Dim Opcode1 As Byte = CByte(aNode.GetLeft().Value And &HFF)
+			Dim LeftValue As Byte = CByte(aNode.GetLeft().Value And &HFF)
 			' Only the low byte is kept, so a value of &H1FF is emitted as &HFF.
-			Dim Opcode2 As Byte = CByte(aNode.GetRight().Value And &HFF)
+			Dim RightValue As Byte = CByte(aNode.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
 			Dim fixup As BranchFixup
 
 			If aNode.IsNegated() Then
 
-				' Loads A from direct Opcode1. CJNE A,#Opcode2 with displacement 0 goes on to the
-				' next byte either way and only sets carry when A is below Opcode2.
-				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
+				' Loads A from direct LeftValue. CJNE A,#RightValue with displacement 0 goes on to the
+				' next byte either way and only sets carry when A is below RightValue.
+				Result = New Byte() {&HC0, &HE0, &HE5, LeftValue, &HB4, RightValue, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 12 is the LJMP address. JNC 3 lets the far jump run only when carry is
 				' set.
 				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 12, aNode.GetPosition())
 
 			Else
 
-				Result = New Byte() {&HC0, &HE0, &HE5, Opcode1, &HB4, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
+				Result = New Byte() {&HC0, &HE0, &HE5, LeftValue, &HB4, RightValue, &H0, &HD0, &HE0, &H40, &H0}
 				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 10, aNode.GetPosition())
 
 			End If

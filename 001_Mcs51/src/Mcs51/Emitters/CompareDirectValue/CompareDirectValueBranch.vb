@@ -19,22 +19,22 @@ Namespace Mcs51.Emitters.CompareDirectValue
 		Public Function Resolve(ByVal aInstruction As CompareCondition) As BranchFixup Implements IResolver.Resolve
             If aInstruction Is Nothing Then Throw New ArgumentNullException(Language.App.Message(MessageKeys.Common.AssemblerParameterNotFound, "aInstruction"))
 
-			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
+			Dim RightValue As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
 			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' When unequal, CJNE A,direct jumps 3 to JC. On equality it falls into the LJMP,
-				' and JC -5 returns to it, so the branch is taken when A <= the byte at Opcode2.
-				Result = New Byte() {&HB5, Opcode2, 3, 2, &H0, &H0, &H40, &HFB}
+				' and JC -5 returns to it, so the branch is taken when A <= the byte at RightValue.
+				Result = New Byte() {&HB5, RightValue, 3, 2, &H0, &H0, &H40, &HFB}
 				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			Else
 
 				' JC -4 reuses the SJMP, whose displacement at offset 4 is patched later. These
 				' displacements must stay in step with the layout.
-				Result = New Byte() {&HB5, Opcode2, 2, &H80, &H0, &H40, &HFC}
+				Result = New Byte() {&HB5, RightValue, 2, &H80, &H0, &H40, &HFC}
 				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 4, aInstruction.GetPosition())
 
 			End If

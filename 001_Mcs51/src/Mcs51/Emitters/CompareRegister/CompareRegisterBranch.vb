@@ -21,23 +21,23 @@ Namespace Mcs51.Emitters.CompareRegister
 
 			' Typ 4 gives 184 (&HB8, CJNE R0,#data,rel).
 			Dim Opcode As Byte = CByte(184 + (CInt(aInstruction.GetLeft().Typ) - ExpressionType.R0))
-			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
+			Dim RightValue As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
 			Dim fixup As BranchFixup
 			If aInstruction.IsNegated() Then
 
 				' When unequal, CJNE jumps 2 to JNC. When equal, SJMP 5 goes past the end. Only a
-				' register below Opcode2 reaches the LJMP. A is never touched, so nothing is
+				' register below RightValue reaches the LJMP. A is never touched, so nothing is
 				' pushed.
-				Result = New Byte() {Opcode, Opcode2, 2, &H80, 5, &H50, 3, 2, &H0, &H0}
+				Result = New Byte() {Opcode, RightValue, 2, &H80, 5, &H50, 3, 2, &H0, &H0}
 				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 8, aInstruction.GetPosition())
 
 			Else
 
 				' Same layout, where SJMP 2 skips the JC on equality. Offset 6 is the JC
 				' displacement.
-				Result = New Byte() {Opcode, Opcode2, 2, &H80, 2, &H40, &H0}
+				Result = New Byte() {Opcode, RightValue, 2, &H80, 2, &H40, &H0}
 				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 6, aInstruction.GetPosition())
 
 			End If

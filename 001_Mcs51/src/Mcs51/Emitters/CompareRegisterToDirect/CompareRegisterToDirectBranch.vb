@@ -21,7 +21,7 @@ Namespace Mcs51.Emitters.CompareRegisterToDirect
 
 			' Typ 4 gives 232 (&HE8, MOV A,R0).
 			Dim Opcode As Byte = CByte(232 + (CInt(aInstruction.GetLeft().Typ) - ExpressionType.R0))
-			Dim Opcode2 As Byte = CByte(aInstruction.GetRight().Value And &HFF)
+			Dim RightValue As Byte = CByte(aInstruction.GetRight().Value And &HFF)
 
 			Dim Result As Byte()
 			Dim fixup As BranchFixup
@@ -29,13 +29,13 @@ Namespace Mcs51.Emitters.CompareRegisterToDirect
 
 				' A is pushed because MOV A,reg overwrites it. CJNE A,direct with displacement 0
 				' only sets carry, and POP ACC leaves carry as it is.
-				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, Opcode2, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
+				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, RightValue, &H0, &HD0, &HE0, &H50, 3, 2, 0, 0}
 				' Offset 11 is the LJMP address. JNC 3 skips the LJMP unless carry is set.
 				fixup = New BranchFixup(BranchKind.BranchKind.Absolute, mCodeSegment.CursorPosition() + 11, aInstruction.GetPosition())
 
 			Else
 
-				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, Opcode2, &H0, &HD0, &HE0, &H40, &H0}
+				Result = New Byte() {&HC0, &HE0, Opcode, &HB5, RightValue, &H0, &HD0, &HE0, &H40, &H0}
 				fixup = New BranchFixup(BranchKind.BranchKind.Relative, mCodeSegment.CursorPosition() + 9, aInstruction.GetPosition())
 
 			End If
