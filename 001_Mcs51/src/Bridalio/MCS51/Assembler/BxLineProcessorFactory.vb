@@ -76,8 +76,7 @@ Public Class BxLineProcessorFactory
     End Function
 
     Friend Shared Function CreateChain(ByVal pp As BxPreprocessor) As ILineProcessor
-        Dim tmpChain As List(Of BxLineProcesssorBase) = IteratorProvider(pp)
-        Return New ChainLineProcessor(tmpChain)
+        Return New ChainLineProcessor(IteratorProvider(pp))
     End Function
 
 End Class
