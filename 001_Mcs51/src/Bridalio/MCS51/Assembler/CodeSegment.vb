@@ -15,7 +15,7 @@ Namespace Bridalio.MCS51.Assembler
     ''' <summary>
     ''' Holds the write cursor. CursorPosition and SetCursorPosition both go through it.
     ''' </summary>
-    Private _itsMemory As BranchEncodings.BranchEncoding
+    Private _cursor As BranchEncodings.BranchEncoding
     ''' <summary>
     ''' Datenbereich des Programmcodes
     ''' </summary>
@@ -117,7 +117,7 @@ Namespace Bridalio.MCS51.Assembler
       _bereichUnterGrenze = 0
       _highestUsedAddress = -1
       _lowestUsedAddress = -1
-      _itsMemory = New BranchEncodings.BranchEncoding()
+      _cursor = New BranchEncodings.BranchEncoding()
       ClearSegment()
       ' The bounds are set after ClearSegment, which always clears all 64K.
       _bereichUnterGrenze = lowerBound
@@ -132,7 +132,7 @@ Namespace Bridalio.MCS51.Assembler
       _bereichUnterGrenze = 0
       _highestUsedAddress = -1
       _lowestUsedAddress = -1
-      _itsMemory = New BranchEncodings.BranchEncoding()
+      _cursor = New BranchEncodings.BranchEncoding()
       ClearSegment()
       _bereichUnterGrenze = 0
       ' The upper bound becomes the last index of content, for example 0x7FF for a 2 KB image.
@@ -144,14 +144,14 @@ Namespace Bridalio.MCS51.Assembler
     ''' Liest den Dateninhaltspointer.
     ''' </summary>
     Friend Function CursorPosition() As Integer
-      Return _itsMemory.Address
+      Return _cursor.Address
     End Function
 
     ''' <summary>
     ''' Verändert den Dateninhaltspointer.
     ''' </summary>
     Friend Sub SetCursorPosition(ByVal value As Integer)
-      _itsMemory.SetAddress(value)
+      _cursor.SetAddress(value)
     End Sub
 
     Friend Function ByteAt(ByVal index As Integer) As Byte
