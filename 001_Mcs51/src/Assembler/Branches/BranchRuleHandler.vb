@@ -89,7 +89,7 @@ Namespace Assembler.Branches
             Dim startToken As TerminalToken
             Dim ErrorText As String
             Dim fixup As BranchFixup
-            Dim isEqualCompare As Boolean = True
+            Dim isWhileTest As Boolean = True
 
             startToken = TryCast(e.Tokens(0), TerminalToken)
             Dim startLocation As Location = startToken.Location
@@ -98,12 +98,12 @@ Namespace Assembler.Branches
             If _code.EmitDebugInfo Then HandleDebugInfoRule(e)
 
             'is == or !=, but not <
-            Dim op As NonterminalToken = CType(e.Tokens(1), NonterminalToken)
+            Dim testTypeToken As NonterminalToken = CType(e.Tokens(1), NonterminalToken)
             ' Any operator rule other than 128 stores the negated comparison. For example,
             ' GreaterEqual becomes LessThan.
-            isEqualCompare = (op.Rule.Id = RuleConstants.Rule_Testtype_While)
+            isWhileTest = (testTypeToken.Rule.Id = RuleConstants.Rule_Testtype_While)
             compOperator = CType(e.Tokens(3).UserObject, CompOperator)
-            If isEqualCompare = False Then compOperator = InvertCompOperator(compOperator)
+            If isWhileTest = False Then compOperator = InvertCompOperator(compOperator)
 
             condition = New CompareCondition(CType(e.Tokens(2).UserObject, ExpressionValue), CType(e.Tokens(4).UserObject, ExpressionValue), compOperator, True, startExactLocation)
 
@@ -171,7 +171,7 @@ Namespace Assembler.Branches
 
             Dim ErrorText As String
             Dim fixup As BranchFixup
-            Dim isEqualCompare As Boolean
+            Dim isWhileTest As Boolean
 
             Dim conditionToken As TerminalToken = TryCast(e.Tokens(3), TerminalToken)
             Dim conditionLocation As Location = conditionToken.Location
@@ -193,11 +193,11 @@ Namespace Assembler.Branches
             End If
 
             'is == or !=, not <
-            Dim operatorToken As NonterminalToken = CType(e.Tokens(4), NonterminalToken)
-            isEqualCompare = (operatorToken.Rule.Id = RuleConstants.Rule_Testtype_While)
+            Dim testTypeToken As NonterminalToken = CType(e.Tokens(4), NonterminalToken)
+            isWhileTest = (testTypeToken.Rule.Id = RuleConstants.Rule_Testtype_While)
 
             compOperator = CType(e.Tokens(6).UserObject, CompOperator)
-            If isEqualCompare = False Then compOperator = InvertCompOperator(compOperator)
+            If isWhileTest = False Then compOperator = InvertCompOperator(compOperator)
             e1expr = CType(e.Tokens(5).UserObject, ExpressionValue)
             e2expr = CType(e.Tokens(7).UserObject, ExpressionValue)
 
