@@ -33,11 +33,11 @@ Namespace Assembler.Branches
 
             Select Case (nonterminal.Rule.Id)
                 Case RuleConstants.Rule_Loopstm_Do_Loop
-                    HandleRule_125(nonterminal)
+                    HandleDoTestLoop(nonterminal)
                 Case RuleConstants.Rule_Loopstm_Do_Loop2
-                    HandleRule_126(nonterminal)
+                    HandleDoLoopTest(nonterminal)
                 Case RuleConstants.Rule_Loopstm_While_End_While
-                    HandleRule_127(nonterminal)
+                    HandleWhileEndWhile(nonterminal)
             End Select
 
             Return
@@ -81,7 +81,7 @@ Namespace Assembler.Branches
         ''' Rule 125 token layout: 0 keyword, 1 operator nonterminal, 2 left expression, 3
         ''' comparison, 4 right expression, 6 separator, 7 trailing keyword.
         ''' </summary>
-        Private Sub HandleRule_125(ByRef e As NonterminalToken)
+        Private Sub HandleDoTestLoop(ByRef e As NonterminalToken)
 
             Dim condition As CompareCondition
             Dim encoding As BranchEncoding
@@ -159,7 +159,7 @@ Namespace Assembler.Branches
         ''' nonterminal, 5 left expression, 6 comparison, 7 right expression. Unlike rule 125, the
         ''' separator is visited before StartConditionalAssembly.
         ''' </summary>
-        Private Sub HandleRule_126(ByRef e As NonterminalToken)
+        Private Sub HandleDoLoopTest(ByRef e As NonterminalToken)
 
             Dim condition As CompareCondition
             Dim compOperator As CompOperator
@@ -260,7 +260,7 @@ Namespace Assembler.Branches
         ''' Rule 127 token layout: 0 keyword, 1 left expression, 2 comparison, 3 right expression, 5
         ''' separator, 6 trailing keyword. The comparison is used as written, with no inversion.
         ''' </summary>
-        Private Sub HandleRule_127(ByRef e As NonterminalToken)
+        Private Sub HandleWhileEndWhile(ByRef e As NonterminalToken)
 
             Dim condition As CompareCondition
             Dim encoding As BranchEncoding
