@@ -119,23 +119,23 @@ Namespace Mcs51TokenHandlers
 			Dim tToken = TryCast(e.Tokens(0), TerminalToken)
 			Dim tokenLoc As Location = tToken.Location
 
-			Dim elseToken As TerminalToken = Nothing
+			Dim thenToken As TerminalToken = Nothing
 			columnNr = tokenLoc.ColumnNr
 			origLineNr = tokenLoc.OriginalLineNumber
 			origFilePath = tokenLoc.OriginalFilePath
 
 			For i = 1 To e.Tokens.Length - 1
 				If TypeOf e.Tokens(i) Is TerminalToken AndAlso DirectCast(DirectCast(e.Tokens(i), TerminalToken).Symbol, Symbol).Id = SymbolConstants.Symbol_Then Then
-					elseToken = DirectCast(e.Tokens(i), TerminalToken)
+					thenToken = DirectCast(e.Tokens(i), TerminalToken)
 					Exit For
 				End If
 			Next
 
-			If elseToken Is Nothing Then
+			If thenToken Is Nothing Then
 				Throw New NotSupportedException(StringTable.BtLA6NloY6(4044))
 			End If
 
-			length = CInt(elseToken.UserObject - columnNr + StringTable.BtLA6NloY6(4114).Length)
+			length = CInt(thenToken.UserObject - columnNr + StringTable.BtLA6NloY6(4114).Length)
 			' This only throws when the computed length is exactly -1.
 			If length = -1 Then
 				Throw New NotSupportedException(StringTable.BtLA6NloY6(4126))
