@@ -125,7 +125,7 @@ Namespace Mcs51TokenHandlers
 			origFilePath = tokenLoc.OriginalFilePath
 
 			For i = 1 To e.Tokens.Length - 1
-				If TypeOf e.Tokens(i) Is TerminalToken AndAlso DirectCast(DirectCast(e.Tokens(i), TerminalToken).Symbol, Symbol).Id = SymbolConstants.Symbol_Then Then
+				If TypeOf e.Tokens(i) Is TerminalToken AndAlso DirectCast(e.Tokens(i), TerminalToken).Symbol.Id = SymbolConstants.Symbol_Then Then
 					thenToken = DirectCast(e.Tokens(i), TerminalToken)
 					Exit For
 				End If

@@ -145,11 +145,11 @@ Namespace Bridalio.MCS51.Assembler
         End Function
 
         Private Sub Parser_TokenRead(sender As LALRParser, args As TokenReadEventArgs)
-            DirectCast(args.Token, Token).UserObject = e_TokenRead(args.Token)
+            args.Token.UserObject = e_TokenRead(args.Token)
         End Sub
 
         Private Sub Parser_Reduce(sender As LALRParser, args As ReduceEventArgs)
-            DirectCast(args.Token, Token).UserObject = e_Reduce(args.Token)
+            args.Token.UserObject = e_Reduce(args.Token)
         End Sub
 
         Private Sub Parser_Accept(sender As LALRParser, args As AcceptEventArgs)
