@@ -21,7 +21,7 @@ Namespace Bridalio.Windows.Forms
         Private mLicense As BxLicence
 
         Public Sub New()
-            Text = Global.AppContext.AppInfo.AppInfo.Info.ProductName
+            Text = Global.My.Application.Info.ProductName
             FormBorderStyle = FormBorderStyle.FixedDialog
             StartPosition = FormStartPosition.CenterParent
             ClientSize = New Size(380, 170)

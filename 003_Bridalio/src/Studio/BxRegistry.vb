@@ -47,21 +47,3 @@ Namespace Bridalio.Progstudio
     End Interface
 
 End Namespace
-
-Namespace AppContext.AppInfo
-
-    ''' <summary>The IDE's assembly information (product name, version, company).</summary>
-    Public NotInheritable Class AppInfo
-
-        Private Sub New()
-        End Sub
-
-        Public Shared ReadOnly Property Info As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo
-            Get
-                Return My.Application.Info
-            End Get
-        End Property
-
-    End Class
-
-End Namespace

@@ -221,7 +221,7 @@ Friend Class ExternalToolMenuItem
                     End Using
                 End If
             Catch ex As Exception
-                MsgBox(ex.ToString, MsgBoxStyle.Critical, AppContext.AppInfo.AppInfo.Info.ProductName)
+                MsgBox(ex.ToString, MsgBoxStyle.Critical, My.Application.Info.ProductName)
             End Try
         End If
     End Sub
@@ -240,7 +240,7 @@ Friend Class ExternalToolMenuItem
             Dim text As String = ReadToExit(DirectCast(state, Process))
             studio.BeginInvoke(New Action(Of String)(AddressOf ShowCapturedOutput), text)
         Catch ex As Exception
-            MsgBox(ex.ToString, MsgBoxStyle.Critical, AppContext.AppInfo.AppInfo.Info.ProductName)
+            MsgBox(ex.ToString, MsgBoxStyle.Critical, My.Application.Info.ProductName)
         End Try
     End Sub
 

@@ -42,11 +42,11 @@ Public Class Activation : Implements Localizer.ILanguageObserver
                 Me.DialogResult = System.Windows.Forms.DialogResult.Yes
                 Me.Hide()
                 MsgBox(StringProvider.Strings.Dialogs.Activation.ActivationSuccess, MsgBoxStyle.Information, _
-                    AppContext.AppInfo.AppInfo.Info.ProductName)
+                    My.Application.Info.ProductName)
                 Me.Close()
             Else
                 MsgBox(StringProvider.Strings.Dialogs.Activation.ActivationFailed, MsgBoxStyle.Critical, _
-                    AppContext.AppInfo.AppInfo.Info.ProductName)
+                    My.Application.Info.ProductName)
             End If
         Else
 
@@ -103,9 +103,9 @@ Public Class Activation : Implements Localizer.ILanguageObserver
     ''' Leaves the remaining-days label alone, since its text is set at Load.
     ''' </summary>
     Public Sub LanguageChanged(ByVal sender As Object) Implements Localizer.ILanguageObserver.LanguageChanged
-        Text = AppContext.AppInfo.AppInfo.Info.ProductName
+        Text = My.Application.Info.ProductName
         HowToLabel.Text = String.Format(Localizer.StringProvider.Strings.Dialogs.Activation.HowWhouldYouLikeToActivateX, _
-            AppContext.AppInfo.AppInfo.Info.ProductName)
+            My.Application.Info.ProductName)
 
         ActivateButton.Text = Localizer.StringProvider.Strings.Dialogs.Activation.ActivateNow
         ActivateLaterButton.Text = Localizer.StringProvider.Strings.Dialogs.Activation.ActivateLater

@@ -405,7 +405,7 @@ Public Class BuildCommand
                     Dim a As Integer = Math.Min(2048, Math.Max(System.Config.MemorySize \ 8, 2048))
                     ' Shows the memory range reserved in the community edition: MemorySize minus
                     ' a, up to MemorySize.
-                    MsgBox(String.Format(Bridalio.Localizer.StringProvider.Strings.Software.ProgStudio.CommunityVersionNagText, System.Config.MemorySize - a, System.Config.MemorySize), MsgBoxStyle.Information, AppContext.AppInfo.AppInfo.Info.ProductName)
+                    MsgBox(String.Format(Bridalio.Localizer.StringProvider.Strings.Software.ProgStudio.CommunityVersionNagText, System.Config.MemorySize - a, System.Config.MemorySize), MsgBoxStyle.Information, My.Application.Info.ProductName)
                 End If
 
 

@@ -231,11 +231,11 @@ Namespace Bridalio.Progstudio
 
                         Next
                     Catch ex As Exception
-                        MsgBox("" & ex.ToString, MsgBoxStyle.Critical, AppContext.AppInfo.AppInfo.Info.ProductName)
+                        MsgBox("" & ex.ToString, MsgBoxStyle.Critical, My.Application.Info.ProductName)
                     End Try
 
 
-                    If overflow Then MsgBox("Overwriting into nowhere aborted after memory end !", MsgBoxStyle.Critical, AppContext.AppInfo.AppInfo.Info.ProductName)
+                    If overflow Then MsgBox("Overwriting into nowhere aborted after memory end !", MsgBoxStyle.Critical, My.Application.Info.ProductName)
 
 
                     ' The stream cannot grow, so this array has the same length as the loaded

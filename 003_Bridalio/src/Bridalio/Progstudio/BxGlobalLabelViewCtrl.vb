@@ -100,7 +100,7 @@ Public Class BxGlobalLabelViewCtrl
 
         Dim fileName As String = labelValue.Filepath
         If Not IO.File.Exists(fileName) Then
-            MsgBox(String.Format("Can't find file {0}, label{1} is defined", Path.GetFileName(fileName), labelValue.StringLiteral), MsgBoxStyle.Exclamation, AppContext.AppInfo.AppInfo.Info.ProductName)
+            MsgBox(String.Format("Can't find file {0}, label{1} is defined", Path.GetFileName(fileName), labelValue.StringLiteral), MsgBoxStyle.Exclamation, My.Application.Info.ProductName)
             Exit Sub
         End If
 
@@ -151,7 +151,7 @@ Public Class BxGlobalLabelViewCtrl
             asm51.Start(system.GetAssemblerEntryFile, system.Out.FileSystemPath, 0, ProgStudio.Projectmanager1.ActiveSystem.Config.MemorySize, system.Config.CreatePreprozessorOutput)
         Catch exp As Exception
             SetGuiToAnalysenData()
-            MsgBox(exp.Message, MsgBoxStyle.Exclamation, AppContext.AppInfo.AppInfo.Info.ProductName)
+            MsgBox(exp.Message, MsgBoxStyle.Exclamation, My.Application.Info.ProductName)
 
         End Try
     End Sub

@@ -44,7 +44,7 @@ Public Class EnvironmentOptions
 
     Private Sub RestoreFileAssocButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RestoreFileAssocButton.Click
         Try
-            Dim fileassoc As New BxFileAssociation(".prj", False, Global.AppContext.AppInfo.AppInfo.Info.ProductName, Application.ExecutablePath, Application.ExecutablePath, "")
+            Dim fileassoc As New BxFileAssociation(".prj", False, My.Application.Info.ProductName, Application.ExecutablePath, Application.ExecutablePath, "")
             BxRegistry.AddFileAssociation(fileassoc)
             BxMsgBox.ShowInfoDialog(Me.TopLevelControl, StringProvider.Strings.Files.Associations.FileAssociationsChangesRequireReboot)
         Catch ex As UnauthorizedAccessException

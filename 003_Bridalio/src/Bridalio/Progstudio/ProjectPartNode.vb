@@ -35,7 +35,7 @@ Public Class ProjectPartNode
             Next
 
             If valid = False Then
-                MsgBox(StringProvider.Strings.Files.Messages.InvalidFilenamePleaseCorrectAndRetry, MsgBoxStyle.Information, AppContext.AppInfo.AppInfo.Info.ProductName)
+                MsgBox(StringProvider.Strings.Files.Messages.InvalidFilenamePleaseCorrectAndRetry, MsgBoxStyle.Information, My.Application.Info.ProductName)
             End If
         End If
         Return valid
