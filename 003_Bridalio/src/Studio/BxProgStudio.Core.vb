@@ -32,7 +32,7 @@ Namespace Bridalio.Progstudio
         Friend MnemonicsViewer As BxMnemonicsViewer
         Friend Documents As DocumentFactory
         Private mProgMode As ProgStudioMode
-        Private WhvlvK92iH As Dictionary(Of SearchLocations, IBxProgstudioFindStrategy)
+        Private mFindStrategies As Dictionary(Of SearchLocations, IBxProgstudioFindStrategy)
 
         ''' <summary>What the IDE does after the running build: show its errors, start debugging or nothing.</summary>
         Friend PendingAfterBuildAction As AfterBuildAction

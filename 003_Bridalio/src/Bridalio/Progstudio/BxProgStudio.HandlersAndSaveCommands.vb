@@ -338,10 +338,10 @@ Namespace Bridalio.Progstudio
             ' Maps each search location to the strategy that serves it. Every call also adds the
             ' three dialog handlers again, so this must run only once or each click is handled
             ' twice.
-            WhvlvK92iH = New Dictionary(Of SearchLocations, IBxProgstudioFindStrategy)()
-            WhvlvK92iH.Add(SearchLocations.File, New FindInCurrentDocument(Me))
-            WhvlvK92iH.Add(SearchLocations.System, New FindInCurrentSystem(Me))
-            WhvlvK92iH.Add(SearchLocations.Project, New FindInCurrentProject(Me))
+            mFindStrategies = New Dictionary(Of SearchLocations, IBxProgstudioFindStrategy)()
+            mFindStrategies.Add(SearchLocations.File, New FindInCurrentDocument(Me))
+            mFindStrategies.Add(SearchLocations.System, New FindInCurrentSystem(Me))
+            mFindStrategies.Add(SearchLocations.Project, New FindInCurrentProject(Me))
 
             AddHandler mSearchDialog.ReplaceAllClicked, AddressOf OnReplaceAllClicked
             AddHandler mSearchDialog.ReplaceClicked, AddressOf OnReplaceClicked
@@ -352,9 +352,9 @@ Namespace Bridalio.Progstudio
 
         Private Sub OnSearchClicked(ByVal e As Object, ByVal g As SearchEventArgs)
             ' A location with no registered strategy is ignored without a message.
-            If WhvlvK92iH.ContainsKey(g.Options.SearchLocation) Then
+            If mFindStrategies.ContainsKey(g.Options.SearchLocation) Then
 
-                Dim ergebnis = WhvlvK92iH(g.Options.SearchLocation).Find(g.Options)
+                Dim ergebnis = mFindStrategies(g.Options.SearchLocation).Find(g.Options)
 
                 If Not ergebnis.Success Then
                     MsgBox(String.Format(StringProvider.Strings.SearchReplaceAndFilter.XNotFound, g.Options.SearchPattern), MsgBoxStyle.Information, Application.ProductName)
@@ -393,12 +393,12 @@ Namespace Bridalio.Progstudio
             Dim Ergebnis As BxFindReplaceResult
             Dim AnzahlErsetzungen As Integer
 
-            If WhvlvK92iH.ContainsKey(g.Options.SearchLocation) Then
+            If mFindStrategies.ContainsKey(g.Options.SearchLocation) Then
 
-                Dim service = WhvlvK92iH(g.Options.SearchLocation)
+                Dim service = mFindStrategies(g.Options.SearchLocation)
 
                 Do
-                    Ergebnis = WhvlvK92iH(g.Options.SearchLocation).Find(g.Options)
+                    Ergebnis = mFindStrategies(g.Options.SearchLocation).Find(g.Options)
                     editor = EditorInfo.ActiveEditor
 
                     If Not editor Is Nothing Then
