@@ -71,7 +71,7 @@ Namespace AST
     Public Overrides Function GetAssumedCodeSize() As Integer
       Dim size As Integer
       For Each stmt As BxAstStatement In Subnodes
-        Dim s As BxAstStatement = TryCast(stmt, BxAstStatement)
+        Dim s As BxAstStatement = stmt
         If Not s Is Nothing Then
           size += s.GetAssumedCodeSize
         End If

@@ -82,7 +82,7 @@ Public Class BxOpenWithDialog
 
         ' Without a main window nothing opens, yet the dialog still returns OK.
         If Not MainFrm Is Nothing Then
-            DirectCast(MainFrm.Projectmanager1.DocumentFactory.CreateDocument(Me._FilePath, ListBox1.SelectedIndex), TD.SandDock.TabbedDocument).Open(TD.SandDock.WindowOpenMethod.OnScreenActivate)
+            MainFrm.Projectmanager1.DocumentFactory.CreateDocument(Me._FilePath, ListBox1.SelectedIndex).Open(TD.SandDock.WindowOpenMethod.OnScreenActivate)
         End If
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

@@ -203,7 +203,7 @@ Public Class ExternalRam
 
     Private Sub DropDownMenuItem1_Activate(sender As System.Object, e As System.EventArgs) Handles DropDownMenuItem1.Activate
         ' Clicking the gear item itself opens its menu.
-        CType(DropDownMenuItem1, TopLevelMenuItemBase).Show()
+        DropDownMenuItem1.Show()
     End Sub
 
     Private Sub SaveBtn_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveBtn.Activate

@@ -113,9 +113,9 @@ Namespace Bridalio.Progstudio
             ' Execute, the label starts with "5|#" and always ends with "|".
             If address >= 0 AndAlso address <= &H7F Then
                 ' Directly addressable data memory
-                Me.CreateWatchRow(folderBits0to15.SubRows, 1, symbol.Name, CType(name & "#" & Compiler.Mcs51.µ51.BitNumberToAddressString(memSymbol.Address, Compiler.Mcs51.µ51Languages.Lng_Unknown) & "|", String), True, memSymbol)
+                Me.CreateWatchRow(folderBits0to15.SubRows, 1, symbol.Name, name & "#" & Compiler.Mcs51.µ51.BitNumberToAddressString(memSymbol.Address, Compiler.Mcs51.µ51Languages.Lng_Unknown) & "|", True, memSymbol)
             Else
-                Me.CreateWatchRow(folderR0R1.SubRows, 1, symbol.Name, CType(name & "z" & Compiler.Mcs51.µ51.BitNumberToAddressString(memSymbol.Address, Compiler.Mcs51.µ51Languages.Lng_Unknown) & "|", String), True, memSymbol)
+                Me.CreateWatchRow(folderR0R1.SubRows, 1, symbol.Name, name & "z" & Compiler.Mcs51.µ51.BitNumberToAddressString(memSymbol.Address, Compiler.Mcs51.µ51Languages.Lng_Unknown) & "|", True, memSymbol)
             End If
         End Sub
         ''' <summary>

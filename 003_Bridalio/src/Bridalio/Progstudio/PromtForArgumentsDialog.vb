@@ -44,7 +44,7 @@ Public Class PromtForArgumentsDialog
 
     Private Sub ShortCutArguments_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShortcutsArgumentsButton.Click
         ' Opens the menu at the button's right edge, level with its top.
-        ExternalArgumentMenu.Show(CType(ShortcutsArgumentsButton, Control), ShortcutsArgumentsButton.Width, 0)
+        ExternalArgumentMenu.Show(ShortcutsArgumentsButton, ShortcutsArgumentsButton.Width, 0)
     End Sub
     Private Sub ShortcutItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
      InsertElementPathButton.Click, CurrentLineToolStripMenuItem.Click, CurrentColumnToolStripMenuItem.Click, _
