@@ -38,10 +38,9 @@ Partial Public Class BxHexDataControl
       ' The bytesPerBlock > 0 guard keeps the division below away from zero.
       If ActiveHexEditor IsNot Nothing AndAlso newDoc.bytesPerBlock > 0 Then
          Dim bytesPerLine As Integer = ActiveHexEditor.WordsPerLine * ActiveHexEditor.BytesPerWord
-         ' Dividing the bytes per line by the new
-         ' block size keeps the same byte width per row. For example, 16 words of 1 byte each with
-         ' a new block size of 2 gives 8 words. A byte count that does not divide evenly is
-         ' rounded by CInt.
+         ' Dividing the bytes per line by the new block size keeps the same byte width per row.
+         ' For example, 16 words of 1 byte each with a new block size of 2 gives 8 words. A byte
+         ' count that does not divide evenly is rounded by CInt.
          newDoc.HexEditor.WordsPerLine = CInt(bytesPerLine / newDoc.bytesPerBlock)
          newDoc.HexEditor.ShowOffsetInsteadOfAddresses = ActiveHexEditor.ShowOffsetInsteadOfAddresses
 
