@@ -50,12 +50,15 @@ namespace Xceed.Chart.Core
 				throw new Exception( "DataSeries.BindDataSeries" );
 
             // A series of a different type is cloned before its type is forced to the existing
-            // one, so the caller's object is left unchanged. The stored items are not converted.
+            // one, so the caller's object is left unchanged. The stored items are then converted
+            // through the indexer, which checks and converts them as Add does.
             if (existing.DataSeriesType != newOne.DataSeriesType)
             {
                 // Keep the type of the existing data series.
                 newOne = ( DataSeries ) newOne.Clone();
                 newOne.m_DataSeriesType = existing.DataSeriesType;
+                for ( int i = 0; i < newOne.Count; ++i )
+                    newOne[i] = newOne[i];
             }
 
             // An unnamed replacement takes the old name, so name lookups keep working after a
