@@ -164,7 +164,7 @@ namespace Xceed.Chart.Core
 
     /// <summary>
     /// The 2D blocks are opened and closed in pairs around the overlay steps. The chart backgrounds
-    /// are drawn between the pairs, outside 2D mode.
+    /// and data are drawn between the pairs, outside 2D mode.
     /// </summary>
     public override void OnRender()
     {
@@ -182,10 +182,11 @@ namespace Xceed.Chart.Core
       foreach (Chart chart in control.m_Charts)
         chart.Render_2D_3D_Backgrounds(this);
 
-      Activate2DRendering();
-      Camera.Activate(null,false,true);
       foreach (Chart chart in control.m_Charts)
         chart.Render_2D_3D_Data(this);
+
+      Activate2DRendering();
+      Camera.Activate(null,false,true);
 
       // The legend is rebuilt at most once per refresh, after the data pass.
       if (m_bUpdateAutoLegendItems)
