@@ -101,6 +101,23 @@ namespace USB.Tests
 		}
 
 		[Fact]
+		public void FailureThatClosesTheSlot_StaysInGetDeviceError()
+		{
+			Open(0, out _);
+			usb.SetDeviceEnabled(0, MC_Modi.IMode_2);
+			usb.PB_Read(0);
+			Assert.False(usb.IsOpened(0));
+			Assert.Equal(IError.Err_DeviceIOCtl, usb.GetDeviceError(0));
+
+			Open(0, out _);
+			Environment.SetEnvironmentVariable("EZUSB_SIM_DEVICES", "");
+			usb.SetDeviceEnabled(0, MC_Modi.SimpleMode);
+			Assert.False(usb.IsOpened(0));
+			Assert.Equal(IError.Err_DeviceIOCtl, usb.GetDeviceError(0));
+			usb.CloseAllDevices();
+		}
+
+		[Fact]
 		public void OpenDevice_WithNoDevice_ReportsNotOpened()
 		{
 			Environment.SetEnvironmentVariable("EZUSB_SIM_DEVICES", "");

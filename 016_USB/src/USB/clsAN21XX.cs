@@ -2221,8 +2221,11 @@ namespace USB
 				iSetDeviceDisabled(DevNum, ref Device[DevNum]);
 				DeviceError(DevNum, Device[DevNum].Error);
 				// Unlike the other parallel-bus methods, a timeout here also closes the slot, so
-				// OpenDevice is needed again.
+				// OpenDevice is needed again. CloseDevice clears Error, so the flags are kept
+				// across it for GetDeviceError.
+				int Error = Device[DevNum].Error;
 				CloseDevice(DevNum);
+				Device[DevNum].Error = Error;
 			}
 
 			Timer.Start();
