@@ -130,6 +130,33 @@ Public Class MainWindowTests
         Assert.Contains("a message", rows(2))
     End Sub
 
+    <Fact>
+    Public Sub ReplaceLeavesASelectionThatOnlyContainsTheSearchText()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & ".asm")
+        IO.File.WriteAllText(file, "; Main program" & vbCrLf & "; Main loop" & vbCrLf)
+        Try
+            ide.Projectmanager1.DocumentFactory.CreateDocument(file, ProgstudioEditor.Source).Open(WindowOpenMethod.OnScreenActivate)
+            Dim editor = ide.EditorInfo.ActiveEditor
+            Dim text As String = editor.Text
+            ' The whole first line is selected, then the Edit menu's search is opened in replace
+            ' mode and Replace clicked to replace "Main" by "Top".
+            editor.SelectText(0, "; Main program".Length)
+            ide.BtnFind.PerformActivate()
+            ide.SearchDialog.ReplaceMode = True
+            ide.SearchDialog.SearchText = "Main"
+            ide.SearchDialog.ReplaceText = "Top"
+            DirectCast(ide.SearchDialog.Controls.Find("BtnBookmarkReplace", True).Single(), Button).PerformClick()
+
+            ' The selection is no match itself: nothing is replaced, and the search selects the first "Main".
+            Assert.Equal(text, editor.Text)
+            Assert.Equal("Main", editor.SelectedText)
+            ide.SearchDialog.Hide()
+            ide.GetTabbedDocumentByPath(file).Close()
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class
 
 Public Class ExitTests

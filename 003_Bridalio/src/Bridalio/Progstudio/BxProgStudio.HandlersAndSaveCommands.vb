@@ -420,8 +420,8 @@ Namespace Bridalio.Progstudio
 
         ''' <summary>
         ''' Runs the search options against the selected text alone. Replacing therefore happens
-        ''' only when the current selection is itself a match. A null or empty selection is never a
-        ''' match.
+        ''' only when the current selection is itself a match, as a whole: a larger selection that
+        ''' merely contains a match is none. A null or empty selection is never a match.
         ''' </summary>
         Private Function MatchesSelectedText(ByVal mOptions As BxFindReplaceOptions, ByVal mSelection As String) As Boolean
             If String.IsNullOrEmpty(mSelection) Then Return False
@@ -432,7 +432,7 @@ Namespace Bridalio.Progstudio
 
             Match = Finder.Find(mOptions)
 
-            Return Match.Success
+            Return Match.Success AndAlso Match.Text = mSelection
 
         End Function
 
