@@ -379,6 +379,22 @@ Public Class BuildTests
     End Sub
 
     <Fact>
+    Public Sub CompilingAHeaderKeepsTheOutputsOfTheCFileOfTheSameName()
+        Dim system As Systemnode = OpenCProject()
+        Build(ProgramFolder)
+        Dim objectFile As String = Path.Combine(system.Src.FileSystemPath, "Main.omf")
+        Assert.True(File.Exists(objectFile), OutputLines() & vbLf & String.Join(vbLf, ErrorRows()))
+        Dim header As String = Path.Combine(system.Src.FileSystemPath, "Main.h")
+        File.WriteAllText(header, "void left(void);" & vbCrLf)
+
+        Dim result As String = _ide.Ui(Function() New BxC51CompileStrategy().Compile(system.Src.AddFileNode(header)))
+
+        Assert.Null(result)
+        Assert.True(File.Exists(objectFile))
+        Assert.Contains("Main.omf", _ide.Ui(Function() Labels(system.Src)).Split(","c))
+    End Sub
+
+    <Fact>
     Public Sub BuildAndRunStartsTheDebuggerAfterAGoodBuild()
         OpenProject(False, "MAIN.ASM",
             "        ORG 0",

@@ -64,6 +64,12 @@ Public Class BxC51CompileStrategy
         ObjectFile = Path.ChangeExtension(fileToCompile.FileSystemPath, "omf")
 
 
+        ' Non-.c files return Nothing before the removals below, so a header never deletes the
+        ' outputs of the .c file that shares its name.
+        If Not fileToCompile.FileSystemPath.EndsWith(".c", StringComparison.InvariantCultureIgnoreCase) Then
+            Return Nothing
+        End If
+
         ' Old dumps and the old object file are removed from the tree and the disk before
         ' compiling. Only files that this run writes are added back below.
         If compiler.DefineDump AndAlso File.Exists(DefineDump) Then
@@ -86,11 +92,6 @@ Public Class BxC51CompileStrategy
         If compiler.ObjectFile AndAlso File.Exists(ObjectFile) Then
             fileToCompile.ParentFolderNode.RemoveFile(ObjectFile)
             File.Delete(ObjectFile)
-        End If
-
-        ' Non-.c files return Nothing, but only after the removals above have run.
-        If Not fileToCompile.FileSystemPath.EndsWith(".c", StringComparison.InvariantCultureIgnoreCase) Then
-            Return Nothing
         End If
 
         If Not File.Exists(fileToCompile.FileSystemPath) Then
