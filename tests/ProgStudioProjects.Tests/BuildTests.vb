@@ -222,6 +222,24 @@ Public Class BuildTests
     End Sub
 
     <Fact>
+    Public Sub KeilCompileErrorIsListedWithItsFileAndLine()
+        Dim tools As String = StubFolder("KeilC51")
+        Settings.ProgStudio.Keil.KeilC51Path = Path.Combine(tools, "C51.exe")
+        Settings.ProgStudio.Keil.C51Output = 0
+        Dim system As Systemnode = OpenProject(True, "Main.c",
+            "void main(void)",
+            "{",
+            "    undefinedname = 1;",
+            "}")
+        _ide.Ui(Sub() system.Config.UsedCompiler = BxCompilerType.KeilC51)
+
+        Build(tools)
+
+        ' The stand-in reports it as C51 does: "Main.c(3): error C20: Undefined identifier 'undefinedname'".
+        Assert.Equal({"Undefined identifier 'undefinedname' | Main.c | 3"}, ErrorRows())
+    End Sub
+
+    <Fact>
     Public Sub DisassemblingAHexImageOpensItsListingInATab()
         ' D52 is the stand-in of stubs/Disassembler, which hands the work to dis51.
         Settings.ProgStudio.Disassembler.PathToD52 = Path.Combine(StubFolder("Disassembler"), "d52.exe")

@@ -104,18 +104,19 @@ Public Class Build_KeilC51_System
 
     'Fehlermeldung analysieren
     'Format der C-Compiler Meldungen: "func.c(9): error C3: constant too big"
-    Dim m As Match = Regex.Match(Linie, ": [ ]*(error|warning) C(\d+): [ ]*([^:]*)[ ]*: (.*)\[")
+    Dim m As Match = Regex.Match(Linie, "^(.+?)\((\d+)\): [ ]*(error|warning) C(\d+): [ ]*(.*)")
 
     If m.Success Then
-      Dim IsError = m.Groups(1).Value.Equals("error")
+      Dim IsError = m.Groups(3).Value.Equals("error")
       Dim Level As BxErrorType = BxErrorType.Warning
       If IsError Then Level = BxErrorType.Error
 
       'Line, File, Message
       Dim Line As Integer = Integer.Parse(m.Groups(2).Value)
       Dim File, Message As String
-      Line = Integer.Parse(m.Groups(3).Value)
-      File = m.Groups(4).Value
+      ' C51 counts lines from 1, the error list (like the editor) from 0.
+      Line -= 1
+      File = m.Groups(1).Value
       Message = m.Groups(5).Value
 
       ProgStudio.WindowErrors.List.AddItem(Level, Message, File, Line, 0, activeProject.Name)
