@@ -20,9 +20,9 @@ Public Class BxCsSpecials
           Exit Sub
         End If
 
-        ' All three forms share the layout Keyword [ name ] = value ; which puts the semicolon at
-        ' token 6.
-        If CsDs.Token(6) <> ";" Then
+        ' Voltage and Calibrate share the layout Keyword [ name ] = value ; which puts the semicolon
+        ' at token 6. Voltage2 may take an expression and checks its own semicolon below.
+        If CsDs.Token(0) <> Keywords.Special.Voltage2 And CsDs.Token(6) <> ";" Then
           CsDs.SetCompilerError(BxCsCompilerErrors.MissingSemicolon)
           Exit Sub
         End If

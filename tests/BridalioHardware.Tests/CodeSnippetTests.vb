@@ -92,6 +92,16 @@ Public Class CodeSnippetTests
     End Sub
 
     <Fact>
+    Public Sub Voltage2TakesAnExpressionForItsSupply()
+        Dim programmer = Simulator.Connect(Nothing)
+        Dim csDs = Compiled("int v = 2000;" & vbLf & "Voltage2[VCC] = v + 1000;")
+
+        programmer.RunCodeSnippet(csDs)
+
+        Assert.Equal(3000, Simulator.Device0().Voltages(2))
+    End Sub
+
+    <Fact>
     Public Sub ChipJobsRunTheChipsSnippetOnABx48AndTheChipMethodsOnABx40()
         Environment.SetEnvironmentVariable(BxUsbDeviceManager.SimulatorVariable, "SimulatedProgrammer.dll")
         Environment.SetEnvironmentVariable(SimulatedProgrammerConnection.DevicesVariable, "bx48:AT89S52;bx40:AT89S52")
