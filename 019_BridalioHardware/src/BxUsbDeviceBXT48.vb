@@ -150,8 +150,8 @@ Public MustInherit Class BxUsbDeviceBXT48
                     Return False
                 End If
             Case Else
-                Dim UsbDeviceDescriptor As New USB.UsbDeviceDescriptor
-                If UsbDeviceDescriptor.idVendor = &H9466 And UsbDeviceDescriptor.iSerialNumber = 0 Then
+                Dim devDesc = UsbConnection.DEVGetDesc
+                If devDesc.VendId = &H19B2 Then
                     Return True
                 Else
                     mConnected = False
@@ -186,7 +186,7 @@ Public MustInherit Class BxUsbDeviceBXT48
                 mUsbDriverName = "\\.\atmusb-" & UsbChannelNumber
                 mController = BxUsbController.AT89C5130
                 ' BXT48 and BXT1 become testers, so TestIfDeviceIsStillValid checks them
-                ' through the descriptor branch and not the vendor ID checks.
+                ' through the tester branch and not the programmer and boot loader checks.
                 If DeviceModel = BxDeviceModel.BXT48 Or DeviceModel = BxDeviceModel.BXT1 Then
                     mDeviceSeries = BxDeviceSeries.BxTester
                 Else

@@ -35,6 +35,18 @@ Public Class ProgrammerMaintenanceTests
     End Sub
 
     <Fact>
+    Public Sub TheTesterStaysConnectedWhenTheDevicesAreLookedForAgain()
+        Plug("bxt48")
+        BxUsbDeviceManager.Singleton.UpdateProgrammerCollection()
+        Dim found As BXT48 = BxUsbDeviceManager.Singleton.BXT48
+
+        BxUsbDeviceManager.Singleton.UpdateProgrammerCollection()
+
+        Assert.True(found.Connected)
+        Assert.Same(found, BxUsbDeviceManager.Singleton.BXT48)
+    End Sub
+
+    <Fact>
     Public Sub AnFpgaImageIsFlashedAndReadBack()
         Dim programmer = Simulator.Connect(Nothing)
         Dim image As Byte() = Simulator.Pattern(&H80000, 5)
