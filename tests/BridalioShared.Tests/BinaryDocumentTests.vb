@@ -88,4 +88,28 @@ Public Class BinaryDocumentTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' SaveAs to another file copies the unchanged regions of a file too large for a memory delta
+    ''' that stay at their own offset, around an overwritten block.
+    ''' </summary>
+    <Fact>
+    Public Sub SaveAsCopiesTheUnchangedRegionsOfALargeFile()
+        Dim file As String = HexFileIOTests.TempFile(".bin")
+        Dim target As String = HexFileIOTests.TempFile(".bin")
+        Dim original As Byte() = Pattern(21 * 1024 * 1024)
+        IO.File.WriteAllBytes(file, original)
+        Try
+            Using doc As New BxBinaryDocument(file)
+                doc.Seek(1000, SeekOrigin.Begin)
+                doc.Write(New Byte() {&HAA, &HBB, &HCC}, 0, 3)
+                doc.SaveAs(target)
+                original(1000) = &HAA : original(1001) = &HBB : original(1002) = &HCC
+                Assert.Equal(original, IO.File.ReadAllBytes(target))
+            End Using
+        Finally
+            IO.File.Delete(file)
+            IO.File.Delete(target)
+        End Try
+    End Sub
+
 End Class

@@ -450,6 +450,10 @@ Public Class BxBinaryDocument
 				If downList.Count > 0 OrElse upList.Count > 0 Then
 
 					Dim filename As String = FileInformation.FullName
+					' Saving to a new file copies every original region. Saving over the source
+					' skips a region already at its own offset, because its bytes are already in
+					' place.
+					Dim createNewFile As Boolean = Not String.Equals(IO.Path.GetFullPath(path), filename, StringComparison.OrdinalIgnoreCase)
 					Using copyStream As New IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite, 4096)
 						' The target is grown before any copying, so seeks and writes beyond its
 						' old end land inside the file. The SetLength after the loops trims it
@@ -490,7 +494,7 @@ Public Class BxBinaryDocument
 							Dim readed As Long = 0
 							Dim addressInFile As Long = entry.Value.OffsetInFile
 							Dim addressInDoc As Long = entry.Key
-							If addressInFile <> addressInDoc Then
+							If addressInFile <> addressInDoc OrElse createNewFile Then
 								Do Until remaining <= 0
 									copyStream.Seek(addressInFile, IO.SeekOrigin.Begin)
 									readed = copyStream.Read(buffer, 0, CInt(Math.Min(buffer.Length, remaining)))
