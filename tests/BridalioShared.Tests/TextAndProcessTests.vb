@@ -39,4 +39,16 @@ Public Class TextAndProcessTests
         Assert.Equal(4L, searcher.Find(options).Offset)
     End Sub
 
+    ''' <summary>
+    ''' A text built from its content needs no file at its path: the content is taken, with CrLf
+    ''' as Lf and a closing line break added.
+    ''' </summary>
+    <Fact>
+    Public Sub RawTextFromContentNeedsNoFile()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".c")
+        Dim raw As New Text.BxRawText(path, "int a;" & vbCrLf & "int b;", True)
+        Assert.Equal("int a;" & vbLf & "int b;" & vbLf, raw.Text)
+        Assert.Equal(path, raw.FilePath)
+    End Sub
+
 End Class

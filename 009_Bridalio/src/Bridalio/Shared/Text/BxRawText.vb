@@ -26,6 +26,7 @@ Public NotInheritable Class BxRawText
 		If filePath Is Nothing Then
 			Throw New ArgumentNullException("filePath")
 		End If
+		If Not System.IO.File.Exists(filePath) Then Throw New System.IO.FileNotFoundException("can't find the input file for the compiler", filePath)
 		Dim content As String = System.IO.File.ReadAllText(filePath)
 		InitializeRawData(filePath, content, autoInsertNewline)
 	End Sub
@@ -86,11 +87,7 @@ Public NotInheritable Class BxRawText
     ' wird vom Konstruktor aufgerufen, um den Text einzulesen und die
     ' Eigenschaften entsprechend zu initialisieren.
     Private Sub InitializeRawData(ByVal filePath As String, ByVal content As String, ByVal autoinsertNewline As Boolean)
-        ' Both constructors require the path to exist on disk, even when the content is passed in
-        ' directly; a missing file throws FileNotFoundException.
-        If Not System.IO.File.Exists(filePath) Then Throw New System.IO.FileNotFoundException("can't find the input file for the compiler", filePath)
-
-        ' The stored text is then rewritten with every CrLf pair collapsed to Lf, e.g. "a\r\nb"
+        ' The stored text is rewritten with every CrLf pair collapsed to Lf, e.g. "a\r\nb"
         ' becomes "a\nb", while a lone Cr is kept. Text positions refer to this normalized text,
         ' not to the file bytes.
         m_Text = content
