@@ -190,7 +190,7 @@ Public Class BxReport
             i += 1
         Next
 
-        Dim Response As BxWebResponse = BxWeb.PostData(ReportUrl, Data)
+        Dim Response As BxWebResponse = BxWeb.PostData(ReportUrl, Data, Proxy)
 
         ' The comparison is exact and case-sensitive, with no trimming. Unlike the later requests,
         ' the status code is not checked here.
@@ -213,7 +213,7 @@ Public Class BxReport
 
             ' Runs only after every attachment has been tried, so the notification comes after the
             ' uploads.
-            If Not TriggerNotificationFor(strBuGGuid) Then MsgBox("failed to complete the bug report.")
+            If Not TriggerNotificationFor(strBuGGuid, Proxy) Then MsgBox("failed to complete the bug report.")
 
             Return strBuGGuid
 
@@ -233,7 +233,7 @@ Public Class BxReport
         Dim PostData As New Specialized.NameValueCollection
         PostData.Add("Bug_GUID", aBugGuid)
 
-        Dim Response As BxWebResponse = BxWeb.UploadFile(ReportUrl, FilePath, PostData)
+        Dim Response As BxWebResponse = BxWeb.UploadFile(ReportUrl, FilePath, PostData, Proxy)
 
         Return (Response.WebError Is Nothing AndAlso Response.Status = HttpStatusCode.OK AndAlso Response.ResponseDocument = "ok")
     End Function
@@ -256,14 +256,14 @@ Public Class BxReport
     ''' </summary>
     ''' <param name="aBugGuid"></param>
     ''' <returns></returns>
-    Private Shared Function TriggerNotificationFor(aBugGuid As String) As Boolean
+    Private Shared Function TriggerNotificationFor(aBugGuid As String, aProxy As IWebProxy) As Boolean
         ' Sends the notification flag for an existing report. True only for status 200 with a body
         ' of exactly "ok".
         Dim PostData As New Specialized.NameValueCollection
         PostData.Add("Bug_GUID", aBugGuid)
         PostData.Add("Send_Notification", "TRUE")
 
-        Dim Response As BxWebResponse = BxWeb.PostData(ReportUrl, PostData)
+        Dim Response As BxWebResponse = BxWeb.PostData(ReportUrl, PostData, aProxy)
         Return (Response.WebError Is Nothing AndAlso Response.Status = HttpStatusCode.OK AndAlso Response.ResponseDocument = "ok")
     End Function
 

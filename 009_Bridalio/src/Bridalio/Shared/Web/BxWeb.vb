@@ -63,14 +63,14 @@ Public Class BxWeb
     ''' Status is always reported as OK on return, because Upload throws for any non-success status.
     ''' Server is left empty.
     ''' </summary>
-    Public Shared Function UploadFile(url As String, filePath As String, Optional formdata As Specialized.NameValueCollection = Nothing) As BxWebResponse
+    Public Shared Function UploadFile(url As String, filePath As String, Optional formdata As Specialized.NameValueCollection = Nothing, Optional proxy As IWebProxy = Nothing) As BxWebResponse
         Dim StopWatch As New Stopwatch
         StopWatch.Start()
         If formdata Is Nothing Then formdata = New Specialized.NameValueCollection
         Try
             ' Opening the file happens in the BxUploadFile constructor. A missing or locked file
             ' throws an exception that is not caught here.
-            Dim _Response = Upload(url, {New BxUploadFile(filePath)}, formdata)
+            Dim _Response = Upload(url, {New BxUploadFile(filePath)}, formdata, proxy)
             StopWatch.Stop()
             Return New BxWebResponse(HttpStatusCode.OK, _Response, String.Empty, "OK", url, StopWatch.Elapsed)
         Catch ex1 As WebException

@@ -16,7 +16,7 @@ Public Class BxHttpUploadHelper
     ''' Sends form fields and files as one multipart POST and returns the body as a string. Throws
     ''' HttpRequestException on a non-success status.
     ''' </summary>
-    Public Shared Function Upload(url As String, files As BxUploadFile(), formdata As Specialized.NameValueCollection) As String
+    Public Shared Function Upload(url As String, files As BxUploadFile(), formdata As Specialized.NameValueCollection, Optional proxy As System.Net.IWebProxy = Nothing) As String
         ' HttpClient object is supposed to be reused.
 
         Using content As New MultipartFormDataContent
@@ -44,7 +44,7 @@ Public Class BxHttpUploadHelper
             Next
 
             ' Wait till completion.
-            Using _response = _httpClient.PostAsync(url, content).GetAwaiter.GetResult
+            Using _proxyClient As HttpClient = If(proxy Is Nothing, Nothing, New HttpClient(New HttpClientHandler With {.Proxy = proxy, .UseProxy = True}, True) With {.Timeout = _httpClient.Timeout}), _response = If(_proxyClient, _httpClient).PostAsync(url, content).GetAwaiter.GetResult
                 ' Make sure it's success.
                 ' You may want to display friendly message without throwing exception here.
                 _response.EnsureSuccessStatusCode()
