@@ -94,6 +94,13 @@ Public Class EnumerationInfo
                 node.Tokens(0).Reduction.Visit(Me)
             Case RuleConstants.Rule_Enumerator_Eq 'G0065: <enumerator> <identifier> <=> <constant expression> 
                 node.Tokens(0).Reduction.Visit(Me)
+                ' An integer constant assigned here replaces the counted value, and the enumerators
+                ' after it count on from it: RED = 5, GREEN gives 5 and 6.
+                Dim assigned As IList(Of BxToken) = BxAstHilfsfunktionen.GetAllBxToken(node.Tokens(2).Reduction)
+                If assigned.Count = 1 AndAlso TypeOf assigned(0).ConstInfo Is Constant(Of Integer) Then
+                    Dim last As Integer = Me._Elements.Count - 1
+                    Me._Elements(last) = New KeyValuePair(Of BxToken, Integer)(Me._Elements(last).Key, CType(assigned(0).ConstInfo, Constant(Of Integer)).Value)
+                End If
 
             Case RuleConstants.Rule_Enumerationconstant_Identifier 'G0134: <enumeration constant> 
                 ' Values count up from 0 in the order enumerators are visited. Each one is the

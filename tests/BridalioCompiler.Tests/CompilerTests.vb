@@ -110,6 +110,31 @@ Public Class CompilerTests
     End Sub
 
     ''' <summary>
+    ''' An enumerator with an assigned constant takes that value, and those after it count on from
+    ''' it.
+    ''' </summary>
+    <Fact>
+    Public Sub EnumeratorsTakeTheirAssignedValues()
+        Compile("colours.c", "enum colour { RED = 5, GREEN, BLUE = 9 };" & vbLf)
+        Assert.Empty(Errors())
+        Dim colours As New EnumerationInfo()
+        EnumSpecifier(BxCompiler.Singleton.ParseTree).Visit(colours)
+        Assert.Equal(New String() {"RED=5", "GREEN=6", "BLUE=9"}, colours.Elements.Select(Function(e) e.Key.Text & "=" & e.Value).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' The reduction of the parse tree that starts with the enum keyword.
+    ''' </summary>
+    Private Shared Function EnumSpecifier(ByVal node As Parser.CalleVioReduction) As Parser.CalleVioReduction
+        If node.Tokens.Count > 0 AndAlso node.Tokens(0).BxToken IsNot Nothing AndAlso node.Tokens(0).BxToken.Text = "enum" Then Return node
+        For Each child As Parser.CalleVioReduction In node.Reductions
+            Dim found As Parser.CalleVioReduction = EnumSpecifier(child)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
     ''' A syntax error and an undefined identifier are reported with their error's text at the
     ''' line and column (both counted from 1) of the token.
     ''' </summary>
