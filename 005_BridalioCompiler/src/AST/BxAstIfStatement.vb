@@ -139,6 +139,11 @@ Namespace AST
         Private Sub PerformIfProcessing(ByVal definition As BxAstDeclarationBase)
             Dim currentOffset As Integer = definition.MCS51Code.Offset
             Dim testExpResult As ExpressionResult = Nothing
+            ' A constant condition evaluates to its own value and type. No other condition can be
+            ' evaluated here, and its result stays Nothing.
+            If Me.TestExpression.ConstantToken IsNot Nothing Then
+                testExpResult = New ExpressionResult(Me.TestExpression.Typ, CStr(Me.TestExpression.Value), Me.TestExpression.ConstantToken)
+            End If
             If testExpResult Is Nothing Then
                 Throw New NotSupportedException()
             End If
@@ -248,6 +253,10 @@ Namespace AST
         Private Sub PerformIfElseProcessing(ByVal definition As BxAstDeclarationBase)
             Dim currentOffset As Integer = definition.MCS51Code.Offset()
             Dim testExpResult As ExpressionResult = Nothing
+            ' Evaluated as in the if without else.
+            If Me.TestExpression.ConstantToken IsNot Nothing Then
+                testExpResult = New ExpressionResult(Me.TestExpression.Typ, CStr(Me.TestExpression.Value), Me.TestExpression.ConstantToken)
+            End If
             AddLineNumber(definition, currentOffset, testExpResult, Nothing)
             If testExpResult.TypeInfo.IsIntegerConstant() Then
                 Dim value As Integer = Integer.Parse(testExpResult.Value)
