@@ -441,12 +441,17 @@ Friend Class MovInstructionEncoder
               codes = New Byte() {0, 0}
               Exit While
             End If
-            If (rightOperand.Typ = ExpressionType.ConstantData) OrElse rightOperand.CastToConstData Then
+            If (rightOperand.Typ = ExpressionType.ConstantData) OrElse rightOperand.CastToConstData OrElse
+              (rightOperand.Typ = ExpressionType.Accu) OrElse (rightOperand.Typ = ExpressionType.Carry) OrElse (rightOperand.Typ = ExpressionType.BIT) OrElse
+              ((rightOperand.Typ >= ExpressionType.R0) AndAlso (rightOperand.Typ <= ExpressionType.R7)) OrElse
+              (rightOperand.Typ = ExpressionType.AtR0) OrElse (rightOperand.Typ = ExpressionType.AtR1) Then
               .Symbols.AddFixup(.ProgramCounter, leftOperand.StringLiteral, .Segment.CursorPosition() + 1, BxFixupType.byte_value, aCodeLine, tkc.Location.ColumnNr, tkc.Location.OriginalFilePath)
             Else
-              ' The destination offset depends on the form. For mov direct,#data (75 dest data)
-              ' the destination is byte 1, so the offset is +1. For mov direct,direct (85 src
-              ' dest) the source comes first and the destination is byte 2, so the offset is +2.
+              ' The destination offset depends on the form. For mov direct,#data (75 dest data),
+              ' mov direct,A (F5), mov direct,Rn (88+n), mov direct,@Ri (86+i), mov bit,C (92) and
+              ' mov bit,bit (A5) the destination is byte 1, so the offset is +1. For mov
+              ' direct,direct (85 src dest) the source comes first and the destination is byte 2, so
+              ' the offset is +2.
               .Symbols.AddFixup(.ProgramCounter, leftOperand.StringLiteral, .Segment.CursorPosition() + 2, BxFixupType.byte_value, aCodeLine, tkc.Location.ColumnNr, tkc.Location.OriginalFilePath)
             End If
             ' The operand stays a Constant with value 0. The next pass then dispatches to
