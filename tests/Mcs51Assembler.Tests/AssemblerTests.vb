@@ -184,6 +184,25 @@ Public Class AssemblerTests
     End Sub
 
     <Fact>
+    Public Sub IfExpressionsReadHexLiteralsAndTestWhetherASymbolIsDefined()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "#define VERSION 0x10",
+            "#if VERSION == 16 && 0FFh == 255",
+            "       MOV A,#1",
+            "#endif",
+            "#if defined(UNSET) || !defined(VERSION)",
+            "       MOV A,#2",
+            "#endif",
+            "       RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Equal("", Errors(output))
+        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H22)
+    End Sub
+
+    <Fact>
     Public Sub AbsoluteCallAndJumpPutAddressBits8To10IntoTheOpcode()
         Dim folder As String = NewFolder()
         Dim main As String = WriteSource(folder, "main.a51",

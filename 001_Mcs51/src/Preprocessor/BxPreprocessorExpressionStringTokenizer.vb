@@ -3,8 +3,9 @@ Imports Bridalio.Localizer
 
 Namespace Bridalio.MCS51.Assembler
 ''' <summary>
-''' Splits a preprocessor expression into tokens: numbers (decimal, with an optional fraction),
-''' TRUE/FALSE (-1/0), identifiers, brackets and the operators ^ (xor), || &amp;&amp; ! == != &lt;
+''' Splits a preprocessor expression into tokens: numbers (decimal, with an optional fraction, or
+''' hex as 0x1F or 1Fh), TRUE/FALSE (-1/0), DEFINED(name)/NOTDEFINED(name) (-1/0 by whether the
+''' preprocessor symbol exists), identifiers, brackets and the operators ^ (xor), || &amp;&amp; ! == != &lt;
 ''' &lt;= &gt; &gt;= &lt;&lt; &gt;&gt; + - % * / **. A character that starts no token is reported
 ''' at the expression's file and line and skipped.
 ''' </summary>
@@ -58,6 +59,11 @@ Friend Class BxPreprocessorExpressionStringTokenizer
 
             If Char.IsDigit(c) OrElse (c = "."c AndAlso _position + 1 < _text.Length AndAlso Char.IsDigit(_text(_position + 1))) Then
                 Dim start As Integer = _position
+                Dim hex As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(_text.Substring(_position), "^(?:0[xX](?<Digits>[0-9A-Fa-f]+)|(?<Digits>[0-9][0-9A-Fa-f]*)[hH])(?![\w.])")
+                If hex.Success Then
+                    _position += hex.Length
+                    Return New BxPreprocessorExpressionToken(PretokenType.Number, Convert.ToInt64(hex.Groups("Digits").Value, 16).ToString(CultureInfo.InvariantCulture))
+                End If
                 While _position < _text.Length AndAlso (Char.IsDigit(_text(_position)) OrElse _text(_position) = "."c)
                     _position += 1
                 End While
@@ -76,6 +82,14 @@ Friend Class BxPreprocessorExpressionStringTokenizer
                         Return New BxPreprocessorExpressionToken(PretokenType.Number, "-1")
                     Case "FALSE"
                         Return New BxPreprocessorExpressionToken(PretokenType.Number, "0")
+                    Case "DEFINED", "NOTDEFINED"
+                        Dim name As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(_text.Substring(_position), "^\s*\(\s*(?<Name>[A-Za-z_]\w*)\s*\)")
+                        If name.Success Then
+                            _position += name.Length
+                            Dim isDefined As Boolean = _pp.Symbols.ContainsKey(name.Groups("Name").Value.ToUpper())
+                            Return New BxPreprocessorExpressionToken(PretokenType.Number, If(isDefined = (word.ToUpperInvariant() = "DEFINED"), "-1", "0"))
+                        End If
+                        Return New BxPreprocessorExpressionToken(PretokenType.Identifier, word)
                     Case Else
                         Return New BxPreprocessorExpressionToken(PretokenType.Identifier, word)
                 End Select

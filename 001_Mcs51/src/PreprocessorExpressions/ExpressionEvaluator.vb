@@ -38,9 +38,10 @@ Namespace PreprocessorExpressions
     Private Function ReplaceSymbols(ByVal line As String) As String
 
       'remove special characters
-      Dim srchstrS As Regex = New Regex("([a-zA-Z_]{1})(\w)*", RegexOptions.IgnoreCase)
+      Dim srchstrS As Regex = New Regex("(?<!\w)(?<!\b(?:DEFINED|NOTDEFINED)\s*\(\s*)([a-zA-Z_]{1})(\w)*", RegexOptions.IgnoreCase)
       ' Every run that starts with a letter or underscore and continues with word characters is
-      ' passed to EvaluateSymbol and replaced by what it returns.
+      ' passed to EvaluateSymbol and replaced by what it returns. Letters inside a number (0x1F,
+      ' 0FFh) and the name that DEFINED or NOTDEFINED tests are left for the tokenizer.
       Return srchstrS.Replace(line, New MatchEvaluator(AddressOf EvaluateSymbol))
 
 
