@@ -519,7 +519,12 @@ Public Class BxFirmwareTools
 
         ' Load the hex file
         Dim fwData As Byte() = New Byte(-1) {}
-        BxInOutIntelHex.LoadIntelHexFile(hexFilePath, fwData, 0, False, 255, 0, 0)
+        Try
+            BxInOutIntelHex.LoadIntelHexFile(hexFilePath, fwData, 0, False, 255, 0, 0)
+        Catch ex As Exception
+            ' a malformed hex file counts as not loaded
+            fwData = Nothing
+        End Try
 
         If fwData Is Nothing OrElse fwData.Length = 0 Then
             BxUtil.LogUsbError("Failed to load stage1 loader hex file")

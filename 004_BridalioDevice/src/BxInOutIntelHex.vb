@@ -172,8 +172,9 @@ Public Class BxInOutIntelHex
             End While
         Catch ex As Exception
             ' A parse failure, such as a missing record mark or a line too short for its fields,
-            ' is only printed. The caller gets no exception and keeps what was loaded so far.
-            Console.WriteLine(ex.ToString())
+            ' goes on to the caller once the file is closed, so a partly loaded buffer is never
+            ' taken for a loaded file.
+            Throw
         Finally
             fs.Close()
         End Try
