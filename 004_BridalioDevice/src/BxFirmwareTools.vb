@@ -1210,7 +1210,7 @@ Public Class BxFirmwareTools
         End Using
 
         If userok Then
-            UpdateCypressCY7C68013A(profile, firmwareBox, newserial, False)
+            userok = UpdateCypressCY7C68013A(profile, firmwareBox, newserial, False)
         End If
 
         sw.Stop()

@@ -78,6 +78,37 @@ Public Class FlashTests
         Assert.Equal("SIM002007", Encoding.ASCII.GetString(eeprom, 8 + 4 * (&H39D8 \ &H3FF + 1) + &H39D8, 9))
     End Sub
 
+    <Fact>
+    Public Sub FlashBx48WithoutTheStage1LoaderIsNotReportedAsSuccessful()
+        Dim folder = BxUsbRun.NewTempFolder()
+        Dim state = Path.Combine(folder, "state")
+        Dim packed As Byte()
+        Using ms As New MemoryStream()
+            Using gz As New GZipStream(ms, CompressionMode.Compress)
+                For Each part In {RandomBytes(&H3A00, 2), RandomBytes(&HFC00, 3), RandomBytes(&H80000, 4)}
+                    gz.Write(BitConverter.GetBytes(part.Length), 0, 4)
+                    gz.Write(part, 0, part.Length)
+                Next
+            End Using
+            packed = ms.ToArray()
+        End Using
+        Dim fwPath = Path.Combine(folder, "Bx48v114ek.bin")
+        File.WriteAllBytes(fwPath, New BxFirmwareTools().EncryptFirmware(packed, New Byte(31) {}))
+        ' the Cypress EEPROM step cannot run without the stage-1 loader beside bxusb.exe
+        Dim loader = Path.Combine(BxUsbRun.AppFolder, "firmware", ".CYFX", "Vend_Ax.hex")
+        File.Move(loader, loader & ".away")
+        Dim run As BxUsbRun
+        Try
+            run = BxUsbRun.Start(TwoDevices, state, "flash", "002:007", fwPath)
+        Finally
+            File.Move(loader & ".away", loader)
+        End Try
+
+        Assert.Contains("Programming FPGA ... 100%", run.Output)
+        Assert.Contains("Stage1 loader not found", run.ErrorOutput)
+        Assert.DoesNotContain("Firmware update successfull", run.Output)
+    End Sub
+
     <Theory>
     <InlineData("002:007", "Bx48v114.bin", "invalid firmware file error")>
     <InlineData("003:009", "Bx48v114ek.bin", "Device ID 003:009 not found.")>
