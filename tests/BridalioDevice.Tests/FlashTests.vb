@@ -40,17 +40,13 @@ Public Class FlashTests
         Assert.Equal(expected, flash.Take(expected.Length).ToArray())
     End Sub
 
-    <Fact>
-    Public Sub FlashBx48ProgramsFpgaMcuAndCypressEeprom()
-        Dim folder = BxUsbRun.NewTempFolder()
-        Dim state = Path.Combine(folder, "state")
-        Dim cypress = RandomBytes(&H3A00, 2)
-        Dim silabs = RandomBytes(&HFC00, 3)
-        Dim altera = RandomBytes(&H80000, 4)
+    ' Packs the Cypress, Silabs and Altera images as a BX48 firmware file (each gzipped with its
+    ' length before it) in folder. The BX48 key is a placeholder of zero bytes.
+    Private Shared Function WriteBx48Firmware(folder As String, ParamArray parts As Byte()()) As String
         Dim packed As Byte()
         Using ms As New MemoryStream()
             Using gz As New GZipStream(ms, CompressionMode.Compress)
-                For Each part In {cypress, silabs, altera}
+                For Each part In parts
                     gz.Write(BitConverter.GetBytes(part.Length), 0, 4)
                     gz.Write(part, 0, part.Length)
                 Next
@@ -58,8 +54,18 @@ Public Class FlashTests
             packed = ms.ToArray()
         End Using
         Dim fwPath = Path.Combine(folder, "Bx48v114ek.bin")
-        ' The BX48 key is a placeholder of zero bytes.
         File.WriteAllBytes(fwPath, New BxFirmwareTools().EncryptFirmware(packed, New Byte(31) {}))
+        Return fwPath
+    End Function
+
+    <Fact>
+    Public Sub FlashBx48ProgramsFpgaMcuAndCypressEeprom()
+        Dim folder = BxUsbRun.NewTempFolder()
+        Dim state = Path.Combine(folder, "state")
+        Dim cypress = RandomBytes(&H3A00, 2)
+        Dim silabs = RandomBytes(&HFC00, 3)
+        Dim altera = RandomBytes(&H80000, 4)
+        Dim fwPath = WriteBx48Firmware(folder, cypress, silabs, altera)
 
         Dim run = BxUsbRun.Start(TwoDevices, state, "flash", "002:007", fwPath)
 
@@ -82,18 +88,7 @@ Public Class FlashTests
     Public Sub FlashBx48WithoutTheStage1LoaderIsNotReportedAsSuccessful()
         Dim folder = BxUsbRun.NewTempFolder()
         Dim state = Path.Combine(folder, "state")
-        Dim packed As Byte()
-        Using ms As New MemoryStream()
-            Using gz As New GZipStream(ms, CompressionMode.Compress)
-                For Each part In {RandomBytes(&H3A00, 2), RandomBytes(&HFC00, 3), RandomBytes(&H80000, 4)}
-                    gz.Write(BitConverter.GetBytes(part.Length), 0, 4)
-                    gz.Write(part, 0, part.Length)
-                Next
-            End Using
-            packed = ms.ToArray()
-        End Using
-        Dim fwPath = Path.Combine(folder, "Bx48v114ek.bin")
-        File.WriteAllBytes(fwPath, New BxFirmwareTools().EncryptFirmware(packed, New Byte(31) {}))
+        Dim fwPath = WriteBx48Firmware(folder, RandomBytes(&H3A00, 2), RandomBytes(&HFC00, 3), RandomBytes(&H80000, 4))
         ' the Cypress EEPROM step cannot run without the stage-1 loader beside bxusb.exe
         Dim loader = Path.Combine(BxUsbRun.AppFolder, "firmware", ".CYFX", "Vend_Ax.hex")
         File.Move(loader, loader & ".away")
