@@ -165,6 +165,17 @@ Public Class ExpressionInfo
         End Get
     End Property
 
+    ''' <summary>
+    ''' A constant evaluates to its own value and type. No other expression can be evaluated this
+    ''' way, and gives Nothing.
+    ''' </summary>
+    Public ReadOnly Property ConstantResult() As ExpressionResult
+        Get
+            If mConstantToken Is Nothing Then Return Nothing
+            Return New ExpressionResult(Me.Typ, CStr(Me.Value), mConstantToken)
+        End Get
+    End Property
+
     Public ReadOnly Property ParentExpression() As ExpressionInfo
         Get
             Return mParentExpression

@@ -196,10 +196,10 @@ Namespace AST
         Private Sub CheckSFRDefinition()
 
             Dim result As ExpressionResult = Nothing
-            ' A constant address evaluates to its own value and type. Any other expression leaves
-            ' result Nothing and is reported as not constant.
-            If Me.m_initializer IsNot Nothing AndAlso Me.m_initializer.Expression IsNot Nothing AndAlso Me.m_initializer.Expression.ConstantToken IsNot Nothing Then
-                result = New ExpressionResult(Me.m_initializer.Expression.Typ, CStr(Me.m_initializer.Expression.Value), Me.m_initializer.Expression.ConstantToken)
+            ' Only a constant address evaluates. Any other expression leaves result Nothing and is
+            ' reported as not constant.
+            If Me.m_initializer IsNot Nothing AndAlso Me.m_initializer.Expression IsNot Nothing Then
+                result = Me.m_initializer.Expression.ConstantResult
             End If
 
             If Me.m_initializer Is Nothing OrElse Me.m_initializer.Expression Is Nothing Then

@@ -138,12 +138,8 @@ Namespace AST
         ''' </summary>
         Private Sub PerformIfProcessing(ByVal definition As BxAstDeclarationBase)
             Dim currentOffset As Integer = definition.MCS51Code.Offset
-            Dim testExpResult As ExpressionResult = Nothing
-            ' A constant condition evaluates to its own value and type. No other condition can be
-            ' evaluated here, and its result stays Nothing.
-            If Me.TestExpression.ConstantToken IsNot Nothing Then
-                testExpResult = New ExpressionResult(Me.TestExpression.Typ, CStr(Me.TestExpression.Value), Me.TestExpression.ConstantToken)
-            End If
+            ' Only a constant condition evaluates. For any other, the result is Nothing.
+            Dim testExpResult As ExpressionResult = Me.TestExpression.ConstantResult
             If testExpResult Is Nothing Then
                 Throw New NotSupportedException()
             End If
@@ -252,11 +248,8 @@ Namespace AST
         ''' </summary>
         Private Sub PerformIfElseProcessing(ByVal definition As BxAstDeclarationBase)
             Dim currentOffset As Integer = definition.MCS51Code.Offset()
-            Dim testExpResult As ExpressionResult = Nothing
             ' Evaluated as in the if without else.
-            If Me.TestExpression.ConstantToken IsNot Nothing Then
-                testExpResult = New ExpressionResult(Me.TestExpression.Typ, CStr(Me.TestExpression.Value), Me.TestExpression.ConstantToken)
-            End If
+            Dim testExpResult As ExpressionResult = Me.TestExpression.ConstantResult
             AddLineNumber(definition, currentOffset, testExpResult, Nothing)
             If testExpResult.TypeInfo.IsIntegerConstant() Then
                 Dim value As Integer = Integer.Parse(testExpResult.Value)

@@ -69,13 +69,9 @@ Namespace AST
     Public Overrides Sub Process(ByVal definition As BxAstDeclarationBase)
       ' StartOffset is the loop top, and every backward jump targets it.
       Dim StartOffset As Integer = definition.MCS51Code.Offset
-      Dim condition As ExpressionResult = Nothing
-      ' A constant condition evaluates to its own value and type. No other condition can be
-      ' evaluated here: without an evaluated condition, an internal error is recorded and no code
-      ' is emitted.
-      If Me.mTestExpression.ConstantToken IsNot Nothing Then
-        condition = New ExpressionResult(Me.mTestExpression.Typ, CStr(Me.mTestExpression.Value), Me.mTestExpression.ConstantToken)
-      End If
+      ' Only a constant condition evaluates. Without an evaluated condition, an internal error is
+      ' recorded and no code is emitted.
+      Dim condition As ExpressionResult = Me.mTestExpression.ConstantResult
       If condition Is Nothing Then
         BxCompiler.Singleton.ErrorList.Add(BxErrorID.InternalCompilerError)
         Return
