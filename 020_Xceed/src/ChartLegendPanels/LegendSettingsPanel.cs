@@ -275,12 +275,21 @@ namespace ChartLegendPanels
                   ( ((SeriesBase)chart.Series[0]).Legend.Mode == SeriesLegendMode.EnabledForSeries ||
                     ((SeriesBase)chart.Series[0]).Legend.Mode == SeriesLegendMode.EnabledForAllItems ) ) ? 1 : 0 ;
 
-            // The legend visibility follows the chart; the style is always reported as index 4,
-            // whatever the chart currently holds.
+            // The legend visibility follows the chart; the style is read back from the legend's
+            // alignments as SetPredefinedLegendStyle sets them, and any other placement shows index 4.
             this.checkBox_AssignedSeries.Checked = legend.Mode != LegendMode.Disabled ;
             this.checkBox_LegendDropShadow.Checked = legend.Backplane.Shadow.Type != ShadowType.None ;
 
-            this.comboBox_LegendStyle.SelectedIndex = 4;
+            int styleIndex = 4;
+            if( legend.VertAlign == VertAlign.Top )
+                styleIndex = (int)( legend.HorzAlign == HorzAlign.Left ? PredefinedLegendStyle.TopLeft : legend.HorzAlign == HorzAlign.Right ? PredefinedLegendStyle.TopRight : PredefinedLegendStyle.Top );
+            else if( legend.VertAlign == VertAlign.Bottom )
+                styleIndex = (int)( legend.HorzAlign == HorzAlign.Left ? PredefinedLegendStyle.BottomLeft : legend.HorzAlign == HorzAlign.Right ? PredefinedLegendStyle.BottomRight : PredefinedLegendStyle.Bottom );
+            else if( legend.HorzAlign == HorzAlign.Left )
+                styleIndex = (int)PredefinedLegendStyle.Left;
+            else if( legend.HorzAlign == HorzAlign.Right )
+                styleIndex = (int)PredefinedLegendStyle.Right;
+            this.comboBox_LegendStyle.SelectedIndex = styleIndex;
             this.colorDialog1.Color = legend.Backplane.FillEffect.Color;
 
             m_bIgnoreUpdates = false ;
