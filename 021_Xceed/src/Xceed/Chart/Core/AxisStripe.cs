@@ -153,10 +153,9 @@ namespace Xceed.Chart.Core
       objectDescription.m_Object        = this;
       objectDescription.m_nChartElement = ChartElement.AxisStripe;
 
-      // The three indices are in the same order as the text in GetEventDescription: series, axis,
-      // stripe.
+      // The three indices are chart, axis, stripe.
       objectDescription.m_arrIndices    = new int[3];
-      objectDescription.m_arrIndices[0] = owningAxis.OwnerChart.m_Series.IndexOf(owningAxis.OwnerChart);
+      objectDescription.m_arrIndices[0] = owningAxis.OwnerChart.Charts.IndexOf(owningAxis.OwnerChart);
       objectDescription.m_arrIndices[1] = owningAxis.OwnerAxes.LastIndexOf(owningAxis);
       objectDescription.m_arrIndices[2] = owningCollection.LastIndexOf(this);
     }
