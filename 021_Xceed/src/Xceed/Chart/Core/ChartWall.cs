@@ -191,9 +191,8 @@ namespace Xceed.Chart.Core
 			objectDescription.m_Object = this;
 			objectDescription.m_nChartElement = ChartElement.Wall;
 			objectDescription.m_arrIndices = new Int32[ 2 ];
-			// The indices hold the same two values the event description prints: the position of
-			// OwnerChart in m_arrAxes, then this wall's position in Walls.
-			objectDescription.m_arrIndices[0] = OwnerChart.m_arrAxes.IndexOf( OwnerChart );
+			// The indices hold the position of OwnerChart in Charts, then this wall's position in Walls.
+			objectDescription.m_arrIndices[0] = OwnerChart.Charts.IndexOf( OwnerChart );
 			objectDescription.m_arrIndices[1] = Walls.LastIndexOf( this );
 		}
 
