@@ -203,6 +203,21 @@ Public Class AssemblerTests
     End Sub
 
     <Fact>
+    Public Sub IfComparesNumbersOfDifferentLengthByValue()
+        Dim folder As String = NewFolder()
+        Dim main As String = WriteSource(folder, "main.a51",
+            "#if 10 > 9 && 10 >= 9 && 9 < 10 && 9 <= 10",
+            "       MOV A,#1",
+            "#endif",
+            "       RET")
+
+        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
+
+        Assert.Equal("", Errors(output))
+        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H22)
+    End Sub
+
+    <Fact>
     Public Sub AbsoluteCallAndJumpPutAddressBits8To10IntoTheOpcode()
         Dim folder As String = NewFolder()
         Dim main As String = WriteSource(folder, "main.a51",

@@ -345,7 +345,7 @@ Namespace PreprocessorExpressions
           If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
             Dim comp As Integer = 0
 
-            If result.Value < t2.Value Then
+            If CDbl(result.Value) < CDbl(t2.Value) Then
               comp = -1
             End If
 
@@ -366,7 +366,7 @@ Namespace PreprocessorExpressions
           If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
             Dim comp As Integer = 0
 
-            If result.Value <= t2.Value Then
+            If CDbl(result.Value) <= CDbl(t2.Value) Then
               comp = -1
             End If
 
@@ -387,7 +387,7 @@ Namespace PreprocessorExpressions
           If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
             Dim comp As Integer = 0
 
-            If result.Value > t2.Value Then
+            If CDbl(result.Value) > CDbl(t2.Value) Then
               comp = -1
             End If
 
@@ -408,7 +408,7 @@ Namespace PreprocessorExpressions
           If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
             Dim comp As Integer = 0
 
-            If result.Value >= t2.Value Then
+            If CDbl(result.Value) >= CDbl(t2.Value) Then
               comp = -1
             End If
 
