@@ -107,8 +107,8 @@ Namespace PreprocessorExpressions
       line = Me.ReplaceSymbols(line)
 
       '===REMOVE SIGN DIFFERENCES==============
-      'Remove +- Combination 
-      line = Regex.Replace(line, "(\+\-)|(\-\+)", "")
+      'Replace +- Combination by -
+      line = Regex.Replace(line, "(\+\-)|(\-\+)", "-")
 
       With Me.preprocessor.GetContext()
         'tokenize the preprocessor expression
