@@ -99,6 +99,26 @@ Public Class ToolsAndHelpTests
     End Sub
 
     <Fact>
+    Public Sub ExternalToolThatSavesBeforeRunReadsTheEditorsChanges()
+        Dim source As String = Path.Combine(NewFolder(), "main.a51")
+        File.WriteAllText(source, "nop" & vbCrLf)
+        ide.Projectmanager1.OpenFile(source, TD.SandDock.WindowOpenMethod.OnScreenActivate)
+        Application.DoEvents()
+        Dim editor As BxSourceEditor = DirectCast(ide.EditorInfo.ActiveEditor, BxSourceEditor)
+        Try
+            editor.SelectText(0, 0)
+            editor.SelectedText = "unsaved-change "
+            Dim tool As New ToolLauncher.ExternalToolMenuItem(ide, "Cat", "/bin/cat", source, "", True, True, False, False)
+            tool.PerformActivate()
+
+            Assert.Contains(ide.OutputList.Lines, Function(l) l.Contains("unsaved-change nop"))
+            Assert.False(editor.IsModified)
+        Finally
+            ide.Commands.GetCommand(PsCommands.CloseAllDocuments).Execute()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AboutShowsTheVersionAndThatTheLicenceServerRefusedTheActivation()
         Dim port As Integer
         Dim probe As New TcpListener(IPAddress.Loopback, 0)

@@ -192,6 +192,11 @@ Friend Class ExternalToolMenuItem
                     End Using
                 End If
 
+                ' The tool reads the files from disk, so the editors' unsaved changes go there first.
+                If SaveBeforeRun Then
+                    studio.CommandManager.GetCommand(PsCommands.SaveAll).Execute()
+                End If
+
                 ' Only the arguments and working directory are expanded. ExecutablePath is used as
                 ' stored.
                 Dim psi As New ProcessStartInfo(ExecutablePath, ExpandMacros(studio, cmd))
