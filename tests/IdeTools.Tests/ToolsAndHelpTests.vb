@@ -71,6 +71,26 @@ Public Class ToolsAndHelpTests
     End Sub
 
     <Fact>
+    Public Sub DebuggerOptionsBoxesSaveTheSettingsTheirCaptionsName()
+        Using page As New DebuggerOptions()
+            Dim box As Func(Of Integer, BxCheckBox) = Function(id) page.Controls.OfType(Of BxCheckBox)().Single(Function(c) c.TextStringID = id)
+            Try
+                page.InitializeOptions()
+                box(929).Checked = True    ' Enable "Edit" & "Continue" while debugging
+                box(1131).Checked = False  ' Update editor lines of current program counter line
+                box(1130).Checked = False  ' Update watch variables in watch windows
+                page.ApplyChangedOptions()
+
+                Assert.True(Settings.ProgStudio.Debugger.EditAndContinue)
+                Assert.False(Settings.ProgStudio.Debugger.UpdateEditor)
+                Assert.False(Settings.ProgStudio.Debugger.UpdateWatchlists)
+            Finally
+                Settings.Load()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExternalToolRunsWithThePromptedArgument()
         Dim tool As New ToolLauncher.ExternalToolMenuItem(ide, "Echo", "/bin/echo", "stored-argument", "", True, False, True, False)
         Dim prompted As String = Nothing

@@ -54,8 +54,8 @@ Partial Class DebuggerOptions
         Me.EditAndContinueCheck.Name = "BxCheckBox4"
         Me.EditAndContinueCheck.Size = New System.Drawing.Size(198, 17)
         Me.EditAndContinueCheck.TabIndex = 8
-        Me.EditAndContinueCheck.Text = "Update registers in register window"
-        Me.EditAndContinueCheck.TextStringID = 1060
+        Me.EditAndContinueCheck.Text = "Enable ""Edit"" && ""Continue"" while debugging"
+        Me.EditAndContinueCheck.TextStringID = 929
         Me.EditAndContinueCheck.UseMnemonic = False
         Me.EditAndContinueCheck.UseVisualStyleBackColor = True
         '
@@ -66,8 +66,8 @@ Partial Class DebuggerOptions
         Me.UpdateXRamCheck.Name = "BxCheckBox3"
         Me.UpdateXRamCheck.Size = New System.Drawing.Size(275, 17)
         Me.UpdateXRamCheck.TabIndex = 7
-        Me.UpdateXRamCheck.Text = "Update editor lines of current program counter line"
-        Me.UpdateXRamCheck.TextStringID = 1131
+        Me.UpdateXRamCheck.Text = "Update memory display windows (XDATA/RAM-content)"
+        Me.UpdateXRamCheck.TextStringID = 931
         Me.UpdateXRamCheck.UseMnemonic = False
         Me.UpdateXRamCheck.UseVisualStyleBackColor = True
         '
@@ -78,8 +78,8 @@ Partial Class DebuggerOptions
         Me.UpdateRamCheck.Name = "BxCheckBox2"
         Me.UpdateRamCheck.Size = New System.Drawing.Size(231, 17)
         Me.UpdateRamCheck.TabIndex = 6
-        Me.UpdateRamCheck.Text = "Update watch variables in watch windows"
-        Me.UpdateRamCheck.TextStringID = 1130
+        Me.UpdateRamCheck.Text = "Update registers in register window"
+        Me.UpdateRamCheck.TextStringID = 1060
         Me.UpdateRamCheck.UseMnemonic = False
         Me.UpdateRamCheck.UseVisualStyleBackColor = True
         '
@@ -90,8 +90,8 @@ Partial Class DebuggerOptions
         Me.UpdateWatchlistsCheck.Name = "BxCheckBox1"
         Me.UpdateWatchlistsCheck.Size = New System.Drawing.Size(320, 17)
         Me.UpdateWatchlistsCheck.TabIndex = 5
-        Me.UpdateWatchlistsCheck.Text = "Update memory display windows (XDATA/RAM-content)"
-        Me.UpdateWatchlistsCheck.TextStringID = 931
+        Me.UpdateWatchlistsCheck.Text = "Update watch variables in watch windows"
+        Me.UpdateWatchlistsCheck.TextStringID = 1130
         Me.UpdateWatchlistsCheck.UseMnemonic = False
         Me.UpdateWatchlistsCheck.UseVisualStyleBackColor = True
         '
@@ -102,8 +102,8 @@ Partial Class DebuggerOptions
         Me.UpdateEditorCheck.Name = "BxCheckEditAndContinue"
         Me.UpdateEditorCheck.Size = New System.Drawing.Size(233, 17)
         Me.UpdateEditorCheck.TabIndex = 4
-        Me.UpdateEditorCheck.Text = "Enable ""Edit"" && ""Continue"" while debugging"
-        Me.UpdateEditorCheck.TextStringID = 929
+        Me.UpdateEditorCheck.Text = "Update editor lines of current program counter line"
+        Me.UpdateEditorCheck.TextStringID = 1131
         Me.UpdateEditorCheck.UseMnemonic = False
         Me.UpdateEditorCheck.UseVisualStyleBackColor = True
         '
