@@ -502,7 +502,7 @@ Public Class BxToken
     End Function
 
     Private Shared Function ReplaceIntegerSuffix(ByVal value As String) As String
-        Return System.Text.RegularExpressions.Regex.Replace(value, "(u|U|l|L|llu|LLu|ll|LL)$", "")
+        Return System.Text.RegularExpressions.Regex.Replace(value, "[uUlL]+$", "")
     End Function
 
     Private Shared Function CharToDigit(ByVal c As Char) As Integer

@@ -123,6 +123,22 @@ Public Class CompilerTests
     End Sub
 
     ''' <summary>
+    ''' An integer constant keeps its value with a combined suffix.
+    ''' </summary>
+    <Fact>
+    Public Sub IntegerConstantsKeepTheirValue()
+        Dim obj As String = Compile("suffix.c",
+            "data unsigned char level;" & vbLf &
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    level = 42ul;" & vbLf &
+            "    level = 42LU;" & vbLf &
+            "}" & vbLf)
+        Assert.Empty(Errors())
+        Assert.Equal(New Byte() {&H0, &H75, &H0, &H2A, &H0, &H75, &H0, &H2A, &H22}, Code(LoadModule(obj), "main"))
+    End Sub
+
+    ''' <summary>
     ''' The reduction of the parse tree that starts with the enum keyword.
     ''' </summary>
     Private Shared Function EnumSpecifier(ByVal node As Parser.CalleVioReduction) As Parser.CalleVioReduction
