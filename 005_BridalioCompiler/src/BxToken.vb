@@ -494,7 +494,7 @@ Public Class BxToken
 
     Private Shared Function ReplaceHexBaseIndicator(ByVal value As String) As String
         ' 0x############xxxxxxxxxxxxxLLLLL
-        If value.StartsWith("0x") Then
+        If value.StartsWith("0x") OrElse value.StartsWith("0X") Then
             value = value.Substring(2)
         End If
 

@@ -123,19 +123,21 @@ Public Class CompilerTests
     End Sub
 
     ''' <summary>
-    ''' An integer constant keeps its value with a combined suffix.
+    ''' An integer constant keeps its value with a combined suffix or an upper-case hex prefix.
     ''' </summary>
     <Fact>
     Public Sub IntegerConstantsKeepTheirValue()
         Dim obj As String = Compile("suffix.c",
             "data unsigned char level;" & vbLf &
+            "data unsigned int wide;" & vbLf &
             "void main(void)" & vbLf &
             "{" & vbLf &
             "    level = 42ul;" & vbLf &
             "    level = 42LU;" & vbLf &
+            "    wide = 0X2A;" & vbLf &
             "}" & vbLf)
         Assert.Empty(Errors())
-        Assert.Equal(New Byte() {&H0, &H75, &H0, &H2A, &H0, &H75, &H0, &H2A, &H22}, Code(LoadModule(obj), "main"))
+        Assert.Equal(New Byte() {&H0, &H75, &H0, &H2A, &H0, &H75, &H0, &H2A, &H0, &H75, &H1, &H0, &H75, &H2, &H2A, &H22}, Code(LoadModule(obj), "main"))
     End Sub
 
     ''' <summary>
