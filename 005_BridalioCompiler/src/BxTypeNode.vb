@@ -471,9 +471,9 @@ Public Class BxTypeNode
     Return MemorySpace = BxOmf51MemorySpace.data OrElse MemorySpace = BxOmf51MemorySpace.sfr
   End Function
   Public Function IsUint8OrIntConstant() As Boolean
-    ' Any type flagged Const passes regardless of size. Without Const, the type must be an 8-bit
+    ' Any integer flagged Const passes regardless of size. Otherwise, the type must be an 8-bit
     ' unsigned integer.
-    If (Flags And BxTypeNodeID.Const) <> BxTypeNodeID.Const AndAlso _
+    If (Flags And BxTypeNodeID.ConstInteger) <> BxTypeNodeID.ConstInteger AndAlso _
       (MemorySize <> 8 OrElse _
       (Flags And BxTypeNodeID.UnsignedInteger) <> BxTypeNodeID.UnsignedInteger) _
       Then Return False

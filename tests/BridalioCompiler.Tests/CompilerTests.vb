@@ -141,6 +141,17 @@ Public Class CompilerTests
     End Sub
 
     ''' <summary>
+    ''' Only an integer constant or an unsigned byte passes where a byte is expected, not a string
+    ''' literal.
+    ''' </summary>
+    <Fact>
+    Public Sub OnlyIntegerConstantsPassAsByteOperands()
+        Assert.True(BxTypeNode.ConstInteger.IsUint8OrIntConstant())
+        Assert.True(BxTypeNode.AccumulatorTypeInfo.IsUint8OrIntConstant())
+        Assert.False(BxTypeNode.StringLiteral.IsUint8OrIntConstant())
+    End Sub
+
+    ''' <summary>
     ''' The reduction of the parse tree that starts with the enum keyword.
     ''' </summary>
     Private Shared Function EnumSpecifier(ByVal node As Parser.CalleVioReduction) As Parser.CalleVioReduction
