@@ -35,7 +35,8 @@ Module MainEntryPoint
         ProgExpress = New MainForm
         ' Run blocks until the main window closes, so the single-instance controller in Main
         ' stays alive for the whole session. (Under Mono, ShowDialog disables the dock windows.)
-        Application.Run(ProgExpress)
+        ' A constructor that failed has shown its error and closed, so disposed, the form.
+        If Not ProgExpress.IsDisposed Then Application.Run(ProgExpress)
     End Sub
 
     Private Sub HandleUnexpectedExceptionAndQuit(ex As Exception)

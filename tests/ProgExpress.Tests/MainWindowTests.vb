@@ -237,4 +237,17 @@ Public Class MainWindowTests
         ' an add-on licence whose activation no licence server confirmed does not unlock the tuner
         Assert.Equal(BxTypes.BxSoftwareProduct.ProgExpress, _form.BxSoftwareProduct)
     End Sub
+
+    <Fact>
+    Public Sub AStartWhoseChipDatabaseIsMissingShowsTheErrorAndEnds()
+        Dim chipDb As String = Bridalio.Database.SqLiteDb.GetDatabaseFilename(Bridalio.Database.DataBaseEnum.ChipDB, True)
+        File.Move(chipDb, chipDb & ".aside")
+        Try
+            Dim entry As Type = GetType(MainForm).Assembly.GetType("ProgExpress.MainEntryPoint")
+            entry.GetMethod("StartFirstInstance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {New String() {}})
+        Finally
+            File.Move(chipDb & ".aside", chipDb)
+        End Try
+        Assert.Contains(_answers.Messages, Function(m) m.Contains("ChipDB"))
+    End Sub
 End Class
