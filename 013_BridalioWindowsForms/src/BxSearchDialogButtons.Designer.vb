@@ -60,8 +60,8 @@ Partial Friend Class BxSearchDialogButtons
         Me.BtnBookmarkReplace.Name = "BtnBookmarkReplace"
         Me.BtnBookmarkReplace.Size = New System.Drawing.Size(105, 23)
         Me.BtnBookmarkReplace.TabIndex = 0
-        Me.BtnBookmarkReplace.Text = "Bookmark All"
-        Me.BtnBookmarkReplace.TextStringID = 730
+        Me.BtnBookmarkReplace.Text = "Replace"
+        Me.BtnBookmarkReplace.TextStringID = 173
         Me.BtnBookmarkReplace.TextWithColon = False
         Me.BtnBookmarkReplace.UseVisualStyleBackColor = True
         '

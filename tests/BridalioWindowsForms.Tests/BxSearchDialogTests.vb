@@ -51,4 +51,17 @@ Public Class BxSearchDialogTests
             Assert.Equal(SearchAlgorithm.RegularExpressions, dialog.SearchOptions.FindReplaceMethod)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SharedButtonOfANewButtonPanelIsLabelledForTheReplaceItRaises()
+        Dim panelType As Type = GetType(BxSearchDialog).Assembly.GetType("Bridalio.Windows.Forms.BxSearchDialogButtons")
+        Using buttons = CType(Activator.CreateInstance(panelType, True), UserControl)
+            Dim replaced As Boolean = False
+            panelType.GetEvent("ReplaceClicked").AddEventHandler(buttons, New EventHandler(Sub(s, e) replaced = True))
+            Dim sharedButton As Button = CType(Part(buttons, "BtnBookmarkReplace"), Button)
+            sharedButton.PerformClick()
+            Assert.True(replaced)
+            Assert.Equal(Bridalio.Localizer.StringProvider.GetStringByID(173, False), sharedButton.Text)
+        End Using
+    End Sub
 End Class
