@@ -292,6 +292,23 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub FileAfterAFileMissingOnDiskIsKeptInTheProject()
+        AnsweringMessageBoxes(DialogResult.OK,
+            Sub()
+                _manager.NewProject(NewProject(NewFolder(), "Gone"))
+                Dim src As Foldernode = _manager.Project(0).Src
+                _manager.CreateNewFile(src, "a.asm")
+                _manager.CreateNewFile(src, "b.asm")
+                Dim projectFile As String = _manager.Project.FileSystemPath
+                _manager.CloseProject()
+                File.Delete(Path.Combine(src.FileSystemPath, "a.asm"))
+
+                Assert.True(_manager.OpenProject(projectFile))
+                Assert.Equal("b.asm,MAIN.ASM", Labels(_manager.Project(0).Src))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FolderFindsItsFilesByAWildcardPattern()
         _ide.Ui(
             Sub()

@@ -217,8 +217,8 @@ Namespace Bridalio.Progstudio
         End Sub
 
         ''' <summary>
-        ''' Adds the file named in the element to the parent folder; fileMissing is shared with
-        ''' ReadFolder across the sibling entries.
+        ''' Adds the file named in the element to the parent folder; fileMissing is set for a
+        ''' missing file and cleared for one that is added.
         ''' </summary>
         Private Shared Sub ReadFileNode(ByVal manager As BxProjectmanager, ByVal xmlReader As XmlTextReader, ByVal parentFolder As Foldernode, ByRef fileMissing As Boolean)
 
@@ -249,12 +249,9 @@ Namespace Bridalio.Progstudio
                     Return
                 End If
 
-                ' If filenode is not marked as missing, parse it.
-                If Not fileMissing Then
-                    addedFileNode = parentFolder.AddFileNode(fileName, manager.GetImageIndex(fileName))
-                    ' The locked state follows from the image index chosen by the project manager.
-                    addedFileNode.Locked = (addedFileNode.ImageIndex = NodeImageIndex.Locked)
-                End If
+                addedFileNode = parentFolder.AddFileNode(fileName, manager.GetImageIndex(fileName))
+                ' The locked state follows from the image index chosen by the project manager.
+                addedFileNode.Locked = (addedFileNode.ImageIndex = NodeImageIndex.Locked)
 
                 fileMissing = False
 
