@@ -309,6 +309,25 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub FolderAfterAFolderMissingOnDiskIsKeptInTheProject()
+        AnsweringMessageBoxes(DialogResult.OK,
+            Sub()
+                _manager.NewProject(NewProject(NewFolder(), "GoneDir"))
+                Dim src As Foldernode = _manager.Project(0).Src
+                _manager.CreateNewFile(_manager.CreateNewFolder(src, "a"), "a.asm")
+                _manager.CreateNewFile(_manager.CreateNewFolder(src, "b"), "b.asm")
+                Dim projectFile As String = _manager.Project.FileSystemPath
+                _manager.CloseProject()
+                Directory.Delete(Path.Combine(src.FileSystemPath, "a"), True)
+
+                Assert.True(_manager.OpenProject(projectFile))
+                src = _manager.Project(0).Src
+                Assert.Equal("b,MAIN.ASM", Labels(src))
+                Assert.Equal("b.asm", Labels(src.GetSubfolders()(0)))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FolderFindsItsFilesByAWildcardPattern()
         _ide.Ui(
             Sub()

@@ -643,16 +643,15 @@ Namespace Bridalio.Progstudio
 
                         ' Check if folder exists.
                         If Not Directory.Exists(folderName) Then
-                            ' A missing folder is reported and not added, so it is dropped at the
-                            ' next save.
+                            ' A missing folder is reported and not added, so it is dropped with its
+                            ' entries at the next save.
                             projectFileMissing = True
+                            tempFolder = Nothing
                             MsgBox(String.Format(StringProvider.Strings.ProjectManager.Messages.UnableToLoadFileXItWillBeRemoved, folderName), MsgBoxStyle.Critical, My.Application.Info.ProductName)
                         Else
 
                             ' Add new folder node.
-                            If Not projectFileMissing Then
-                                tempFolder = parentFolder.AddFolderNode(folderName)
-                            End If
+                            tempFolder = parentFolder.AddFolderNode(folderName)
                             projectFileMissing = False
                         End If
 
@@ -663,9 +662,14 @@ Namespace Bridalio.Progstudio
                         xmlReader.MoveToElement()
 
                         ' Recursion consumes the folder's content up to its own end tag; a
-                        ' self-closing folder element has none and is not entered.
+                        ' self-closing folder element has none and is not entered. The content of
+                        ' a missing folder is passed over up to its end tag.
                         If Not xmlReader.IsEmptyElement AndAlso Not tempFolder Is Nothing AndAlso tempFolder.IsFileSystemSynchronisationValid() Then
                             ReadFolder(manager, xmlReader, tempFolder)
+                        ElseIf Not xmlReader.IsEmptyElement AndAlso projectFileMissing Then
+                            Dim depth As Integer = xmlReader.Depth
+                            Do While xmlReader.Read() AndAlso xmlReader.Depth > depth
+                            Loop
                         End If
 
                     ElseIf xmlReader.NodeType = XmlNodeType.Element AndAlso xmlReader.Name = ELEMENT_FILE_NODE Then
