@@ -237,6 +237,20 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub Ps6KeywordsAndUmlautsAreImportedInUpperCase()
+        _ide.Ui(
+            Sub()
+                Dim ps6 As String = Path.Combine(NewFolder(), "logic.ps6")
+                File.WriteAllText(ps6, "       MOV A,#3 and 5 ; Z" & ChrW(&HE4) & "hler" & vbCrLf)
+                _manager.NewProject(NewProject(NewFolder(), "Upper"))
+
+                Dim node As FileNode = _manager.ImportPS6File(ps6, _manager.Project(0).Src)
+
+                Assert.Equal("       MOV A,#3 AND 5 ;  Z" & ChrW(&HC4) & "hler" & vbCrLf, File.ReadAllText(node.FileSystemPath))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Ps6LabelsWithAQuestionMarkAreRenamedWhereTheyAreDefinedAndUsed()
         _ide.Ui(
             Sub()

@@ -145,7 +145,7 @@ Namespace Bridalio.Progstudio
                                 System.Text.RegularExpressions.Regex.Replace( _
                                     Content.Tokens(index).Text, _
                                     ImportTokenReplacer.RE_CONSTANTUPPERCASE, _
-                                    "${keyword?upper}", _
+                                    Function(m As Match) m.Groups("keyword").Value.ToUpper(), _
                                     RegexOptions.IgnoreCase Or RegexOptions.Compiled)
 
                     End Select
@@ -278,7 +278,7 @@ Namespace Bridalio.Progstudio
                     System.Text.RegularExpressions.Regex.Replace( _
                         Content.Tokens(index).Text, _
                         "([öäü])", _
-                        "${1?upper}", _
+                        Function(m As Match) m.Value.ToUpper(), _
                         RegexOptions.IgnoreCase Or RegexOptions.Compiled)
                 ' The inline (?-i:...) keeps this match case-sensitive despite IgnoreCase. The
                 ' text quote, comma, underscore, quote, when not preceded by a word character,
