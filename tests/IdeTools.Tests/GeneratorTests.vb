@@ -130,6 +130,21 @@ Public Class GeneratorTests
         Assert.DoesNotContain(Bridalio.Localizer.StringProvider.Strings.ProjectManager.Generator.SourceTemplates.TodoHandleTimer0Interrupt, handlers)
     End Sub
 
+    <Fact>
+    Public Sub EightWireLcdWithAnEmptyDataPinIsGenerated()
+        Using wizard As Generator = NewWizard()
+            Click(wizard.RadioLCDCreateCode)
+            Click(wizard.LcdRadio8Wire)
+            ' Pins P2.0 to P2.6 and the last one left empty.
+            Dim pins As TextBox() = {wizard.LcdTextBoxData0, wizard.LcdTextBoxData1, wizard.LcdTextBoxData2, wizard.LcdTextBoxData3, wizard.LcdTextBoxData4, wizard.LcdTextBoxData5, wizard.LcdTextBoxData6, wizard.LcdTextBoxData7}
+            For n As Integer = 0 To 7
+                pins(n).Text = If(n < 7, "P2." & n, "")
+            Next
+            wizard.GenerateWizardCode()
+        End Using
+        Assert.Contains("P2.6", Generator.GeneratedData.ConstantsDefinitionCode)
+    End Sub
+
     Private Shared Function Reload(timer As Bridalio.Progstudio.Timer) As String
         Return timer.HighByte.ToString("X2") & " " & timer.LoByte.ToString("X2")
     End Function

@@ -314,6 +314,9 @@ Partial Public Class Generator
                 If Integer.TryParse(LcdAddr(n).Substring(LcdAddr(n).Length - 1, 1), val) AndAlso val <> n Then
                     Return False
                 End If
+            Else
+                ' An empty pin name has no prefix to share.
+                Return False
             End If
         Next
 
