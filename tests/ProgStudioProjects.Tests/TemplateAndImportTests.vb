@@ -79,6 +79,24 @@ Public Class TemplateAndImportTests
     End Sub
 
     <Fact>
+    Public Sub SystemPageKeepsTheProjectNameCheckboxHiddenWhenSetBeforeItIsShown()
+        _ide.Ui(
+            Sub()
+                Using form As New Form()
+                    Dim page As New BxSystem()
+                    form.Controls.Add(page)
+                    page.ShowUseProjectNameCheckbox = False
+                    form.Show()
+
+                    Assert.False(page.ShowUseProjectNameCheckbox)
+                    Assert.False(page.UseProjectNameCheckbox.Visible)
+                    Assert.False(page.UseProjectNameCheckbox.Checked)
+                    Assert.True(Find(Of Bridalio.Windows.Forms.BxClearableTextbox)(page, "SystemNameTextbox").Visible)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CProjectFromTheNewProjectDialogInGodModeBuildsWithSdcc()
         Dim folder As String = NewFolder()
         Dim manager As BxProjectmanager = _ide.Studio.Projectmanager1

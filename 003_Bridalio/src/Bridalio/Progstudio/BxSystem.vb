@@ -33,17 +33,21 @@ Public Class BxSystem
         End Get
     End Property
 
+    ' Kept apart from the checkbox's Visible, which reads False while the parent form is not shown.
+    Private _showUseProjectNameCheckbox As Boolean = True
+
     <System.ComponentModel.DefaultValueAttribute(True)> _
     Public Property ShowUseProjectNameCheckbox() As Boolean
         Get
-            Return UseProjectNameCheckbox.Visible
+            Return _showUseProjectNameCheckbox
         End Get
         Set(ByVal value As Boolean)
-            ' Returning early when visibility already matches leaves Checked alone. Checked is set
+            ' Returning early when the setting already matches leaves Checked alone. Checked is set
             ' first, so its CheckedChanged handler runs: hiding the checkbox unchecks it and
             ' brings the name textbox back.
-            If Me.UseProjectNameCheckbox.Visible = value Then Return
+            If _showUseProjectNameCheckbox = value Then Return
 
+            _showUseProjectNameCheckbox = value
             UseProjectNameCheckbox.Checked = value
             UseProjectNameCheckbox.Visible = value
         End Set
