@@ -112,4 +112,33 @@ Public Class BinaryDocumentTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Saving in place, with Save and with SaveAsBinaryAsync, after inserting a block longer than
+    ''' a stream buffer before an unchanged region of a large file that is longer than the copy
+    ''' buffer moves the region up intact.
+    ''' </summary>
+    <Fact>
+    Public Sub SavingInPlaceAfterAnInsertMovesALargeRegionIntact()
+        Dim file As String = HexFileIOTests.TempFile(".bin")
+        Dim original As Byte() = Pattern(21 * 1024 * 1024)
+        Dim block As Byte() = Pattern(70000)
+        Dim expected As New List(Of Byte)(original)
+        expected.InsertRange(1000, block)
+        Try
+            For Each inBackground As Boolean In {False, True}
+                IO.File.WriteAllBytes(file, original)
+                Using doc As New BxBinaryDocument(file), done As New Threading.ManualResetEvent(False)
+                    AddHandler doc.SaveBinaryCompleted, Sub(sender, e) done.Set()
+                    doc.Seek(1000, SeekOrigin.Begin)
+                    doc.Insert(block, 0, block.Length)
+                    If inBackground Then doc.SaveAsBinaryAsync(file) Else doc.Save() : done.Set()
+                    Assert.True(done.WaitOne(60000))
+                End Using
+                Assert.Equal(expected.ToArray(), IO.File.ReadAllBytes(file))
+            Next
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

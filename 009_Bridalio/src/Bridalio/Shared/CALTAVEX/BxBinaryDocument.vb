@@ -472,10 +472,13 @@ Public Class BxBinaryDocument
 							Dim addressInFile As Long = entry.Value.OffsetInFile
 							Dim addressInDoc As Long = entry.Key
 							If addressInFile <> addressInDoc Then
-								copyStream.Seek(addressInFile, IO.SeekOrigin.Begin)
-								saveStream.Seek(addressInDoc, IO.SeekOrigin.Begin)
+								' The region moves up over its own later bytes, so it is copied from
+								' its end: each chunk is read before the chunk below it is written.
 								Do Until remaining <= 0
-									readed = copyStream.Read(buffer, 0, CInt(Math.Min(buffer.Length, remaining)))
+									readed = Math.Min(buffer.Length, remaining)
+									copyStream.Seek(addressInFile + remaining - readed, IO.SeekOrigin.Begin)
+									saveStream.Seek(addressInDoc + remaining - readed, IO.SeekOrigin.Begin)
+									readed = copyStream.Read(buffer, 0, CInt(readed))
 									saveStream.Write(buffer, 0, CInt(readed))
 									remaining -= readed
 								Loop
@@ -988,10 +991,13 @@ Public Class BxBinaryDocument
 							' source skips a region already at its own offset, because its bytes
 							' are already in place.
 							If addressInFile <> addressInDoc OrElse createNewFile Then
-								copyStream.Seek(addressInFile, IO.SeekOrigin.Begin)
-								saveStream.Seek(addressInDoc, IO.SeekOrigin.Begin)
+								' The region moves up over its own later bytes, so it is copied from
+								' its end: each chunk is read before the chunk below it is written.
 								Do Until remaining <= 0
-									readed = copyStream.Read(buffer, 0, CInt(Math.Min(buffer.Length, remaining)))
+									readed = Math.Min(buffer.Length, remaining)
+									copyStream.Seek(addressInFile + remaining - readed, IO.SeekOrigin.Begin)
+									saveStream.Seek(addressInDoc + remaining - readed, IO.SeekOrigin.Begin)
+									readed = copyStream.Read(buffer, 0, CInt(readed))
 									saveStream.Write(buffer, 0, CInt(readed))
 									remaining -= readed
 									currentCount += readed
