@@ -118,11 +118,11 @@ Public Class BxFileIO
                 End Select
             End If
         Catch ex As System.Exception
-            ' IndexOutOfRangeException ends the load silently with no prompt, leaving databuffer
-            ' as the loader left it. Every other exception, including the initValue range error
-            ' above, goes to the report prompt. Nothing is rethrown, so callers cannot detect a
-            ' failed load.
-            If TypeOf (ex) Is System.IndexOutOfRangeException Then Exit Sub
+            ' IndexOutOfRangeException, such as a loader's from a line cut short, goes on to the
+            ' caller with no prompt, so a partly filled databuffer is not taken for a loaded file.
+            ' Every other exception, including the initValue range error above, goes to the report
+            ' prompt. It is not rethrown, so callers cannot detect such a failed load.
+            If TypeOf (ex) Is System.IndexOutOfRangeException Then Throw
             If MsgBox("The application failed to load file '" & filename & "' due to an unexpected io error." & vbCrLf & "Whould you like to report this error to the developers?", CType(vbQuestion + vbYesNo, MsgBoxStyle)) = vbYes Then
                 Using report As New BxReport()
                     If File.Exists(filename) Then
