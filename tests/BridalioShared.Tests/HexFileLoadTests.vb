@@ -84,4 +84,19 @@ Public Class HexFileLoadTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' An S-record file with a line cut short after its count field fails to load instead of
+    ''' handing back the buffer as the loader left it.
+    ''' </summary>
+    <Fact>
+    Public Sub SRecordLineCutShortFailsTheLoad()
+        Dim file As String = WriteTemp(".s19", {"S00600004844521B", "S113", "S9030000FC"})
+        Try
+            Dim buffer(0) As Byte
+            Assert.Throws(Of IndexOutOfRangeException)(Sub() BxFileIO.LoadFile(file, HexFileFormat.Motorola, buffer))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

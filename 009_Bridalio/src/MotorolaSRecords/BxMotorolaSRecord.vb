@@ -192,14 +192,11 @@ Friend NotInheritable Class BxMotorolaSRecord
                 End If
             Loop Until bEnd
         Catch ex As Exception
-            ' An IndexOutOfRangeException, e.g. from a line shorter than its count field claims or
-            ' an address past the buffer end, ends loading without any message. Other exceptions
-            ' are only shown, not rethrown, so the caller always gets back a buffer holding the
-            ' records stored up to that point.
-            If TypeOf ex Is IndexOutOfRangeException Then
-            Else
-                MsgBox(ex.Message)
-            End If
+            ' Any exception, such as the checksum or record type error above or an
+            ' IndexOutOfRangeException from a line shorter than its count field claims or an
+            ' address past the buffer end, goes on to the caller once the buffer is trimmed below,
+            ' so the records stored up to that point are never taken for a loaded file.
+            Throw
         Finally
             CurrentStream.Close()
             '   Array Wieder kleiner machen. Je nachdem ob wir mit oder ohne Laden 

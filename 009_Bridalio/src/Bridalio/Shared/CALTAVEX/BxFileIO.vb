@@ -49,8 +49,8 @@ Public Class BxFileIO
     End Function
     Public Shared Sub LoadFile(ByVal filename As String, ByVal format As HexFileFormat, ByRef databuffer() As Byte, Optional ByVal useroffset As Integer = 0, Optional ByVal preserve As Boolean = False, Optional ByVal initValue As Integer = -1, Optional ByVal databufferByteCount As Integer = -1, Optional ByVal bufferOverSize As Integer = 0)
         Try
-            ' This throw happens inside the Try, so it ends in the report prompt below rather than
-            ' reaching the caller.
+            ' This throw happens inside the Try, so it goes to the report prompt below before it
+            ' reaches the caller.
             If initValue > &HFF Then
                 Throw New ArgumentOutOfRangeException("initValue")
             End If
@@ -79,8 +79,8 @@ Public Class BxFileIO
                     Case HexFileFormat.Intel
                         BxInOutIntelHex.LoadIntelHexFile(filename, databuffer, useroffset, preserve, initValueByte, databufferByteCount, bufferOverSize)
                     Case HexFileFormat.Motorola
-                        ' Invalid lines or checksums in an S-record file are not reported. The
-                        ' load ends as if it had succeeded.
+                        ' The S-record loader throws neither of these two; its checksum and
+                        ' record errors go to the Catch below like any other loader's.
                         Try
                             BxInOutMotorolaHex.LoadMotorolaSRecordFile(filename, databuffer, useroffset, preserve, initValueByte, databufferByteCount, bufferOverSize)
                         Catch ex2 As CaltaVexHexFileContainsInvalidLinesException
@@ -121,8 +121,9 @@ Public Class BxFileIO
             ' IndexOutOfRangeException, such as a loader's from a line cut short, goes on to the
             ' caller with no prompt, so a partly filled databuffer is not taken for a loaded file.
             ' Every other exception, including the initValue range error above, goes to the report
-            ' prompt. It is not rethrown, so callers cannot detect such a failed load.
-            If TypeOf (ex) Is System.IndexOutOfRangeException Then Throw
+            ' prompt and then on to the caller too. Auto and Unknown pass on the one that their
+            ' recursive call has already shown.
+            If TypeOf (ex) Is System.IndexOutOfRangeException OrElse format = HexFileFormat.Unknown OrElse format = HexFileFormat.Auto Then Throw
             If MsgBox("The application failed to load file '" & filename & "' due to an unexpected io error." & vbCrLf & "Whould you like to report this error to the developers?", CType(vbQuestion + vbYesNo, MsgBoxStyle)) = vbYes Then
                 Using report As New BxReport()
                     If File.Exists(filename) Then
@@ -133,6 +134,7 @@ Public Class BxFileIO
                     report.PostReport()
                 End Using
             End If
+            Throw
         End Try
     End Sub
     Public Shared Function LoadFile(ByVal aFileName As String, Optional ByVal format As HexFileFormat = HexFileFormat.Auto) As BxBinaryDocument
