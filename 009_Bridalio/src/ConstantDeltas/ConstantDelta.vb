@@ -262,7 +262,7 @@ Namespace ConstantDeltas
 
 			Dim file As Bridalio.[Shared].CALTAVEX.BxBinaryDocument = Bridalio.[Shared].CALTAVEX.BxFileIO.LoadFile(binaryFile, HexFileFormat.Auto)
 
-			' Off offset 0 the run is split first. The function has no Return, so its result is 0.
+			' Off offset 0 the run is split first. Returns the inserted length.
 			Dim cnst As New DocumentDeltas.WrappedDocumentDelta(file, 0, file.Length, True)
 			If deltaOffset = 0 Then
 				cnst.InsertBefore(Me)
@@ -271,6 +271,7 @@ Namespace ConstantDeltas
 				cnst.InsertAfter(Me)
 			End If
 
+			Return cnst.Length
 		End Function
 		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As DeltaItems.Delta
 			If aDeltaIndex < 0 OrElse aDeltaIndex > Me.Length Then

@@ -371,7 +371,7 @@ Namespace MemoryDeltas
 
 			' The whole file is wrapped as one delta. At offset 0 it goes to InsertBefore; elsewhere
 			' this delta is split first and the file passed to InsertAfter with the head. Returns
-			' 0, not the inserted length.
+			' the inserted length.
 			Dim cnst As New WrappedDocumentDelta(file, 0, file.Length, True)
 			If deltaOffset = 0 Then
 				cnst.InsertBefore(Me)
@@ -380,7 +380,7 @@ Namespace MemoryDeltas
 				cnst.InsertAfter(Me)
 			End If
 
-			Return 0
+			Return cnst.Length
 		End Function
 		Public Overrides Function Clone(ByVal aDeltaIndex As Long, ByVal aLength As Long) As DeltaItems.Delta
 			If (aLength <> 0) AndAlso (aDeltaIndex >= Length) Then
