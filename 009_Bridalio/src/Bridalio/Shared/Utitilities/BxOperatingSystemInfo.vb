@@ -453,6 +453,8 @@ Namespace Bridalio.Shared.Utitilities
 
     Public Shared Function Is64BitWindows() As Boolean
       Dim _is64BitWindows As Boolean = False
+      ' A 64-bit process runs only on 64-bit Windows, yet IsWow64Process reports False for it.
+      If Global.System.Environment.Is64BitProcess Then Return True
       ' The export is looked up first so that IsWow64Process is called only where kernel32
       ' provides it.
       If SafeNativeMethods.DoesWin32MethodExist("kernel32.dll", "IsWow64Process") Then
