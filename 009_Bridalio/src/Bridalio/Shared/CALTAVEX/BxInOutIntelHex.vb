@@ -319,7 +319,9 @@ Namespace Bridalio.[Shared].CALTAVEX
                     End If
                 Loop Until redrawForm
             Catch exp As Exception
-                MsgBox(exp.Message)
+                ' A parse or checksum error goes on to the caller once the file is closed, so a
+                ' partly loaded buffer is never taken for a loaded file.
+                Throw
             Finally
                 s.Close()
             End Try
