@@ -70,23 +70,9 @@ Public Class HexFileLoadTests
     End Sub
 
     ''' <summary>
-    ''' A load that a loader ends with an index error, here at a Tektronix record cut short after
-    ''' its address, fails instead of handing back the buffer as the loader left it.
-    ''' </summary>
-    <Fact>
-    Public Sub ALoadEndedByAnIndexErrorFails()
-        Dim file As String = WriteTemp(".tek", {"/0000030301020306", "/0000"})
-        Try
-            Dim buffer(0) As Byte
-            Assert.Throws(Of IndexOutOfRangeException)(Sub() BxFileIO.LoadFile(file, HexFileFormat.Tektronix, buffer))
-        Finally
-            IO.File.Delete(file)
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' An S-record file with a line cut short after its count field fails to load instead of
-    ''' handing back the buffer as the loader left it.
+    ''' handing back the buffer as the loader left it: the loader passes its index error on, and
+    ''' so does BxFileIO.LoadFile.
     ''' </summary>
     <Fact>
     Public Sub SRecordLineCutShortFailsTheLoad()

@@ -203,34 +203,22 @@ Public Class AssemblerTests
     End Sub
 
     <Fact>
-    Public Sub IfComparesNumbersOfDifferentLengthByValue()
-        Dim folder As String = NewFolder()
-        Dim main As String = WriteSource(folder, "main.a51",
-            "#if 10 > 9 && 10 >= 9 && 9 < 10 && 9 <= 10",
-            "       MOV A,#1",
-            "#endif",
-            "       RET")
-
-        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
-
-        Assert.Equal("", Errors(output))
-        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H22)
-    End Sub
-
-    <Fact>
-    Public Sub IfPlusFollowedByMinusSubtracts()
+    Public Sub IfExpressionsCompareNumbersByValueAndFoldPlusMinusToMinus()
         Dim folder As String = NewFolder()
         Dim main As String = WriteSource(folder, "main.a51",
             "#define OFFSET -3",
-            "#if 5+OFFSET == 2 && 5-+3 == 2",
+            "#if 10 > 9 && 10 >= 9 && 9 < 10 && 9 <= 10",
             "       MOV A,#1",
+            "#endif",
+            "#if 5+OFFSET == 2 && 5-+3 == 2",
+            "       MOV A,#2",
             "#endif",
             "       RET")
 
         Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
 
         Assert.Equal("", Errors(output))
-        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H22)
+        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H74, &H2, &H22)
     End Sub
 
     <Fact>

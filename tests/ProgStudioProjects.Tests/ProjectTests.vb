@@ -306,37 +306,23 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
-    Public Sub FileAfterAFileMissingOnDiskIsKeptInTheProject()
+    Public Sub EntriesAfterEntriesMissingOnDiskAreKeptInTheProject()
         AnsweringMessageBoxes(DialogResult.OK,
             Sub()
                 _manager.NewProject(NewProject(NewFolder(), "Gone"))
                 Dim src As Foldernode = _manager.Project(0).Src
-                _manager.CreateNewFile(src, "a.asm")
-                _manager.CreateNewFile(src, "b.asm")
-                Dim projectFile As String = _manager.Project.FileSystemPath
-                _manager.CloseProject()
-                File.Delete(Path.Combine(src.FileSystemPath, "a.asm"))
-
-                Assert.True(_manager.OpenProject(projectFile))
-                Assert.Equal("b.asm,MAIN.ASM", Labels(_manager.Project(0).Src))
-            End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub FolderAfterAFolderMissingOnDiskIsKeptInTheProject()
-        AnsweringMessageBoxes(DialogResult.OK,
-            Sub()
-                _manager.NewProject(NewProject(NewFolder(), "GoneDir"))
-                Dim src As Foldernode = _manager.Project(0).Src
                 _manager.CreateNewFile(_manager.CreateNewFolder(src, "a"), "a.asm")
                 _manager.CreateNewFile(_manager.CreateNewFolder(src, "b"), "b.asm")
+                _manager.CreateNewFile(src, "c.asm")
+                _manager.CreateNewFile(src, "d.asm")
                 Dim projectFile As String = _manager.Project.FileSystemPath
                 _manager.CloseProject()
                 Directory.Delete(Path.Combine(src.FileSystemPath, "a"), True)
+                File.Delete(Path.Combine(src.FileSystemPath, "c.asm"))
 
                 Assert.True(_manager.OpenProject(projectFile))
                 src = _manager.Project(0).Src
-                Assert.Equal("b,MAIN.ASM", Labels(src))
+                Assert.Equal("b,d.asm,MAIN.ASM", Labels(src))
                 Assert.Equal("b.asm", Labels(src.GetSubfolders()(0)))
             End Sub)
     End Sub
