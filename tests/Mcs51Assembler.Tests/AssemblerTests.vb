@@ -184,41 +184,29 @@ Public Class AssemblerTests
     End Sub
 
     <Fact>
-    Public Sub IfExpressionsReadHexLiteralsAndTestWhetherASymbolIsDefined()
+    Public Sub IfExpressionsReadHexLiteralsDefinedSymbolsComparisonsAndSigns()
         Dim folder As String = NewFolder()
         Dim main As String = WriteSource(folder, "main.a51",
             "#define VERSION 0x10",
+            "#define OFFSET -3",
             "#if VERSION == 16 && 0FFh == 255",
             "       MOV A,#1",
             "#endif",
             "#if defined(UNSET) || !defined(VERSION)",
             "       MOV A,#2",
             "#endif",
-            "       RET")
-
-        Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
-
-        Assert.Equal("", Errors(output))
-        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H22)
-    End Sub
-
-    <Fact>
-    Public Sub IfExpressionsCompareNumbersByValueAndFoldPlusMinusToMinus()
-        Dim folder As String = NewFolder()
-        Dim main As String = WriteSource(folder, "main.a51",
-            "#define OFFSET -3",
             "#if 10 > 9 && 10 >= 9 && 9 < 10 && 9 <= 10",
-            "       MOV A,#1",
+            "       MOV A,#3",
             "#endif",
             "#if 5+OFFSET == 2 && 5-+3 == 2",
-            "       MOV A,#2",
+            "       MOV A,#4",
             "#endif",
             "       RET")
 
         Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
 
         Assert.Equal("", Errors(output))
-        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H74, &H2, &H22)
+        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H74, &H3, &H74, &H4, &H22)
     End Sub
 
     <Fact>
