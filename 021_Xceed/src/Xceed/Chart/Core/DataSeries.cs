@@ -592,8 +592,6 @@ Check DataSeriesType property." );
             if ( enumerator == null )
                 throw new Exception( "Cant get the enumerator for the collection." );
 
-            enumerator.Reset();
-
             // The series is cleared only after an enumerator is obtained, so a null source or a
             // failed enumerator leaves the old data in place.
             this.Clear();
