@@ -230,20 +230,21 @@ Public Class BxToken
 
             Dim value As Int32
 
-            ' A leading 1-9 means decimal. A leading 0 without x/X means octal, so a lone "0"
-            ' is read in base 8 and gives 0.
-            If System.Text.RegularExpressions.Regex.IsMatch(Me._text, "^[1-9]") Then
+            ' A leading 1-9 with decimal digits means decimal. A leading 0 with octal digits means
+            ' octal, so a lone "0" is read in base 8 and gives 0. 0x or 0X with hex digits means
+            ' hex. Each may end in an integer suffix.
+            If System.Text.RegularExpressions.Regex.IsMatch(Me._text, "^[1-9][0-9]*[uUlL]*$") Then
                 value = CreateValueFromString(10)
 
-            ElseIf System.Text.RegularExpressions.Regex.IsMatch(Me._text, "^0(?![xX])") Then
+            ElseIf System.Text.RegularExpressions.Regex.IsMatch(Me._text, "^0[0-7]*[uUlL]*$") Then
                 value = CreateValueFromString(8)
 
-            ElseIf System.Text.RegularExpressions.Regex.IsMatch(_text, "^(0x+|0X+)") Then
+            ElseIf System.Text.RegularExpressions.Regex.IsMatch(_text, "^0[xX][0-9a-fA-F]+[uUlL]*$") Then
                 value = CreateValueFromString(16)
 
             Else
-                ' Unrecognised forms report error 20 and carry the value 1, so later stages
-                ' still get a usable constant.
+                ' Unrecognised forms, such as a floating constant (1.5, 1e3), report error 20 and
+                ' carry the value 1, so later stages still get a usable constant.
                 value = 1
                 BxCompiler.Singleton.ErrorList.Add(20, Me, BxErrorType.[Error])
             End If

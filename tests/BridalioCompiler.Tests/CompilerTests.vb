@@ -164,8 +164,8 @@ Public Class CompilerTests
     End Function
 
     ''' <summary>
-    ''' A syntax error and an undefined identifier are reported with their error's text at the
-    ''' line and column (both counted from 1) of the token.
+    ''' A syntax error, an undefined identifier and a floating constant are reported with their
+    ''' error's text at the line and column (both counted from 1) of the token.
     ''' </summary>
     <Fact>
     Public Sub SyntaxErrorAndUndefinedIdentifierAreReportedAtTheirToken()
@@ -188,6 +188,16 @@ Public Class CompilerTests
         Dim undefined As BxCompilerErrorItem = Assert.Single(Errors(), Function(e) e.Description = MessageOf(BxErrorID.IdentifierMissing))
         Assert.Equal(3, undefined.Line)
         Assert.Equal(5, undefined.Column)
+
+        ' A floating constant is no integer constant: its fraction or exponent is not read as digits.
+        Compile("float.c",
+            "data unsigned char level;" & vbLf &
+            "void main(void)" & vbLf &
+            "{" & vbLf &
+            "    level = 1.5;" & vbLf &
+            "    level = 1e3;" & vbLf &
+            "}" & vbLf)
+        Assert.Equal(New String() {"4:13", "5:13"}, Errors().Where(Function(e) e.Description = MessageOf(BxErrorID.SyntaxError)).Select(Function(e) e.Line & ":" & e.Column).ToArray())
     End Sub
 
 End Class
