@@ -316,14 +316,12 @@ Public Class BxToken
 #Region "Public Methoden"
 
     Public Sub UnescapeText()
-        ' Only string literals are unescaped. Escapes not listed here stay as written.
+        ' Only string literals are unescaped. Escapes not listed here stay as written. Each escape
+        ' is found from left to right and replaced on its own, so the backslash that an escaped
+        ' backslash gives does not start another escape ("\\n" gives \n, not a newline).
         If Me.ID = BxTokenID.StringLiteral Then
-            _text = _text.Replace("\\", "\")
-            _text = _text.Replace("\a", vbAlert)
-            _text = _text.Replace("\n", vbLf)
-            _text = _text.Replace("\b", vbBack)
-            _text = _text.Replace("\t", vbTab)
-            _text = _text.Replace("\r", vbCr)
+            _text = System.Text.RegularExpressions.Regex.Replace(_text, "\\[\\abntr]",
+                Function(m) m.Value.Replace("\\", "\").Replace("\a", vbAlert).Replace("\n", vbLf).Replace("\b", vbBack).Replace("\t", vbTab).Replace("\r", vbCr))
         End If
     End Sub
 

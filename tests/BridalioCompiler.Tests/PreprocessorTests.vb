@@ -37,6 +37,9 @@ Public Class PreprocessorTests
     Public Sub CharacterConstantsAndEscapesAreWrittenBackAsSource()
         Assert.Equal("x = 'b'; y = '\n'; s = ""A" & Char.ConvertFromUtf32(&H1F600) & """;" & vbLf,
                      Preprocess("x = 'b'; y = '\n'; s = ""\u0041\U0001F600"";" & vbLf))
+        ' A stringized argument is unescaped from left to right: a\\n gives a backslash and n.
+        WriteSource("pp.c", "#define S(x) #x" & vbLf & "S(a\\n)" & vbLf)
+        Assert.Equal("a\n", New BxPreprocessor().ProcessInput(SourcePath("pp.c")).Single(Function(t) t.ID = BxTokenID.StringLiteral).Text)
     End Sub
 
 End Class
