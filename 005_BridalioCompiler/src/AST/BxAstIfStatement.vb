@@ -185,15 +185,20 @@ Namespace AST
 
                     ' The long form only warns when the body actually fit a signed byte. The short
                     ' form is an error when it did not.
+                    ' The jump emitted with 0 gets the end of the body: the LJMP (opcode at
+                    ' startInstruction + 2) its offset in the code, the short jump its distance.
                     If bodySize > 127 Then
                         If relDistance >= SByte.MinValue AndAlso relDistance <= SByte.MaxValue Then
                             BxCompiler.AddWarning("The condition for the branch statement should be changed to 'if?.Z=0' and the preceeding 'JMP' instruction should be changed into a 'JNZ'.", Me.IfKeywordToken)
                         End If
+                        definition.MCS51Code.SetByte(startInstruction + 3, CByte(definition.MCS51Code.Offset() >> 8))
+                        definition.MCS51Code.SetByte(startInstruction + 4, CByte(definition.MCS51Code.Offset() And &HFF))
                     Else
                         If relDistance < SByte.MinValue OrElse relDistance > SByte.MaxValue Then
                             ' YOU OFFSET IS TOO BIG!
                             BxCompiler.AddError(BxErrorID.RelativeJmpDestinationIsToFarAway, Me.IfKeywordToken)
                         End If
+                        definition.MCS51Code.SetByte(startInstruction + 1, CByte(relDistance And &HFF))
                     End If
                 Else
                     Throw New NotSupportedException()
@@ -237,6 +242,7 @@ Namespace AST
                     ' YOU OFFSET IS TOO BIG!
                     Throw New NotImplementedException()
                 End If
+                definition.MCS51Code.SetByte(jmpTarget, CByte(relDistance))
             Else
                 Throw New NotImplementedException()
             End If
@@ -291,12 +297,18 @@ Namespace AST
                     Dim endIFB As UInt16 = CType(definition.MCS51Code.Offset(), UInt16)
                     relDistance = endIFB - jmpTarget + If(Me.ElseBody.GetAssumedCodeSize() > 127, 3, 2)
                     ' Wenn If größer 127 darf diese Soll NICHT kürzer sein!
+                    ' The test jump, whose operand emitted as 0 is at afterbodyTarget, gets the start
+                    ' of the else-branch behind the jump that closes the then-branch.
                     If bodySize > 127 Then
                         If relDistance >= SByte.MinValue AndAlso relDistance <= SByte.MaxValue Then
                             BxCompiler.AddWarning("The condition for the first branch statement should be changed to 'if?.Z=0' and the preceeding 'JMP' instruction should be changed into a 'JNZ'.", Me.IfKeywordToken)
                         End If
+                        definition.MCS51Code.SetByte(afterbodyTarget, CByte((jmpTarget + relDistance) >> 8))
+                        definition.MCS51Code.SetByte(afterbodyTarget + 1, CByte((jmpTarget + relDistance) And &HFF))
                     ElseIf relDistance > SByte.MaxValue Then
                         BxCompiler.AddError(BxErrorID.RelativeJmpDestinationIsToFarAway, Me.IfKeywordToken)
+                    Else
+                        definition.MCS51Code.SetByte(afterbodyTarget, CByte(relDistance))
                     End If
                     ' bodySize now holds the else estimate. It decides whether the jump closing
                     ' the then-branch, which skips the else-branch, is an LJMP or an SJMP.
@@ -315,14 +327,19 @@ Namespace AST
 
                     ' As with the then-branch, a long jump over a body that fits a signed byte
                     ' only warns, while a short jump that cannot reach is an error.
+                    ' The closing jump, emitted as 0 just before elseTarget, gets the end of the
+                    ' else-branch.
                     If bodySize > 127 Then
                         If relElse <= SByte.MaxValue Then
                             BxCompiler.AddWarning("The first branch statement has a very large body. Use a less straight implementation which uses a while Statement the condition IF.ACC.0=1 and then DEC ACC.", Me.IfKeywordToken)
                         End If
+                        definition.MCS51Code.SetByte(elseTarget - 2, CByte(definition.MCS51Code.Offset() >> 8))
+                        definition.MCS51Code.SetByte(elseTarget - 1, CByte(definition.MCS51Code.Offset() And &HFF))
                     Else
                         If relElse > SByte.MaxValue Then
                             BxCompiler.AddError("The first branch is larger then 127 bytes (" & relElse & " bytes). Use a less straight implementation which uses a while Statement the condition IF.ACC.0=1 and then DEC ACC.", Me.IfKeywordToken)
                         End If
+                        definition.MCS51Code.SetByte(elseTarget - 1, CByte(relElse And &HFF))
                     End If
                 Else
                     Throw New NotImplementedException()
@@ -357,6 +374,7 @@ Namespace AST
                     ' INTERNAL ERROR: This statement should not be larger > 128 BYtes
                     Throw New NotImplementedException()
                 End If
+                definition.MCS51Code.SetByte(afterIfBody - 1, CByte(jmpDistance))
                 Me.ElseBody?.Process(definition)
                 ' The SJMP must reach the end of the else-branch within a signed byte.
                 jmpDistance = definition.MCS51Code.Offset() - instrStart
@@ -364,6 +382,7 @@ Namespace AST
                     ' INTERNAL ERROR: This statement should not be larger > 128 BYtes
                     Throw New NotImplementedException()
                 End If
+                definition.MCS51Code.SetByte(afterElseBody, CByte(jmpDistance))
             Else
                 Throw New NotImplementedException()
             End If
