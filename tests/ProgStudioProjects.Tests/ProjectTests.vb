@@ -111,6 +111,7 @@ Public Class ProjectTests
                 Dim cSystem As New Systemnode(True, "Board", CStr(project.GetSystemPath("Board")), BxMcs51ChipManufacturerList.GetInstance().Default8051, True)
                 cSystem.Config.UsedCompiler = BxCompilerType.SDCC
                 project.AddSystem(cSystem)
+                project(0).Config.BxAsmPPOut = True
                 Dim src As Foldernode = project(0).Src
 
                 Dim lib1 As Foldernode = _manager.CreateNewFolder(src, "lib")
@@ -126,6 +127,7 @@ Public Class ProjectTests
                 Assert.True(File.Exists(Path.Combine(folder, "Parts", "Source", "table.inc")))
                 Assert.True(project(1).IsCSystem)
                 Assert.Equal(BxCompilerType.SDCC, project(1).Config.UsedCompiler)
+                Assert.True(project(0).Config.BxAsmPPOut)
                 Assert.Equal("Main.c", Labels(project(1).Src))
                 Assert.Same(project(0), _manager.ActiveSystem)
             End Sub)

@@ -129,7 +129,7 @@ Namespace Bridalio.Progstudio
             WriteSystemXmlEntry(xmlWriter, ELEMENT_XRAM_SIZE, CStr(node.Config.XRamSize))
             WriteSystemXmlEntry(xmlWriter, ELEMENT_BX_C51_ABORT_LEVEL, CStr(node.Config.BxC51AbortLevel))
 
-            WriteSystemXmlEntry(xmlWriter, ELEMENT_FREQUENCY, CStr(node.Config.Frequency))
+            WriteSystemXmlEntry(xmlWriter, ELEMENT_CREATE_PPOUT, CStr(node.Config.BxAsmPPOut))
             WriteSystemXmlEntry(xmlWriter, ELEMENT_SDCC_LINKER_FILE, node.Config.SdccLinkerArguments)
 
             WriteSystemXmlEntry(xmlWriter, ELEMENT_OVERWRITES_ENABLED, CStr(node.Config.OverwritesEnabled))
