@@ -225,7 +225,7 @@ Public Class ProjectTests
             Sub()
                 Dim folder As String = NewFolder()
                 Dim ps6 As String = Path.Combine(NewFolder(), "blink.ps6")
-                File.WriteAllText(ps6, "START: MOV A,FFh" & vbCrLf & "       MOV R0,$1F ; count" & vbCrLf & "       SJMP START" & vbCrLf)
+                File.WriteAllText(ps6, "START: MOV A,FFh" & vbCrLf & "       MOV R0,$1F ; count" & vbCrLf & "       MOV R1,#5&3" & vbCrLf & "       SJMP START" & vbCrLf)
                 _manager.NewProject(NewProject(folder, "Import"))
                 Dim src As Foldernode = _manager.Project(0).Src
 
@@ -234,7 +234,7 @@ Public Class ProjectTests
                 Assert.Equal(Path.Combine(src.FileSystemPath, "blink.asm"), node.FileSystemPath)
                 Assert.Equal("blink.asm,MAIN.ASM", Labels(src))
                 Dim text As String = File.ReadAllText(node.FileSystemPath)
-                Assert.Equal("START: MOV A,0FFH" & vbCrLf & "       MOV R0,01FH ;  count" & vbCrLf & "       SJMP START" & vbCrLf, text)
+                Assert.Equal("START: MOV A,0FFH" & vbCrLf & "       MOV R0,01FH ;  count" & vbCrLf & "       MOV R1,#5${0x26}3" & vbCrLf & "       SJMP START" & vbCrLf, text)
             End Sub)
     End Sub
 

@@ -362,9 +362,9 @@ Namespace Bridalio.Progstudio
         ''' <param name="match">Treffer, welcher über eine Regular Expression gefunden wurde</param>
         ''' <returns> zu ersetzenden Ausdruck zurück</returns>
         Private Function ReplaceExpressionCharsBytes(ByVal match As Match) As String
-            ' Returns "${0x" followed by the decimal character code from AscW, with no closing
-            ' brace. For example, "!" (code 33) gives "${0x33" and a tab gives "${0x9".
-            Return "${0x" & AscW(match.Value)
+            ' Returns "${0x" followed by the hexadecimal character code from AscW and a closing
+            ' brace. For example, "!" (code 33) gives "${0x21}" and a tab gives "${0x9}".
+            Return "${0x" & Hex(AscW(match.Value)) & "}"
         End Function
     End Class
 
