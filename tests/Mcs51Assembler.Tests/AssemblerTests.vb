@@ -201,12 +201,18 @@ Public Class AssemblerTests
             "#if 5+OFFSET == 2 && 5-+3 == 2",
             "       MOV A,#4",
             "#endif",
+            "#if 8 - 4 - 4 || 2 * 3 * 4 == 6",
+            "       MOV A,#5",
+            "#endif",
+            "#if 0 || 0 || 10 - 2 - 3 == 5 && 1 + 5 % 3 == 3 && 2 ** 3 ** 2 == 512",
+            "       MOV A,#6",
+            "#endif",
             "       RET")
 
         Dim output As MCS51AssemblerOutput = MCS51Assembler.Assemble(main)
 
         Assert.Equal("", Errors(output))
-        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H74, &H3, &H74, &H4, &H22)
+        AssertBytes(HexFileBytes(output, folder), 0, &H74, &H1, &H74, &H3, &H74, &H4, &H74, &H6, &H22)
     End Sub
 
     <Fact>

@@ -119,7 +119,8 @@ Namespace PreprocessorExpressions
         Try
           ' Precedence runs from lowest to highest: xor, ||, &&, !, comparisons, shifts, + and -,
           ' %, * and /, unary + and -, **, then brackets. Each level calls the next tighter one
-          ' for its operands.
+          ' for its operands and repeats while its operator follows, so 8 - 2 - 1 is (8 - 2) - 1;
+          ' only ** groups from the right.
           Return Me.ParseRoot()
         Finally
           'Automatic disposal of the object after processing
@@ -137,6 +138,10 @@ Namespace PreprocessorExpressions
       'first token - || , then expression
       Dim result As BxPreprocessorExpressionToken = Me.ParseExpression()
       If result Is Nothing Then Return False
+
+      ' A token left after the whole expression, such as a second number with no operator
+      ' before it, is rejected rather than ignored.
+      If tokenizer.Peek IsNot Nothing Then Throw New ArgumentException("Error:Syntax error, unexpected token after the expression.")
 
       ' The result is judged by its text. '0x01' and '0x00' are recognised, and any other number
       ' except the exact text '0' is true, so -1 and 5 are both true.
@@ -173,7 +178,7 @@ Namespace PreprocessorExpressions
 
       ' Xor works bitwise on Long, so with -1/0 truth values it acts as a logical xor: -1 Xor 0 =
       ' -1 and -1 Xor -1 = 0.
-      If tokenizer.Peek.Typ = PretokenType.Xor Then
+      While tokenizer.Peek IsNot Nothing AndAlso tokenizer.Peek.Typ = PretokenType.Xor
         'read token since it is ok
         tokenizer.Read()
 
@@ -185,11 +190,12 @@ Namespace PreprocessorExpressions
         If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
           ' CLng rounds fractional values to the nearest even integer: 2.5 becomes 2 and 3.5
           ' becomes 4.
-          Return New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) Xor CLng(t2.Value))
+          t = New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) Xor CLng(t2.Value))
+          Continue While
         End If
 
         Throw New ArgumentException("Error:Syntax error for binary expression, only numbers are alowed as result.")
-      End If
+      End While
 
       Return t
 
@@ -205,7 +211,7 @@ Namespace PreprocessorExpressions
       If tokenizer.Peek Is Nothing Then Return t
 
       ' This is bitwise: 2 Or 4 = 6, which is nonzero and so true.
-      If tokenizer.Peek.Typ = PretokenType.Or Then
+      While tokenizer.Peek IsNot Nothing AndAlso tokenizer.Peek.Typ = PretokenType.Or
         'read token since it is ok
         tokenizer.Read()
 
@@ -215,11 +221,12 @@ Namespace PreprocessorExpressions
         If t2 Is Nothing Then Throw New ArgumentException("Error:2nd binary compare expression parameter for or is not correct")
 
         If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-          Return New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) Or CLng(t2.Value))
+          t = New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) Or CLng(t2.Value))
+          Continue While
         End If
 
         Throw New ArgumentException("Error:Syntax error for binary expression, only numbers are alowed as result.")
-      End If
+      End While
 
       Return t
 
@@ -236,7 +243,7 @@ Namespace PreprocessorExpressions
 
       ' This is bitwise as well: -1 And -1 = -1, but 1 And 2 = 0, so two nonzero values can still
       ' give false.
-      If tokenizer.Peek.Typ = PretokenType.And Then
+      While tokenizer.Peek IsNot Nothing AndAlso tokenizer.Peek.Typ = PretokenType.And
         'read token since it is ok
         tokenizer.Read()
 
@@ -246,11 +253,12 @@ Namespace PreprocessorExpressions
         If t2 Is Nothing Then Throw New ArgumentException("Error:2nd binary compare expression parameter for and is not correct")
 
         If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-          Return New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) And CLng(t2.Value))
+          t = New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) And CLng(t2.Value))
+          Continue While
         End If
 
         Throw New ArgumentException("Error:Syntax error for binary expression, only numbers are alowed as result.")
-      End If
+      End While
 
       Return t
 
@@ -287,139 +295,148 @@ Namespace PreprocessorExpressions
 
       Dim result As BxPreprocessorExpressionToken = Me.ParseShiftExpression
 
-      If tokenizer.Peek Is Nothing Then Return result
+      Do While tokenizer.Peek IsNot Nothing
 
-      Select Case tokenizer.Peek.Typ
-        Case PretokenType.Equal
-          'read token since it is ok
-          tokenizer.Read()
+        Select Case tokenizer.Peek.Typ
+          Case PretokenType.Equal
+            'read token since it is ok
+            tokenizer.Read()
 
-          'Read next binary expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
+            'Read next binary expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
 
-          If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            ' Every comparison yields -1 for true and 0 for false, matching ON and OFF.
-            Dim comp As Integer = 0
+            If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              ' Every comparison yields -1 for true and 0 for false, matching ON and OFF.
+              Dim comp As Integer = 0
 
-            If result.Value = t2.Value Then
-              comp = -1
+              If result.Value = t2.Value Then
+                comp = -1
+              End If
+
+              result = New BxPreprocessorExpressionToken(PretokenType.Number, comp)
+              Continue Do
             End If
 
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, comp)
-          End If
+            Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
 
-          Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
+          Case PretokenType.NotEqual
+            'read token since it is ok
+            tokenizer.Read()
 
-        Case PretokenType.NotEqual
-          'read token since it is ok
-          tokenizer.Read()
+            'Read next binary expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
 
-          'Read next binary expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
+            If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              Dim comp As Integer = 0
 
-          If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            Dim comp As Integer = 0
+              If result.Value <> t2.Value Then
+                comp = -1
+              End If
 
-            If result.Value <> t2.Value Then
-              comp = -1
+              result = New BxPreprocessorExpressionToken(PretokenType.Number, comp)
+              Continue Do
             End If
 
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, comp)
-          End If
+            Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
 
-          Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
+          Case PretokenType.Less
+            'read token since it is ok
+            tokenizer.Read()
 
-        Case PretokenType.Less
-          'read token since it is ok
-          tokenizer.Read()
+            'Read next binary expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
 
-          'Read next binary expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
+            If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              Dim comp As Integer = 0
 
-          If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            Dim comp As Integer = 0
+              If CDbl(result.Value) < CDbl(t2.Value) Then
+                comp = -1
+              End If
 
-            If CDbl(result.Value) < CDbl(t2.Value) Then
-              comp = -1
+              result = New BxPreprocessorExpressionToken(PretokenType.Number, comp)
+              Continue Do
             End If
 
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, comp)
-          End If
+            Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
 
-          Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
+          Case PretokenType.LessEqual
+            'read token since it is ok
+            tokenizer.Read()
 
-        Case PretokenType.LessEqual
-          'read token since it is ok
-          tokenizer.Read()
+            'Read next binary expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
 
-          'Read next binary expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
+            If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              Dim comp As Integer = 0
 
-          If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            Dim comp As Integer = 0
+              If CDbl(result.Value) <= CDbl(t2.Value) Then
+                comp = -1
+              End If
 
-            If CDbl(result.Value) <= CDbl(t2.Value) Then
-              comp = -1
+              result = New BxPreprocessorExpressionToken(PretokenType.Number, comp)
+              Continue Do
             End If
 
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, comp)
-          End If
+            Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
 
-          Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
+          Case PretokenType.Greater
+            'read token since it is ok
+            tokenizer.Read()
 
-        Case PretokenType.Greater
-          'read token since it is ok
-          tokenizer.Read()
+            'Read next binary expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
 
-          'Read next binary expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
+            If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              Dim comp As Integer = 0
 
-          If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            Dim comp As Integer = 0
+              If CDbl(result.Value) > CDbl(t2.Value) Then
+                comp = -1
+              End If
 
-            If CDbl(result.Value) > CDbl(t2.Value) Then
-              comp = -1
+              result = New BxPreprocessorExpressionToken(PretokenType.Number, comp)
+              Continue Do
             End If
 
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, comp)
-          End If
+            Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
 
-          Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
+          Case PretokenType.GreaterEqual
+            'read token since it is ok
+            tokenizer.Read()
 
-        Case PretokenType.GreaterEqual
-          'read token since it is ok
-          tokenizer.Read()
+            'Read next binary expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
 
-          'Read next binary expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseShiftExpression
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd compare expression parameter is not correct")
+            If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              Dim comp As Integer = 0
 
-          If result.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            Dim comp As Integer = 0
+              If CDbl(result.Value) >= CDbl(t2.Value) Then
+                comp = -1
+              End If
 
-            If CDbl(result.Value) >= CDbl(t2.Value) Then
-              comp = -1
+              result = New BxPreprocessorExpressionToken(PretokenType.Number, comp)
+              Continue Do
             End If
 
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, comp)
-          End If
+            Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
 
-          Throw New ArgumentException("Error:Syntax error for compare expression, only numbers are alowed as parameters.")
+          Case Else
+            Return result
+        End Select
+      Loop
 
-        Case Else
-          Return result
-      End Select
+      Return result
 
     End Function
 
@@ -429,49 +446,54 @@ Namespace PreprocessorExpressions
 
       Dim t As BxPreprocessorExpressionToken = Me.ParseAddExpression
 
-      If tokenizer.Peek Is Nothing Then Return t
+      Do While tokenizer.Peek IsNot Nothing
 
-      Select Case tokenizer.Peek.Typ
-        Case PretokenType.ShiftLeft
-          'read token since it is ok
-          tokenizer.Read()
+        Select Case tokenizer.Peek.Typ
+          Case PretokenType.ShiftLeft
+            'read token since it is ok
+            tokenizer.Read()
 
-          'Read next shift expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseAddExpression
+            'Read next shift expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseAddExpression
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd shift expression parameter is not correct")
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd shift expression parameter is not correct")
 
-          If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            ' A shift count on Long uses only its low six bits: 1 << 4 = 16, while 1 << 65 = 2.
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) << CInt(t2.Value))
-          End If
+            If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              ' A shift count on Long uses only its low six bits: 1 << 4 = 16, while 1 << 65 = 2.
+              t = New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) << CInt(t2.Value))
+              Continue Do
+            End If
 
-          Throw New ArgumentException("Error:Syntax error for shift expression, only numbers are alowed as parameters.")
+            Throw New ArgumentException("Error:Syntax error for shift expression, only numbers are alowed as parameters.")
 
-        Case PretokenType.ShiftRight
-          'read token since it is ok
-          tokenizer.Read()
+          Case PretokenType.ShiftRight
+            'read token since it is ok
+            tokenizer.Read()
 
-          'Read next shift expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseAddExpression
+            'Read next shift expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseAddExpression
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd shift expression parameter is not correct")
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd shift expression parameter is not correct")
 
-          If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            ' A right shift on Long keeps the sign: -8 >> 1 = -4.
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) >> CInt(t2.Value))
-          End If
+            If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              ' A right shift on Long keeps the sign: -8 >> 1 = -4.
+              t = New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) >> CInt(t2.Value))
+              Continue Do
+            End If
 
-          Throw New ArgumentException("Error:Syntax error for shift expression, only numbers are alowed as parameters.")
+            Throw New ArgumentException("Error:Syntax error for shift expression, only numbers are alowed as parameters.")
 
-        Case Else
-          Return t
-      End Select
+          Case Else
+            Return t
+        End Select
+      Loop
+
+      Return t
 
     End Function
 
     Private Function ParseAddExpression() As BxPreprocessorExpressionToken
-      '<Add Expressions>      := <Modulo Expressions> (<Add> <Multiplicative Expressions>)
+      '<Add Expressions>      := <Modulo Expressions> (<Add> <Modulo Expressions>)
       '<Add>                 := (+ | -)
 
       Dim t As BxPreprocessorExpressionToken = Me.ParseModuloExpression
@@ -481,45 +503,50 @@ Namespace PreprocessorExpressions
       ' minus with '!' on its left.
       If t.Typ = PretokenType.Not Then Return t
 
-      If tokenizer.Peek Is Nothing Then Return t
+      Do While tokenizer.Peek IsNot Nothing
 
-      Dim t3 As BxPreprocessorExpressionToken = tokenizer.Peek
+        Dim t3 As BxPreprocessorExpressionToken = tokenizer.Peek
 
-      Select Case t3.Typ
-        Case PretokenType.Plus
-          'read token since it is ok
-          tokenizer.Read()
+        Select Case t3.Typ
+          Case PretokenType.Plus
+            'read token since it is ok
+            tokenizer.Read()
 
-          'Read next expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseMultiplicativeExpression
+            'Read next expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseModuloExpression
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd add expression parameter is not correct")
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd add expression parameter is not correct")
 
-          If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            ' Addition and subtraction are done in Double, so '0.5 + 0.5' gives 1.
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) + CDbl(t2.Value))
-          End If
+            If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              ' Addition and subtraction are done in Double, so '0.5 + 0.5' gives 1.
+              t = New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) + CDbl(t2.Value))
+              Continue Do
+            End If
 
-          Throw New ArgumentException("Error:Syntax error for add expression, only numbers are alowed as parameters.")
+            Throw New ArgumentException("Error:Syntax error for add expression, only numbers are alowed as parameters.")
 
-        Case PretokenType.Minus
-          'read token since it is ok
-          tokenizer.Read()
+          Case PretokenType.Minus
+            'read token since it is ok
+            tokenizer.Read()
 
-          'Read next expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseMultiplicativeExpression
+            'Read next expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseModuloExpression
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd add expression parameter is not correct")
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd add expression parameter is not correct")
 
-          If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) - CDbl(t2.Value))
-          End If
+            If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              t = New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) - CDbl(t2.Value))
+              Continue Do
+            End If
 
-          Throw New ArgumentException("Error:Syntax error for add expression, only numbers are alowed as parameters.")
+            Throw New ArgumentException("Error:Syntax error for add expression, only numbers are alowed as parameters.")
 
-        Case Else
-          Return t
-      End Select
+          Case Else
+            Return t
+        End Select
+      Loop
+
+      Return t
 
     End Function
 
@@ -531,7 +558,7 @@ Namespace PreprocessorExpressions
 
       If tokenizer.Peek Is Nothing Then Return t
 
-      If tokenizer.Peek.Typ = PretokenType.Modulo Then
+      While tokenizer.Peek IsNot Nothing AndAlso tokenizer.Peek.Typ = PretokenType.Modulo
         'read token since it is ok
         tokenizer.Read()
 
@@ -543,11 +570,12 @@ Namespace PreprocessorExpressions
         If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
           ' Mod on Double keeps the sign of the dividend and any fraction: -7 % 3 = -1 and 7.5 % 2
           ' = 1.5. A zero divisor gives NaN instead of an exception.
-          Return New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) Mod CDbl(t2.Value))
+          t = New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) Mod CDbl(t2.Value))
+          Continue While
         End If
 
         Throw New ArgumentException("Error:Syntax error for multiplicative modulo expression, only numbers are alowed as parameters.")
-      End If
+      End While
 
       Return t
 
@@ -558,46 +586,51 @@ Namespace PreprocessorExpressions
 
       Dim t As BxPreprocessorExpressionToken = Me.ParseUnaryExpression
 
-      If tokenizer.Peek Is Nothing Then Return t
+      Do While tokenizer.Peek IsNot Nothing
 
-      Select Case tokenizer.Peek.Typ
-        Case PretokenType.Multiplication
-          'read token since it is ok
-          tokenizer.Read()
+        Select Case tokenizer.Peek.Typ
+          Case PretokenType.Multiplication
+            'read token since it is ok
+            tokenizer.Read()
 
-          'Read next expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseUnaryExpression
+            'Read next expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseUnaryExpression
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd expression parameter is not correct")
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd expression parameter is not correct")
 
-          If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            ' Multiplication is done in Double. A product beyond the Long range fails with
-            ' OverflowException only when a later step converts it with CLng.
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) * CDbl(t2.Value))
-          End If
+            If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              ' Multiplication is done in Double. A product beyond the Long range fails with
+              ' OverflowException only when a later step converts it with CLng.
+              t = New BxPreprocessorExpressionToken(PretokenType.Number, CDbl(t.Value) * CDbl(t2.Value))
+              Continue Do
+            End If
 
-          Throw New ArgumentException("Error:Syntax error for multiplicative multiplication expression, only numbers are alowed as parameters.")
+            Throw New ArgumentException("Error:Syntax error for multiplicative multiplication expression, only numbers are alowed as parameters.")
 
-        Case PretokenType.Division
-          'read token since it is ok
-          tokenizer.Read()
+          Case PretokenType.Division
+            'read token since it is ok
+            tokenizer.Read()
 
-          'Read next expression
-          Dim t2 As BxPreprocessorExpressionToken = Me.ParseUnaryExpression
+            'Read next expression
+            Dim t2 As BxPreprocessorExpressionToken = Me.ParseUnaryExpression
 
-          If t2 Is Nothing Then Throw New ArgumentException("Error:2nd expression parameter is not correct")
+            If t2 Is Nothing Then Throw New ArgumentException("Error:2nd expression parameter is not correct")
 
-          If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
-            ' This is integer division on Long, truncating toward zero: 7 / 2 = 3 and -7 / 2 = -3.
-            ' A zero divisor throws DivideByZeroException.
-            Return New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) \ CLng(t2.Value))
-          End If
+            If t.Typ = PretokenType.Number AndAlso t2.Typ = PretokenType.Number Then
+              ' This is integer division on Long, truncating toward zero: 7 / 2 = 3 and -7 / 2 = -3.
+              ' A zero divisor throws DivideByZeroException.
+              t = New BxPreprocessorExpressionToken(PretokenType.Number, CLng(t.Value) \ CLng(t2.Value))
+              Continue Do
+            End If
 
-          Throw New ArgumentException("Error:Syntax error for multiplicative division expression, only numbers are alowed as parameters.")
+            Throw New ArgumentException("Error:Syntax error for multiplicative division expression, only numbers are alowed as parameters.")
 
-        Case Else
-          Return t
-      End Select
+          Case Else
+            Return t
+        End Select
+      Loop
+
+      Return t
 
     End Function
 
@@ -636,7 +669,7 @@ Namespace PreprocessorExpressions
 
     'Exponentiation
     Private Function ParsePowerExpression() As BxPreprocessorExpressionToken
-      '<Sub Unary Expr> := <Exponentation Expressions> (** <Exponentation Expressions>)
+      '<Sub Unary Expr> := <Exponentation Expressions> (** <Unary Expressions>)
 
       Dim t As BxPreprocessorExpressionToken = Me.ParsePrimary
 
@@ -646,7 +679,7 @@ Namespace PreprocessorExpressions
         'read token since it is ok
         tokenizer.Read()
 
-        Dim t2 As BxPreprocessorExpressionToken = Me.ParsePrimary
+        Dim t2 As BxPreprocessorExpressionToken = Me.ParseUnaryExpression
 
         If t.Typ = PretokenType.Number And t2.Typ = PretokenType.Number Then
           ' Power is done in Double: 2 ** 10 = 1024 and 2 ** -1 = 0.5.
