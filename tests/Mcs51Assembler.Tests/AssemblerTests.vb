@@ -122,6 +122,7 @@ Public Class AssemblerTests
             "       ACALL LATER",
             "       CJNE R0,#7,LATER",
             "       JNZ LATER",
+            "       AJMP 0,LATER",
             "       DS 10h",
             "LATER: NOP")
 
@@ -129,9 +130,9 @@ Public Class AssemblerTests
 
         Assert.Equal("", Errors(output))
         Dim bytes = HexFileBytes(output, folder)
-        ' LATER = 3 + 3 + 2 + 3 + 2 + 10h = 1Dh
-        AssertBytes(bytes, 0, &H2, &H0, &H1D, &H90, &H0, &H1D, &H11, &H1D, &HB8, &H7, &H12, &H70, &H10)
-        AssertBytes(bytes, &H1D, &H0)
+        ' LATER = 3 + 3 + 2 + 3 + 2 + 2 + 10h = 1Fh
+        AssertBytes(bytes, 0, &H2, &H0, &H1F, &H90, &H0, &H1F, &H11, &H1F, &HB8, &H7, &H14, &H70, &H12, &H1, &H1F)
+        AssertBytes(bytes, &H1F, &H0)
     End Sub
 
     <Fact>

@@ -1,7 +1,9 @@
 Imports Bridalio.MCS51.Assembler
 Imports Bridalio.Parser
 Imports Bridalio.Localizer.StringProvider.Strings.Assembler
+Imports Bridalio.MCS51.Assembler.Extensions
 Imports CodeRules
+Imports ForwardRefs
 
 Namespace Mcs51.Rules.PageJumpOperand '' ajmp addr11
     ''' <summary>
@@ -59,8 +61,11 @@ Namespace Mcs51.Rules.PageJumpOperand '' ajmp addr11
                         cg.AddError(ErrorsWarningsMessages.AsmError002, t.Location)
                     End If
                     If op2.StringLiteral.Length > 0 Then opcode_2 = CByte(Asc(op2.StringLiteral(0)) And &HFF)
-                ' Any other operand type, including unresolved names, is reported as unknown and
-                ' nothing is emitted.
+                ' A name defined later leaves the low byte 0. A fixup keyed to the current PC is
+                ' queued, and it writes the page and low byte of the name's address.
+                Case ExpressionType.UnknownIdentifier
+                    cg.PendingReferences.Add(New PendingFixup(cg.Segment.CursorPosition(), op2.StringLiteral, t.Location.ToExactRawPosition))
+                ' Any other operand type is reported as unknown and nothing is emitted.
                 Case Else
                     cg.AddUnknownIdentifierError(op2.Text, t.Location)
                     Return
