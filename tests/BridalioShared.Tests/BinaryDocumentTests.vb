@@ -141,4 +141,46 @@ Public Class BinaryDocumentTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Saving in place with SaveAsBinaryAsync after removing bytes at the start of a file large
+    ''' enough for the save to report its progress moves the rest down intact.
+    ''' </summary>
+    <Fact>
+    Public Sub SavingInPlaceInTheBackgroundAfterRemovingTheStartMovesTheRestDown()
+        Dim file As String = HexFileIOTests.TempFile(".bin")
+        Dim chunk As Byte() = Pattern(1024 * 1024)
+        Using stream As New FileStream(file, FileMode.Create)
+            For i As Integer = 1 To 512 : stream.Write(chunk, 0, chunk.Length) : Next
+        End Using
+        Try
+            Dim saved As Object = Nothing
+            Using doc As New BxBinaryDocument(file), done As New Threading.ManualResetEvent(False)
+                AddHandler doc.SaveBinaryCompleted,
+                    Sub(sender, e)
+                        saved = e.Result
+                        done.Set()
+                    End Sub
+                doc.Remove(10)
+                doc.SaveAsBinaryAsync(file)
+                Assert.True(done.WaitOne(60000))
+            End Using
+            Assert.Equal(True, saved)
+            Assert.Equal(512L * chunk.Length - 10, New FileInfo(file).Length)
+            ' Each 1 MB of the saved file holds the pattern shifted by the 10 removed bytes.
+            Dim expected As Byte() = chunk.Skip(10).Concat(chunk.Take(10)).ToArray()
+            Dim buffer(chunk.Length - 1) As Byte
+            Using stream As New FileStream(file, FileMode.Open)
+                For i As Integer = 1 To 512
+                    Dim count As Integer = stream.Read(buffer, 0, buffer.Length)
+                    Assert.Equal(If(i < 512, buffer.Length, buffer.Length - 10), count)
+                    For j As Integer = 0 To count - 1
+                        If buffer(j) <> expected(j) Then Assert.Equal(expected(j), buffer(j))
+                    Next
+                Next
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

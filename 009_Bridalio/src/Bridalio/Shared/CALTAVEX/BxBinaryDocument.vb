@@ -857,7 +857,7 @@ Public Class BxBinaryDocument
 
 			For Each entry In _downList
 				currentDeltaLength = entry.Delta.Length
-				If createNewFile OrElse newAddress <> entry.Address Then
+				If createNewFile OrElse entry.Delta.OffsetInFile <> entry.Address Then
 					output += currentDeltaLength
 				End If
 				newAddress += currentDeltaLength
