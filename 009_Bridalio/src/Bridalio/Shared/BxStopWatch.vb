@@ -23,14 +23,16 @@ Public Class BxStopWatch
     End Property
 
     ''' <summary>
-    ''' Stop and Pause behave the same: elapsed time is kept and Continue resumes it.
+    ''' Stop and Pause differ only in State: elapsed time is kept and Continue resumes it.
     ''' </summary>
     Public Sub [Stop]()
         myInternalStopwatch.Stop()
+        myState = BxStopWatchState.Stopped
     End Sub
 
     Public Sub Pause()
         myInternalStopwatch.Stop()
+        myState = BxStopWatchState.Pause
     End Sub
 
     ''' <summary>
@@ -43,6 +45,7 @@ Public Class BxStopWatch
 
     Public Sub Reset()
         myInternalStopwatch.Reset()
+        myState = BxStopWatchState.Stopped
     End Sub
 
     ''' <summary>
