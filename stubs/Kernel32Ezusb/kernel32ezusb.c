@@ -22,8 +22,10 @@
  *    port block (byte 0 = 2): SetPorts (byte 1 = 3: OEA, OEB, OEC, OUTA, OUTB, OUTC into the
  *    registers 0x7F9C..0x7F9E and 0x7F96..0x7F98) and ReadPorts (byte 1 = 0: PINSA..PINSC as a
  *    3-byte reply on pipe 1). A pin is driven by OUTx where OEx sets it, else pulled up (reads 1).
- *    Frames of other blocks and data on pipe 4 are taken but get no reply, so a read waiting for
- *    one fails.
+ *    I2C and EEPROM frames (byte 0 = 4, 6 or 8) meet a bus where every slave acknowledges and
+ *    nothing drives data: the 2-byte reply on pipe 1 is 0xFF (the byte of a single-byte read)
+ *    and status 0. Frames of other blocks and data on pipe 4 are taken but get no reply, and no
+ *    block data comes on pipe 3, so a read waiting for one fails.
  */
 #include <stdint.h>
 #include <stdlib.h>
@@ -133,6 +135,11 @@ static void set_reply(device_t *d, int pipe, const uint8_t *data, int len)
 /* A command frame of the library's firmware, received on pipe 2. */
 static void firmware_frame(device_t *d, const uint8_t *f, int len)
 {
+    static const uint8_t i2c_ack[2] = { 0xFF, 0 };
+    if (len >= 2 && (f[0] == 4 || f[0] == 6 || f[0] == 8)) { /* I2C, EEP1B, EEP2B: all ACK */
+        set_reply(d, 1, i2c_ack, 2);
+        return;
+    }
     if (len < 2 || f[0] != 2) return; /* only the port block is simulated */
     if (f[1] == 3 && len >= 8) {       /* SetPorts */
         for (int i = 0; i < 3; i++) {

@@ -101,6 +101,20 @@ namespace USB.Tests
 		}
 
 		[Fact]
+		public void EepromByteTransfers_ThatSucceed_ThrowNothing()
+		{
+			Open(0, out _);
+			usb.SetDeviceEnabled(0, MC_Modi.SimpleMode);
+			usb.ThrowException = true;
+
+			Assert.Equal(0xFF, usb.EEP_Read(0, 4, 0xA0, 0x123));
+			usb.EEP_Write(0, 4, 0xA0, 0x123, 0x55);
+			Assert.Equal(IError.Err_No, usb.GetDeviceError(0));
+			usb.ThrowException = false;
+			usb.CloseAllDevices();
+		}
+
+		[Fact]
 		public void FailureThatClosesTheSlot_StaysInGetDeviceError()
 		{
 			Open(0, out _);

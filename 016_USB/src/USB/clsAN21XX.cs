@@ -3064,7 +3064,10 @@ namespace USB
 				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
             
-			DeviceError(DevNum, Device[DevNum].Error);
+			if (Device[DevNum].Error != 0)
+			{
+				DeviceError(DevNum, Device[DevNum].Error);
+			}
 			Timer.Start();
 			return Buffer1[0];
 		}
@@ -3430,7 +3433,10 @@ namespace USB
 				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
-			DeviceError(DevNum, Device[DevNum].Error);
+			if (Device[DevNum].Error != 0)
+			{
+				DeviceError(DevNum, Device[DevNum].Error);
+			}
 			Timer.Start();
 		}
 
