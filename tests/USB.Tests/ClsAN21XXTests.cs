@@ -101,7 +101,7 @@ namespace USB.Tests
 		}
 
 		[Fact]
-		public void EepromByteTransfers_ThatSucceed_ThrowNothing()
+		public void I2CAndEepromTransfers_ThatSucceed_ThrowNothing()
 		{
 			Open(0, out _);
 			usb.SetDeviceEnabled(0, MC_Modi.SimpleMode);
@@ -109,6 +109,7 @@ namespace USB.Tests
 
 			Assert.Equal(0xFF, usb.EEP_Read(0, 4, 0xA0, 0x123));
 			usb.EEP_Write(0, 4, 0xA0, 0x123, 0x55);
+			usb.I2C_Write(0, 0x40, new byte[] { 0x12, 0x34 });
 			Assert.Equal(IError.Err_No, usb.GetDeviceError(0));
 			usb.ThrowException = false;
 			usb.CloseAllDevices();

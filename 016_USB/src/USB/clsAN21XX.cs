@@ -2960,7 +2960,10 @@ namespace USB
 				Device[DevNum].Error |= IError.Err_DI2CNotAck;
 			}
 
-			DeviceError(DevNum, Device[DevNum].Error);
+			if (Device[DevNum].Error != 0)
+			{
+				DeviceError(DevNum, Device[DevNum].Error);
+			}
 			Timer.Start();
 		}
 
