@@ -145,18 +145,18 @@ static const struct { uint32_t code; const char *text; } messages[] = {
 
 /* kernel32.dll: only FORMAT_MESSAGE_FROM_SYSTEM into a caller buffer (the wizard's use). The
  * text ends in CR LF like the system's; an unknown code fails with ERROR_MR_MID_NOT_FOUND. */
-int64_t FormatMessageA(int64_t flags, const void *source, int64_t messageId, int64_t languageId,
-                       char *buffer, int64_t size, int64_t arguments)
+uint32_t FormatMessageA(uint32_t flags, const void *source, uint32_t messageId, uint32_t languageId,
+                        char *buffer, uint32_t size, void *arguments)
 {
     (void)source; (void)languageId; (void)arguments;
-    if (!(flags & 0x1000) || (flags & 0x100) || !buffer || size <= 0) {
+    if (!(flags & 0x1000) || (flags & 0x100) || !buffer || size == 0) {
         set_last_error(ERROR_INVALID_PARAMETER);
         return 0;
     }
     for (size_t i = 0; i < sizeof messages / sizeof messages[0]; i++) {
         if (messages[i].code == (uint32_t)messageId) {
             int n = snprintf(buffer, (size_t)size, "%s\r\n", messages[i].text);
-            if (n >= size) {
+            if ((uint32_t)n >= size) {
                 set_last_error(122u); /* ERROR_INSUFFICIENT_BUFFER */
                 return 0;
             }

@@ -9,7 +9,7 @@ Namespace Bridalio.Driver.Setup
             Return System.Runtime.InteropServices.Marshal.GetLastWin32Error()
         End Function
         ' lpSource is a pointer (LPCVOID); an Object would go as a VARIANT, which Mono cannot marshal.
-        Declare Function FormatMessage Lib "kernel32" Alias "FormatMessageA" (ByVal dwFlags As Long, ByVal lpSource As IntPtr, ByVal dwMessageId As Long, ByVal dwLanguageId As Long, ByVal lpBuffer As String, ByVal nSize As Long, ByVal Arguments As Long) As Long
+        Declare Function FormatMessage Lib "kernel32" Alias "FormatMessageA" (ByVal dwFlags As Integer, ByVal lpSource As IntPtr, ByVal dwMessageId As Integer, ByVal dwLanguageId As Integer, ByVal lpBuffer As String, ByVal nSize As Integer, ByVal Arguments As IntPtr) As Integer
 
         ''' <summary>
         ''' The Unicode entry point takes the hardware ID and full INF path. needReboot is set only
