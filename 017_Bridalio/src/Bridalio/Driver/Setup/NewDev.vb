@@ -25,7 +25,7 @@ Namespace Bridalio.Driver.Setup
 
         Declare Function DiInstallDriver Lib "newdev" Alias "DiInstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByRef NeedReboot As Boolean) As Boolean
         Declare Function DiUninstallDriver Lib "newdev" Alias "DiUninstallDriverA" (ByVal HWND As Integer, ByVal infFilePath As String, ByVal Flags As Integer, ByRef NeedReboot As Boolean) As Boolean
-        Declare Function DiUninstallDevice Lib "newdev" (ByVal HWND As Integer, ByVal DeviceInfoSet As String, ByVal DeviceInfoData As String, ByVal Flags As Integer, ByVal NeedReboot As Boolean) As Boolean
+        Declare Function DiUninstallDevice Lib "newdev" (ByVal HWND As Integer, ByVal DeviceInfoSet As IntPtr, ByVal DeviceInfoData As IntPtr, ByVal Flags As Integer, ByRef NeedReboot As Boolean) As Boolean
 
     End Class
 End Namespace
