@@ -31,10 +31,11 @@ Public Class CodeSnippetTests
             "    Store ACC;" & vbLf &
             "    sum += ACC;" & vbLf &
             "} while(++AddressPins != AddressICJANE);" & vbLf &
-            "IRQ 38, 1, sum;")
+            "IRQ 38, 1, sum;" & vbLf &
+            "IRQ 34, 1, AddressPins;")
 
         Assert.Equal({"0: MOVD", "1: MOVD", "2: MOVD", "3: NONE", "4: NONE", "5: CTRL CHIPR", "6: STORE", "7: ADDR", "8: ICJANE",
-                      "9: MOVR", "10: CTRL INTERRUPT_CONST_32_ACC_Bits", "11: CTRL SNIPEND"},
+                      "9: MOVR", "10: CTRL INTERRUPT_CONST_32_ACC_Bits", "11: MOVR", "12: CTRL INTERRUPT_CONST_12_ACC_Bits", "13: CTRL SNIPEND"},
                      csDs.SnippetCommands.Select(Function(c) c.ToString()).ToArray())
         Dim sum As BxCodeVariable = csDs.GetVariable("sum")
         Assert.Equal(CByte(sum.Register), csDs.SnippetCommands(7).Register1)
@@ -48,9 +49,10 @@ Public Class CodeSnippetTests
         Dim stored = programmer.RunCodeSnippet(csDs)
 
         Assert.Equal({5L, 6L, 7L, 8L}, stored.ToArray())
-        Assert.Equal(SnippetDebugLogCategory.DebugInfo, log.Single().Category)
-        Assert.Equal(26L, log.Single().DebugValue1)
-        Assert.Equal(1, view.EntryCount)
+        Assert.All(log, Sub(e) Assert.Equal(SnippetDebugLogCategory.DebugInfo, e.Category))
+        ' IRQ 34 sends AddressPins (4), not the sum still left in ACC.
+        Assert.Equal({26L, 4L}, log.Select(Function(e) e.DebugValue1).ToArray())
+        Assert.Equal(2, view.EntryCount)
     End Sub
 
     <Fact>
