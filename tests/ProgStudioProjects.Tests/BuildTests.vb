@@ -240,6 +240,36 @@ Public Class BuildTests
     End Sub
 
     <Fact>
+    Public Sub KeilToolchainGetsEachDirectiveAsAnArgumentOfItsOwn()
+        ' C51 and BL51 as scripts: C51 lists its arguments and writes the object file, BL51 the target.
+        Dim tools As String = NewFolder()
+        File.WriteAllText(Path.Combine(tools, "C51.exe"), "#!/bin/sh" & vbLf &
+                          "for a in ""$@""; do echo ""argument: $a""; done" & vbLf &
+                          "f=""$1""; : > ""${f%.*}.omf""" & vbLf)
+        File.WriteAllText(Path.Combine(tools, "BL51.EXE"), "#!/bin/sh" & vbLf &
+                          "for a; do case ""$a"" in *.omf|NOPF) ;; *) echo ':00000001FF' > ""$a"";; esac; done" & vbLf &
+                          "echo 'LINK/LOCATE RUN COMPLETE.  0 WARNING(S),  0 ERROR(S)'" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(tools, "C51.exe") & """ """ & Path.Combine(tools, "BL51.EXE") & """").WaitForExit()
+        Settings.ProgStudio.Keil.KeilC51Path = Path.Combine(tools, "C51.exe")
+        Settings.ProgStudio.Keil.C51Debug = True
+        Settings.ProgStudio.Keil.C51Output = 1
+        Settings.ProgStudio.Assembler.CreateIntelHexOutput = False
+        Try
+            Dim system As Systemnode = OpenProject(True, "Main.c", "void main(void) { }")
+            _ide.Ui(Sub() system.Config.UsedCompiler = BxCompilerType.KeilC51)
+
+            Build(tools)
+
+            Dim output As String = OutputLines()
+            Assert.Contains("argument: DEBUG" & vbLf & "argument: src2" & vbLf, output)
+            Assert.True(_ide.Ui(Function() Labels(system.Out)).Contains("merged"), output)
+        Finally
+            Settings.ProgStudio.Keil.C51Debug = False
+            Settings.ProgStudio.Keil.C51Output = 0
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DisassemblingAHexImageOpensItsListingInATab()
         ' D52 is the stand-in of stubs/Disassembler, which hands the work to dis51.
         Settings.ProgStudio.Disassembler.PathToD52 = Path.Combine(StubFolder("Disassembler"), "d52.exe")

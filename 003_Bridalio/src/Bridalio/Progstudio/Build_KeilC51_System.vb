@@ -13,10 +13,10 @@ Public Class Build_KeilC51_System
   Inherits BxAbstractProgStudioCommand
 
   ''' <summary>
-  ''' Indexed by the C51Output setting; index 0 appends nothing, and a setting outside 0 to 3 throws
-  ''' IndexOutOfRangeException.
+  ''' Indexed by the C51Output setting; index 0 appends nothing, the others a directive after a space;
+  ''' a setting outside 0 to 3 throws IndexOutOfRangeException.
   ''' </summary>
-  Private Shared ReadOnly outputOptions() As String = {"", "src2", "asm2", "lst2"}
+  Private Shared ReadOnly outputOptions() As String = {"", " src2", " asm2", " lst2"}
 
   ''' <summary>
   ''' Pfad zur ausführbaren Datei des Compilers.
