@@ -240,13 +240,16 @@ Public Class BuildTests
     End Sub
 
     <Fact>
-    Public Sub KeilToolchainGetsEachDirectiveAsAnArgumentOfItsOwn()
-        ' C51 and BL51 as scripts: C51 lists its arguments and writes the object file, BL51 the target.
+    Public Sub KeilToolchainGetsEachDirectiveAsAnArgumentOfItsOwnAndTheLinkerIsReadToTheEnd()
+        ' C51 and BL51 as scripts: C51 lists its arguments and writes the object file, BL51 writes
+        ' more lines than a pipe holds, then the target.
         Dim tools As String = NewFolder()
+        Dim pidFile As String = Path.Combine(tools, "pid")
         File.WriteAllText(Path.Combine(tools, "C51.exe"), "#!/bin/sh" & vbLf &
                           "for a in ""$@""; do echo ""argument: $a""; done" & vbLf &
                           "f=""$1""; : > ""${f%.*}.omf""" & vbLf)
-        File.WriteAllText(Path.Combine(tools, "BL51.EXE"), "#!/bin/sh" & vbLf &
+        File.WriteAllText(Path.Combine(tools, "BL51.EXE"), "#!/bin/sh" & vbLf & "echo $$ > '" & pidFile & "'" & vbLf &
+                          "i=0; while [ $i -lt 700 ]; do echo 'linking ....................................................................................................'; i=$((i+1)); done" & vbLf &
                           "for a; do case ""$a"" in *.omf|NOPF) ;; *) echo ':00000001FF' > ""$a"";; esac; done" & vbLf &
                           "echo 'LINK/LOCATE RUN COMPLETE.  0 WARNING(S),  0 ERROR(S)'" & vbLf)
         Process.Start("chmod", "+x """ & Path.Combine(tools, "C51.exe") & """ """ & Path.Combine(tools, "BL51.EXE") & """").WaitForExit()
@@ -256,12 +259,31 @@ Public Class BuildTests
         Settings.ProgStudio.Assembler.CreateIntelHexOutput = False
         Try
             Dim system As Systemnode = OpenProject(True, "Main.c", "void main(void) { }")
+            Dim studio As BxProgStudio = _ide.Studio
             _ide.Ui(Sub() system.Config.UsedCompiler = BxCompilerType.KeilC51)
 
-            Build(tools)
+            ' The Keil build runs on the window thread: a linker that hangs is ended, so it runs on.
+            Dim finished As New ManualResetEventSlim()
+            Dim inTime As Boolean
+            AnsweringDialogs(
+                Sub()
+                    _ide.Ui(Sub() studio.BeginInvoke(New Action(
+                        Sub()
+                            Try
+                                BuildCommand.GetCommand(studio).Execute()
+                            Finally
+                                finished.Set()
+                            End Try
+                        End Sub)))
+                    inTime = finished.Wait(60000)
+                    If Not inTime Then Process.Start("kill", File.ReadAllText(pidFile).Trim()).WaitForExit()
+                    finished.Wait(30000)
+                End Sub)
 
             Dim output As String = OutputLines()
+            Assert.True(inTime, "the build waited for the linker")
             Assert.Contains("argument: DEBUG" & vbLf & "argument: src2" & vbLf, output)
+            Assert.Contains("LINK/LOCATE RUN COMPLETE.  0 WARNING(S),  0 ERROR(S)", output)
             Assert.True(_ide.Ui(Function() Labels(system.Out)).Contains("merged"), output)
         Finally
             Settings.ProgStudio.Keil.C51Debug = False

@@ -251,12 +251,11 @@ Public Class Build_KeilC51_System
     Try
       process = System.Diagnostics.Process.Start(initialStartInfo)
 
-      process.WaitForExit()
-
     Catch ex As Exception
       MsgBox(ex.ToString(), MsgBoxStyle.Critical)
     End Try
 
+    ' The output is read while the linker runs, so it never blocks on a full pipe.
     Dim ProcessOutputLine As String
     ProcessOutputLine = process.StandardOutput.ReadLine
 
@@ -264,6 +263,7 @@ Public Class Build_KeilC51_System
       HandleC51Outputline(ProcessOutputLine)
       ProcessOutputLine = process.StandardOutput.ReadLine
     Loop
+    process.WaitForExit()
 
     If System.IO.File.Exists(TargetFile) Then
       activeProject.Out.AddFileNode(TargetFile)
