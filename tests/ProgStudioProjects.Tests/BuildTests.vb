@@ -185,6 +185,34 @@ Public Class BuildTests
         Assert.Contains("Main.hex", _ide.Ui(Function() Labels(system.Out)))
     End Sub
 
+    <Fact>
+    Public Sub SdccLinkerMessagesAllReachTheOutput()
+        ' main calls two functions that no module defines: the linker reports each, then fails.
+        Dim program As New List(Of String) From {"void foo(void);", "void bar(void);"}
+        program.AddRange(SdccProgram.Select(Function(l) l.Replace("P1 = 0x5A;", "foo(); bar();")))
+        Dim system As Systemnode = OpenProject(True, "Main.c", program.ToArray())
+        _ide.Ui(Sub() system.Config.UsedCompiler = BxCompilerType.SDCC)
+        ' An sdcc first on PATH that writes the linker's messages at once and exits at once.
+        Dim tools As String = NewFolder()
+        Dim sdcc As String = Environment.GetEnvironmentVariable("PATH").Split(Path.PathSeparator).Select(Function(f) Path.Combine(f, "sdcc")).First(Function(f) File.Exists(f))
+        File.WriteAllText(Path.Combine(tools, "sdcc"), "#!/bin/sh" & vbLf &
+                          "case ""$*"" in *--compile-only*) exec '" & sdcc & "' ""$@"";; esac" & vbLf &
+                          "messages=$('" & sdcc & "' ""$@"" 2>&1 >/dev/null); code=$?; echo ""$messages"" >&2; exit $code" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(tools, "sdcc") & """").WaitForExit()
+        Dim pathVariable As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", tools & Path.PathSeparator & pathVariable)
+        Try
+            Build()
+        Finally
+            Environment.SetEnvironmentVariable("PATH", pathVariable)
+        End Try
+
+        Dim output As String = OutputLines()
+        Assert.Contains("Undefined Global '_foo' referenced by module 'Main'", output)
+        Assert.Contains("Undefined Global '_bar' referenced by module 'Main'", output)
+        Assert.False(_ide.Ui(Function() BuildSDCCSystem.GetCommand(_ide.Studio).BuildSuccess), output)
+    End Sub
+
     ''' <summary>The folder of a stand-in program in stubs/, found above the test's folder.</summary>
     Private Shared Function StubFolder(name As String) As String
         Dim folder As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)

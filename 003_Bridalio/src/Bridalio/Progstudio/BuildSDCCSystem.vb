@@ -528,14 +528,13 @@ Namespace Bridalio.Progstudio
 
 
                 Dim line As String
-                While Not linkProcess.HasExited
+                line = linkProcess.StandardError.ReadLine()
+                While Not line Is Nothing
+                    output.AddLine(line)
                     line = linkProcess.StandardError.ReadLine()
-                    If Not line Is Nothing Then
-                        output.AddLine(line)
-                    End If
                 End While
 
-                ' The loop above ends only when HasExited is true, so this wait returns at once.
+                ' The loop above ends at the end of the error stream, when the linker is done.
                 linkProcess.WaitForExit(30000)
 
 
