@@ -22,6 +22,9 @@ Public Class IdeDeviceJobTests
 
     Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "devjobs-" & Path.GetRandomFileName())
 
+    ''' <summary>The IDE program RunIde starts; its folder holds the tools it looks for beside it.</summary>
+    Private mProgram As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DeviceJobs.Tests.dll")
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(mFolder) Then Directory.Delete(mFolder, True)
     End Sub
@@ -37,7 +40,7 @@ Public Class IdeDeviceJobTests
     ''' </summary>
     Private Function RunIde(environment As Dictionary(Of String, String), ParamArray job As String()) As String
         Directory.CreateDirectory(Folder("project"))
-        Dim arguments As New List(Of String) From {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DeviceJobs.Tests.dll"), job(0), Folder("project")}
+        Dim arguments As New List(Of String) From {mProgram, job(0), Folder("project")}
         arguments.AddRange(job.Skip(1))
         Dim info As New ProcessStartInfo("mono", String.Join(" ", arguments.Select(Function(a) """" & a & """"))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
@@ -72,6 +75,29 @@ Public Class IdeDeviceJobTests
         Assert.Contains("connection=USB", state)
         Assert.Contains("security=SSL1", state)
         AssertHoldsImage(File.ReadAllBytes(Path.Combine(Folder("isp"), "flash.bin")))
+    End Sub
+
+    <Fact>
+    Public Sub IspShowsWhatBatchispWritesToItsErrorOutput()
+        ' The IDE from a folder of its own whose batchisp writes more to its error output than a
+        ' pipe holds, then fails.
+        Dim program As String = Folder("program")
+        Directory.CreateDirectory(program)
+        Process.Start("cp", "-rs """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".") & """ """ & program & """").WaitForExit()
+        File.Delete(Path.Combine(program, "DeviceJobs.Tests.dll"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DeviceJobs.Tests.dll"), Path.Combine(program, "DeviceJobs.Tests.dll"))
+        Dim batchisp As String = Path.Combine(program, "atmelflip", "batchisp.exe")
+        File.Delete(batchisp)
+        File.WriteAllText(batchisp, "#!/bin/sh" & vbLf & "echo 'Running batchisp'" & vbLf &
+                          "i=0; while [ $i -lt 700 ]; do echo 'ISP Error: ....................................................................................................' >&2; i=$((i+1)); done" & vbLf &
+                          "echo 'Error: the target device does not answer' >&2; exit 1" & vbLf)
+        Process.Start("chmod", "+x """ & batchisp & """").WaitForExit()
+        mProgram = Path.Combine(program, "DeviceJobs.Tests.dll")
+
+        Dim output As String = RunIde(New Dictionary(Of String, String), "isp", "AT89C51RD2", "0")
+
+        Assert.Contains("OUT: Running batchisp", output)
+        Assert.Contains("OUT: Error: the target device does not answer", output)
     End Sub
 
     <Fact>

@@ -228,6 +228,10 @@ Namespace Bridalio.Progstudio
 
                     rProcess.Start()
 
+                    ' The error stream is read in the background, so the tool never blocks on a full
+                    ' error pipe; its text follows the output lines.
+                    Dim rErrors As Threading.Tasks.Task(Of String) = rProcess.StandardError.ReadToEndAsync()
+
                     Dim rStartTime As Date = Now
                     Dim rCurrentLine As String
 
@@ -258,6 +262,8 @@ Namespace Bridalio.Progstudio
                         Lines.Add(rCurrentLine)
                         rCurrentLine = rProcess.StandardOutput.ReadLine()
                     Loop
+
+                    Lines.AddRange(rErrors.Result.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries))
 
                     Dim rDoneOnDelegate As ActionCallback = New ActionCallback(AddressOf OnDone)
 
