@@ -846,12 +846,10 @@ Public Class BxBinaryDocument
 		Public Function CalculateTotalCount(createNewFile As Boolean) As Long
 			Dim output As Long = 0
 
-			Dim newAddress As Long = 0
 			Dim currentDeltaLength As Long
 
 			For Each entry In _upList
 				currentDeltaLength = entry.Delta.Length
-				newAddress += currentDeltaLength
 				output += currentDeltaLength
 			Next
 
@@ -860,12 +858,10 @@ Public Class BxBinaryDocument
 				If createNewFile OrElse entry.Delta.OffsetInFile <> entry.Address Then
 					output += currentDeltaLength
 				End If
-				newAddress += currentDeltaLength
 			Next
 
 			For Each entry In _otherList
 				currentDeltaLength = entry.Delta.Length
-				newAddress += currentDeltaLength
 				output += currentDeltaLength
 			Next
 
