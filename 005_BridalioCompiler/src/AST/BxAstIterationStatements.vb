@@ -153,15 +153,20 @@ Namespace AST
 
           ' Compares the real body size against the form chosen from the estimate. A long exit
           ' that wasn't needed gives a warning. A short exit that cannot reach is an error.
+          ' The exit emitted as 0 at start gets the loop end: the LJMP its offset in the code,
+          ' the short branch diff, counted from start2, the byte after it.
           Dim diff As Integer = definition.MCS51Code.Offset - start2
           If bodySize > SByte.MaxValue Then
             If diff <= SByte.MaxValue Then
               BxCompiler.AddWarning("", Me.mWhileKeyword)
             End If
+            definition.MCS51Code.SetByte(start, CByte(definition.MCS51Code.Offset >> 8))
+            definition.MCS51Code.SetByte(start + 1, CByte(definition.MCS51Code.Offset And &HFF))
           Else
             If diff > SByte.MaxValue Then
               BxCompiler.AddError(BxErrorID.RelativeJmpDestinationIsToFarAway, Me.WhileKeywordToken)
             End If
+            definition.MCS51Code.SetByte(start, CByte(diff And &HFF))
           End If
 
         Else
