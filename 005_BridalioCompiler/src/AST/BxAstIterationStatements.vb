@@ -262,14 +262,18 @@ Namespace AST
           If diff <= SByte.MaxValue Then
             BxCompiler.AddWarning("exppErrorMessageCodeSizeToSmall", Me.mWhileKeyword)
           End If
+          ' The exit LJMP emitted as 0 gets the loop end's offset in the code.
+          definition.MCS51Code.SetByte(offset1, CByte(definition.MCS51Code.Offset >> 8))
+          definition.MCS51Code.SetByte(offset1 + 1, CByte(definition.MCS51Code.Offset And &HFF))
         Else
           ' The exit displacement counts from the byte after the displacement (offset1 + 1) to the
-          ' loop end. Outside -128..127 it is error 114.
+          ' loop end, and is written at offset1. Outside -128..127 it is error 114.
           offset2 = definition.MCS51Code.Offset - (offset1 + 1)
           If offset2 < SByte.MinValue OrElse offset2 > SByte.MaxValue Then
             BxCompiler.Singleton.ErrorList.Add(114, Me.WhileKeywordToken, BxErrorType.Error)
             offset2 = 0
           End If
+          definition.MCS51Code.SetByte(offset1, CByte(offset2))
         End If
 
       Else
