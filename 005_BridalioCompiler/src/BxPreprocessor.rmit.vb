@@ -174,6 +174,7 @@ Partial Friend Class BxPP_RMIT
             Dim current As LinkedListNode(Of BxToken) = argumentLists(0).First
             While current IsNot Nothing AndAlso r
                 If current.Value.ID <> BxTokenID.Whitespace Then r = False
+                current = current.Next
             End While
         End If
         Return r
