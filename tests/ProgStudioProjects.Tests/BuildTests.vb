@@ -313,6 +313,11 @@ Public Class BuildTests
             Assert.Contains("argument: DEBUG" & vbLf & "argument: src2" & vbLf, output)
             Assert.Contains("LINK/LOCATE RUN COMPLETE.  0 WARNING(S),  0 ERROR(S)", output)
             Assert.True(_ide.Ui(Function() Labels(system.Out)).Contains("merged"), output)
+
+            ' Without BL51 the build says so in a message box and ends.
+            File.Delete(Path.Combine(tools, "BL51.EXE"))
+            Dim shown As List(Of String) = AnsweringDialogs(Sub() _ide.Ui(Sub() BuildCommand.GetCommand(studio).Execute()))
+            Assert.NotEmpty(shown)
         Finally
             Settings.ProgStudio.Keil.C51Debug = False
             Settings.ProgStudio.Keil.C51Output = 0

@@ -253,6 +253,7 @@ Public Class Build_KeilC51_System
 
     Catch ex As Exception
       MsgBox(ex.ToString(), MsgBoxStyle.Critical)
+      Return
     End Try
 
     ' The output is read while the linker runs, so it never blocks on a full pipe.
