@@ -284,7 +284,7 @@ Public Class BuildTests
         Settings.ProgStudio.Keil.KeilC51Path = Path.Combine(tools, "C51.exe")
         Settings.ProgStudio.Keil.C51Debug = True
         Settings.ProgStudio.Keil.C51Output = 1
-        Settings.ProgStudio.Assembler.CreateIntelHexOutput = False
+        Settings.ProgStudio.Assembler.CreateIntelHexOutput = True
         Try
             Dim system As Systemnode = OpenProject(True, "Main.c", "void main(void) { }")
             Dim studio As BxProgStudio = _ide.Studio
@@ -293,7 +293,7 @@ Public Class BuildTests
             ' The Keil build runs on the window thread: a linker that hangs is ended, so it runs on.
             Dim finished As New ManualResetEventSlim()
             Dim inTime As Boolean
-            AnsweringDialogs(
+            Dim shown As List(Of String) = AnsweringDialogs(
                 Sub()
                     _ide.Ui(Sub() studio.BeginInvoke(New Action(
                         Sub()
@@ -314,9 +314,10 @@ Public Class BuildTests
             Assert.Contains("LINK/LOCATE RUN COMPLETE.  0 WARNING(S),  0 ERROR(S)", output)
             Assert.True(_ide.Ui(Function() Labels(system.Out)).Contains("merged"), output)
 
-            ' Without BL51 the build says so in a message box and ends.
+            ' objtohex is not on the PATH, and then BL51 is gone: the build says so in a message box and ends.
+            Assert.NotEmpty(shown)
             File.Delete(Path.Combine(tools, "BL51.EXE"))
-            Dim shown As List(Of String) = AnsweringDialogs(Sub() _ide.Ui(Sub() BuildCommand.GetCommand(studio).Execute()))
+            shown = AnsweringDialogs(Sub() _ide.Ui(Sub() BuildCommand.GetCommand(studio).Execute()))
             Assert.NotEmpty(shown)
         Finally
             Settings.ProgStudio.Keil.C51Debug = False

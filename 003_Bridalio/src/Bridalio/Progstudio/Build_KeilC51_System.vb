@@ -273,7 +273,12 @@ Public Class Build_KeilC51_System
         initialStartInfo = New ProcessStartInfo("objtohex.exe", """" & TargetFile & """")
         initialStartInfo.UseShellExecute = False
         initialStartInfo.CreateNoWindow = True
-        process = System.Diagnostics.Process.Start(initialStartInfo)
+        Try
+          process = System.Diagnostics.Process.Start(initialStartInfo)
+        Catch ex As Exception
+          MsgBox(ex.ToString(), MsgBoxStyle.Critical)
+          Return
+        End Try
         process.WaitForExit()
 
         ' The map file is listed only when Intel HEX output is enabled.
